@@ -1,0 +1,7 @@
+Namespace AlnoRen
+Partial Public Class MainForm
+    Inherits Form
+
+End Class
+
+End Namespace
