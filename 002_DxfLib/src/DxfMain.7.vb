@@ -188,11 +188,11 @@ Partial Public Class DxfMain
             Dim att As ArrayList = Nothing
             Dim listAtt As AttributeStructureShort
             attributes = Nothing
-            If _currentValue = StringTable.BT() Then
+            If _currentValue = StringTable.BT_2() Then
                 att = New ArrayList
                 ' ReadAttribute must advance the reader, or this loop never reaches the end
                 ' marker.
-                While _currentValue <> StringTable.BN()
+                While _currentValue <> StringTable.BN_2()
                     listAtt = ReadAttribute()
                     att.Add(listAtt)
                 End While
@@ -210,7 +210,7 @@ Partial Public Class DxfMain
             If BlockAktif = True Then
                 newidins = 0
             End If
-            If CallByName(CallByName(Database, StringTable.BK(), CallType.Get), StringTable.aS(), CallType.Get, blocknametmp) = False Or Left(blocknametmp, 1) = StringTable.Bt() Then
+            If CallByName(CallByName(Database, StringTable.BK(), CallType.Get), StringTable.aS(), CallType.Get, blocknametmp) = False Or Left(blocknametmp, 1) = StringTable.Bt_3() Then
             End If
             ' Only a non-default extrusion moves the base point through the normal matrix. In that
             ' case the X and Z scale signs are also flipped.
@@ -316,7 +316,7 @@ Partial Public Class DxfMain
     Public Sub ReadDimentionStyles()
         ' The style named by StringTable.Bn() supplies every value that the file omits or gives
         ' out of range. Code 340 uses the same name for its fallback text style.
-        Dim dim05 As DimensionStyle = CType(CallByName(CallByName(Database, StringTable.Bu(), CallType.Get), StringTable.aq(), CallType.Get, StringTable.Bn()), DimensionStyle)
+        Dim dim05 As DimensionStyle = CType(CallByName(CallByName(Database, StringTable.Bu_2(), CallType.Get), StringTable.aq(), CallType.Get, StringTable.Bn()), DimensionStyle)
         Dim ds As New DimensionStyle
 
         ds.TextStyle = New TextStylesInfo
@@ -465,11 +465,11 @@ Partial Public Class DxfMain
                     ds.DIMJUST = CInt(_currentValue)
                     readRecord()
                 Case 340
-                    Dim styleObj As Object = CallByName(CallByName(Database, StringTable.BS(), CallType.Get), StringTable.aq(), CallType.Get, StringTable.Bn())
+                    Dim styleObj As Object = CallByName(CallByName(Database, StringTable.BS_2(), CallType.Get), StringTable.aq(), CallType.Get, StringTable.Bn())
                     ' The handle's style replaces the default text style only when this check on
                     ' the trimmed value returns True.
-                    If CBool(CallByName(CallByName(Database, StringTable.BS(), CallType.Get), StringTable.aQ(), CallType.Get, _currentValue.Trim())) Then
-                        styleObj = CallByName(CallByName(Database, StringTable.BS(), CallType.Get), StringTable.aq(), CallType.Get, _currentValue.Trim())
+                    If CBool(CallByName(CallByName(Database, StringTable.BS_2(), CallType.Get), StringTable.aQ_2(), CallType.Get, _currentValue.Trim())) Then
+                        styleObj = CallByName(CallByName(Database, StringTable.BS_2(), CallType.Get), StringTable.aq(), CallType.Get, _currentValue.Trim())
                     End If
                     ds.TextStyle = CType(styleObj, TextStylesInfo)
                     readRecord()
@@ -491,7 +491,7 @@ Partial Public Class DxfMain
         Dim IsFoundStyle As Boolean = False
         ' Names are compared in lower case. A style already present is not added again, but its
         ' arrows are still fetched and redrawn below.
-        For Each Item1 As DimensionStyle In CallByName(Database, StringTable.Bv(), CallType.Get)
+        For Each Item1 As DimensionStyle In CallByName(Database, StringTable.Bv_2(), CallType.Get)
             If Item1.name.ToLower = ds.name.ToLower Then
                 IsFoundStyle = True : Exit For
             End If
@@ -501,7 +501,7 @@ Partial Public Class DxfMain
             ' The arrow blocks are created before the style is added, so they can be looked up by
             ' the style name below.
             DimentionModule.CreateDimArrows(ds.name)
-            CallByName(CallByName(Database, StringTable.Bu(), CallType.Get), StringTable.BW(), CallType.Method, ds, ds.name)
+            CallByName(CallByName(Database, StringTable.Bu_2(), CallType.Get), StringTable.BW_2(), CallType.Method, ds, ds.name)
         End If
         ' All three arrows are looked up with the same key, so the leader arrow and both dimension
         ' arrows get the block stored under this style's name.

@@ -39,7 +39,7 @@ Partial Public Class DxfMain
                     fontName = _currentValue
                     ' The case-insensitive check strips the last four characters, so a
                     ' 10-character name ending in either suffix keeps its first 6.
-                    If LCase(Right(fontName, 4)) = StringTable.BX() Or LCase(Right(fontName, 4)) = StringTable.Bx() Then
+                    If LCase(Right(fontName, 4)) = StringTable.BX_2() Or LCase(Right(fontName, 4)) = StringTable.Bx_3() Then
                         fontName = Left(fontName, Len(fontName) - 4)
                     End If
                     readRecord()
@@ -84,7 +84,7 @@ Partial Public Class DxfMain
         ' The style is saved only when it has both a name and a font.
         If (Not String.IsNullOrEmpty(styleName)) And (Not String.IsNullOrEmpty(fontName)) Then
 
-            If CallByName(Database.CollectionTextStyles, StringTable.aQ(), CallType.Get, styleName) Then
+            If CallByName(Database.CollectionTextStyles, StringTable.aQ_2(), CallType.Get, styleName) Then
 
                 Dim oTextStyleInF As ObjLib.TextStylesInfo = CType(CallByName(Database.CollectionTextStyles, StringTable.aq(), CallType.Get, styleName), ObjLib.TextStylesInfo)
                 With oTextStyleInF
@@ -94,11 +94,11 @@ Partial Public Class DxfMain
                     .FontName = fontName
                     .FontSize = height
                     Select Case fontName
-                        Case StringTable.BY()
+                        Case StringTable.BY_2()
                             fontName = StringTable.Bn()
-                        Case StringTable.By()
+                        Case StringTable.By_3()
                             fontName = StringTable.Bn()
-                        Case StringTable.BZ()
+                        Case StringTable.BZ_4()
                             fontName = StringTable.Bz()
                     End Select
                     ' The default name is looked up as it is; other names get the
@@ -126,9 +126,9 @@ Partial Public Class DxfMain
                     .FontName = fontName
                     .FontSize = height
                     Select Case fontName
-                        Case StringTable.BY()
+                        Case StringTable.BY_2()
                             fontName = StringTable.Bn()
-                        Case StringTable.By()
+                        Case StringTable.By_3()
                             fontName = StringTable.Bn()
                         Case StringTable.bB()
                             fontName = StringTable.Bz()

@@ -10,7 +10,7 @@ Partial Public Class DxfSave2007
     Public Sub dxfsaveEntities_POINT(ByVal file As StreamWriter, ByVal Ent1 As Entity)
 
         ' The common header must reach the stream before the coordinates.
-        dxfSaveEntities_common(file, Ent1, StringTable.Be())
+        dxfSaveEntities_common(file, Ent1, StringTable.Be_2())
 
         Dim ent_pnt1 As PointEnt = Ent1
         Dim Offset_ As Vector = New Vector
@@ -19,16 +19,16 @@ Partial Public Class DxfSave2007
             Offset_ = DocumentContext.ActiveDoc1.OffsetUCS()
         End If
         file.WriteLine(StringTable.eV())
-        file.WriteLine(StringTable.IV())
+        file.WriteLine(StringTable.IV_4())
         file.WriteLine(StringTable.gd())
-        file.WriteLine(Replace((ent_pnt1.X + Offset_.X).ToString, StringTable.af(), StringTable.aF()))
+        file.WriteLine(Replace((ent_pnt1.X + Offset_.X).ToString, StringTable.af_2(), StringTable.aF()))
 
         file.WriteLine(StringTable.GU())
-        file.WriteLine(Replace((ent_pnt1.Y + Offset_.Y).ToString, StringTable.af(), StringTable.aF()))
+        file.WriteLine(Replace((ent_pnt1.Y + Offset_.Y).ToString, StringTable.af_2(), StringTable.aF()))
 
-        file.WriteLine(StringTable.gF())
+        file.WriteLine(StringTable.gF_3())
         ' Z gets no offset; only X and Y are shifted.
-        file.WriteLine(Replace((ent_pnt1.Z).ToString, StringTable.af(), StringTable.aF()))
+        file.WriteLine(Replace((ent_pnt1.Z).ToString, StringTable.af_2(), StringTable.aF()))
 
 
     End Sub
@@ -48,14 +48,14 @@ Partial Public Class DxfSave2007
             file.WriteLine(Version)
         End If
         file.WriteLine(StringTable.eV())
-        file.WriteLine(StringTable.Gu())
+        file.WriteLine(StringTable.Gu_2())
         file.WriteLine(StringTable.FH())
         file.WriteLine(Ent1._Layer.Name)
 
         file.WriteLine(StringTable.ga())           'color code
         file.WriteLine(Ent1._Color.Index.ToString)
 
-        file.WriteLine(StringTable.GK())           'linetype
+        file.WriteLine(StringTable.GK_2())           'linetype
         file.WriteLine(Ent1.MyLineType.name)
 
         file.WriteLine(StringTable.dK())

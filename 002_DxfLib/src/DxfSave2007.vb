@@ -53,7 +53,7 @@ Partial Public Class DxfSave2007
     ''' </summary>
     Public Sub WriteEof(ByVal file As System.IO.StreamWriter)
         file.WriteLine(CadTools.StringTable.aM())
-        file.WriteLine(CadTools.StringTable.bb())
+        file.WriteLine(CadTools.StringTable.bb_2())
     End Sub
     ''' <summary>
     ''' Writes the same fixed lines on every call. It reads no field and nothing from the drawing,
@@ -71,12 +71,12 @@ Partial Public Class DxfSave2007
         ' Three fixed pairs come before the repeated block. The third has the same first line as
         ' the repeats (be) but ends with bF instead of bf, so it must not be merged into the
         ' repeated run.
-        file.WriteLine(CadTools.StringTable.bc())
+        file.WriteLine(CadTools.StringTable.bc_2())
         file.WriteLine(CadTools.StringTable.bD())
-        file.WriteLine(CadTools.StringTable.bd())
-        file.WriteLine(CadTools.StringTable.bE())
+        file.WriteLine(CadTools.StringTable.bd_2())
+        file.WriteLine(CadTools.StringTable.bE_3())
         file.WriteLine(CadTools.StringTable.be())
-        file.WriteLine(CadTools.StringTable.bF())
+        file.WriteLine(CadTools.StringTable.bF_2())
         ' From here the be/bf pair repeats 184 times without change. Edit it only in whole pairs:
         ' one extra or missing line would shift every later line of the file into the wrong
         ' code/value position. Reordering be and bf inside a pair has the same effect.

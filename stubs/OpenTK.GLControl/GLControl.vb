@@ -14,6 +14,7 @@ Public Class GLControl
     Private Declare Sub glXSwapBuffers Lib "libGL.so.1" (dpy As IntPtr, drawable As IntPtr)
     Private Declare Sub glXDestroyContext Lib "libGL.so.1" (dpy As IntPtr, ctx As IntPtr)
     Private Declare Function glXGetCurrentContext Lib "libGL.so.1" () As IntPtr
+    Private Declare Function glXGetCurrentDrawable Lib "libGL.so.1" () As IntPtr
     Private Declare Function glXGetProcAddressARB Lib "libGL.so.1" (name As String) As IntPtr
     Private Declare Function XCreateColormap Lib "libX11.so.6" (dpy As IntPtr, w As IntPtr, visual As IntPtr, alloc As Integer) As IntPtr
     Private Declare Function XFree Lib "libX11.so.6" (data As IntPtr) As Integer
@@ -74,11 +75,13 @@ Public Class GLControl
         MyBase.OnHandleDestroyed(e)
     End Sub
 
-    ' A context that stays current keeps the old window size; binding it anew makes the driver read the new one.
+    ' Mesa's software GLX reads the window size again only after a swap; without it the first frame after a resize keeps the old size.
     Protected Overrides Sub OnResize(e As EventArgs)
-        If ctx <> IntPtr.Zero AndAlso glXGetCurrentContext() = ctx Then
-            glXMakeCurrent(display, IntPtr.Zero, IntPtr.Zero)
+        If ctx <> IntPtr.Zero Then
+            Dim prevCtx = glXGetCurrentContext(), prevDrawable = glXGetCurrentDrawable()
             MakeCurrent()
+            glXSwapBuffers(display, Handle)
+            If prevCtx <> ctx Then glXMakeCurrent(display, prevDrawable, prevCtx)
         End If
         MyBase.OnResize(e)
     End Sub

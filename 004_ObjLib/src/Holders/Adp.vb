@@ -145,7 +145,7 @@ Namespace Global.ada
         Public Shared ReadOnly Property [hj_2] As String = "VPORT"
         Public Shared ReadOnly Property [Hk] As String = "ENDSEC"
         Public Shared ReadOnly Property [hk_2] As String = "AcDbSymbolTableRecord"
-        Public Shared ReadOnly Property [HK_3] As String = "msgBinaryDxfNotSupported"
+        Public Shared ReadOnly Property [HK_3] As String = "ERROR_IS_BINARY"
         Public Shared ReadOnly Property [hK_4] As String = "*Model_Space"
         Public Shared ReadOnly Property [HL] As String = "SECTION"
         Public Shared ReadOnly Property [Hl_2] As String = "HEADER"

@@ -136,6 +136,18 @@ Partial Public Class AciColor
         Return DirectCast(MemberwiseClone(), AciColor)
     End Function
 
+    ''' <summary>System.Drawing.Color.Black; entity code reaches it as Color.Black through its Color property.</summary>
+    Public Shared ReadOnly Property Black As Color
+        Get
+            Return Color.Black
+        End Get
+    End Property
+
+    ''' <summary>System.Drawing.Color.FromArgb; entity code reaches it as Color.FromArgb through its Color property.</summary>
+    Public Shared Function FromArgb(ByVal r As Integer, ByVal g As Integer, ByVal b As Integer) As Color
+        Return Color.FromArgb(r, g, b)
+    End Function
+
     Public Function ToColor() As Color
         Return Color.FromArgb(R, G, B)
     End Function

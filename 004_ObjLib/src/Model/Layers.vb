@@ -20,6 +20,9 @@ Public Class Layers
     Public Handle As IntPtr
     Public CollectionEntities As New List(Of IntPtr)
 
+    ''' <summary>Names the default dimension styles, the oblique-tick arrow block and the layer of the arrow blocks are made with.</summary>
+    Public Const Standard As String = "Standard", HighLevel As String = "ISO-25", Hidden As String = "_Oblique", Dimension As String = "0"
+
     Public Sub New()
     End Sub
 

@@ -1,0 +1,92 @@
+Namespace Global.App.Strings
+    ''' <summary>Strings of the PDF export: scale words, control names and labels of MySaveDialogControl, member
+    ''' names reached late-bound on the drawing, font, hatch pattern and glyph style names.</summary>
+    Public NotInheritable Class StringTable
+        Public Shared ReadOnly Property GetString2 As String = ""
+        Public Shared ReadOnly Property GetString3 As String = "0"
+        Public Shared ReadOnly Property GetString4 As String = "1:1"
+        Public Shared ReadOnly Property GetString5 As String = ":"
+        ''' <summary>Key of the Language resources (Class1.GetStr) for a scale that is not a number or a ratio.</summary>
+        Public Shared ReadOnly Property GetString6 As String = "PdfScaleInvalid"
+        Public Shared ReadOnly Property GetString7 As String = "= "
+        Public Shared ReadOnly Property GetString8 As String = "."
+        ''' <summary>The decimal separator Double.Parse expects in the current culture.</summary>
+        Public Shared ReadOnly Property GetString9 As String
+            Get
+                Return Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+            End Get
+        End Property
+        Public Shared ReadOnly Property GetString10 As String = " pt"
+        Public Shared ReadOnly Property GetString11 As String = "Error"
+        Public Shared ReadOnly Property GetString12 As String = "The file could not be written: "
+        Public Shared ReadOnly Property GetString13 As String = "Save PDF"
+        Public Shared ReadOnly Property GetString14 As String = "Choose the paper, the orientation, the area to print (the display or a window picked in the drawing) and the scale, then the file name."
+        Public Shared ReadOnly Property GetString15 As String = "CheckBoxForceAllColorToBlack"
+        Public Shared ReadOnly Property GetString16 As String = "Print all colours black"
+        Public Shared ReadOnly Property GetString17 As String = "Button3.Image"
+        Public Shared ReadOnly Property GetString18 As String = "Button3"
+        Public Shared ReadOnly Property GetString19 As String = "Page setup"
+        Public Shared ReadOnly Property GetString20 As String = "Microsoft Sans Serif"
+        Public Shared ReadOnly Property GetString21 As String = "GroupBoxPrintArea"
+        Public Shared ReadOnly Property GetString22 As String = "Area to print"
+        Public Shared ReadOnly Property GetString23 As String = "ButtonPick"
+        Public Shared ReadOnly Property GetString24 As String = "Pick window <"
+        Public Shared ReadOnly Property GetString25 As String = "RadioButtonWindow"
+        Public Shared ReadOnly Property GetString26 As String = "Window"
+        Public Shared ReadOnly Property GetString27 As String = "RadioButtonDisplay"
+        Public Shared ReadOnly Property GetString28 As String = "Display"
+        Public Shared ReadOnly Property GetString29 As String = "ComboBox1"
+        Public Shared ReadOnly Property GetString30 As String = "Label1"
+        Public Shared ReadOnly Property GetString31 As String = "Paper:"
+        Public Shared ReadOnly Property GetString32 As String = "RadioButton1"
+        Public Shared ReadOnly Property GetString33 As String = "Portrait"
+        Public Shared ReadOnly Property GetString34 As String = "RadioButton2"
+        Public Shared ReadOnly Property GetString35 As String = "Landscape"
+        Public Shared ReadOnly Property GetString36 As String = "PictureBox1"
+        Public Shared ReadOnly Property GetString37 As String = "GroupBox1"
+        Public Shared ReadOnly Property GetString38 As String = "Orientation"
+        Public Shared ReadOnly Property GetString39 As String = "Panel1"
+        Public Shared ReadOnly Property GetString40 As String = "GroupBoxPrintScale"
+        Public Shared ReadOnly Property GetString41 As String = "Scale"
+        Public Shared ReadOnly Property GetString42 As String = "Label13"
+        Public Shared ReadOnly Property GetString43 As String = "= 1 pt"
+        Public Shared ReadOnly Property GetString44 As String = "Label1DrawingUnit"
+        Public Shared ReadOnly Property GetString45 As String = "1 drawing unit"
+        Public Shared ReadOnly Property GetString46 As String = "CheckBoxFitToPaper"
+        Public Shared ReadOnly Property GetString47 As String = "Fit to paper"
+        Public Shared ReadOnly Property GetString48 As String = "1:2"
+        Public Shared ReadOnly Property GetString49 As String = "1:4"
+        Public Shared ReadOnly Property GetString50 As String = "1:5"
+        Public Shared ReadOnly Property GetString51 As String = "1:8"
+        Public Shared ReadOnly Property GetString52 As String = "1:10"
+        Public Shared ReadOnly Property GetString53 As String = "1:16"
+        Public Shared ReadOnly Property GetString54 As String = "1:20"
+        Public Shared ReadOnly Property GetString55 As String = "1:30"
+        Public Shared ReadOnly Property GetString56 As String = "1:40"
+        Public Shared ReadOnly Property GetString57 As String = "1:50"
+        Public Shared ReadOnly Property GetString58 As String = "1:100"
+        Public Shared ReadOnly Property GetString59 As String = "2:1"
+        Public Shared ReadOnly Property GetString60 As String = "4:1"
+        Public Shared ReadOnly Property GetString61 As String = "ComboBox2"
+        Public Shared ReadOnly Property GetString62 As String = "CheckBoxScaleLineWeight"
+        Public Shared ReadOnly Property GetString63 As String = "Scale lineweights"
+        Public Shared ReadOnly Property GetString64 As String = "Label10"
+        Public Shared ReadOnly Property GetString65 As String = "Scale:"
+        Public Shared ReadOnly Property GetString66 As String = "MySaveDialogControl"
+        ''' <summary>Method of the drawing (AlnoRen.Form1) giving the world corners of its view, top left and bottom right.</summary>
+        Public Shared ReadOnly Property GetString67 As String = "getScreenRect"
+        ''' <summary>Method of the drawing that starts a command by its word, and the word of the PDF window pick (drawing mode 9002).</summary>
+        Public Shared ReadOnly Property GetString68 As String = "MyKomutIsle"
+        Public Shared ReadOnly Property GetString69 As String = "PDFWINDOW"
+        Public Shared ReadOnly Property GetString81 As String = "Arial"
+        Public Shared ReadOnly Property GetString82 As String = "ANSI31"
+        Public Shared ReadOnly Property GetString83 As String = "SOLID"
+        Public Shared ReadOnly Property GetString84 As String = "Solid"
+        ''' <summary>Name of the standard single-stroke font in FontCollections.</summary>
+        Public Shared ReadOnly Property GetString95 As String = "txt"
+        ''' <summary>Glyph key prefixes of a font's bold italic, bold and italic styles.</summary>
+        Public Shared ReadOnly Property GetString103 As String = "P"
+        Public Shared ReadOnly Property GetString104 As String = "B"
+        Public Shared ReadOnly Property GetString105 As String = "I"
+    End Class
+End Namespace
