@@ -308,7 +308,7 @@ Partial Public Class DxfMain
                     readRecord()
                     newHeaderVariables.CMLStyle = _currentValue
 
-                Case ObjLib.DocumentContext.DimStyleAction
+                Case ObjLib.DocumentContext.DimStyleAction_2
 
                     ' read next line for value
                     readRecord()
@@ -534,7 +534,7 @@ Partial Public Class DxfMain
                             Loop
 
                             ' section getirir. eof bulana kadar tabloyu okur.
-                        Case ObjLib.DocumentContext.dimstyleAction
+                        Case ObjLib.DocumentContext.dimstyleAction_2
                             ReadDimentionStyles()
 
                         Case ObjLib.DocumentContext.ltypeAction

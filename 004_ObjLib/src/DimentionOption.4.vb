@@ -21,11 +21,11 @@ Partial Public Class DimentionOption
             Case ada.adp.Fq
                 arv.DimArrow1 = ActiveDoc1.EB.Dt(ada.adp.HF & arv.name)
             Case ada.adp.FR
-                arv.DimArrow1 = ActiveDoc1.EB.Dt(ada.adp.Hf & arv.name)
+                arv.DimArrow1 = ActiveDoc1.EB.Dt(ada.adp.Hf_2 & arv.name)
             Case ada.adp.FS
                 arv.DimArrow1 = ActiveDoc1.EB.Dt(ada.adp.HG & arv.name)
-            Case ada.adp.Fs
-                arv.DimArrow1 = ActiveDoc1.EB.Dt(ada.adp.Hg & arv.name)
+            Case ada.adp.Fs_2
+                arv.DimArrow1 = ActiveDoc1.EB.Dt(ada.adp.Hg_2 & arv.name)
         End Select
 
         dimlistUpdate(arv)
@@ -43,11 +43,11 @@ Partial Public Class DimentionOption
             Case ada.adp.Fq
                 arv.DimArrow2 = ActiveDoc1.EB.Dt(ada.adp.HF & arv.name)
             Case ada.adp.FR
-                arv.DimArrow2 = ActiveDoc1.EB.Dt(ada.adp.Hf & arv.name)
+                arv.DimArrow2 = ActiveDoc1.EB.Dt(ada.adp.Hf_2 & arv.name)
             Case ada.adp.FS
                 arv.DimArrow2 = ActiveDoc1.EB.Dt(ada.adp.HG & arv.name)
-            Case ada.adp.Fs
-                arv.DimArrow2 = ActiveDoc1.EB.Dt(ada.adp.Hg & arv.name)
+            Case ada.adp.Fs_2
+                arv.DimArrow2 = ActiveDoc1.EB.Dt(ada.adp.Hg_2 & arv.name)
         End Select
         dimlistUpdate(arv)
 
@@ -242,16 +242,16 @@ Partial Public Class DimentionOption
             Case 0
                 deger = ada.adp.CK
             Case 1
-                deger = ada.adp.Ck
+                deger = ada.adp.Ck_2
             Case 2 : deger = ada.adp.Ha
             Case 3 : deger = ada.adp.HB
-            Case 4 : deger = ada.adp.Hb
+            Case 4 : deger = ada.adp.Hb_2
             Case 5 : deger = ada.adp.HC
-            Case 6 : deger = ada.adp.Hc
+            Case 6 : deger = ada.adp.Hc_2
             Case 7 : deger = ada.adp.HD
-            Case 8 : deger = ada.adp.Hd
+            Case 8 : deger = ada.adp.Hd_2
             Case 9 : deger = ada.adp.HE
-            Case 10 : deger = ada.adp.He
+            Case 10 : deger = ada.adp.He_2
         End Select
 
         fnt = New Font(fmly, fontHeight, sty)

@@ -462,7 +462,7 @@ Public Class ENH_profil
             For i As Integer = 0 To YeniPt.Count - 1
 
                 Dim Yazi As Object = ActiveDoc1.AddText
-                CallByName(Yazi, ada.adp.abG, CallType.Let, New Vector(YeniPt(i).X + 1 * CallByName(CallByName(ActiveDoc1.HEC, ada.adp.BK, CallType.Get), ada.adp.Bk, CallType.Get).X, YeniPt(i).Y, 0))
+                CallByName(Yazi, ada.adp.abG, CallType.Let, New Vector(YeniPt(i).X + 1 * CallByName(CallByName(ActiveDoc1.HEC, ada.adp.BK, CallType.Get), ada.adp.Bk_2, CallType.Get).X, YeniPt(i).Y, 0))
                 Yazi.AlignmentPoint = 7
                 Yazi.Text = i
                 Yazi.Add()
@@ -550,7 +550,7 @@ Public Class ENH_profil
                             Tablo = ActiveDoc1.AddText
                             CallByName(Tablo, ada.adp.abG, CallType.Let, New Vector(BastanMesafeler(pindex) * YatayOlcek - 60, 43, 0))
                             Tablo.AlignmentPoint = 3
-                            Tablo.Text = ada.adp.abi
+                            Tablo.Text = ada.adp.abi_2
                             Tablo = Nothing
                             ActiveDoc1.AddText.Add()
 
@@ -564,14 +564,14 @@ Public Class ENH_profil
                             Tablo = ActiveDoc1.AddText
                             CallByName(Tablo, ada.adp.abG, CallType.Let, New Vector(BastanMesafeler(pindex) * YatayOlcek - 60, 31, 0))
                             Tablo.AlignmentPoint = 3
-                            Tablo.Text = ada.adp.abj
+                            Tablo.Text = ada.adp.abj_2
                             Tablo = Nothing
                             ActiveDoc1.AddText.Add()
 
                             Tablo = ActiveDoc1.AddText
                             CallByName(Tablo, ada.adp.abG, CallType.Let, New Vector(BastanMesafeler(pindex) * YatayOlcek - 60, 25, 0))
                             Tablo.AlignmentPoint = 3
-                            Tablo.Text = ada.adp.abK
+                            Tablo.Text = ada.adp.abK_2
                             Tablo = Nothing
                             ActiveDoc1.AddText.Add()
 
@@ -613,31 +613,31 @@ Public Class ENH_profil
                         Tablo.AlignmentPoint = 3
                         Select Case j
                             Case 1
-                                Tablo.Text = ada.adp.abl
+                                Tablo.Text = ada.adp.abl_2
                                 Tablo.Add()
                             Case 2
                                 Tablo.Text = ada.adp.abM
                                 Tablo.Add()
                             Case 3
-                                Tablo.Text = ada.adp.abm
+                                Tablo.Text = ada.adp.abm_2
                                 Tablo.Add()
                             Case 4
                                 Tablo.Text = ada.adp.abN
                                 Tablo.Add()
                             Case 5
-                                Tablo.Text = ada.adp.abn
+                                Tablo.Text = ada.adp.abn_2
                                 Tablo.Add()
                             Case 6
                                 Tablo.Text = ada.adp.abO
                                 Tablo.Add()
                             Case 7
-                                Tablo.Text = ada.adp.abo
+                                Tablo.Text = ada.adp.abo_2
                                 Tablo.Add()
                             Case 8
                                 Tablo.Text = ada.adp.abP
                                 Tablo.Add()
                             Case 9
-                                Tablo.Text = ada.adp.abp
+                                Tablo.Text = ada.adp.abp_2
                                 Tablo.Add()
                             Case 10
                                 Tablo.Text = ada.adp.abQ
@@ -660,7 +660,7 @@ Public Class ENH_profil
                         Tablo.Position = New Vector(BastanMesafeler(i) * YatayOlcek, -j * 10 + 3.75, 0)
                         Tablo.Text = ada.adp.abR & i
                         If i = 1 Then
-                            Tablo.Text = ada.adp.abr
+                            Tablo.Text = ada.adp.abr_2
                             Tablo.Position = New Vector(BastanMesafeler(i - 1) * YatayOlcek + 2, -j * 10 + 3.75, 0)
                         End If
                         ' A label equal to ada.adp.BF is not added.

@@ -231,8 +231,8 @@ Public Class Enhsablon
                 a2.Pruz(1) = 0.285
                 a2.Pruz(2) = 0.192
 
-            Case ada.adp.aBu
-                a2.Name = ada.adp.aBu
+            Case ada.adp.aBu_2
+                a2.Name = ada.adp.aBu_2
                 a2.D = 10.11 'iletken çapı (mm)
                 a2.S = 62.38 'iletken kesiti (mm2)
                 a2.IEi = 6500 'initial =baslangic Modülü
@@ -278,8 +278,8 @@ Public Class Enhsablon
                 a2.Pruz(1) = 0.6232
                 a2.Pruz(2) = 0.4637
 
-            Case ada.adp.aBv
-                a2.Name = ada.adp.aBv
+            Case ada.adp.aBv_2
+                a2.Name = ada.adp.aBv_2
                 a2.D = 16.28 'iletken çapı (mm)
                 a2.S = 157.2 'iletken kesiti (mm2)
                 a2.IEi = 6200 'initial =baslangic Modülü
@@ -301,8 +301,8 @@ Public Class Enhsablon
                 a2.Pruz(1) = 0.8138
                 a2.Pruz(2) = 0.6548
 
-            Case ada.adp.aBW
-                a2.Name = ada.adp.aBW
+            Case ada.adp.aBW_2
+                a2.Name = ada.adp.aBW_2
                 a2.D = 21.8 'iletken çapı (mm)
                 a2.S = 281.1 'iletken kesiti (mm2)
                 a2.IEi = 6200 'initial =baslangic Modülü
@@ -543,7 +543,7 @@ Public Class Enhsablon
     ''' 100 and Tn = 250 give 2.5.
     ''' </summary>
     Public Function Fn(ByVal Tn As Double, ByVal Pn As Double, ByVal ar As Double) As Double
-        Fn = Format(Pn * ar ^ 2 / 8 / Tn, ada.adp.aBX)
+        Fn = Format(Pn * ar ^ 2 / 8 / Tn, ada.adp.aBX_3)
     End Function
     ''' <summary>
     ''' Same formula with the span fixed at 100 (a² = 10000), so Pn = 0.5 and Tn = 250 give 2.5.
@@ -591,7 +591,7 @@ Public Class Enhsablon
             Tn = 2 * Math.Sqrt(-(p / 3)) * Math.Cos(fi) - Ka / 3
         End If
         ' The result is rounded by the ada.adp.aBX pattern.
-        Tn = Format(Tn, ada.adp.aBX)
+        Tn = Format(Tn, ada.adp.aBX_3)
     End Function
     ''' <summary>
     ''' Inverts the sag formula, a = √(8·T·f/P), with the allowable sag f derived from the clearance

@@ -72,13 +72,13 @@ Public Class GroupBoxYeni
         Dim TextColor As Color = Color.Blue
         Dim Expand As String = ada.adp.BF()
         If _MyOpen = False Then
-            Expand = ada.adp.Bf()
+            Expand = ada.adp.Bf_2()
         Else
             Expand = ada.adp.BG()
             FStyle = FontStyle.Bold
             TextColor = Color.Black
         End If
-        Dim aFont As New Font(New FontFamily(ada.adp.Bg()), 9, FStyle)
+        Dim aFont As New Font(New FontFamily(ada.adp.Bg_2()), 9, FStyle)
         e.Graphics.FillRectangle(New SolidBrush(Color.Gray), rect)
         ' draw caption
         e.Graphics.DrawString(Expand & CaptionYeni, aFont, New SolidBrush(TextColor), rect)

@@ -417,7 +417,7 @@ Public Class Hatch
                     End If
                 Next
             ElseIf segType = 4 Then '' circle
-                startCircle.Center = CallByName(seg.Obje, ada.adp.abs(), CallType.Get)
+                startCircle.Center = CallByName(seg.Obje, ada.adp.abs_2(), CallType.Get)
                 startCircle._radius = CallByName(seg.Obje, ada.adp.wj(), CallType.Get)
                 Dim intpt1, intpt2 As Vector
                 If CadTools.KenarKesisimi(cizgNok_Start, cizgNok_end, startCircle, intpt1, intpt2) Then
@@ -436,10 +436,10 @@ Public Class Hatch
                 End If
 
             ElseIf segType = 44 Then '' Arc ise
-                startArc.Center = CallByName(seg.Obje, ada.adp.abs(), CallType.Get)
+                startArc.Center = CallByName(seg.Obje, ada.adp.abs_2(), CallType.Get)
                 startArc._Radius = CallByName(seg.Obje, ada.adp.wj(), CallType.Get)
                 startArc._StartAngle = CallByName(seg.Obje, ada.adp.abT(), CallType.Get)
-                startArc._EndAngle = CallByName(seg.Obje, ada.adp.abt(), CallType.Get)
+                startArc._EndAngle = CallByName(seg.Obje, ada.adp.abt_2(), CallType.Get)
                 Dim intpt1, intpt2 As Vector
                 If CadTools.KenarKesisimi(cizgNok_Start, cizgNok_end, startArc, intpt1, intpt2) Then
                     Dim arcstart = startArc._StartAngle
@@ -595,7 +595,7 @@ Public Class Hatch
                     End If
                 Next
             ElseIf segType = 4 Then '' circle
-                startCircle.Center = CallByName(seg.Obje, ada.adp.abs(), CallType.Get)
+                startCircle.Center = CallByName(seg.Obje, ada.adp.abs_2(), CallType.Get)
                 startCircle._radius = CallByName(seg.Obje, ada.adp.wj(), CallType.Get)
                 Dim intpt1, intpt2 As Vector
                 If CadTools.KenarKesisimi(cizgNok_Start, cizgNok_end, startCircle, intpt1, intpt2) Then
@@ -614,10 +614,10 @@ Public Class Hatch
                 End If
 
             ElseIf segType = 44 Then '' Arc ise
-                startArc.Center = CallByName(seg.Obje, ada.adp.abs(), CallType.Get)
+                startArc.Center = CallByName(seg.Obje, ada.adp.abs_2(), CallType.Get)
                 startArc._Radius = CallByName(seg.Obje, ada.adp.wj(), CallType.Get)
                 startArc._StartAngle = CallByName(seg.Obje, ada.adp.abT(), CallType.Get)
-                startArc._EndAngle = CallByName(seg.Obje, ada.adp.abt(), CallType.Get)
+                startArc._EndAngle = CallByName(seg.Obje, ada.adp.abt_2(), CallType.Get)
                 Dim intpt1, intpt2 As Vector
                 If CadTools.KenarKesisimi(cizgNok_Start, cizgNok_end, startArc, intpt1, intpt2) Then
                     Dim arcstart = startArc._StartAngle
@@ -727,8 +727,8 @@ Public Class Hatch
 
                     Next
                     If esitmi1 = False Then
-                        Dim p11 As New PointF(CallByName(p1, ada.adp.[If](), CallType.Get) * scale1.X - panpt.X, CallByName(p1, ada.adp.wJ(), CallType.Get) * scale1.Y - panpt.Y)
-                        Dim p22 As New PointF(CallByName(p2, ada.adp.[If](), CallType.Get) * scale1.X - panpt.X, CallByName(p2, ada.adp.wJ(), CallType.Get) * scale1.Y - panpt.Y)
+                        Dim p11 As New PointF(CallByName(p1, ada.adp.[If](), CallType.Get) * scale1.X - panpt.X, CallByName(p1, ada.adp.wJ_2(), CallType.Get) * scale1.Y - panpt.Y)
+                        Dim p22 As New PointF(CallByName(p2, ada.adp.[If](), CallType.Get) * scale1.X - panpt.X, CallByName(p2, ada.adp.wJ_2(), CallType.Get) * scale1.Y - panpt.Y)
 
                         gr.DrawLine(pen1, p11.X, -p11.Y, p22.X, -p22.Y)
 
@@ -809,7 +809,7 @@ Public Class Hatch
                 Next
             ElseIf segType = 4 Then '' circle
 
-                startCircle.Center = CallByName(seg.Obje, ada.adp.abs(), CallType.Get)
+                startCircle.Center = CallByName(seg.Obje, ada.adp.abs_2(), CallType.Get)
                 startCircle._radius = CallByName(seg.Obje, ada.adp.wj(), CallType.Get)
 
                 Dim intpt1, intpt2 As Vector
@@ -830,10 +830,10 @@ Public Class Hatch
                 End If
 
             ElseIf segType = 44 Then '' Arc ise
-                startArc.Center = CallByName(seg.Obje, ada.adp.abs(), CallType.Get)
+                startArc.Center = CallByName(seg.Obje, ada.adp.abs_2(), CallType.Get)
                 startArc._Radius = CallByName(seg.Obje, ada.adp.wj(), CallType.Get)
                 startArc._StartAngle = CallByName(seg.Obje, ada.adp.abT(), CallType.Get)
-                startArc._EndAngle = CallByName(seg.Obje, ada.adp.abt(), CallType.Get)
+                startArc._EndAngle = CallByName(seg.Obje, ada.adp.abt_2(), CallType.Get)
 
 
                 Dim intpt1, intpt2 As New Vector
@@ -1266,14 +1266,14 @@ ayni1:  Dim kullanildi As Boolean
 
 
             Dim ref As New Vector(1, 0, 0)
-            Dim vecrt As Vector = CallByName(seg1.points.Item(1) - CallByName(arc2, ada.adp.kI(), CallType.Get), ada.adp.abv(), CallType.Get)
+            Dim vecrt As Vector = CallByName(seg1.points.Item(1) - CallByName(arc2, ada.adp.kI(), CallType.Get), ada.adp.abv_3(), CallType.Get)
             ''Burada eklendi ark ve circle için x kadar ve y kadra z yokmiş nedense
             '' hata tespit edildiğinde ekleniyor.
 
             BaslangicAngle = Class1.GetAngle(ref, vecrt) * Math.PI / 180
 
             ''test için yapılan kısım. - eklendi.
-            Dim vecrt2 As Vector = CallByName(seg1.points.Item(seg1.points.Count) - CallByName(arc2, ada.adp.kI(), CallType.Get), ada.adp.abv(), CallType.Get)
+            Dim vecrt2 As Vector = CallByName(seg1.points.Item(seg1.points.Count) - CallByName(arc2, ada.adp.kI(), CallType.Get), ada.adp.abv_3(), CallType.Get)
             BitisAngle = Class1.GetAngle(ref, vecrt2) * Math.PI / 180
 
             ' An arc segment whose ends meet is sampled as a full turn.
@@ -1301,7 +1301,7 @@ ayni1:  Dim kullanildi As Boolean
             ' never overshoots the arc end.
             For aci1 As Double = BaslangicAngle To (BitisAngle - aralik) Step aralik
                 cx = CallByName(center1, ada.adp.[If](), CallType.Get) + Radius1 * Math.Cos(aci1)
-                cy = CallByName(center1, ada.adp.wJ(), CallType.Get) + Radius1 * Math.Sin(aci1)
+                cy = CallByName(center1, ada.adp.wJ_2(), CallType.Get) + Radius1 * Math.Sin(aci1)
                 yeniNokta.X = cx
                 yeniNokta.Y = cy
 
@@ -1310,7 +1310,7 @@ ayni1:  Dim kullanildi As Boolean
             Next
 
             cx = CallByName(center1, ada.adp.[If](), CallType.Get) + Radius1 * Math.Cos(BitisAngle)
-            cy = CallByName(center1, ada.adp.wJ(), CallType.Get) + Radius1 * Math.Sin(BitisAngle)
+            cy = CallByName(center1, ada.adp.wJ_2(), CallType.Get) + Radius1 * Math.Sin(BitisAngle)
             yeniNokta.X = cx
             yeniNokta.Y = cy
             points3.Add(yeniNokta)
@@ -1635,7 +1635,7 @@ ayni1:  Dim kullanildi As Boolean
         End If
 
 
-        If _PatternName = ada.adp.XU() Or _PatternName = ada.adp.abx() Then
+        If _PatternName = ada.adp.XU() Or _PatternName = ada.adp.abx_2() Then
             draw4_print(scaleprint, panpt, gr, pen1)
 
             ' ResetTransform also clears any transform the caller had set on gr.
@@ -1842,7 +1842,7 @@ ayni1:  Dim kullanildi As Boolean
         End If
         colorActivedrawingcoloralpha = 1
         If _PatternName = ada.adp.abY() Then
-            _PatternName = ada.adp.aby()
+            _PatternName = ada.adp.aby_2()
 
         End If
         ' An unknown pattern name is replaced by the default from ada.adp.abX(), so
@@ -2043,7 +2043,7 @@ ayni1:  Dim kullanildi As Boolean
         End If
         Dim scale1 As Double = HatchScale
         If _PatternName = ada.adp.abY() Then
-            _PatternName = ada.adp.aby()
+            _PatternName = ada.adp.aby_2()
         End If
 
         If HatchPatternsCollection.Contains(_PatternName) = False Then
@@ -2051,7 +2051,7 @@ ayni1:  Dim kullanildi As Boolean
         End If
 
 
-        If _PatternName = ada.adp.XU() Or _PatternName = ada.adp.abx() Then
+        If _PatternName = ada.adp.XU() Or _PatternName = ada.adp.abx_2() Then
             draw4()
 
             Exit Sub
@@ -2171,7 +2171,7 @@ atla1:
             _PatternName = ada.adp.abX()
         End If
 
-        If _PatternName = ada.adp.XU() Or _PatternName = ada.adp.abx() Then
+        If _PatternName = ada.adp.XU() Or _PatternName = ada.adp.abx_2() Then
 
             Exit Sub
         End If

@@ -63,7 +63,7 @@ Partial Class KapiPencere
         Me.Label1.Name = ada.adp.CT()
         Me.Label1.Size = New System.Drawing.Size(17, 13)
         Me.Label1.TabIndex = 2
-        Me.Label1.Text = ada.adp.ch()
+        Me.Label1.Text = ada.adp.ch_2()
         '
         'TextBox1
         '
@@ -88,7 +88,7 @@ Partial Class KapiPencere
         Me.Label2.Name = ada.adp.CV()
         Me.Label2.Size = New System.Drawing.Size(38, 13)
         Me.Label2.TabIndex = 4
-        Me.Label2.Text = ada.adp.Qj()
+        Me.Label2.Text = ada.adp.Qj_2()
         '
         'TextBox3
         '
@@ -105,7 +105,7 @@ Partial Class KapiPencere
         Me.Label3.Name = ada.adp.CW()
         Me.Label3.Size = New System.Drawing.Size(41, 13)
         Me.Label3.TabIndex = 6
-        Me.Label3.Text = ada.adp.QK()
+        Me.Label3.Text = ada.adp.QK_2()
         '
         'Button1
         '

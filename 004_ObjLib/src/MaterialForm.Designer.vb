@@ -59,7 +59,7 @@ Partial Class MaterialForm
         Me.Cancel_Button.Anchor = System.Windows.Forms.AnchorStyles.None
         Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Cancel_Button.Location = New System.Drawing.Point(76, 3)
-        Me.Cancel_Button.Name = ada.adp.Qm()
+        Me.Cancel_Button.Name = ada.adp.Qm_2()
         Me.Cancel_Button.Size = New System.Drawing.Size(67, 23)
         Me.Cancel_Button.TabIndex = 1
         Me.Cancel_Button.Text = ada.adp.Dg()
@@ -67,7 +67,7 @@ Partial Class MaterialForm
         'PropertyGrid1
         '
         Me.PropertyGrid1.Location = New System.Drawing.Point(260, 19)
-        Me.PropertyGrid1.Name = ada.adp.QN()
+        Me.PropertyGrid1.Name = ada.adp.QN_2()
         Me.PropertyGrid1.Size = New System.Drawing.Size(270, 342)
         Me.PropertyGrid1.TabIndex = 1
         '

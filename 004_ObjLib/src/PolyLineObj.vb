@@ -1218,7 +1218,7 @@ Public Class PolyLineObj
         st = aCO
         st += Q1 + _Layer.Name + CRLF
         For i As Integer = 1 To Points.Count - 1
-            st += (aCo & (i) & aCP & Points(i).Location.ToString & CRLF)
+            st += (aCo_2 & (i) & aCP & Points(i).Location.ToString & CRLF)
         Next
         Dim pLen As Double = 0
         For i As Integer = 1 To vertexler.Count - 2
@@ -1230,7 +1230,7 @@ Public Class PolyLineObj
 
         A = pLen
         a_ = CalcAreaNowell()
-        st += (aCp & (A) & CRLF)
+        st += (aCp_2 & (A) & CRLF)
         st += aCQ & a_ & CRLF
         Return st
     End Function
@@ -1655,7 +1655,7 @@ Public Class PolyLineObj
                     End If
                 End If
             Else
-                plinewidtCiz(aCq(), scale1, Panpt, Gr, pen1)
+                plinewidtCiz(aCq_2(), scale1, Panpt, Gr, pen1)
 
             End If
         Else

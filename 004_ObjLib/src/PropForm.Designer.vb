@@ -57,7 +57,7 @@ Partial Class PropForm
         Me.Controls.Add(Me.formPropGrid)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.SizableToolWindow
         Me.MinimumSize = New System.Drawing.Size(28, 78)
-        Me.Name = ReplacerSharp.Replacer.rs()
+        Me.Name = ReplacerSharp.Replacer.rs_2()
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Tag = ReplacerSharp.Replacer.BF()

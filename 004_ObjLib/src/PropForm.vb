@@ -45,7 +45,7 @@ Public Class PropForm
                     If CallByName(CallByName(grditem2, ReplacerSharp.Replacer.Sa(), CallType.Get), ReplacerSharp.Replacer.SB(), CallType.Get) = ReplacerSharp.Replacer.cs() _
                         Or CallByName(CallByName(grditem2, ReplacerSharp.Replacer.Sa(), CallType.Get), ReplacerSharp.Replacer.Sb(), CallType.Get) = ReplacerSharp.Replacer.rt() Then
 
-                        CallByName(CallByName(grditem2, ReplacerSharp.Replacer.Sa(), CallType.Get), ReplacerSharp.Replacer.SC(), CallType.Let, True)
+                        CallByName(CallByName(grditem2, ReplacerSharp.Replacer.Sa(), CallType.Get), ReplacerSharp.Replacer.SC_2(), CallType.Let, True)
 
                     End If
                 Next
@@ -146,7 +146,7 @@ Public Class PropForm
         ' Only the first top-level item with the wanted label is expanded, and within it only the
         ' children with the two matching labels.
         For Each childItem As GridItem In grdItem.GridItems
-            If childItem.Label = ReplacerSharp.Replacer.rT() Then  'gerekli Parent
+            If childItem.Label = ReplacerSharp.Replacer.rT_2() Then  'gerekli Parent
                 childItem.Expanded = True
                 For Each grditem2 As GridItem In childItem.GridItems
                     If grditem2.Label = ReplacerSharp.Replacer.cs() Or grditem2.Label = ReplacerSharp.Replacer.rt() Then
@@ -205,7 +205,7 @@ Public Class PropForm
                     objecttypee = 44
                 End If
 
-                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.iu()) Then
+                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.iu_2()) Then
                     objecttypee = 4
                 End If
 
@@ -213,7 +213,7 @@ Public Class PropForm
                     objecttypee = 41
                 End If
 
-                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.rv()) Then
+                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.rv_2()) Then
                     objecttypee = 42
                 End If
 
@@ -221,7 +221,7 @@ Public Class PropForm
                     objecttypee = 19
                 End If
 
-                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.rw()) Then
+                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.rw_2()) Then
                     objecttypee = 190
                 End If
 
@@ -229,7 +229,7 @@ Public Class PropForm
                     objecttypee = 191
                 End If
 
-                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.rx()) Then
+                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.rx_2()) Then
                     objecttypee = 192
                 End If
 
@@ -237,7 +237,7 @@ Public Class PropForm
                     objecttypee = 193
                 End If
 
-                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.ry()) Then
+                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.ry_2()) Then
                     objecttypee = 45
                 End If
 
@@ -253,7 +253,7 @@ Public Class PropForm
                     objecttypee = 9
                 End If
 
-                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.rz()) Then
+                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.rz_2()) Then
                     objecttypee = 18
                 End If
 
@@ -273,7 +273,7 @@ Public Class PropForm
                     objecttypee = 3
                 End If
 
-                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.SA()) Then
+                If CallByName(CallByName(sender, ReplacerSharp.Replacer.rV(), CallType.Get), ReplacerSharp.Replacer.Bi(), CallType.Method, ReplacerSharp.Replacer.SA_2()) Then
                     objecttypee = 14
                 End If
 
@@ -431,7 +431,7 @@ Public Class PropForm
                     Next
                     ' The first entry always carries the total count. It is the entry that
                     ' propDropDownChane treats as "show everything".
-                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sd() & CStr(formPropGrid.SelectedObjects.Count) & ReplacerSharp.Replacer.SE())
+                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sd_2() & CStr(formPropGrid.SelectedObjects.Count) & ReplacerSharp.Replacer.SE())
                     ' Entries follow in ascending Type order, one per type present, with its
                     ' count. For example, 3 of one type and 2 of another give three entries, the
                     ' first showing 5. Types with no Case get no entry but still count in the
@@ -441,47 +441,47 @@ Public Class PropForm
                         If EntitiCounter(i) > 0 Then
                             Select Case i
                                 Case EntityType.Arc
-                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Se() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
+                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Se_2() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.Circle
                                     objectDropDown.Items.Add(ReplacerSharp.Replacer.SF() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.Ray
-                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sf() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
+                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sf_2() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.XLine
                                     objectDropDown.Items.Add(ReplacerSharp.Replacer.SG() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.DimentionLinear
-                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sg() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
+                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sg_2() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.DimentionAligned
                                     objectDropDown.Items.Add(ReplacerSharp.Replacer.SH() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.DimentionRadius
-                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sh() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
+                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sh_2() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.DimentionDiameter
                                     objectDropDown.Items.Add(ReplacerSharp.Replacer.SI() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.DimentionAngular
-                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Si() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
+                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Si_2() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.Ellipse
                                     objectDropDown.Items.Add(ReplacerSharp.Replacer.SJ() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.Hatch
-                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sj() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
+                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sj_2() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.Image
                                     objectDropDown.Items.Add(ReplacerSharp.Replacer.SK() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.Insert
-                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sk() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
+                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sk_2() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.Leader
                                     objectDropDown.Items.Add(ReplacerSharp.Replacer.SL() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.Line
-                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sl() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
+                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sl_2() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.MultiLine
                                     objectDropDown.Items.Add(ReplacerSharp.Replacer.SM() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.Point
-                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sm() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
+                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sm_2() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.PolyLine
                                     objectDropDown.Items.Add(ReplacerSharp.Replacer.SN() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.Spline
-                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sn() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
+                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.Sn_2() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case EntityType.Text
                                     objectDropDown.Items.Add(ReplacerSharp.Replacer.SO() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                                 Case 12
-                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.So() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
+                                    objectDropDown.Items.Add(ReplacerSharp.Replacer.So_2() & CStr(EntitiCounter(i)) & ReplacerSharp.Replacer.SE())
                             End Select
 
                         End If
@@ -499,23 +499,23 @@ Public Class PropForm
                         Case EntityType.Arc
                             objectDropDown.Items.Add(ReplacerSharp.Replacer.iU())
                         Case EntityType.Circle
-                            objectDropDown.Items.Add(ReplacerSharp.Replacer.iu())
+                            objectDropDown.Items.Add(ReplacerSharp.Replacer.iu_2())
                         Case EntityType.Ray
                             objectDropDown.Items.Add(ReplacerSharp.Replacer.aH())
                         Case EntityType.XLine
-                            objectDropDown.Items.Add(ReplacerSharp.Replacer.rv())
+                            objectDropDown.Items.Add(ReplacerSharp.Replacer.rv_2())
                         Case EntityType.DimentionLinear
                             objectDropDown.Items.Add(ReplacerSharp.Replacer.rW())
                         Case EntityType.DimentionAligned
-                            objectDropDown.Items.Add(ReplacerSharp.Replacer.rw())
+                            objectDropDown.Items.Add(ReplacerSharp.Replacer.rw_2())
                         Case EntityType.DimentionRadius
                             objectDropDown.Items.Add(ReplacerSharp.Replacer.rX())
                         Case EntityType.DimentionDiameter
-                            objectDropDown.Items.Add(ReplacerSharp.Replacer.rx())
+                            objectDropDown.Items.Add(ReplacerSharp.Replacer.rx_2())
                         Case EntityType.DimentionAngular
                             objectDropDown.Items.Add(ReplacerSharp.Replacer.rY())
                         Case EntityType.Ellipse
-                            objectDropDown.Items.Add(ReplacerSharp.Replacer.ry())
+                            objectDropDown.Items.Add(ReplacerSharp.Replacer.ry_2())
                         Case EntityType.Hatch
                             objectDropDown.Items.Add(ReplacerSharp.Replacer.nQ())
                         Case EntityType.Image
@@ -523,7 +523,7 @@ Public Class PropForm
                         Case EntityType.Insert
                             objectDropDown.Items.Add(ReplacerSharp.Replacer.Df())
                         Case EntityType.Leader
-                            objectDropDown.Items.Add(ReplacerSharp.Replacer.rz())
+                            objectDropDown.Items.Add(ReplacerSharp.Replacer.rz_2())
                         Case EntityType.Line
                             objectDropDown.Items.Add(ReplacerSharp.Replacer.FZ())
                         Case EntityType.MultiLine
@@ -533,11 +533,11 @@ Public Class PropForm
                         Case EntityType.PolyLine
                             objectDropDown.Items.Add(ReplacerSharp.Replacer.aD())
                         Case EntityType.Spline
-                            objectDropDown.Items.Add(ReplacerSharp.Replacer.SA())
+                            objectDropDown.Items.Add(ReplacerSharp.Replacer.SA_2())
                         Case EntityType.Text
                             objectDropDown.Items.Add(ReplacerSharp.Replacer.fm())
                         Case EntityType.Solid
-                            objectDropDown.Items.Add(ReplacerSharp.Replacer.Sp())
+                            objectDropDown.Items.Add(ReplacerSharp.Replacer.Sp_2())
 
                     End Select
 

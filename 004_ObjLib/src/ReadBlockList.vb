@@ -120,7 +120,7 @@ Public Module ReadBlockList
         ' A binary file gets only a message. Nothing is parsed, and the empty collection from
         ' InitializeCollections is returned.
         If IsBinary(filestream) Then
-            MsgBox(Class1.GetStr(adp.HK()))
+            MsgBox(Class1.GetStr(adp.HK_3()))
         Else
             ' Reads the whole file a second time, through its own handle, just to count its lines.
             GlobalRedingLineNumber = File.ReadAllLines(FileName).Count
@@ -148,11 +148,11 @@ Public Module ReadBlockList
                     read_()
                     Dim savesec As String = ReadingLineValue
                     Select Case savesec
-                        Case adp.Hl()
+                        Case adp.Hl_2()
                             readheader()
                         Case adp.HM()
                             readclasses()
-                        Case adp.Hm()
+                        Case adp.Hm_2()
                             readtables()
                         Case adp.HN()
                             ' Set before readblok so that the end marker closing the block section
@@ -234,112 +234,112 @@ Public Module ReadBlockList
         Dim tmpMyYeniHeaderVariables As New MyHeaderVariables
         While ReadingLineValue <> adp.Hk()
             Select Case ReadingLineValue
-                Case adp.Hn()
+                Case adp.Hn_2()
                     read_()
                     tmpMyYeniHeaderVariables.AcadVer = ReadingLineValue
                 Case adp.HO()
                     read_()
                     tmpMyYeniHeaderVariables.HandleSeed = ReadingLineValue
-                Case adp.Ho()
+                Case adp.Ho_2()
                     read_()
                     tmpMyYeniHeaderVariables.Angbase = ReadingLineValue
                 Case adp.HP()
                     read_()
                     tmpMyYeniHeaderVariables.Angdir = ReadingLineValue
-                Case adp.Hp()
+                Case adp.Hp_2()
                     read_()
                     tmpMyYeniHeaderVariables.AttMode = ReadingLineValue
                 Case adp.HQ()
                     read_()
                     tmpMyYeniHeaderVariables.AUnits = ReadingLineValue
-                Case adp.Hq()
+                Case adp.Hq_2()
                     read_()
                     tmpMyYeniHeaderVariables.AUprec = ReadingLineValue
                 Case adp.HR()
                     read_()
                     tmpMyYeniHeaderVariables.CeColor = ReadingLineValue
-                Case adp.Hr()
+                Case adp.Hr_2()
                     read_()
                     tmpMyYeniHeaderVariables.CeLtScale = ReadingLineValue
                 Case adp.HS()
                     read_()
                     tmpMyYeniHeaderVariables.CeLweight = ReadingLineValue
-                Case adp.Hs()
+                Case adp.Hs_2()
                     read_()
                     tmpMyYeniHeaderVariables.CeLtype = ReadingLineValue
                 Case adp.HT()
                     read_()
                     tmpMyYeniHeaderVariables.CLayer = ReadingLineValue
-                Case adp.Ht()
+                Case adp.Ht_2()
                     read_()
                     tmpMyYeniHeaderVariables.CMLJust = ReadingLineValue
                 Case adp.HU()
                     read_()
                     tmpMyYeniHeaderVariables.CMLScale = ReadingLineValue
-                Case adp.Hu()
+                Case adp.Hu_2()
                     read_()
                     tmpMyYeniHeaderVariables.CMLStyle = ReadingLineValue
                 Case adp.HV()
                     read_()
                     tmpMyYeniHeaderVariables.DimStyle = ReadingLineValue
-                Case adp.Hv()
+                Case adp.Hv_2()
                     read_()
                     tmpMyYeniHeaderVariables.TextSize = ReadingLineValue
                 Case adp.HW()
                     read_()
                     tmpMyYeniHeaderVariables.TextStyle = ReadingLineValue
-                Case adp.Hw()
+                Case adp.Hw_2()
                     read_()
                     tmpMyYeniHeaderVariables.LUnits = ReadingLineValue
                 Case adp.HX()
                     read_()
                     tmpMyYeniHeaderVariables.LUprec = ReadingLineValue
-                Case adp.Hx()
+                Case adp.Hx_2()
                     read_()
                     tmpMyYeniHeaderVariables.DwgCodePage = ReadingLineValue
                 Case adp.HY()
                     read_()
                     tmpMyYeniHeaderVariables.Extnames = ReadingLineValue
-                Case adp.Hy()
+                Case adp.Hy_2()
                     read_()
                     tmpMyYeniHeaderVariables.InsBase = ReadingLineValue
                 Case adp.HZ()
                     read_()
                     tmpMyYeniHeaderVariables.InsUnits = ReadingLineValue
-                Case adp.Hz()
+                Case adp.Hz_2()
                     read_()
                     tmpMyYeniHeaderVariables.LastSavedBy = ReadingLineValue
-                Case adp.hA()
+                Case adp.hA_2()
                     read_()
                     tmpMyYeniHeaderVariables.LwDisplay = ReadingLineValue
-                Case adp.ha()
+                Case adp.ha_3()
                     read_()
                     tmpMyYeniHeaderVariables.LtScale = ReadingLineValue
-                Case adp.hB()
+                Case adp.hB_3()
                     read_()
                     tmpMyYeniHeaderVariables.PdMode = ReadingLineValue
-                Case adp.hb()
+                Case adp.hb_4()
                     read_()
                     tmpMyYeniHeaderVariables.PdSize = ReadingLineValue
-                Case adp.hC()
+                Case adp.hC_3()
                     read_()
                     tmpMyYeniHeaderVariables.PLineGen = ReadingLineValue
-                Case adp.hc()
+                Case adp.hc_4()
                     read_()
                     tmpMyYeniHeaderVariables.PsLtScale = ReadingLineValue
-                Case adp.hD()
+                Case adp.hD_3()
                     read_()
                     tmpMyYeniHeaderVariables.TdCreate = ReadingLineValue
-                Case adp.hd()
+                Case adp.hd_4()
                     read_()
                     tmpMyYeniHeaderVariables.TduCreate = ReadingLineValue
-                Case adp.hE()
+                Case adp.hE_3()
                     read_()
                     tmpMyYeniHeaderVariables.TdUpdate = ReadingLineValue
-                Case adp.he()
+                Case adp.he_4()
                     read_()
                     tmpMyYeniHeaderVariables.TduUpdate = ReadingLineValue
-                Case adp.hF()
+                Case adp.hF_3()
                     read_()
                     tmpMyYeniHeaderVariables.TdinDwg = ReadingLineValue
                 Case Else
@@ -396,14 +396,14 @@ Public Module ReadBlockList
     ''' </summary>
     Private Sub readtables()
         While ReadingLineValue <> adp.Hk()
-            If ReadingLineValue = adp.hf() Then
-                While ReadingLineValue <> adp.hL()
+            If ReadingLineValue = adp.hf_4() Then
+                While ReadingLineValue <> adp.hL_3()
                     Select Case ReadingLineValue
-                        Case adp.hG()
+                        Case adp.hG_3()
                             read_()
-                        Case adp.bT()
+                        Case adp.bT_2()
                             call_DIMSTYLE()
-                        Case adp.hg()
+                        Case adp.hg_4()
                             Dim tmphandle As String = adp.BF()
                             read_()
                             ' Scans one record up to the next group code 0. The handle (code 5) is
@@ -413,7 +413,7 @@ Public Module ReadBlockList
                             While SayacPointCode <> 0
                                 Select Case SayacPointCode
                                     Case 2
-                                        If ReadingLineValue = adp.hK() Then
+                                        If ReadingLineValue = adp.hK_4() Then
                                             currentBlockName = ReadingLineValue
                                             currenObjectHandle = tmphandle
                                         End If
@@ -422,27 +422,27 @@ Public Module ReadBlockList
                                 End Select
                                 read_()
                             End While
-                        Case adp.hH()
+                        Case adp.hH_2()
                             ' Advances to the adp.hk() pair, where call_LTYPE starts.
-                            While ReadingLineValue <> adp.hk()
+                            While ReadingLineValue <> adp.hk_2()
                                 read_()
                             End While
                             call_LTYPE()
-                        Case adp.hh()
-                            While ReadingLineValue <> adp.hk()
+                        Case adp.hh_3()
+                            While ReadingLineValue <> adp.hk_2()
                                 read_()
                             End While
                             call_LAYER_TABLE()
                         Case adp.hI()
                             read_()
-                        Case adp.hi()
-                            While ReadingLineValue <> adp.hk()
+                        Case adp.hi_2()
+                            While ReadingLineValue <> adp.hk_2()
                                 read_()
                             End While
                             call_STYLE_TABLE()
                         Case adp.hJ()
                             read_()
-                        Case adp.hj()
+                        Case adp.hj_2()
                             read_()
                         Case Else
                             read_()
@@ -472,7 +472,7 @@ Public Module ReadBlockList
         End While
         NewLType.name = ReadingLineValue
 
-        If (ReadingLineValue.Contains(adp.hl()) Or ReadingLineValue.Contains(adp.hM())) Then
+        If (ReadingLineValue.Contains(adp.hl_4()) Or ReadingLineValue.Contains(adp.hM_3())) Then
             LTypeScale = 1
         End If
 
@@ -491,7 +491,7 @@ Public Module ReadBlockList
                     Dim Seg As CizgiTipiSegType = Nothing
                     ' A value containing adp.hm() keeps the unscaled number in degerStr with type
                     ' 1 and leaves Deger at 0. All other values are scaled into Deger with type 0.
-                    If ReadingLineValue.Contains(adp.hm()) = False Then
+                    If ReadingLineValue.Contains(adp.hm_4()) = False Then
                         Seg.Deger = GetDbl(ReadingLineValue) * LTypeScale
                         Seg.type = 0
                     Else
@@ -605,28 +605,28 @@ Public Module ReadBlockList
     Private Sub readObjects()
         While ReadingLineValue <> adp.Hk()
             Select Case ReadingLineValue
-                Case adp.hN()
+                Case adp.hN_3()
                     read_()
-                Case adp.hn()
+                Case adp.hn_4()
                     read_()
-                Case adp.hO()
+                Case adp.hO_3()
                     read_()
-                Case adp.ho()
+                Case adp.ho_4()
                     read_()
-                Case adp.hP()
-                    While ReadingLineValue <> adp.hS()
+                Case adp.hP_3()
+                    While ReadingLineValue <> adp.hS_3()
                         read_()
                     End While
                     call_OBJECT_ENTRY()
-                Case adp.hp()
+                Case adp.hp_4()
                     read_()
-                Case adp.hQ()
+                Case adp.hQ_3()
                     read_()
-                Case adp.hq()
+                Case adp.hq_4()
                     read_()
-                Case adp.hR()
+                Case adp.hR_3()
                     read_()
-                Case adp.hr()
+                Case adp.hr_4()
                     read_()
                 Case Else
                     read_()
@@ -672,7 +672,7 @@ Public Module ReadBlockList
         reader.BaseStream.Position = 0
 
         ' check if this is the right string
-        Return sb.ToString() = adp.hs()
+        Return sb.ToString() = adp.hs_4()
     End Function
 
 #End Region
@@ -771,27 +771,27 @@ Public Module ReadBlockList
             ' code 0 and returns with it loaded, which is where the caller's next readEntity
             ' starts.
             Select Case currenObjectOwnerID
-                Case adp.hT()
+                Case adp.hT_3()
                     call_ARC(layerobj, ProcessDraw)
-                Case adp.ht()
+                Case adp.ht_4()
                     call_ATTDEF(layerobj, ProcessDraw)
-                Case adp.hU()
+                Case adp.hU_3()
                     call_CIRCLE(layerobj, ProcessDraw)
                 Case adp.bz()
                     call_ELLIPSE(layerobj, ProcessDraw)
-                Case adp.hu()
+                Case adp.hu_4()
                     call_DIMENSION(layerobj, ProcessDraw)
-                Case adp.hV()
+                Case adp.hV_3()
                     call_INSERT(layerobj, ProcessDraw)
-                Case adp.hv()
+                Case adp.hv_4()
                     call_LINE(layerobj, ProcessDraw)
-                Case adp.hW()
+                Case adp.hW_3()
                     call_LWPOLYLINE(layerobj, ProcessDraw)
-                Case adp.hw()
+                Case adp.hw_4()
                     call_MTEXT(layerobj, ProcessDraw)
-                Case adp.hX()
+                Case adp.hX_3()
                     call_POINT(layerobj, ProcessDraw)
-                Case adp.hx()
+                Case adp.hx_4()
                     call_TEXT(layerobj, ProcessDraw)
                 ' Kinds with no reader are skipped to the next group code 0. A code 0 pair with an
                 ' empty value is stepped over once first; if a second one follows, nothing more is
@@ -874,7 +874,7 @@ Public Module ReadBlockList
         read_()
         While ReadingLineValue <> adp.Hk()
             Select Case ReadingLineValue
-                Case adp.hY()
+                Case adp.hY_3()
                     call_BLOCK()
                 Case Else
                     read_()
@@ -929,7 +929,7 @@ Public Module ReadBlockList
             MyBlokCollection.Add(currentBlok, currentBlok.Name)
         End If
 
-        While ReadingLineValue <> adp.hy()
+        While ReadingLineValue <> adp.hy_4()
             ' With ProcessDraw True, the entries read here are added to currentBlok, which the
             ' entity readers need to be set.
             readEntity(True)
@@ -1675,7 +1675,7 @@ Public Module ReadBlockList
                         Select Case subclassmarker
                             ' Leaving here does not call read_, so the marker pair stays loaded
                             ' for the type reader, which steps past it.
-                            Case adp.hZ(), adp.hz(), adp.IA(), adp.Ia(), adp.IB(), adp.Ib(), adp.IC()
+                            Case adp.hZ_3(), adp.hz_4(), adp.IA(), adp.Ia_2(), adp.IB(), adp.Ib_2(), adp.IC_2()
                                 cont = True
 
                         End Select
@@ -2212,7 +2212,7 @@ Public Module ReadBlockList
                 objectAttributes = New ArrayList	' * Atribut ise 
                 ' Each ReadAttribute call consumes one attribute record and stops on the next
                 ' group code 0, so the loop ends when that pair's value is adp.Ie().
-                While ReadingLineValue <> adp.Ie()
+                While ReadingLineValue <> adp.Ie_2()
                     '   * Read Objects Parameters
                     Dim Attribute As AttributeStructureShort = ReadAttribute()
                     objectAttributes.Add(Attribute)
@@ -2229,7 +2229,7 @@ Public Module ReadBlockList
             End If
 
             ' * Skip Borders
-            If (Left(BlokName, 1) = adp.EF() Or Left(BlokName, 2) = adp.[IF]()) Then
+            If (Left(BlokName, 1) = adp.EF() Or Left(BlokName, 2) = adp.IF_2()) Then
 
                 ' This early exit comes only after the attribute records are consumed, so the
                 ' reader still stands on the next entry.
@@ -2402,7 +2402,7 @@ Public Module ReadBlockList
             DXFDimStyle.DimScaleOverall = Dimcache.DimScaleOverall
 
             ' Advances to the adp.hk() pair, then reads the record up to the next group code 0.
-            While ReadingLineValue <> adp.hk()
+            While ReadingLineValue <> adp.hk_2()
                 read_()
 
             End While
@@ -2525,7 +2525,7 @@ Public Module ReadBlockList
             If DXFDimStyle.name Is Nothing Then read_() : Exit Sub
             ' The name is lowercased before comparison, so it can match adp.Ig() only if that
             ' value has no capitals. A matching style is not added.
-            If LCase(DXFDimStyle.name) <> adp.Ig() Then
+            If LCase(DXFDimStyle.name) <> adp.Ig_2() Then
                 ' *  Create New Arrows
                 DimentionModule.CreateDimArrows(DXFDimStyle.name)
 

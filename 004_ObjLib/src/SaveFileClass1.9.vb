@@ -17,7 +17,7 @@ Partial Public Class SaveFileClass1
         FilePut(FileNo, 10)
         ' The count is written after the header. The reader reads it but stops only at a zero
         ' length field.
-        Dim linetypesCount As Integer = CInt(CallByName(CallByName(Materials1, CJ(), CallType.Get), Cl(), CallType.Get))
+        Dim linetypesCount As Integer = CInt(CallByName(CallByName(Materials1, CJ(), CallType.Get), Cl_2(), CallType.Get))
 
         FilePut(FileNo, linetypesCount)
         Dim i As Integer = 0
@@ -57,9 +57,9 @@ Partial Public Class SaveFileClass1
                         If segmt.type = 0 Then
                             segmentString = segmentString & Replace(Trim(segmt.Deger), EN(), Em(), , , vbBinaryCompare) & Pb()
                         Else
-                            segmentString = segmentString & PT() & segmt.degerStr & Pt() & segmt.TextStyle.Name & PU() & Replace(segmt.TextHeight.ToString, EN(), Em(), , , vbBinaryCompare) & Pu() & _
+                            segmentString = segmentString & PT() & segmt.degerStr & Pt_2() & segmt.TextStyle.Name & PU() & Replace(segmt.TextHeight.ToString, EN(), Em(), , , vbBinaryCompare) & Pu_2() & _
                                             Replace(CStr(segmt.TextRotation), EN(), Em(), , , vbBinaryCompare) & PV() & _
-                                            Replace(CStr(segmt.TextOffsetX), EN(), Em(), , , vbBinaryCompare) & Pv() & _
+                                            Replace(CStr(segmt.TextOffsetX), EN(), Em(), , , vbBinaryCompare) & Pv_2() & _
                                             Replace(CStr(segmt.TextOffsetY), EN(), Em(), , , vbBinaryCompare) & PW()
 
                         End If
@@ -67,9 +67,9 @@ Partial Public Class SaveFileClass1
                         If segmt.type = 0 Then
                             segmentString = segmentString & Replace(Trim(segmt.Deger), EN(), Em(), , , vbBinaryCompare)
                         Else
-                            segmentString = segmentString & PT() & segmt.degerStr & Pt() & segmt.TextStyle.Name & PU() & Replace(segmt.TextHeight.ToString, EN(), Em(), , , vbBinaryCompare) & Pu() & _
+                            segmentString = segmentString & PT() & segmt.degerStr & Pt_2() & segmt.TextStyle.Name & PU() & Replace(segmt.TextHeight.ToString, EN(), Em(), , , vbBinaryCompare) & Pu_2() & _
                                             Replace(CStr(segmt.TextRotation), EN(), Em(), , , vbBinaryCompare) & PV() & _
-                                            Replace(CStr(segmt.TextOffsetX), EN(), Em(), , , vbBinaryCompare) & Pv() & _
+                                            Replace(CStr(segmt.TextOffsetX), EN(), Em(), , , vbBinaryCompare) & Pv_2() & _
                                             Replace(CStr(segmt.TextOffsetY), EN(), Em(), , , vbBinaryCompare) & PS()
                         End If
 
@@ -250,7 +250,7 @@ Partial Public Class SaveFileClass1
                     ' The path is checked as stored first, then beside the open document. If the
                     ' file is found there, only its bare file name is kept.
                     If Not File.Exists(.FileName) Then
-                        Dim projxpath As String = Path.GetDirectoryName(Path.GetFullPath(CStr(CallByName(ActiveDoc1, BD(), CallType.Get)))) & Bd() & Path.GetFileName(.FileName)
+                        Dim projxpath As String = Path.GetDirectoryName(Path.GetFullPath(CStr(CallByName(ActiveDoc1, BD_2(), CallType.Get)))) & Bd() & Path.GetFileName(.FileName)
                         If File.Exists(projxpath) Then
                             .FileName = Path.GetFileName(projxpath)
                         End If

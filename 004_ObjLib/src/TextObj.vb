@@ -42,22 +42,22 @@ Public Class TextObj : Inherits Entity
         Dim ControlString As String
         'Every next Line is being written so that the StringText Coming from It Is compatible to Viewer and  displayed Correctly.
         While True
-            InstrRetVal = InStr(Text1, aCr, CompareMethod.Binary)
+            InstrRetVal = InStr(Text1, aCr_2, CompareMethod.Binary)
             If InstrRetVal = 0 Then Exit While
             ControlString = Mid(Text1, InstrRetVal + 2, 1)
             Select Case ControlString
-                Case wy
+                Case wy_2
                     Text1 = Replace(Text1, aCs, aCT, 1, -1, CompareMethod.Binary)
                 Case aBD
-                    Text1 = Replace(Text1, aCt, aCU, 1, -1, CompareMethod.Binary)
-                Case aCS
-                    Text1 = Replace(Text1, aCu, aCV, 1, -1, CompareMethod.Binary)
-                Case aBL
-                    Text1 = Replace(Text1, aCv, aCT, 1, -1, CompareMethod.Binary)
-                Case aBP
+                    Text1 = Replace(Text1, aCt_2, aCU, 1, -1, CompareMethod.Binary)
+                Case aCS_2
+                    Text1 = Replace(Text1, aCu_2, aCV, 1, -1, CompareMethod.Binary)
+                Case aBL_3
+                    Text1 = Replace(Text1, aCv_2, aCT, 1, -1, CompareMethod.Binary)
+                Case aBP_3
                     Text1 = Replace(Text1, aCW, aCU, 1, -1, CompareMethod.Binary)
                 Case XX
-                    Text1 = Replace(Text1, aCw, aCV, 1, -1, CompareMethod.Binary)
+                    Text1 = Replace(Text1, aCw_2, aCV, 1, -1, CompareMethod.Binary)
                 Case Else
                     Exit While
             End Select
@@ -131,12 +131,12 @@ Public Class TextObj : Inherits Entity
         Dim szoom As Double = FontSize
         For Lenghts As Integer = 1 To Len(Me.textStr) 'For Every single line in it, the definitions are being updated to the Font.
             Dim A2 As String = Mid(Me.textStr, Lenghts, 1)
-            If A2 = Ef Then width1 += 0.4 * szoom
+            If A2 = Ef_2 Then width1 += 0.4 * szoom
             Dim swidth1 As Double = 0 'to Store a constant width for Space 
             ' Characters equal to sT, and characters with a code of 33 or less other than Ef, add
             ' no width. A character equal to Ef adds 0.4 × FontSize. For example, glyph widths of
             ' 0.6 and 0.8 at FontSize 2.5 give MaxX = 1.5 + 2.0 = 3.5.
-            If A2 <> Ef And A2 <> sT And Asc(A2) > 33 Then 'If we do not use this Statement, our Program will try, to 'draw' every single 'space' in it. 
+            If A2 <> Ef_2 And A2 <> sT And Asc(A2) > 33 Then 'If we do not use this Statement, our Program will try, to 'draw' every single 'space' in it. 
                 Dim FontSymbol1 As Byte = Asc(A2) 'THis Create stores ASCII value of that symbol if it is available in our Library.
                 ' Widths are measured with the key xa & code, without the fontbold prefix. Bold
                 ' and italic text is therefore measured with the regular glyph widths.
@@ -262,8 +262,8 @@ Public Class TextObj : Inherits Entity
         Dim Total As Double = 0
         For i As Integer = 1 To Len(cumle)
             Dim harf As String = Mid(cumle, i, 1)
-            If harf = Ef Then Total += 0.4 * FontSize
-            If harf <> Ef And harf <> sT And Asc(harf) > 33 Then
+            If harf = Ef_2 Then Total += 0.4 * FontSize
+            If harf <> Ef_2 And harf <> sT And Asc(harf) > 33 Then
                 Dim harfkod As Byte = Asc(harf)
                 If TextStyle.AlnoRenFont.Fontlar.Contains(fontbold & xa & harfkod) Then
 
@@ -317,12 +317,12 @@ Public Class TextObj : Inherits Entity
                 harf = Mid(Me.textStr, i, 1)
                 ' A character missing from the table keeps the previous character's aX and aW, so
                 ' its highlight repeats the previous cell.
-                If harf = Ef Then
+                If harf = Ef_2 Then
                     aX = Total
                     aW = 0.4 * FontSize
                     Total += 0.4 * Me.FontSize
                 End If
-                If harf <> Ef Then
+                If harf <> Ef_2 Then
                     Dim harfkod1 As Byte = Asc(harf) 'THis Create stores ASCII value of that symbol if it is available in our Library.
                     If TextStyle.AlnoRenFont.Fontlar.Contains(fontbold & xa & harfkod1) Then
                         sfont = TextStyle.AlnoRenFont.Fontlar.Item(fontbold & xa & harfkod1)
@@ -427,9 +427,9 @@ Public Class TextObj : Inherits Entity
         Dim harfwidth As Double = 0.0
         For i As Integer = 1 To Me.textStr.Length
             Dim harf As String = Mid(Me.textStr, i, 1)
-            If harf = Ef Then Total += 0.4 * fHeight
+            If harf = Ef_2 Then Total += 0.4 * fHeight
             harfwidth = 0.0
-            If harf <> Ef And harf <> sT And Asc(harf) > 33 Then
+            If harf <> Ef_2 And harf <> sT And Asc(harf) > 33 Then
                 Dim FontSymbol1 As Byte = Asc(harf)
                 Dim str As Fonts = TextStyle.AlnoRenFont.Fontlar.Item(xa & FontSymbol1)
                 If Not str Is Nothing Then
@@ -443,7 +443,7 @@ Public Class TextObj : Inherits Entity
             ' Both ends are set, which collapses any selection. A point past the last midpoint
             ' puts the caret at the text length.
             If pt.X < (Total - harfwidth / 2.0) Then
-                If harf = Ef Then harfwidth = 0.4 * fHeight
+                If harf = Ef_2 Then harfwidth = 0.4 * fHeight
                 BeamPos = i - 1
                 BeamPos2 = i - 1
                 Return BeamPos
@@ -470,9 +470,9 @@ Public Class TextObj : Inherits Entity
         Dim Fon1 As Fonts = Nothing
         For i As Integer = 1 To Me.textStr.Length
             Dim harf As String = Mid(Me.textStr, i, 1)
-            If harf = Ef Then Total += 0.4 * fHeight
+            If harf = Ef_2 Then Total += 0.4 * fHeight
             harfwidth = 0.0
-            If harf <> Ef And harf <> sT And Asc(harf) > 33 Then
+            If harf <> Ef_2 And harf <> sT And Asc(harf) > 33 Then
                 Dim FontSymbol1 As Byte = Asc(harf)
                 If TextStyle.AlnoRenFont.Fontlar.Contains(xa & FontSymbol1) Then
                     Fon1 = TextStyle.AlnoRenFont.Fontlar.Item(xa & FontSymbol1)
@@ -482,7 +482,7 @@ Public Class TextObj : Inherits Entity
                 If Not Fon1 Is Nothing Then
                     Fon1.x = Total
                     Fon1.y = 0
-                    If harf <> Ef Then
+                    If harf <> Ef_2 Then
                         harfwidth = Fon1.BBoxGen.X * FontSize 'Bboxgen.x is bcoz Every Coordinate and Definition used for Drawing Font is Stored in it .
                         Total += harfwidth
                     End If
@@ -528,7 +528,7 @@ Public Class TextObj : Inherits Entity
         Origin = Pt3
     End Sub
     Public Overrides Function GetList() As String
-        Return aCX & abc & _Layer.Name & ss & aCx & textStr & ss
+        Return aCX & abc & _Layer.Name & ss & aCx_2 & textStr & ss
     End Function
     ''' <summary>
     ''' Commits the move without regen or BBoxupdate. MoveGripEnd runs both afterwards.
@@ -724,8 +724,8 @@ Public Class TextObj : Inherits Entity
                 Dim Total As Double = 0
                 For i As Integer = 1 To Len(Me.textStr)
                     Dim harf As String = Mid(Me.textStr, i, 1)
-                    If harf = Ef Then Total += 0.4 * FontSize
-                    If harf <> Ef And harf <> sT And Asc(harf) > 33 Then
+                    If harf = Ef_2 Then Total += 0.4 * FontSize
+                    If harf <> Ef_2 And harf <> sT And Asc(harf) > 33 Then
                         Dim harfkod As Byte = Asc(harf)
 
                         If TextStyle.AlnoRenFont.Fontlar.Contains(fontbold & xa & harfkod) Then

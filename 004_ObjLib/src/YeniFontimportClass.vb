@@ -91,7 +91,7 @@ Public Class YeniFontimportClass
                 Application.DoEvents()
                 ' vs runs from 1 to 892 (4 styles × 223 codes). Dividing by 888 puts the last
                 ' glyphs just over 100 (892 × 100 / 888 ≈ 100.45), and CInt rounds that to 100.
-                TextObj.text = ada.adp.Xx() + fontname1 + ada.adp.XY() + CStr(CInt((vs * 100) / 888R)) + ada.adp.SE()
+                TextObj.text = ada.adp.Xx_2() + fontname1 + ada.adp.XY() + CStr(CInt((vs * 100) / 888R)) + ada.adp.SE()
                 TextObj.Draw()
 
                 i += 1
@@ -111,7 +111,7 @@ Public Class YeniFontimportClass
             fs_Renamed.Close()
         Else
             ' FileMode.Create overwrites any earlier file for the same font name.
-            Dim fs_Renamed22 As New System.IO.FileStream(Application.StartupPath & ada.adp.Xz() & fontismi & ada.adp.xA(), System.IO.FileMode.Create, System.IO.FileAccess.Write, System.IO.FileShare.None)
+            Dim fs_Renamed22 As New System.IO.FileStream(Application.StartupPath & ada.adp.Xz_2() & fontismi & ada.adp.xA_2(), System.IO.FileMode.Create, System.IO.FileAccess.Write, System.IO.FileShare.None)
             formatter.Serialize(fs_Renamed22, mf)
             fs_Renamed22.Close()
         End If

@@ -9,7 +9,7 @@ Public Class Layers
     Public IsLocked As Boolean
     Public IsVisible As Boolean = True
     Public LineType As CizgiTipi
-    Public _LineWeight As LineWeight
+    Public _LineWeight As LineWeight = LineWeight.Default
     ''' <summary>Screen line width in pixels for _LineWeight, as LineKalinlikAyarla sets it.</summary>
     Public Kalinlik As Double = 1
     Public Plot As Boolean = True

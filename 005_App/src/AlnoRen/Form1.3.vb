@@ -417,10 +417,10 @@ Partial Public Class Form1
         ColorCollection.Add(New AciColor(8), StringTable.CachedString1469())
         ColorCollection.Add(New AciColor(9), StringTable.CachedString1470())
 
-        RibbonSetup.MainForm.KomutCollection.Add(GeometryHelpers.GetStr(StringTable.BU()) & StringTable.Bu())
+        RibbonSetup.MainForm.KomutCollection.Add(GeometryHelpers.GetStr(StringTable.ReadyPromptKey()) & StringTable.Bu())
         CadCommandHelper.ShowCommandTooltips()
         RibbonSetup.MainForm.SELECTION_MODE = secimTip.STANDART
-        CadCommandHelper.SetCommandLineText(StringTable.Bt(), Keys.None, GeometryHelpers.GetStr(StringTable.BU()) & StringTable.Bu())
+        CadCommandHelper.SetCommandLineText(StringTable.Bt(), Keys.None, GeometryHelpers.GetStr(StringTable.ReadyPromptKey()) & StringTable.Bu())
         CursorChange()
         RibbonSetup.MainForm.activePage.ActiveLayerIndex = RibbonSetup.MainForm.activePage.LayerCollection.Item(StringTable.Bk())
         RibbonSetup.MainForm.activePage.ActiveLineWeightKalinlik = RibbonSetup.MainForm.activePage.ActiveLayerIndex.Kalinlik

@@ -20,7 +20,7 @@ Partial Module CadCommandHelper
         ' Option Compare Text makes these string cases match the command regardless of letter
         ' case.
         Select Case command
-            Case StringTable.CZ
+            Case StringTable.LayerOffCommand
                 Dim groupNumber As Long = 0
                 ' Only the first selected entity with a nonzero GroupNo sets the group. If
                 ' entities from two groups are selected, only one group is hidden.
@@ -97,7 +97,7 @@ Partial Module CadCommandHelper
                     layerList = Nothing
                 End If
                 result = 1
-            Case StringTable.ca
+            Case StringTable.LayerLockCommand
                 Dim layerList As New List(Of Layers)
                 For Each handlePtr As IntPtr In RibbonSetup.MainForm.activePage.SecilenCizgiler
                     Dim handle As GCHandle = GCHandle.FromIntPtr(handlePtr)
@@ -130,7 +130,7 @@ Partial Module CadCommandHelper
                     RibbonSetup.MainForm.CadPolylinePoints = New PolylineVertex(0) {}
                 End If
                 layerList = Nothing
-            Case StringTable.cb
+            Case StringTable.LayerUnlockCommand
                 RibbonSetup.MainForm.LastCommandEkle(command)
                 RibbonSetup.MainForm.secimiptal()
                 RibbonSetup.MainForm.glControlPaint()
@@ -140,7 +140,7 @@ Partial Module CadCommandHelper
                 CommandCounter = 0
                 RibbonSetup.MainForm.CadPolylinePoints = New PolylineVertex(0) {}
                 result = 1
-            Case StringTable.cc
+            Case StringTable.LayerIsolateCommand
                 RibbonSetup.MainForm.LastCommandEkle(command)
                 RibbonSetup.MainForm.secimiptal()
                 RibbonSetup.MainForm.glControlPaint()
@@ -152,7 +152,7 @@ Partial Module CadCommandHelper
                 CommandCounter = 0
                 RibbonSetup.MainForm.CadPolylinePoints = New PolylineVertex(0) {}
                 result = 1
-            Case StringTable.cd
+            Case StringTable.LayerFreezeCommand
                 Dim layerList As New List(Of Layers)
                 For Each handlePtr As IntPtr In RibbonSetup.MainForm.activePage.SecilenCizgiler
                     Dim handle As GCHandle = GCHandle.FromIntPtr(handlePtr)
@@ -185,7 +185,7 @@ Partial Module CadCommandHelper
                     RibbonSetup.MainForm.CadPolylinePoints = New PolylineVertex(0) {}
                 End If
                 layerList = Nothing
-            Case StringTable.ce
+            Case StringTable.LayerUnisolateCommand
                 RibbonSetup.MainForm.LastCommandEkle(command)
                 For Each layer As Layers In RibbonSetup.MainForm.activePage.LayerCollection.Values
                     ' Only layers named in GizlenenLayerler are touched. When TextCommandMode
@@ -203,7 +203,7 @@ Partial Module CadCommandHelper
                 RibbonSetup.MainForm.glControlPaint()
                 RibbonSetup.MainForm.savebackgroundimage()
                 result = 1
-            Case StringTable.cf
+            Case StringTable.LayerCurrentCommand
                 RibbonSetup.MainForm.LastCommandEkle(command)
                 RibbonSetup.MainForm.secimiptal()
                 RibbonSetup.MainForm.DrawingMode = 1529
@@ -212,7 +212,7 @@ Partial Module CadCommandHelper
                 CommandCounter = 0
                 RibbonSetup.MainForm.CadPolylinePoints = New PolylineVertex(0) {}
                 result = 1
-            Case StringTable.cG
+            Case StringTable.LayerMoveCommand
                 RibbonSetup.MainForm.LastCommandEkle(command)
                 RibbonSetup.MainForm.secimiptal()
                 RibbonSetup.MainForm.glControlPaint()
@@ -245,7 +245,7 @@ Partial Module CadCommandHelper
                 RibbonSetup.MainForm.glControlPaint()
                 RibbonSetup.MainForm.savebackgroundimage()
                 result = 1
-            Case StringTable.ch
+            Case StringTable.LayerThawAllCommand
                 RibbonSetup.MainForm.LastCommandEkle(command)
                 RibbonSetup.MainForm.secimiptal()
                 For Each layer As Layers In RibbonSetup.MainForm.activePage.LayerCollection.Values
@@ -257,7 +257,7 @@ Partial Module CadCommandHelper
                 RibbonSetup.MainForm.glControlPaint()
                 RibbonSetup.MainForm.savebackgroundimage()
                 result = 1
-            Case StringTable.cI
+            Case StringTable.LayerDeleteCommand
                 RibbonSetup.MainForm.LastCommandEkle(command)
                 ' DefaultButton2 makes No the default, so pressing Enter does not clear anything.
                 ' Any answer other than Yes leaves the drawing unchanged.
