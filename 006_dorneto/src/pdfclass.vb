@@ -100,7 +100,7 @@ Public Class pdfclass
                                                   Places.Programs, Places.Fonts)
 
             End If
-            If Extensions.ShowDialog(saveDialog, saveDialogCtrl, Class1.ActiveMainform1) = DialogResult.OK Then
+            If FileDialogExtenders.Extensions.ShowDialog(saveDialog, saveDialogCtrl, Class1.ActiveMainform1) = DialogResult.OK Then
                 filename1 = saveDialog.FileName
 
                 ' An older .bak is deleted first because File.Copy without overwrite throws when
@@ -616,7 +616,7 @@ Public Class pdfclass
                         Dim FontSizer As Single = segmentnext.TextHeight * LScale * scalepage * 3.7795
                         Dim xtext As Single = ptTextStart.X
                         Dim ytext As Single = ptTextStart.Y
-                        Dim myDrawingFont As Font = New System.Drawing.Font(StringTable.GetString81(), FontSizer, System.Drawing.FontStyle.Regular)
+                        Dim myDrawingFont As New PdfSharp.Drawing.XFont(StringTable.GetString81(), FontSizer, PdfSharp.Drawing.XFontStyleEx.Regular)
 
                         ' Save and Restore bracket the translate and rotate calls so the text
                         ' transform does not leak into later drawing. They must stay paired.
@@ -1516,7 +1516,7 @@ segmentlerBitti:
         ' Unicode encoding lets characters outside the 8-bit PDF encodings be written.
         Dim prf As PdfSharp.Drawing.XPdfFontOptions = New PdfSharp.Drawing.XPdfFontOptions(PdfSharp.Pdf.PdfFontEncoding.Unicode, PdfSharp.Pdf.PdfFontEmbedding.Default)
 
-        Dim font1 As PdfSharp.Drawing.XFont = New PdfSharp.Drawing.XFont(str1, size1, PdfSharp.Drawing.XFontStyle.Regular, prf)
+        Dim font1 As PdfSharp.Drawing.XFont = New PdfSharp.Drawing.XFont(str1, size1, PdfSharp.Drawing.XFontStyleEx.Regular, prf)
         ' Rotate, draw, then rotate back by the opposite angle. This order must be kept or the
         ' rotation stays on the graphics state.
         gfx.RotateAtTransform(angle1, New PdfSharp.Drawing.XPoint(x1, y1))
@@ -2578,13 +2578,13 @@ segmentlerBitti:
 
         Select Case ftstyle
             Case StringTable.GetString104()
-                myFont1 = New PdfSharp.Drawing.XFont(str1, size1, PdfSharp.Drawing.XFontStyle.Bold, prf)
+                myFont1 = New PdfSharp.Drawing.XFont(str1, size1, PdfSharp.Drawing.XFontStyleEx.Bold, prf)
             Case StringTable.GetString105()
-                myFont1 = New PdfSharp.Drawing.XFont(str1, size1, PdfSharp.Drawing.XFontStyle.Italic, prf)
+                myFont1 = New PdfSharp.Drawing.XFont(str1, size1, PdfSharp.Drawing.XFontStyleEx.Italic, prf)
             Case StringTable.GetString103()
-                myFont1 = New PdfSharp.Drawing.XFont(str1, size1, PdfSharp.Drawing.XFontStyle.BoldItalic, prf)
+                myFont1 = New PdfSharp.Drawing.XFont(str1, size1, PdfSharp.Drawing.XFontStyleEx.BoldItalic, prf)
             Case Else
-                myFont1 = New PdfSharp.Drawing.XFont(str1, size1, PdfSharp.Drawing.XFontStyle.Regular, prf)
+                myFont1 = New PdfSharp.Drawing.XFont(str1, size1, PdfSharp.Drawing.XFontStyleEx.Regular, prf)
         End Select
         ' A space is not drawn and advances the pen by 0.3 × size × 1.3. Example: size 2.5 gives
         ' 0.975.

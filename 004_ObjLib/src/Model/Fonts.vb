@@ -129,9 +129,9 @@ Public Class Fonts
     End Sub
 End Class
 
-''' <summary>A loaded font: its glyphs in Fontlar, keyed by style prefix and character code, and its metrics in em units.</summary>
+''' <summary>A loaded font (a value type): its glyphs in Fontlar, keyed by style prefix and character code, and its metrics in em units.</summary>
 <Serializable()>
-Public Class FontConnectionInfo
+Public Structure FontConnectionInfo
     Public FontName As String
     Public Fontlar As Collection
     Public FontLineSpacing As Double
@@ -139,7 +139,7 @@ Public Class FontConnectionInfo
     Public CellAscent As Double
     Public CellDescent As Double
     Public isSingleStroke As Boolean
-End Class
+End Structure
 
 ''' <summary>Formatting of one run of words in a multiline text.</summary>
 Public Class MTextLineStyle

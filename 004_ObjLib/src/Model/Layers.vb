@@ -37,23 +37,10 @@ Public Class Layers
         LineKalinlikAyarla(lineWeight)
     End Sub
 
-    ''' <summary>
-    ''' Sets _LineWeight and Kalinlik: the weight in millimetres (0 counts as 0.01, the default as
-    ''' 0.25, anything else negative as 1) times the screen factor, in whole pixels, at least 1.
-    ''' </summary>
+    ''' <summary>Sets _LineWeight and Kalinlik, the screen width of that weight (Class1.GetLayerLineKalinlik).</summary>
     Public Sub LineKalinlikAyarla(ByVal lw As LineWeight)
         _LineWeight = lw
-        Dim mm As Double
-        If lw = 0 Then
-            mm = 0.01
-        ElseIf lw > 0 Then
-            mm = lw / 100
-        ElseIf lw = LineWeight.Default Then
-            mm = 0.25
-        Else
-            mm = 1
-        End If
-        Kalinlik = Math.Max(1, Int((mm * Class1.EkranKalinlikAyari * 1.68) / 2.645833333))
+        Kalinlik = Class1.GetLayerLineKalinlik(Me, lw)
     End Sub
 
     ''' <summary>A copy with its own colour and an empty entity list.</summary>

@@ -14,8 +14,6 @@ Namespace AlnoRen
 Partial Public Class Form1
     Inherits Form
 
-    Public OSNAP As Boolean, GRID As Boolean, SNAP As Boolean, POLAR As Boolean,
-            OTRACK As Boolean, DYN As Boolean, ShowLineWeight As Boolean, Drawing As Boolean
     Public WithEvents SimpleOpenGlControl1 As OpenTK.GLControl
 
     ''' <summary>

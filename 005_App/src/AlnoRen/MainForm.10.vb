@@ -16,17 +16,7 @@ Namespace AlnoRen
 Partial Class MainForm
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' lParam is passed ByRef, so the receiver of the message can read and fill the MainForm.Rect
-    ''' in place.
-    ''' </summary>
-    <DllImport("user32.dll", EntryPoint:="SendMessage")>
-    Private Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByRef lParam As MainForm.Rect) As Integer
-    End Function
 
-    <DllImport("user32", EntryPoint:="HideCaret")>
-    Private Shared Function HideCaret(ByVal hWnd As IntPtr) As Boolean
-    End Function
 
     ''' <summary>
     ''' Reapplies every visible text for the current language. Each statement only overwrites a

@@ -20,13 +20,7 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
 
-    <DllImport("user32.dll", EntryPoint:="SendMessage")>
-    Private Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByRef lParam As Rect) As Integer
-    End Function
 
-    <DllImport("user32", EntryPoint:="HideCaret")>
-    Private Shared Function HideCaret(ByVal hWnd As IntPtr) As Boolean
-    End Function
 
     Private Sub OnDrawToolClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
 

@@ -9,9 +9,7 @@ Namespace AlnoRen
 Partial Public Class MainForm
     Inherits Form
 
-    Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessage" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByRef lParam As Rect) As Integer
 
-    Private Declare Function HideCaret Lib "user32" (ByVal hwnd As IntPtr) As Boolean
 
     Private Sub OnDrawingAidsMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If RibbonSetup.MainForm IsNot Nothing And e.Button = MouseButtons.Right Then

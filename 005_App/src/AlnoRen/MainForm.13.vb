@@ -8,14 +8,7 @@ Namespace AlnoRen
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    <System.Runtime.InteropServices.DllImport("user32.dll", EntryPoint:="SendMessage")>
-    Private Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr,
-                                    ByRef lParam As Rect) As Integer
-    End Function
 
-    <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="HideCaret")>
-    Private Shared Function HideCaret(ByVal hwnd As IntPtr) As Boolean
-    End Function
 
     ''' <summary>
     ''' Each Apply handler copies Tag and Image from the chosen variant onto the parent split

@@ -12,13 +12,7 @@ Namespace AlnoRen
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    <DllImport("user32.dll", EntryPoint:="SendMessage")>
-    Private Shared Function SendMessage(p0 As IntPtr, p1 As Integer, p2 As IntPtr, ByRef p3 As Rect) As Integer
-    End Function
 
-    <DllImport("user32", EntryPoint:="HideCaret")>
-    Private Shared Function HideCaret(p0 As IntPtr) As Boolean
-    End Function
 
     Private Sub ShowLineTypeDropdown(sender As Object, e As MouseEventArgs) Handles ToolStripPropLType.MouseUp
         Dim handlers As New ColorPanelHandlers(Nothing)

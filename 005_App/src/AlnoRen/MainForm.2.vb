@@ -42,17 +42,7 @@ Partial Public Class MainForm
     Dim _contextMenu As New ContextMenu
 
 
-    ''' <summary>
-    ''' The last argument is passed ByRef, so the window handling the message can write its result
-    ''' back into the caller's Rect.
-    ''' </summary>
-    <DllImport("user32.dll", EntryPoint:="SendMessage")>
-    Private Shared Function SendMessage(p0 As IntPtr, p1 As Integer, p2 As IntPtr, ByRef p3 As Rect) As Integer
-    End Function
 
-    <DllImport("user32", EntryPoint:="HideCaret", CharSet:=CharSet.Ansi)>
-    Private Shared Function HideCaret(p0 As IntPtr) As Boolean
-    End Function
 
     Public Sub New()
 

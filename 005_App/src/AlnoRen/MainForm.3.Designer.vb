@@ -46,7 +46,6 @@ Partial Class MainForm
     Friend WithEvents DirekTipiHesaplaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem27 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents EskiVersiyonAcToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ImportDwgDxfToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TrafoEnerjilendirToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 End Class
 End Namespace

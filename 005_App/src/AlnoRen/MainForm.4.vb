@@ -51,26 +51,7 @@ Partial Public Class MainForm
     Friend WithEvents RecentFile2MenuItem As ToolStripMenuItem
     Friend WithEvents RecentFile3MenuItem As ToolStripMenuItem
 
-    ''' <summary>
-    ''' lParam is passed ByRef, so the window gets a pointer to this Rect and can read or fill it.
-    ''' Rect's layout must match the RECT the message expects. The return value's meaning depends on
-    ''' msg.
-    ''' </summary>
-    <DllImport("user32.dll", EntryPoint:="SendMessage")>
-    Private Shared Function SendMessage(
-        ByVal hWnd As IntPtr,
-        ByVal msg As Integer,
-        ByVal wParam As IntPtr,
-        ByRef lParam As Rect) As Integer
-    End Function
 
-    ''' <summary>
-    ''' Hides are counted: each successful call needs a matching ShowCaret before the caret shows
-    ''' again. It fails and returns False when hWnd does not own the caret.
-    ''' </summary>
-    <DllImport("user32", EntryPoint:="HideCaret")>
-    Private Shared Function HideCaret(ByVal hWnd As IntPtr) As Boolean
-    End Function
 
 End Class
 End Namespace

@@ -40,21 +40,6 @@ Partial Class MainForm
     Friend WithEvents HelpAboutButton As ToolStripButton
     Friend WithEvents SeparatorThirtyTwo As ToolStripSeparator
 
-    ''' <summary>
-    ''' ByRef passes the address of the Rect, so the control can read or fill it in place. Rect's
-    ''' field layout must match the native four-integer RECT, or the values land in the wrong
-    ''' fields.
-    ''' </summary>
-    <DllImport("user32.dll", EntryPoint:="SendMessage")>
-    Private Shared Function SendMessage(hWnd As IntPtr, msg As Integer, wParam As IntPtr, ByRef lParam As Rect) As Integer
-    End Function
 
-    ''' <summary>
-    ''' Hiding the caret is cumulative in Win32: each call needs a matching ShowCaret before it
-    ''' reappears. It returns False when the window does not own the caret.
-    ''' </summary>
-    <DllImport("user32", EntryPoint:="HideCaret")>
-    Private Shared Function HideCaret(hWnd As IntPtr) As Boolean
-    End Function
 End Class
 End Namespace

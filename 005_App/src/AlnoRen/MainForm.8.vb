@@ -21,10 +21,6 @@ Partial Public Class MainForm
     Friend WithEvents ActionButton As Button
     Public WithEvents TabDrawingForms As ObjLib.Controls.Vs2010TabControl
 
-    <DllImport("user32.dll", EntryPoint:="SendMessage")> _
-    Private Overloads Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr, ByRef lParam As Rect) As Integer
-
-    End Function
     Public Function GetDemoMode() As Boolean
         Return demomode
     End Function
@@ -50,9 +46,6 @@ Partial Public Class MainForm
 
     Public Function GetProductName() As String
         Return My.Application.Info.ProductName
-    End Function
-    <DllImport("user32", EntryPoint:="HideCaret")> _
-    Private Shared Function HideCaret(ByVal IntPtrhWnd As IntPtr) As Boolean
     End Function
 
 End Class

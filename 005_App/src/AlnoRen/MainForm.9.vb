@@ -13,13 +13,7 @@ Namespace AlnoRen
 Partial Public Class MainForm
     Inherits Form
 
-    <DllImport("user32.dll", EntryPoint:="SendMessage")>
-    Private Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByRef lParam As Rect) As Integer
-    End Function
 
-    <DllImport("user32", EntryPoint:="HideCaret")>
-    Private Shared Function HideCaret(ByVal hWnd As IntPtr) As Boolean
-    End Function
 
     Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try

@@ -48,7 +48,6 @@ Partial Class MainForm
     Friend WithEvents toolStripMenuItem16 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents cancelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents imageList2 As System.Windows.Forms.ImageList
-    Friend WithEvents importDataToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents openToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents dsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents exitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -369,23 +369,7 @@ Partial Public Class MainForm
     Dim _lastTabName As String
 
 
-    ''' <summary>
-    ''' ByRef passes a pointer to the Rect, so Rect must lay out exactly like the Win32 RECT: four
-    ''' sequential 32-bit integers in the order left, top, right, bottom. SendMessage is synchronous
-    ''' and does not return until the target window has handled the message. What the Integer result
-    ''' means depends on the message sent.
-    ''' </summary>
-    <Runtime.InteropServices.DllImport("user32.dll", EntryPoint:="SendMessage")>
-    Private Shared Function SendMessage(ByVal hwnd As System.IntPtr, ByVal MSG As Integer, ByVal wParam As System.IntPtr, ByRef lParam As Rect) As Integer
-    End Function
 
-    ''' <summary>
-    ''' HideCaret acts only on a caret owned by the given window and does nothing otherwise. Hiding
-    ''' is counted, so each successful call needs its own ShowCaret before the caret appears again.
-    ''' </summary>
-    <Runtime.InteropServices.DllImport("user32", EntryPoint:="HideCaret")>
-    Private Shared Function HideCaret(ByVal hwnd As System.IntPtr) As Boolean
-    End Function
 
 
 

@@ -16,9 +16,6 @@ Imports Line = ObjLib.Line
 Namespace App
 Partial Module CadCommandHelper
 
-    <DllImport("user32", EntryPoint:="HideCaret")>
-    Public Function HideCaret(ByVal hWnd As System.IntPtr) As Boolean
-    End Function
     Public CursorTimer As System.Windows.Forms.Timer
     Public PrimaryToolTip As New CustomToolTipPanel
     Public SecondaryToolTip As New CustomToolTipPanel

@@ -6,11 +6,6 @@ Imports App.Resources
 
 Namespace App
 Partial Module CadCommandHelper
-    ''' <summary>
-    ''' Win32 HideCaret hides the caret of the window with the given handle and returns False on
-    ''' failure.
-    ''' </summary>
-    Public Declare Function HideCaret Lib "user32" (ByVal hwnd As IntPtr) As Boolean
 
     ''' <summary>
     ''' Case Else returns 0 for a command this handler does not know.

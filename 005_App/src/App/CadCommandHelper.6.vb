@@ -12,7 +12,6 @@ Imports App.Resources
 Namespace App
 Partial Module CadCommandHelper
 
-    Public Declare Function HideCaret Lib "user32" (ByVal p0 As IntPtr) As Boolean
     Sub ComputeIntersections()
         Dim content As Double = CDbl(CallByName(My.Forms.MainWindow.TesisatObj, StringTable.CachedString640(), CallType.Get))
         Dim rowidx As Double = CDbl(CallByName(My.Forms.MainWindow.TesisatObj, StringTable.CachedString641(), CallType.Get))

@@ -9,8 +9,6 @@ Imports App.Resources
 Namespace App
 Partial Module CadCommandHelper
 
-    <DllImport("user32")> Public Function HideCaret(ByVal hWnd As IntPtr) As Boolean
-    End Function
 
     Public Sub DispatchDrawingCommand()
         Dim NoktaSayisi As Integer

@@ -5,7 +5,6 @@ Imports App.Resources
 Namespace App
 Partial Module CadCommandHelper
 
-    Public Declare Function HideCaret Lib "user32" (ByVal p0 As IntPtr) As Boolean
 
 #Region "Properties"
 

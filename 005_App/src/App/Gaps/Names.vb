@@ -1,0 +1,96 @@
+' Names that the App's files use for one thing that another name holds (see the README's list of joins).
+
+Namespace Global.ObjLib
+    ''' <summary>The App's name for ObjLib.Class1 (shared state and helpers): reached as GeometryHelpers.X and ObjLib.GeometryHelpers.X.</summary>
+    Public NotInheritable Class GeometryHelpers
+        Inherits Class1
+    End Class
+End Namespace
+
+Namespace My
+    Partial Friend Module MyProject
+        ''' <summary>Other names of the main window's and the navigator's default instances.</summary>
+        Partial Friend NotInheritable Class MyForms
+            Public ReadOnly Property MainWindow As Global.AlnoRen.MainForm
+                Get
+                    Return MainForm
+                End Get
+            End Property
+            Public ReadOnly Property MainFrame As Global.AlnoRen.MainForm
+                Get
+                    Return MainForm
+                End Get
+            End Property
+            Public ReadOnly Property DocumentWindow As Global.AlnoRen.MainForm
+                Get
+                    Return MainForm
+                End Get
+            End Property
+            Public ReadOnly Property B As Global.AlnoRen.MainForm
+                Get
+                    Return MainForm
+                End Get
+            End Property
+            Public ReadOnly Property BarkodPlanlama As Global.AlnoRen.MainForm
+                Get
+                    Return MainForm
+                End Get
+            End Property
+            Public ReadOnly Property ProfileForm As Global.AlnoRen.MainForm
+                Get
+                    Return MainForm
+                End Get
+            End Property
+            Public ReadOnly Property InstallationForm As Global.AlnoRen.MainForm
+                Get
+                    Return MainForm
+                End Get
+            End Property
+            Public ReadOnly Property EditorForm As Global.AlnoRen.MainForm
+                Get
+                    Return MainForm
+                End Get
+            End Property
+            Public ReadOnly Property VpCamera As Global.AlnoRen.MainForm
+                Get
+                    Return MainForm
+                End Get
+            End Property
+            Public ReadOnly Property NavigatorForm As Global.AlnoRen.NavigateForm
+                Get
+                    Return NavigateForm
+                End Get
+            End Property
+        End Class
+    End Module
+End Namespace
+
+Namespace App
+    ''' <summary>The App's name for My: MyAccessors.Forms, MyAccessors.Application and MyAccessors.MainWindow.</summary>
+    Friend NotInheritable Class MyAccessors
+        Friend Shared ReadOnly Property Forms As Global.My.MyProject.MyForms
+            Get
+                Return Global.My.Forms
+            End Get
+        End Property
+        Friend Shared ReadOnly Property Application As Global.My.MyApplication
+            Get
+                Return Global.My.Application
+            End Get
+        End Property
+        Friend Shared ReadOnly Property MainWindow As Global.AlnoRen.MainForm
+            Get
+                Return Global.My.Forms.MainForm
+            End Get
+        End Property
+    End Class
+
+    Partial Module RibbonSetup
+        ''' <summary>The drawing document that commands work on (the same field as MainForm here).</summary>
+        Public ReadOnly Property ActiveDrawing As AlnoRen.Form1
+            Get
+                Return MainForm
+            End Get
+        End Property
+    End Module
+End Namespace
