@@ -2579,7 +2579,7 @@ Public Class Class1
                                 For ıo = 0 To solidobj.Materials.Count - 1
                                     solidobj.Groups(ıo).Name = solidobj.Materials(ıo).Name
                                 Next
-                                For a = 0 To solidobj.f.Count - 1
+                                For a As Integer = 0 To solidobj.f.Count - 1
                                     For k = 0 To solidobj.Groups.Count - 1
                                         If solidobj.Materials(solidobj.f(a)(0)(5)).Name = solidobj.Groups(k).Name Then
                                             For ı = 0 To solidobj.f(a).Count - 1
@@ -2693,7 +2693,7 @@ Public Class Class1
                 For aı = 0 To solidobj.f.Count - 1
                     For k = 0 To solidobj.Groups.Count - 1
                         If solidobj.Materials(solidobj.f(aı)(0)(5)).Name = solidobj.Groups(k).Name Then
-                            For a = 0 To solidobj.f(aı).Count - 1
+                            For a As Integer = 0 To solidobj.f(aı).Count - 1
                                 solidobj.f(aı)(a)(3) = k
                                 solidobj.f(aı)(a)(4) = 0
                             Next
@@ -3666,7 +3666,7 @@ Public Class Class1
                     ' From here dashlenght1 is in scaled units. Continuing the example, 0.2 × 2 =
                     ' 0.4, so g runs from -32 to 32 in steps of 0.4.
                     dashlenght1 = dashlenght1 * SCalHatch
-                    For h = -Boyut To Boyut
+                    For h As Integer = -Boyut To Boyut
 
                         position1_2 = (LayerDetail1.dy * SCalHatch) * Dx1 * h
                         position1 = LayerDetail1.dx * SCalHatch * nv * h

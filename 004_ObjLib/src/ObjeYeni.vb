@@ -125,7 +125,7 @@ Public Class ObjeYeni
                 If Tri Is Nothing Then
                     For s2 = 0 To f.Count - 1
                         Dim p1() As Double = pt(f(s2)(0)(0))
-                        For a = 1 To (f(s2).Count - 2)
+                        For a As Integer = 1 To (f(s2).Count - 2)
                             Dim p2() As Double = pt(f(s2)(a)(0))
                             Dim p3() As Double = pt(f(s2)(a + 1)(0))
                             ' The normal comes from the first fan triangle of each face and is
@@ -165,7 +165,7 @@ Public Class ObjeYeni
                     For s = 0 To f.Count - 1
                         Dim p1() As Double = pt(f(s)(0)(0))
                         Dim surf As Surface = Materials(f(s)(0)(5))
-                        For a = 1 To (f(s).Count - 2)
+                        For a As Integer = 1 To (f(s).Count - 2)
                             Dim p2() As Double = pt(f(s)(a)(0))
                             Dim p3() As Double = pt(f(s)(a + 1)(0))
                             If a = 1 Then
@@ -244,7 +244,7 @@ Public Class ObjeYeni
                         Dim p1() As Double = pt(f(s)(0)(0))
                         Dim t1() As Double = vt(f(s)(0)(1))
                         Dim surf As Surface = Materials(f(s)(0)(5))
-                        For a = 1 To (f(s).Count - 2)
+                        For a As Integer = 1 To (f(s).Count - 2)
                             Dim p2() As Double = pt(f(s)(a)(0))
                             Dim p3() As Double = pt(f(s)(a + 1)(0))
                             Dim t2() As Double = vt(f(s)(a)(1))

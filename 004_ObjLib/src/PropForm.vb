@@ -370,7 +370,7 @@ Public Class PropForm
                         ' For other entity types, the first xData entry whose name equals the
                         ' edited label takes the new value. This branch does not call regen.
                         If Not activEnty.xData Is Nothing Then
-                            For Each data In activEnty.xData
+                            For Each data As KeyValuePair(Of String, AttributeStructureShort) In activEnty.xData
                                 Dim datavalue As AttributeStructureShort = data.Value
                                 If datavalue.Name = e.ChangedItem.Label Then
                                     datavalue.DefaultValue = e.ChangedItem.Value

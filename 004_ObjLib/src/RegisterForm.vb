@@ -62,7 +62,7 @@ Partial Public Class RegisterForm
 
         Else
             'newreg yap
-            Dim reqstr As String = "http://licence.example/register.php?product=" & cmbProduct.Text & "&version=" & "3" & "&guid=" & txtGUID.Text & "&pc=" & txtPC.Text & "&date=" & Year(Now) & "-" & Month(Now) & "-" & Day(Now) & "&end=1"
+            Dim reqstr As String = "http://licence.example/register.php?product=" & cmbProduct.Text & "&version=" & "3" & "&guid=" & txtGUID.Text & "&pc=" & txtPC.Text & "&date=" & Year(Now) & "-" & Month(Now) & "-" & Microsoft.VisualBasic.Day(Now) & "&end=1"
             Dim gelenstr As String = GetWebResponse(reqstr)
 
             If gelenstr.Length >= 36 Then ' form guid boyu 36 karakter

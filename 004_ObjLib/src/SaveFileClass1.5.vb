@@ -25,7 +25,7 @@ Partial Public Class SaveFileClass1
         MultilineStylesN = ActiveDocument.MultilineStyles.Count
         FilePut(FileNo, MultilineStylesN, Position:=-1)
         Dim ID = 0
-        For Each _MultilineStyle As ObjLib.ObjDXF.MultilineStructure In ActiveDocument.MultilineStyles
+        For Each _MultilineStyle As MultilineStructure In ActiveDocument.MultilineStyles
             ID += 1
             _MultilineStyle.id = ID
             Dim YazilacakYazi As String = _MultilineStyle.Name & ClassActiveDoc1.pp
@@ -328,7 +328,7 @@ Partial Public Class SaveFileClass1
         Dim max_ID As Integer = Class1.ActiveDoc1.DimensionStyles.Count
         FilePut(FileNo, max_ID, Position:=-1)
         Dim i, j, k, l As Integer
-        For Each dimstyle As ObjLib.ObjDXF.DimensionStyle In Class1.ActiveDoc1.DimensionStyles
+        For Each dimstyle As DimensionStyle In Class1.ActiveDoc1.DimensionStyles
             Dim YaziliyaziName As String = dimstyle.name & ClassActiveDoc1.pp
             Dim ss As Byte() = System.Text.Encoding.UTF8.GetBytes(YaziliyaziName)
             i = ss.Count - 1

@@ -117,10 +117,10 @@ Public Class TesisatArmatur
         Dim pyeni As Vector
         width = bboxmax.X
         height = bboxmax.Y
-        pyeni = Rotate(New Vector(width, 0, 0), New Vector(0, 0, 1), Angl) + Origin
-        p3 = Rotate(New Vector(width, height, 0), New Vector(0, 0, 1), Angl) + Origin
+        pyeni = H.Rotate3Dpoint(New Vector(width, 0, 0), New Vector(0, 0, 1), Angl) + Origin
+        p3 = H.Rotate3Dpoint(New Vector(width, height, 0), New Vector(0, 0, 1), Angl) + Origin
         Dim p4 As Vector
-        p4 = Rotate(New Vector(0, height, 0), New Vector(0, 0, 1), Angl) + Origin
+        p4 = H.Rotate3Dpoint(New Vector(0, height, 0), New Vector(0, 0, 1), Angl) + Origin
         If bboxmin.X > pyeni.X Then
             bboxmin.X = pyeni.X
         End If
@@ -245,7 +245,7 @@ Public Class TesisatArmatur
         If ColorDrawing = False AndAlso Enerjili = False Then
             Gl.glColor3f(0.5, 0.5, 0)
         End If
-        For Each entPtr As IntPtr In Me.blok1.Objects()
+        For Each entPtr As IntPtr In Me.blok1.Objects
             Dim gch1 As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.FromIntPtr(entPtr)
             Dim ent1 As Entity = gch1.Target
             ' Each child gets its own matrix push and pop so one entity's transform cannot

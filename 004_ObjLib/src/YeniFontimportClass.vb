@@ -34,7 +34,7 @@ Public Class YeniFontimportClass
         'Text Write
         '----------------------------
 
-        For ii = 1 To 4
+        For ii As Integer = 1 To 4
             If ii = 1 Then
                 txt1 = ada.adp.BF()
                 font_style = FontStyle.Regular

@@ -104,3 +104,127 @@ Partial Public Class Class1
     Private Const AraCaracterWrite As String = ";", Rai As String = "|", tag_PanelIsnumberRef As String = "#", Tag_content As String = "="
     Private Const tag_panelend As String = "|"
 End Class
+
+Partial Public Class Class1
+    ''' <summary>The document's line types as the App hands them to DegerAta.</summary>
+    Public Shared AktifCizgiTipleri As CizgiTipi()
+    Public Const CRLF As String = vbCrLf
+    ''' <summary>Unit normal of the triangle p1, p2, p3 (Vector.CalcNormal), as BumpMap calls it.</summary>
+    Public Shared Function CalcNormal(ByVal p1 As Vector, ByVal p2 As Vector, ByVal p3 As Vector) As Vector
+        Return Vector.CalcNormal(p1, p2, p3)
+    End Function
+End Class
+
+' Names the entity, form and file classes use unqualified. A property slot equal to Class1.Farkli ("*") means
+' "the selected entities differ": SetProperties leaves that property as it is.
+Partial Public Class Arc
+    Friend Const nesneBilgisi As String = "ARC" & vbCrLf, printLayer As String = "  Layer: ", printcenter As String = "  Center: "
+    Friend Const printradius As String = "  Radius: ", printStartAngle As String = "  Start angle: ", printEndAngle As String = "  End angle: "
+End Class
+Partial Public Class BlockInsert
+    Friend Const Karisik As String = Class1.Farkli
+    ''' <summary>Name of the active page's current layer, which an insert built without a line type goes on.</summary>
+    Friend Shared ReadOnly Property CurrentLayer As String
+        Get
+            Return AciColor.CurrentLayerName
+        End Get
+    End Property
+End Class
+Partial Public Class DimentionAligned
+    Friend Const BACK_TO_PREVIOUS_PROPERTIES As String = Class1.Farkli
+End Class
+Partial Public Class DimentionAngular
+    Friend Const Tanimsiz As String = Class1.Farkli
+End Class
+Partial Public Class DimentionDiameter
+    ''' <summary>A user text equal to this (none given) shows the measured diameter.</summary>
+    Friend Const ObjectsText As String = ""
+    Friend Const NotAvailable As String = Class1.Farkli
+End Class
+Partial Public Class TransmissionObj
+    Friend Const strIgnore As String = Class1.Farkli
+End Class
+Partial Public Class DimentionModule
+    ' Arrow block names are these prefixes followed by the dimension style name (DimentionOption compares the same words).
+    Friend Const ADVANCE_STEEL As String = "_ClosedFilled", DWT_Detail_Num As String = "_ClosedBlank", Accent1 As String = "_Dot"
+    Friend Const Point_symbol As String = "_PointSymbol", Breakline_Symbol As String = "_BreakLineSymbol"
+    Friend Const Visibility_Gap_Symbol As String = "_VisibilityGapSymbol", Section_Symbol As String = "_SectionSymbol"
+End Class
+Partial Public Class SaveFileClass1
+    ''' <summary>The filled arrow block of a dimension style: prefix and style name, as DimentionModule.CreateDimArrows builds it.</summary>
+    Friend Const dim_arrows_prefix As String = DimentionModule.ADVANCE_STEEL
+    Friend Const kapaliDosyaAcilamaz As String = "Error while reading a block insert: "
+End Class
+Partial Public Class Images
+    Friend Const BOŞLUK As String = "", ONEMLİ As String = Class1.Farkli, LayerName01 As String = "0"
+    ' Map settings as MapSettings saves them: application "OBJECT", section "MapSettings"; the "...Secret" value is the server URL.
+    Friend Const cizimyolu As String = "OBJECT", MAPREG As String = "MapSettings"
+    Friend Const GOOGLEKEYREG As String = "GoogleKey", GOOGLEURLREG As String = "GoogleSecret", BINGKEYREG As String = "BingKey"
+    Friend Const BINGURLREG As String = "BingSecret", OSMKEYREG As String = "OpenStreetKey", OSMURLREG As String = "OpenStreetSecret"
+    Friend Const WMSKEYREG As String = "WmsKey", WMSURLREG As String = "WmsSecret"
+    ' Tile server (zoom/x/y), static imagery (Bing REST), static map (OSM, same default as MapSettings) and WMS requests.
+    Friend Const GoogleMapsBaseUrl As String = "https://tile.openstreetmap.org/", KATALOGAYRACI As String = "/", GOOGLETILEEKLENTI As String = ".png"
+    Friend Const BingMapsBaseUrl As String = "https://dev.virtualearth.net/REST/v1/Imagery/Map/"
+    Friend Const BingTileServerÜrl As String = "Road", BingTileServerÜrl2 As String = "Aerial", BingTileServerÜrl3 As String = "AerialWithLabels"
+    Friend Const STATIC_IMAGERY_STYLE As String = "?mapSize=", REQUESTEKLENTI As String = "&key="
+    Friend Const OpenStreetMapBaseUrl As String = "https://maps.example/", CENTERWORD As String = "?center=", ZOOMWORTD As String = "&zoom="
+    Friend Const SIZEWORD As String = "&maptype=", APPID As String = "&size="
+    Friend Const OpenStreetMapBaseImageOsmarenderer As String = "osmarender", OpenStreetMapBaseImageMapnik As String = "mapnik", OpenStreetMapBaseImageCyclemap As String = "cycle"
+    Friend Const BaseUrlWms As String = "https://basemap.nationalmap.gov/arcgis/services/USGSTopo/MapServer/WMSServer"
+    Friend Const SERVICEWMS As String = "?SERVICE=WMS&REQUEST=GetMap&FORMAT=image/png&LAYERS=", BBOXEKLENTI As String = "&BBOX="
+    Friend Const WIDTHEKLENTI As String = "&ZOOM=", HEIGHTEKLENTI As String = "&HEIGHT="
+    Friend Const WMSLAYERONEMLİ As String = "0", WMSLAYER2 As String = "1", WMSLAYERROADS As String = "2", WMSLAYERUSGS As String = "3"
+    Friend Const googlemaplayerimg As String = "Google Maps", bingmaplayerimg As String = "Bing Maps", openstreetmaplayerimg As String = "OpenStreetMap"
+    Friend Const WMSLAYERIMG As String = "WMS", GOOGLEMAPERRORURL As String = ": the map image could not be loaded. "
+End Class
+Partial Public Class TesisatPriz
+    ''' <summary>Attribute name of a block text that is not an attribute.</summary>
+    Friend Const ATT_NONE As String = ""
+    Friend Const ARMATUR_PRIZ_064 As String = "Priz_064.dxf", ARMATUR_PRIZ_034 As String = "Priz_034.dxf", ARMATUR_PRIZ_044 As String = "Priz_044.dxf"
+End Class
+Partial Public Class TesisatPano
+    Friend Const TipTextObj As Integer = EntityType.Text, TipPolyLine As Integer = EntityType.PolyLine, TipArc As Integer = EntityType.Arc
+    Friend Const aSemboator As String = "PANO", aEnerji As String = " W", getfontName As String = "Standard"
+    Friend Const aTesisatPano As String = "Pano.dxf", aProjektorper As String = "Projektor.dxf", aExima As String = "Exima.dxf"
+End Class
+Partial Public Class TesisatBuat
+    Friend Const STipiBasligi As String = "Buat.dxf", STipiSembolYolu As String = "", STipiAyiraci As String = vbTab
+End Class
+Partial Public Class FontEdit
+    ''' <summary>An empty text box or style name; the style then falls back to "Standard".</summary>
+    Friend Const StyleDef As String = ""
+    Friend Const popupFontAyar As String = "Tahoma"
+End Class
+
+''' <summary>The "varies" marker as Arc's SetProperties reads it.</summary>
+Public NotInheritable Class EntityOrhanVar
+    Public Const EF As String = Class1.Farkli
+End Class
+''' <summary>What the native file writer appends to names (the reader trims it) and the attribute record version.</summary>
+Public NotInheritable Class ClassActiveDoc1
+    Public Const pp As String = " "
+    ''' <summary>Version 2: the reader also takes Invisible, Verify, Lock and Constant (version 1 leaves them at their defaults).</summary>
+    Public Const aAk As String = "2"
+End Class
+''' <summary>DimentionAngular's names: no user text (show the measured angle) and the standard dimension style.</summary>
+Public NotInheritable Class raltafen
+    Public Const Tanimsiz As String = ""
+    Public NotInheritable Class iOtoCAD
+        Public Const Standart As String = "Standard", Tanimsiz As String = ""
+    End Class
+End Class
+Public NotInheritable Class obj_types
+    Public Const angularDimension As Integer = EntityType.DimentionAngular
+End Class
+''' <summary>ObjeYeni's "varies" marker.</summary>
+Public NotInheritable Class kApplication
+    Public NotInheritable Class vblib
+        Public NotInheritable Class strings
+            Public Const Varies As String = Class1.Farkli
+        End Class
+    End Class
+End Class
+Partial Public Class Images
+    ''' <summary>Draws the text elements of the outline's line type.</summary>
+    Friend TextObj As New TextObj
+End Class

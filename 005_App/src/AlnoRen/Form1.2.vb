@@ -509,7 +509,7 @@ Partial Public Class Form1
                 Gl.glCullFace(Gl.GL_BACK)
                 SceneRenderer.DrawScene(view)
                 If RibbonSetup.MainForm.DrawingMode <> 0 And RibbonSetup.MainForm.pan And IsPanning Then
-                    CanvasDrawing.DrawPanCursor(CadPointWin, newMousePt)
+                    CanvasDrawing.DrawPointPrompt(CadPointWin, newMousePt)
                 End If
                 ' The overlay list is drawn last so it sits on top of the scene before the swap.
                 Gl.glCallList(RibbonSetup.ErrorCodeDenied)

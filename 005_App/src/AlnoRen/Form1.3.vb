@@ -23,7 +23,7 @@ Partial Public Class Form1
 
         Try
             If epsg_code <> 4326 And epsg_code <> 0 Then
-                My.Forms.Form1.MapObj_itrf()
+                My.Forms.MainForm.MapObj_itrf()
             Else
                 ' Push and pop keep the caller's modelview matrix unchanged.
                 Gl.glPushMatrix()
@@ -32,7 +32,7 @@ Partial Public Class Form1
                 ' gives 0.0025, so 400 units become 1.
                 Gl.glScalef(2 / viewport1.width, 2 / viewport1.Height, 1.0F)
                 Gl.glTranslated(0, 0, 0)
-                My.Forms.Form1.MapObj()
+                My.Forms.MainForm.MapObj()
 
                 Gl.glPopMatrix()
             End If
@@ -128,7 +128,7 @@ Partial Public Class Form1
             Dim blockerase As GCHandle
             Dim blockinside As Boolean = True
             EnhTabActive = False
-            If (My.Forms.Form1.PageTabs.SelectedTab.Name = StringTable.GetString989()) Then EnhTabActive = True
+            If (My.Forms.MainForm.PageTabs.SelectedTab.Name = StringTable.GetString989()) Then EnhTabActive = True
             For Each layer1 As Layers In RibbonSetup.MainForm.activePage.LayerCollection.Values
                 If layer1.IsVisible = True And layer1.isFrozen = False Then
                     For Each ptr As IntPtr In layer1.CollectionEntities
@@ -370,7 +370,7 @@ Partial Public Class Form1
                     TextDegerGirisiIslemYapildi = True
                 End If
             End Sub
-        AddHandler TextDegerGirisi.MouseWheel, Sub(sender1, e1 As System.Windows.Forms.MouseEventArgs)
+        AddHandler TextDegerGirisi.MouseWheel, Sub(sender1 As Object, e1 As System.Windows.Forms.MouseEventArgs)
                                                    ' The box has focus while open, so wheel events are
                                                    ' forwarded to the canvas at the last cursor
                                                    ' position.
@@ -499,7 +499,7 @@ Partial Public Class Form1
                 CadCommandHelper.IsDrawingActive = True
             Else
                 If e1.KeyCode = Keys.Space Then
-                    My.Forms.Form1.Menuentergirisi()
+                    My.Forms.MainForm.Menuentergirisi()
                 End If
             End If
             ' This tag marks the first input field. For some settings and for polyline flags 90 to

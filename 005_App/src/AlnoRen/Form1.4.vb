@@ -93,7 +93,7 @@ Partial Public Class Form1
         ActiveTab = TabPageText
 
         activePage = ActivePages.Item(ActiveTab.ToString())
-        activePage.activeViewPort = activePage.ViewPort.Item(0)
+        activePage.activeViewPort = activePage.ViewPort(0)
         RibbonSetup.MainForm.glControlPaint()
 
         RibbonSetup.MainForm.DegisiklikVar = True

@@ -32,10 +32,10 @@ Partial Public Class Form1
         activecolor = RibbonSetup.MainForm.activePage.ActiveColorIndex.ToColor
         activecolor = Color.FromArgb(1, 0, 0, 0)
 
-        My.Forms.MainWindow.ToolstripLayerLayerUpdateCurrent(My.Forms.MainWindow.ToolLayerLayerCombo, 0, RibbonSetup.MainForm.activePage.ActiveLayerIndex)
-        My.Forms.MainWindow.ToolstripLayerLayerUpdateCurrent(My.Forms.MainWindow.ToolStripPropColor, 1, , activecolor)
-        My.Forms.MainWindow.ToolstripLayerLayerUpdateCurrent(My.Forms.MainWindow.ToolStripPropLWeight, 2, , , RibbonSetup.MainForm.activePage.ActiveLineWeight)
-        My.Forms.MainWindow.ToolstripLayerLayerUpdateCurrent(My.Forms.MainWindow.ToolStripPropLType, 3, , , , RibbonSetup.MainForm.activePage.ActiveLineType)
+        My.Forms.MainWindow.ToolstripLayerLayerUpdateCurrent(My.Forms.MainWindow.ToolLayerLayerCombo, 0, RibbonSetup.MainForm.activePage.ActiveLayerIndex, Nothing, Nothing, Nothing)
+        My.Forms.MainWindow.ToolstripLayerLayerUpdateCurrent(My.Forms.MainWindow.ToolStripPropColor, 1, Nothing, activecolor, Nothing, Nothing)
+        My.Forms.MainWindow.ToolstripLayerLayerUpdateCurrent(My.Forms.MainWindow.ToolStripPropLWeight, 2, Nothing, Nothing, RibbonSetup.MainForm.activePage.ActiveLineWeight, Nothing)
+        My.Forms.MainWindow.ToolstripLayerLayerUpdateCurrent(My.Forms.MainWindow.ToolStripPropLType, 3, Nothing, Nothing, Nothing, RibbonSetup.MainForm.activePage.ActiveLineType)
 
         If activePage.LayerCollection IsNot Nothing Then
             EntityCommands.Dimensions.Clear()
@@ -179,12 +179,12 @@ Partial Public Class Form1
             Dim worldscaletext As ToolStripMenuItem = New ToolStripMenuItem
             worldscaletext.Text = GeometryHelpers.GetStr(934)
             worldscaletext.Image = ImageResources.GetBitmap114()
-            AddHandler worldscaletext.Click, Sub() OnAddTab()
+            AddHandler worldscaletext.Click, Sub() TabEkle()
 
 
             Dim worldscaleDetailText As ToolStripMenuItem = New ToolStripMenuItem
             worldscaleDetailText.Text = GeometryHelpers.GetStr(935)
-            AddHandler worldscaleDetailText.Click, Sub() OnRemoveTab()
+            AddHandler worldscaleDetailText.Click, Sub() TabSil()
 
             _primaryContextMenu.Items.Add(worldscaletext)
             _primaryContextMenu.Items.Add(worldscaleDetailText)
@@ -262,7 +262,7 @@ Partial Public Class Form1
     Public Sub KomutaGonder(komut As String)
         ' Commands equal to I(5594) are ignored. After any other command starts, the GL control is
         ' marked inactive.
-        If komut <> I(5594) Then
+        If komut <> TextAt(5594) Then
             CadCommandHelper.StartCommand(komut)
             formLostFocus()
         End If
@@ -346,11 +346,11 @@ Partial Public Class Form1
                 Dim polardistance = polarVector.norm2
                 Dim rAngle = GeometryHelpers.GetAngle(New Vector(1, 0, 0), polarVector.norm)
 
-                My.Forms.MainWindow.ToolStripCoordinatStatusLabelCurrent.Text = polardistance.ToString(I(6940), CultureInfo.InvariantCulture) + I(1516) + rAngle.ToString(I(6940), CultureInfo.InvariantCulture)
+                My.Forms.MainWindow.ToolStripCoordinatStatusLabelCurrent.Text = polardistance.ToString(TextAt(6940), CultureInfo.InvariantCulture) + TextAt(1516) + rAngle.ToString(TextAt(6940), CultureInfo.InvariantCulture)
             Case 1
                 ' X and Y include the viewport's VirtualPan offset, but Z does not. Values are
                 ' shown to 4 decimals.
-                My.Forms.MainWindow.ToolStripCoordinatStatusLabelCurrent.Text = FormatNumber(newMousePt.X + RibbonSetup.MainForm.activePage.activeViewPort.VirtualPan.X, 4) + I(1488) + FormatNumber(newMousePt.Y + RibbonSetup.MainForm.activePage.activeViewPort.VirtualPan.Y, 4) + I(4831) + FormatNumber(newMousePt.Z, 4) + I(4831)
+                My.Forms.MainWindow.ToolStripCoordinatStatusLabelCurrent.Text = FormatNumber(newMousePt.X + RibbonSetup.MainForm.activePage.activeViewPort.VirtualPan.X, 4) + TextAt(1488) + FormatNumber(newMousePt.Y + RibbonSetup.MainForm.activePage.activeViewPort.VirtualPan.Y, 4) + TextAt(4831) + FormatNumber(newMousePt.Z, 4) + TextAt(4831)
         End Select
     End Sub
     Public Sub PhysicsMoveObj(e As MouseEventArgs)

@@ -43,43 +43,43 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub FileTabPageUpdate(addok As Boolean, closeok As Boolean)
         Try
-            Form1.FrmPropertiesWindow.Visible = False
-            Form1.FrmPropertiesWindow.SuspendLayout()
+            My.Forms.MainForm.FrmPropertiesWindow.Visible = False
+            My.Forms.MainForm.FrmPropertiesWindow.SuspendLayout()
             Dim tabpgs As TabControl.TabPageCollection
-            tabpgs = Form1.TabDrawingForms.TabPages
+            tabpgs = My.Forms.MainForm.TabDrawingForms.TabPages
             ' The properties window is shown over the document area when fewer than 3 tabs exist,
             ' meaning at most one drawing. When closing, the limit is 4, because the closing
             ' drawing's tab is still counted.
             Dim yeniform As Integer = 3
             If closeok = True Then yeniform = 4
-            If Form1.TabDrawingForms.TabPages.Count < yeniform And Not addok Then
-                Form1.FrmPropertiesWindow.Visible = True
-                Form1.FrmPropertiesWindow.Left = Form1.dockPanel.DocumentWindowBounds.Left
-                Form1.FrmPropertiesWindow.Top = Form1.dockPanel.Top
-                Form1.FrmPropertiesWindow.Width = Form1.dockPanel.DocumentWindowBounds.Width + 2
-                Form1.FrmPropertiesWindow.Height = Form1.dockPanel.DocumentWindowBounds.Height + 6
+            If My.Forms.MainForm.TabDrawingForms.TabPages.Count < yeniform And Not addok Then
+                My.Forms.MainForm.FrmPropertiesWindow.Visible = True
+                My.Forms.MainForm.FrmPropertiesWindow.Left = My.Forms.MainForm.dockPanel.DocumentWindowBounds.Left
+                My.Forms.MainForm.FrmPropertiesWindow.Top = My.Forms.MainForm.dockPanel.Top
+                My.Forms.MainForm.FrmPropertiesWindow.Width = My.Forms.MainForm.dockPanel.DocumentWindowBounds.Width + 2
+                My.Forms.MainForm.FrmPropertiesWindow.Height = My.Forms.MainForm.dockPanel.DocumentWindowBounds.Height + 6
             End If
-            Form1.FrmPropertiesWindow.ResumeLayout()
+            My.Forms.MainForm.FrmPropertiesWindow.ResumeLayout()
             ' DegisiklikYapma stays True only while the tab collection is cleared and refilled,
             ' and is reset once the rebuild is done.
-            Form1.DegisiklikYapma = True
-            Form1.TabDrawingForms.SuspendLayout()
-            Form1.TabDrawingForms.TabPages.Clear()
-            Form1.TabDrawingForms.TabPages.Add(GetStr(StringTable.CachedString1513()))
+            My.Forms.MainForm.DegisiklikYapma = True
+            My.Forms.MainForm.TabDrawingForms.SuspendLayout()
+            My.Forms.MainForm.TabDrawingForms.TabPages.Clear()
+            My.Forms.MainForm.TabDrawingForms.TabPages.Add(GetStr(StringTable.CachedString1513()))
             Dim mdiFormWindow As System.Windows.Forms.Form
             For Each mdiFormWindow In Me.MdiChildren
-                Form1.TabDrawingForms.TabPages.Add(mdiFormWindow.Text)
+                My.Forms.MainForm.TabDrawingForms.TabPages.Add(mdiFormWindow.Text)
             Next mdiFormWindow
-            Form1.TabDrawingForms.TabPages.Add(StringTable.CachedString661())
+            My.Forms.MainForm.TabDrawingForms.TabPages.Add(StringTable.CachedString661())
 
 
             ' Count - 2 skips the trailing fixed tab, so the last drawing tab is selected. With no
             ' children, this is the first fixed tab.
-            Form1.TabDrawingForms.SelectedTab = Form1.TabDrawingForms.TabPages(Form1.TabDrawingForms.TabPages.Count - 2)
+            My.Forms.MainForm.TabDrawingForms.SelectedTab = My.Forms.MainForm.TabDrawingForms.TabPages(My.Forms.MainForm.TabDrawingForms.TabPages.Count - 2)
 
-            Form1.TabDrawingForms.ResumeLayout()
-            Form1.TabDrawingForms.Regen = True
-            Form1.DegisiklikYapma = False
+            My.Forms.MainForm.TabDrawingForms.ResumeLayout()
+            My.Forms.MainForm.TabDrawingForms.Regen = True
+            My.Forms.MainForm.DegisiklikYapma = False
         Catch ex As System.Exception
         End Try
     End Sub
@@ -91,7 +91,7 @@ Partial Public Class Form1
         GlobalSettings = ActiveGlobalSettings
         segmentsayisi = GlobalSettings.Window_DisplayResArcSegment
         segmentsayisiPoly = GlobalSettings.Window_DisplayResPolyCurveSegment
-        globalltscale = MainForm.DrawingProperties.DrawingUnits_LTscale
+        globalltscale = RibbonSetup.MainForm.DrawingProperties.DrawingUnits_LTscale
         ' A zero linetype scale is replaced by 1, so globalltscale is never zero.
         If globalltscale = 0 Then globalltscale = 1
         ApplyViewport(Me.activePage.activeViewPort)
@@ -150,18 +150,18 @@ Partial Public Class Form1
 
                     ' The world size of the visible area comes from picking the two opposite
                     ' screen corners.
-                    p1D = PickWorldPoint(0, 0, MainForm.activePage.activeViewPort)
-                    p2D = PickWorldPoint(MainForm.ActiveGlControl.Width, MainForm.ActiveGlControl.Height, MainForm.activePage.activeViewPort)
+                    p1D = PickWorldPoint(0, 0, RibbonSetup.MainForm.activePage.activeViewPort)
+                    p2D = PickWorldPoint(RibbonSetup.MainForm.ActiveGlControl.Width, RibbonSetup.MainForm.ActiveGlControl.Height, RibbonSetup.MainForm.activePage.activeViewPort)
                     Dim hor, ver As Double
                     hor = Math.Abs(p2D.X - p1D.X)
                     ver = Math.Abs(p2D.Y - p1D.Y)
                     ' Each key press pans by one fifth of the visible extent. For example, a view
                     ' 100 units wide moves 20 units. Left adds to PanPt.X and Right subtracts from
                     ' it.
-                    If keyData = Keys.Left Then MainForm.activePage.activeViewPort.PanPt.X = MainForm.activePage.activeViewPort.PanPt.X + hor / 5
-                    If keyData = Keys.Right Then MainForm.activePage.activeViewPort.PanPt.X = MainForm.activePage.activeViewPort.PanPt.X - hor / 5
-                    If keyData = Keys.Up Then MainForm.activePage.activeViewPort.PanPt.Y = MainForm.activePage.activeViewPort.PanPt.Y - ver / 5
-                    If keyData = Keys.Down Then MainForm.activePage.activeViewPort.PanPt.Y = MainForm.activePage.activeViewPort.PanPt.Y + ver / 5
+                    If keyData = Keys.Left Then RibbonSetup.MainForm.activePage.activeViewPort.PanPt.X = RibbonSetup.MainForm.activePage.activeViewPort.PanPt.X + hor / 5
+                    If keyData = Keys.Right Then RibbonSetup.MainForm.activePage.activeViewPort.PanPt.X = RibbonSetup.MainForm.activePage.activeViewPort.PanPt.X - hor / 5
+                    If keyData = Keys.Up Then RibbonSetup.MainForm.activePage.activeViewPort.PanPt.Y = RibbonSetup.MainForm.activePage.activeViewPort.PanPt.Y - ver / 5
+                    If keyData = Keys.Down Then RibbonSetup.MainForm.activePage.activeViewPort.PanPt.Y = RibbonSetup.MainForm.activePage.activeViewPort.PanPt.Y + ver / 5
 
                 End If
 
@@ -173,17 +173,17 @@ Partial Public Class Form1
         If e.Button = System.Windows.Forms.MouseButtons.Middle Then
             ZoomToLayer(StringTable.ZoomTargetName())
         Else
-            OnMouseDown(sender, e)
+            CanvasEventHandlers.OnMouseDown(sender, e)
 
         End If
     End Sub
 
     Private Sub ForwardDragOver(sender As Object, e As DragEventArgs)
-        OnDragOver(ActiveGlControl, e)
+        CanvasEventHandlers.OnDragOver(ActiveGlControl, e)
     End Sub
 
     Private Sub ForwardDragDrop(sender As Object, e As DragEventArgs)
-        OnDragOver(ActiveGlControl, e)
+        CanvasEventHandlers.OnDragOver(ActiveGlControl, e)
     End Sub
 
     Public Sub KameraAyarimap()
@@ -191,7 +191,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub UpdateStatusButtons(sender As Object, e As EventArgs) Handles Me.Closed
-        Form1.checkStatusButtons()
+        My.Forms.MainForm.checkStatusButtons()
     End Sub
 
 #Region "initfonts methods"
@@ -228,7 +228,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ForwardControlEvent(sender As Object, e As EventArgs)
-        UpdateViewPort(sender, e)
+        CanvasEventHandlers.OnGlControlResize(sender, e)
     End Sub
 
     Public Sub dxffac(fname As String, KaynakEpsg As Integer, HedefEpgs As Integer)
@@ -441,8 +441,8 @@ Partial Public Class Form1
     Public Sub SecilenTextStyleUpdate(textstylename As String)
 
         ' The Dictionary indexer throws KeyNotFoundException when the style name is unknown.
-        Dim TStyle1 As TextStylesInfo = MainForm.TextStyles(textstylename)
-        For Each layerg As Layers In MainForm.activePage.LayerCollection.Values
+        Dim TStyle1 As TextStylesInfo = RibbonSetup.MainForm.TextStyles(textstylename)
+        For Each layerg As Layers In RibbonSetup.MainForm.activePage.LayerCollection.Values
             For Each item As IntPtr In layerg.CollectionEntities
                 ' Layer collections hold GCHandle pointers, so each entity is taken from the
                 ' handle's Target.
@@ -463,15 +463,15 @@ Partial Public Class Form1
         ' After the changes the view is set up again, the drawing list is refreshed and the view
         ' is repainted before the background image is saved, so the saved image shows the new
         ' styles.
-        ApplyViewport(MainForm.activePage.activeViewPort)
-        MainForm.CizimListUpdate(0)
-        MainForm.glControlPaint()
-        MainForm.savebackgroundimage()
+        ApplyViewport(RibbonSetup.MainForm.activePage.activeViewPort)
+        RibbonSetup.MainForm.CizimListUpdate(0)
+        RibbonSetup.MainForm.glControlPaint()
+        RibbonSetup.MainForm.savebackgroundimage()
     End Sub
 
     Public Sub SecilenDimStyleUpdate(DimStyle1 As DimensionStyle)
 
-        For Each layerg As Layers In MainForm.activePage.LayerCollection.Values
+        For Each layerg As Layers In RibbonSetup.MainForm.activePage.LayerCollection.Values
             For Each item As IntPtr In layerg.CollectionEntities
                 Dim ehandle0 As Runtime.InteropServices.GCHandle = Runtime.InteropServices.GCHandle.FromIntPtr(item)
                 Dim Eted As Entity = CType(ehandle0.Target, Entity)
@@ -519,10 +519,10 @@ Partial Public Class Form1
                 End If
             Next
         Next
-        ApplyViewport(MainForm.activePage.activeViewPort)
-        MainForm.CizimListUpdate(0)
-        MainForm.glControlPaint()
-        MainForm.savebackgroundimage()
+        ApplyViewport(RibbonSetup.MainForm.activePage.activeViewPort)
+        RibbonSetup.MainForm.CizimListUpdate(0)
+        RibbonSetup.MainForm.glControlPaint()
+        RibbonSetup.MainForm.savebackgroundimage()
     End Sub
 
 

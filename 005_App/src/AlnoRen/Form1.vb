@@ -334,7 +334,7 @@ Partial Public Class Form1
             ' Uses the active layer index, which is filled in earlier if it was Nothing.
             LayerDrawing.RefreshLayerToolbar(activePage.ActiveLayerIndex, Nothing)
             'new dimn parri aare ari düzeltir
-            RegenDimArrows()
+            DimentionModule.RegenDimArrows()
 
             Dim bc As Vector = RibbonSetup.GlobalSettings.Window_2D_Model_Space.background
             Gl.glClearColor(bc.X, bc.Y, bc.Z, 1)
@@ -459,7 +459,7 @@ Partial Public Class Form1
                     ' FromIntPtr to succeed.
                     Dim e As Entity = CType(GCHandle.FromIntPtr(child).Target, Entity)
 
-                    If e.Type = enttype.BlockInsert Then
+                    If e.Type = EntityType.BlockInsert Then
                         ' Option Compare Text makes this name comparison case-insensitive, so
                         ' "Pole" and "POLE" count as the same block.
                         If CType(e, BlockInsert).blok1.Name = BlokName Then

@@ -72,7 +72,7 @@ Partial Public Class MainForm
 
         If itn > 234 Then
 
-            Dim scrollHandlers As New ScrollBarHandlers(Nothing)
+            Dim scrollHandlers As New ScrollBarHandlers()
             scrollHandlers.Handlers = handlers
             scrollHandlers.Scrollbar = New System.Windows.Forms.VScrollBar
             With scrollHandlers.Scrollbar
@@ -354,7 +354,7 @@ Partial Public Class MainForm
                 Select Case GetLanguageComboBox().SelectedIndex
                     Case 0
                         _languageCode = StringTable.GetString1331()
-                        SaveSetting(StringTable.GetString953(), StringTable.GetString954(), StringTable.CachedString1492(), StringTable.GetString1332())
+                        SaveSetting(StringTable.GetString953(), StringTable.GetString954(), StringTable.CachedString1492(), StringTable.GetString1331())
                     Case 1
                         _languageCode = StringTable.GetString1333()
                         SaveSetting(StringTable.GetString953(), StringTable.GetString954(), StringTable.CachedString1492(), StringTable.StringAt2559())
@@ -412,7 +412,7 @@ Partial Public Class MainForm
     Private Sub OpenSelectedItem(sender As Object, e As MouseEventArgs)
         Try
             If GetRecentFilesListBox().SelectedIndex > -1 Then
-                DrawingCommands2.OpenRecentFile(CallByName(GetRecentFilesListBox().Items(GetRecentFilesListBox().SelectedIndex), StringTable.StringAt2560(), CallType.Get).ToString())
+                DrawingCommands2.openFile(CallByName(GetRecentFilesListBox().Items(GetRecentFilesListBox().SelectedIndex), StringTable.StringAt2560(), CallType.Get).ToString())
             End If
         Catch ex As Exception
             MsgBox(ex.Message)

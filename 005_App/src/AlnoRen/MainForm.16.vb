@@ -12,19 +12,19 @@ Partial Public Class MainForm
             ' All four status buttons share one tooltip, so each show replaces the title and text
             ' of the last one.
             GetHelpToolTip().IsBalloon = True
-            GetHelpToolTip().ToolTipTitle = get_PolarButton().ToolTipText
+            GetHelpToolTip().ToolTipTitle = PolarButton.ToolTipText
             ' The form's Left and Top are subtracted because Show places the balloon relative to
             ' this form. The Y offset puts it the button height plus 50 pixels above the status
             ' strip, and it hides itself after 2000 ms.
-            GetHelpToolTip().Show(StringTable.StringAt2572() & IIf(RibbonSetup.MainForm.POLAR, StringTable.StringAt2567(), StringTable.StringAt2568()), Me, get_StatusStrip().PointToScreen(New System.Drawing.Point(get_PolarButton().Bounds.Left - Left, 0 - get_PolarButton().Bounds.Height - 50 - Top)), 2000)
+            GetHelpToolTip().Show(StringTable.StringAt2572() & IIf(RibbonSetup.MainForm.POLAR, StringTable.StringAt2567(), StringTable.StringAt2568()), Me, StatusStrip.PointToScreen(New System.Drawing.Point(PolarButton.Bounds.Left - Left, 0 - PolarButton.Bounds.Height - 50 - Top)), 2000)
         End If
     End Sub
 
     Private Sub ShowOTrackTooltip(ByVal df As Object, ByVal dg As System.EventArgs)
         If (RibbonSetup.MainForm IsNot Nothing) Then
             GetHelpToolTip().IsBalloon = True
-            GetHelpToolTip().ToolTipTitle = get_OtrackButton().ToolTipText
-            GetHelpToolTip().Show(StringTable.StringAt2573() & IIf(RibbonSetup.MainForm.OTRACK, StringTable.StringAt2567(), StringTable.StringAt2568()), Me, get_StatusStrip().PointToScreen(New System.Drawing.Point(get_OtrackButton().Bounds.Left - Left, 0 - get_OtrackButton().Bounds.Height - 50 - Top)), 2000)
+            GetHelpToolTip().ToolTipTitle = OtrackButton.ToolTipText
+            GetHelpToolTip().Show(StringTable.StringAt2573() & IIf(RibbonSetup.MainForm.OTRACK, StringTable.StringAt2567(), StringTable.StringAt2568()), Me, StatusStrip.PointToScreen(New System.Drawing.Point(OtrackButton.Bounds.Left - Left, 0 - OtrackButton.Bounds.Height - 50 - Top)), 2000)
         End If
     End Sub
 
@@ -32,7 +32,7 @@ Partial Public Class MainForm
         If (RibbonSetup.MainForm IsNot Nothing) Then
             GetHelpToolTip().IsBalloon = True
             GetHelpToolTip().ToolTipTitle = GetToolOSNAP().ToolTipText
-            GetHelpToolTip().Show(StringTable.StringAt2574() & IIf(RibbonSetup.MainForm.OSNAP, StringTable.StringAt2567(), StringTable.StringAt2568()), Me, get_StatusStrip().PointToScreen(New System.Drawing.Point(GetToolOSNAP().Bounds.Left - Left, 0 - GetToolOSNAP().Bounds.Height - 50 - Top)), 2000)
+            GetHelpToolTip().Show(StringTable.StringAt2574() & IIf(RibbonSetup.MainForm.OSNAP, StringTable.StringAt2567(), StringTable.StringAt2568()), Me, StatusStrip.PointToScreen(New System.Drawing.Point(GetToolOSNAP().Bounds.Left - Left, 0 - GetToolOSNAP().Bounds.Height - 50 - Top)), 2000)
         End If
     End Sub
 
@@ -40,7 +40,7 @@ Partial Public Class MainForm
         If (RibbonSetup.MainForm IsNot Nothing) Then
             GetHelpToolTip().IsBalloon = True
             GetHelpToolTip().ToolTipTitle = GetToolLwtButton().ToolTipText
-            GetHelpToolTip().Show(StringTable.StringAt2575() & IIf(RibbonSetup.MainForm.ShowLineWeight, StringTable.StringAt2567(), StringTable.StringAt2568()), Me, get_StatusStrip().PointToScreen(New System.Drawing.Point(GetToolLwtButton().Bounds.Left - Left, 0 - GetToolLwtButton().Bounds.Height - 50 - Top)), 2000)
+            GetHelpToolTip().Show(StringTable.StringAt2575() & IIf(RibbonSetup.MainForm.ShowLineWeight, StringTable.StringAt2567(), StringTable.StringAt2568()), Me, StatusStrip.PointToScreen(New System.Drawing.Point(GetToolLwtButton().Bounds.Left - Left, 0 - GetToolLwtButton().Bounds.Height - 50 - Top)), 2000)
         End If
     End Sub
 
@@ -660,7 +660,7 @@ Partial Public Class MainForm
             If (Val(My.Application.Info.Version.Major.ToString()) < Val(header(0))) Then
                 MsgBox(ObjLib.GeometryHelpers.GetStr(StringTable.GetString1360()))
             Else
-                DrawingCommands2.OpenPlanningFile(FileName)
+                YeniFilePlanlamaOpen(FileName)
             End If
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -165,12 +165,12 @@ Partial Public Class MainForm
         g.FillRectangle(lineargradientbrush, bmp.GetBounds(Drawing.GraphicsUnit.Pixel))
         GetMainMenuStrip().Renderer = GeometryHelpers.ColorClass
         GetHelpToolStrip().Renderer = GeometryHelpers.ColorClass
-        get_StatusStrip().SendToBack()
-        Dim bmp2 As Bitmap = New Bitmap(Screen.PrimaryScreen.Bounds.Width, get_StatusStrip().ClientSize.Height, Imaging.PixelFormat.Format32bppArgb)
+        StatusStrip.SendToBack()
+        Dim bmp2 As Bitmap = New Bitmap(Screen.PrimaryScreen.Bounds.Width, StatusStrip.ClientSize.Height, Imaging.PixelFormat.Format32bppArgb)
         Dim lineargradientbrush2 As LinearGradientBrush = New LinearGradientBrush(bmp.GetBounds(Drawing.GraphicsUnit.Pixel), Color.FromArgb(120, 120, 120), Color.FromArgb(60, 60, 60), LinearGradientMode.Horizontal)
         Dim g2 As Graphics = Graphics.FromImage(bmp2)
         g2.FillRectangle(lineargradientbrush2, bmp2.GetBounds(Drawing.GraphicsUnit.Pixel))
-        For Each tsi As Object In get_MainFileContextMenu().Items
+        For Each tsi As Object In MainFileContextMenu.Items
             If tsi.GetType = GetType(ToolStripMenuItem) Then
                 For Each dd As Object In tsi.DropDownItems
                     If dd.GetType = GetType(ToolStripMenuItem) Then
@@ -180,20 +180,20 @@ Partial Public Class MainForm
                 Next
             End If
         Next
-        get_OsnapContextMenu().Renderer = GeometryHelpers.ColorClass
+        OsnapContextMenu.Renderer = GeometryHelpers.ColorClass
         GetContextMenu04().Renderer = GeometryHelpers.ColorClass
         For Each tsi As Object In GetContextMenu04().Items
         Next
-        For Each tsi As Object In get_OsnapContextMenu().Items
+        For Each tsi As Object In OsnapContextMenu.Items
         Next
 
         DockCadPilotSayfasi.Panel1.SendToBack()
-        get_StatusStrip().SendToBack()
+        StatusStrip.SendToBack()
         dockPanel.DocumentStyle = DocumentStyle.SystemMdi
         dockPanel.BackColor = Color.LightGray
         dockPanel.DockBackColor = Color.LightGray
         dockPanel.BringToFront()
-        get_StatusStrip().SendToBack()
+        StatusStrip.SendToBack()
 
         _deserializeDockContent = New WeifenLuo.WinFormsUI.Docking.DeserializeDockContent(AddressOf GetDockContentByName)
         Try
@@ -257,7 +257,7 @@ Partial Public Class MainForm
         Dim args As String() = Environment.GetCommandLineArgs()
         If args.Count > 1 Then
             If ishere Then
-                Dim s As String = args.Item(1)
+                Dim s As String = args(1)
                 If System.IO.File.Exists(s) Then
                     If System.IO.Path.GetExtension(s).ToLower = StringTable.GetString1359() Then
                         DrawingCommands2.OpenFile(s)
@@ -284,7 +284,7 @@ Partial Public Class MainForm
                 Next
                 If Not secilenTextObj Is Nothing Then
                     Select Case secilenTextObj.Type
-                        Case GeometryType.TEXT
+                        Case EntityType.Text
                             StretcVertexToolStripMenuItem.Text = StringTable.LoadString1979()
                             StretcVertexToolStripMenuItem.Visible = True
                             AddVertexToolStripMenuItem.Visible = True
@@ -293,7 +293,7 @@ Partial Public Class MainForm
                             GetContextAddVertex().Show(Cursor.Position.X + 15, Cursor.Position.Y + 15)
                             Cursor.Position = New Point(Cursor.Position.X + 20, Cursor.Position.Y + 20)
                             GetContextAddVertex().Focus()
-                        Case GeometryType.LINE
+                        Case EntityType.Line
                             StretcVertexToolStripMenuItem.Text = StringTable.GetString2093()
                             StretcVertexToolStripMenuItem.Visible = True
                             AddVertexToolStripMenuItem.Visible = False
@@ -352,7 +352,7 @@ Partial Public Class MainForm
         If regBool = False Then
             GetStartingPanel().Visible = True
             MainTabControl.Enabled = False
-            get_StatusStrip().Enabled = False
+            StatusStrip.Enabled = False
             GetInputTextBox().Enabled = False
             GetDrawingPanel().Enabled = False
             DockCadPilotSayfasi.ToolStrip1.Enabled = False
@@ -370,34 +370,34 @@ Partial Public Class MainForm
                 GetToolOSNAP().Image = ImageResources.GetBitmap77()
             End If
             If RibbonSetup.MainForm.GRID Then
-                get_GridButton().Image = ImageResources.GetBitmap38()
+                GridButton.Image = ImageResources.GetBitmap38()
             Else
-                get_GridButton().Image = ImageResources.GetBitmap37()
+                GridButton.Image = ImageResources.GetBitmap37()
             End If
             If RibbonSetup.MainForm.SNAP Then
-                get_SnapButton().Image = ImageResources.GetBitmap109()
+                SnapButton.Image = ImageResources.GetBitmap109()
             Else
-                get_SnapButton().Image = ImageResources.GetBitmap108()
+                SnapButton.Image = ImageResources.GetBitmap108()
             End If
             If RibbonSetup.MainForm.ORTHO Then
-                get_OrthoButton().Image = ImageResources.GetBitmap76()
+                OrthoButton.Image = ImageResources.GetBitmap76()
             Else
-                get_OrthoButton().Image = ImageResources.GetBitmap75()
+                OrthoButton.Image = ImageResources.GetBitmap75()
             End If
             If RibbonSetup.MainForm.POLAR Then
-                get_PolarButton().Image = ImageResources.GetBitmap89()
+                PolarButton.Image = ImageResources.GetBitmap89()
             Else
-                get_PolarButton().Image = ImageResources.GetBitmap88()
+                PolarButton.Image = ImageResources.GetBitmap88()
             End If
             If RibbonSetup.MainForm.OTRACK Then
-                get_OtrackButton().Image = ImageResources.GetBitmap80()
+                OtrackButton.Image = ImageResources.GetBitmap80()
             Else
-                get_OtrackButton().Image = ImageResources.GetBitmap79()
+                OtrackButton.Image = ImageResources.GetBitmap79()
             End If
             If RibbonSetup.MainForm.DYN Then
-                get_DynButton().Image = ImageResources.GetBitmap27()
+                DynButton.Image = ImageResources.GetBitmap27()
             Else
-                get_DynButton().Image = ImageResources.GetBitmap26()
+                DynButton.Image = ImageResources.GetBitmap26()
             End If
             If RibbonSetup.MainForm.ShowLineWeight Then
                 GetToolLwtButton().Image = ImageResources.GetBitmap59()

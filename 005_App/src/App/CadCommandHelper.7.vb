@@ -203,7 +203,7 @@ Partial Module CadCommandHelper
                     End If
                 Case 1502
                     If NoktaSayisi = 2 Then
-                        CopyTool.ApplyCopy()
+                        CopyCommands.CreateSHPcurve()
                         ' Copy repeats. The mode drops to 0 while the view is repainted and the
                         ' background saved. The list is then reseeded with the mouse point as the
                         ' next base point (an array of two means one point), and mode 1502

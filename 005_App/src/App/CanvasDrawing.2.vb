@@ -344,19 +344,19 @@ Partial Module CanvasDrawing
                             Gl.glLineWidth(5)
                             Gl.glColor3f(1.0#, 0.0#, 1.0#)
                             Gl.glBegin(Gl.GL_LINES)
-                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints.Item(1).Location.X, RibbonSetup.MainForm.CadPolylinePoints.Item(1).Location.Y, RibbonSetup.MainForm.CadPolylinePoints.Item(1).Location.Z)
-                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints.Item(2).Location.X, RibbonSetup.MainForm.CadPolylinePoints.Item(2).Location.Y, RibbonSetup.MainForm.CadPolylinePoints.Item(2).Location.Z)
-                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints.Item(3).Location.X, RibbonSetup.MainForm.CadPolylinePoints.Item(3).Location.Y, RibbonSetup.MainForm.CadPolylinePoints.Item(3).Location.Z)
-                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints.Item(4).Location.X, RibbonSetup.MainForm.CadPolylinePoints.Item(4).Location.Y, RibbonSetup.MainForm.CadPolylinePoints.Item(4).Location.Z)
+                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints(1).Location.X, RibbonSetup.MainForm.CadPolylinePoints(1).Location.Y, RibbonSetup.MainForm.CadPolylinePoints(1).Location.Z)
+                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints(2).Location.X, RibbonSetup.MainForm.CadPolylinePoints(2).Location.Y, RibbonSetup.MainForm.CadPolylinePoints(2).Location.Z)
+                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints(3).Location.X, RibbonSetup.MainForm.CadPolylinePoints(3).Location.Y, RibbonSetup.MainForm.CadPolylinePoints(3).Location.Z)
+                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints(4).Location.X, RibbonSetup.MainForm.CadPolylinePoints(4).Location.Y, RibbonSetup.MainForm.CadPolylinePoints(4).Location.Z)
                             Gl.glEnd()
                         Case StringTable.CachedString536()
                             Gl.glLineWidth(5)
                             Gl.glColor3f(1.0#, 0.0#, 1.0#)
                             Gl.glBegin(Gl.GL_LINES)
-                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints.Item(1).Location.X, RibbonSetup.MainForm.CadPolylinePoints.Item(1).Location.Y, RibbonSetup.MainForm.CadPolylinePoints.Item(1).Location.Z)
-                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints.Item(2).Location.X, RibbonSetup.MainForm.CadPolylinePoints.Item(2).Location.Y, RibbonSetup.MainForm.CadPolylinePoints.Item(2).Location.Z)
-                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints.Item(3).Location.X, RibbonSetup.MainForm.CadPolylinePoints.Item(3).Location.Y, RibbonSetup.MainForm.CadPolylinePoints.Item(3).Location.Z)
-                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints.Item(4).Location.X, RibbonSetup.MainForm.CadPolylinePoints.Item(4).Location.Y, RibbonSetup.MainForm.CadPolylinePoints.Item(4).Location.Z)
+                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints(1).Location.X, RibbonSetup.MainForm.CadPolylinePoints(1).Location.Y, RibbonSetup.MainForm.CadPolylinePoints(1).Location.Z)
+                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints(2).Location.X, RibbonSetup.MainForm.CadPolylinePoints(2).Location.Y, RibbonSetup.MainForm.CadPolylinePoints(2).Location.Z)
+                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints(3).Location.X, RibbonSetup.MainForm.CadPolylinePoints(3).Location.Y, RibbonSetup.MainForm.CadPolylinePoints(3).Location.Z)
+                            Gl.glVertex3d(RibbonSetup.MainForm.CadPolylinePoints(4).Location.X, RibbonSetup.MainForm.CadPolylinePoints(4).Location.Y, RibbonSetup.MainForm.CadPolylinePoints(4).Location.Z)
                             Gl.glEnd()
                     End Select
                 End If
@@ -406,10 +406,10 @@ Partial Module CanvasDrawing
         ' OTrackPtler holds positions into SecimOTracks, and an empty list draws no tracks. Each
         ' entry goes through CInt, so it must convert to an index present in SecimOTracks.
         For counter As Integer = 0 To RibbonSetup.MainForm.OTrackPtler.Count - 1
-            Dim trackStart As ObjLib.Vector = RibbonSetup.MainForm.SecimOTracks.Item(CInt(RibbonSetup.MainForm.OTrackPtler.Item(counter))).Pt
-            Dim trackEnd As ObjLib.Vector = RibbonSetup.MainForm.SecimOTracks.Item(CInt(RibbonSetup.MainForm.OTrackPtler.Item(counter))).Pt2
+            Dim trackStart As ObjLib.Vector = RibbonSetup.MainForm.SecimOTracks(CInt(RibbonSetup.MainForm.OTrackPtler.Item(counter))).Pt
+            Dim trackEnd As ObjLib.Vector = RibbonSetup.MainForm.SecimOTracks(CInt(RibbonSetup.MainForm.OTrackPtler.Item(counter))).Pt2
             If RibbonSetup.MainForm.OsnapType = 6 Then
-                trackEnd = RibbonSetup.MainForm.SecimOTracks.Item(CInt(RibbonSetup.MainForm.OTrackPtler.Item(counter))).Pt2
+                trackEnd = RibbonSetup.MainForm.SecimOTracks(CInt(RibbonSetup.MainForm.OTrackPtler.Item(counter))).Pt2
             End If
             Gl.glBegin(Gl.GL_LINES)
             Gl.glVertex3d(trackStart.X, trackStart.Y, trackStart.Z)

@@ -50,7 +50,7 @@ Partial Module CanvasDrawing
         'section dynamic dimensions (cases)
         If RibbonSetup.MainForm.polarVar Then RibbonSetup.MainForm.TextDegerGirisi.Tag = StringTable.Bk()
         Select Case RibbonSetup.MainForm.DrawingMode
-            Case DrawMode.BasitCizgi
+            Case DrawingMode.BasitCizgi
                 If ptSayisi = 1 Then
                     DrawCoordinateLabels(cizpt)
                 ElseIf ptSayisi = 2 Then
@@ -76,7 +76,7 @@ Partial Module CanvasDrawing
                     End If
                     Exit Sub
                 End If
-            Case DrawMode.Circle1Center, DrawMode.Daire2Nokta, DrawMode.Daire3Nokta, DrawMode.Ellipse2P, DrawMode.Ellipse3P
+            Case DrawingMode.Circle1Center, DrawingMode.Daire2Nokta, DrawingMode.Daire3Nokta, DrawingMode.Ellipse2P, DrawingMode.Ellipse3P
                 ' Flag_Polyline values 90 through 94 inclusive show the raw, unrounded distance
                 ' and skip every other dimension for these modes.
                 If RibbonSetup.MainForm.Flag_Polyline >= 90 And RibbonSetup.MainForm.Flag_Polyline <= 94 Then
@@ -101,7 +101,7 @@ Partial Module CanvasDrawing
                 End If
 
                 Exit Sub
-            Case DrawMode.Daire_Diameter
+            Case DrawingMode.Daire_Diameter
                 If ptSayisi = 1 Then
                     DrawCoordinateLabels(cizpt)
                 Else
@@ -114,13 +114,13 @@ Partial Module CanvasDrawing
                     Dim cevap As String = Math.Round((cizpt - sonpt).Lenght, 2) & StringTable.CachedString647()
                     DrawPromptText(cizpt, cevap)
                 End If
-            Case DrawMode.Polyline
+            Case DrawingMode.Polyline
                 If ptSayisi = 1 Then
                     DrawCoordinateLabels(cizpt)
                 Else
                     DrawLinearDimension(cizpt, sonpt)
                 End If
-            Case DrawMode.ParalelCizgi
+            Case DrawingMode.ParalelCizgi
                 If ptSayisi = 1 Then
                     DrawCoordinateLabels(cizpt)
                     Exit Sub
@@ -269,7 +269,7 @@ Partial Module CanvasDrawing
 
             ' These modes show the same single length label as a two-point simple line, for any
             ' point count other than 1.
-            Case DrawMode.BasitCizgi_Normal, DrawMode.Dik_Cizgi, DrawMode.Dik_Cizgi1, DrawMode.DikCizgiNoktadan, DrawMode.KonumCizgi
+            Case DrawingMode.BasitCizgi_Normal, DrawingMode.Dik_Cizgi, DrawingMode.Dik_Cizgi1, DrawingMode.DikCizgiNoktadan, DrawingMode.KonumCizgi
                 If ptSayisi = 1 Then
                     DrawCoordinateLabels(cizpt)
                 Else
@@ -281,7 +281,7 @@ Partial Module CanvasDrawing
                     Dim girdi As String = Math.Round(inputDist, 2) & StringTable.CachedString647()
                     DrawPromptText(cizpt, girdi)
                 End If
-            Case DrawMode.Kutu, DrawMode.Ayna
+            Case DrawingMode.Kutu, DrawingMode.Ayna
                 'noktalar sonpt veya CadPolyLinePoints 4 nokta kutu icin
                 Dim xekseni As Vector = New Vector(1, 0, 0)
                 ' With exactly one point, this case draws nothing.
@@ -293,7 +293,7 @@ Partial Module CanvasDrawing
                     DrawArc(RibbonSetup.MainForm.CadPolylinePoints(1).Location, (RibbonSetup.MainForm.newMousePt - RibbonSetup.MainForm.CadPolylinePoints(1).Location).Lenght, 0, cizgiAcisi)
                     Exit Sub
                 End If
-            Case DrawMode.Image_on
+            Case DrawingMode.Image_on
                 If ptSayisi <> 1 Then
                     Dim ayniDegilmidir As Boolean = (CadCommandHelper.PrimaryInput.Text <> StringTable.BJ() And CadCommandHelper.PrimaryInput.Lock)
 
@@ -309,7 +309,7 @@ Partial Module CanvasDrawing
                     DrawPromptText(cizpt, cevap)
                     Exit Sub
                 End If
-            Case DrawMode.Daire, DrawMode.RevisionCloud
+            Case DrawingMode.Daire, DrawingMode.RevisionCloud
                 If ptSayisi <> 1 Then
                     Dim ayniDegilmidir As Boolean = (CadCommandHelper.PrimaryInput.Text <> StringTable.BJ() And CadCommandHelper.PrimaryInput.Lock)
                     Dim radius As Double
@@ -326,7 +326,7 @@ Partial Module CanvasDrawing
                     Exit Sub
                 End If
 
-            Case DrawMode.Tasi
+            Case DrawingMode.Tasi
                 Dim ayniDegilmidir As Boolean
                 ' Move shows a distance only when EmptySetting equals CachedString428 and more
                 ' than one point has been picked.

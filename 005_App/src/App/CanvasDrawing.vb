@@ -112,7 +112,7 @@ Partial Module CanvasDrawing
         End If
         'tesisat
         If RibbonSetup.MainForm.TesisatDrawing AndAlso My.Forms.MainWindow.TesisatObj IsNot Nothing Then
-            DrawInstallationCursor(coord)
+            DrawCursorMarker(coord)
         End If
         Gl.glDisable(Gl.GL_BLEND)
 

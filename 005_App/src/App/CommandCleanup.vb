@@ -114,7 +114,7 @@ Namespace App
                 ' glDeleteLists ignores names that are not in use, so this has no effect when no
                 ' list exists under ErrorCodeDenied.
                 Gl.glDeleteLists(RibbonSetup.ErrorCodeDenied, 1)
-                frmMain.CommandLine.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+                frmMain.CommandLineT.AutoCompleteMode = AutoCompleteMode.SuggestAppend
                 If frmMain.custoncolorform IsNot Nothing Then
                     frmMain.custoncolorform.Close()
                     frmMain.custoncolorform = Nothing

@@ -33,7 +33,7 @@ Module CopyCommands
         Dim demoCount As Integer = 0
         ' Entities are stored as GCHandle pointers. Only block inserts (Type 9) with TypeAlt 761
         ' are counted, across all layers.
-        If My.Forms.Form1.demomode Then
+        If My.Forms.MainForm.demomode Then
             For Each lyr As ObjLib.Layers In CallByName(CallByName(CallByName(ObjLib.GeometryHelpers.ActiveDoc1, StringTable.GetString865(), CallType.Get), StringTable.GetString866(), CallType.Get), StringTable.GetString867(), CallType.Get)
                 If lyr.CollectionEntities.Count > 0 Then
                     For Each elemnt As IntPtr In lyr.CollectionEntities
@@ -57,7 +57,7 @@ Module CopyCommands
             ' Demo limit: once the drawing holds more than 10 of these (11 or more), selected
             ' entities with TypeAlt 761 are deselected and not copied. The count is taken before
             ' copying, so with 10 present and 5 selected, all 5 are copied.
-            If My.Forms.Form1.demomode AndAlso demoCount > 10 AndAlso cizgi.TypeAlt = 761 Then
+            If My.Forms.MainForm.demomode AndAlso demoCount > 10 AndAlso cizgi.TypeAlt = 761 Then
                 cizgi.Selected = False
             End If
             If cizgi.Selected = True Then

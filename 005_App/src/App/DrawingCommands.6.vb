@@ -143,7 +143,7 @@ Partial Module DrawingCommands
         Dim CID As Integer = GeometryHelpers.GetGlID()
         If MainForm.BlockEditBaslandi Then CID = 0
 
-        Dim style As DimentionStyle = MainForm.CurrentDimStyle
+        Dim style As DimensionStyle = MainForm.CurrentDimStyle
         Dim means As Integer = 0
 
         Select Case MainForm.DrawingMode_alt

@@ -256,7 +256,7 @@ ende:
                     bm += txtSplt(i) & "|"
                 Next
                 ' Drops the "|" added after the last line before the closing "|0" is appended.
-                bm = Left(bm, Len(bm) - 1)
+                bm = VB.Left(bm, Len(bm) - 1)
                 bm += "|0"
                 contents = bm
             End If
@@ -350,7 +350,7 @@ ende:
                     txtSplt(i) = Replace(txtSplt(i), vbCr, txtBOS)
                     bm += txtSplt(i) & "|"
                 Next
-                bm = Left(bm, Len(bm) - 1)
+                bm = VB.Left(bm, Len(bm) - 1)
                 bm += "|0"
                 contents = bm
             End If

@@ -278,7 +278,7 @@ Partial Module DrawingCommands
         End If
         ' Centre, radius and angles are copied from the preview element as they stand, so that
         ' element must already hold the circle when this runs.
-        AddEntity(New ObjLib.ArcEntity(2, ID, RubberBandPreview.CadEleman.Center, RubberBandPreview.CadEleman._Radius, RubberBandPreview.CadEleman._StartAngle, RubberBandPreview.CadEleman._EndAngle, level, color, lineType, weight))
+        AddEntity(New ObjLib.Arc(2, ID, RubberBandPreview.CadEleman.Center, RubberBandPreview.CadEleman._Radius, RubberBandPreview.CadEleman._StartAngle, RubberBandPreview.CadEleman._EndAngle, level, color, lineType, weight))
         RibbonSetup.MainForm.DrawingMode = 0
         RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {}
     End Sub
@@ -304,7 +304,7 @@ Partial Module DrawingCommands
             ID = 0
         End If
         ' Only X and Y of the centre are kept, so the arc is always placed at Z = 0.
-        AddEntity(New ObjLib.ArcEntity(2, ID, New ObjLib.Vector(center.X, center.Y, 0), uzunluk, angleIlk, angleBit, level, color, lineType, weight))
+        AddEntity(New ObjLib.Arc(2, ID, New ObjLib.Vector(center.X, center.Y, 0), uzunluk, angleIlk, angleBit, level, color, lineType, weight))
 
         RibbonSetup.MainForm.DrawingMode = 0
         RibbonSetup.MainForm.DrawingMode_alt = 0
@@ -329,7 +329,7 @@ Partial Module DrawingCommands
         If RibbonSetup.MainForm.BlockEditBaslandi = True Then
             ID = 0
         End If
-        AddEntity(New ObjLib.ArcEntity(2, ID, New ObjLib.Vector(center.X, center.Y, 0), uzunluk, angleIlk, angleBit, level, color, lineType, weight))
+        AddEntity(New ObjLib.Arc(2, ID, New ObjLib.Vector(center.X, center.Y, 0), uzunluk, angleIlk, angleBit, level, color, lineType, weight))
         RibbonSetup.MainForm.DrawingMode = 0
         RibbonSetup.MainForm.DrawingMode_alt = 0
         RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {}
@@ -367,7 +367,7 @@ Partial Module DrawingCommands
             If RibbonSetup.MainForm.BlockEditBaslandi = True Then
                 ID = 0
             End If
-            AddEntity(New ObjLib.ArcEntity(2, ID, New ObjLib.Vector(center.X, center.Y, 0), uzunluk, angleIlk, angleBit, level, color, lineType, weight))
+            AddEntity(New ObjLib.Arc(2, ID, New ObjLib.Vector(center.X, center.Y, 0), uzunluk, angleIlk, angleBit, level, color, lineType, weight))
         End If
         RibbonSetup.MainForm.DrawingMode = 0
         RibbonSetup.MainForm.DrawingMode_alt = 0
@@ -409,7 +409,7 @@ Partial Module DrawingCommands
         If RibbonSetup.MainForm.BlockEditBaslandi = True Then
             ID = 0
         End If
-        AddEntity(New ObjLib.ArcEntity(2, ID, New ObjLib.Vector(center.X, center.Y, 0), r, start, [end], level, color, lineType, weight))
+        AddEntity(New ObjLib.Arc(2, ID, New ObjLib.Vector(center.X, center.Y, 0), r, start, [end], level, color, lineType, weight))
         RibbonSetup.MainForm.DrawingMode = 0
         RibbonSetup.MainForm.DrawingMode_alt = 0
         RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {}
@@ -454,7 +454,7 @@ Partial Module DrawingCommands
         If RibbonSetup.MainForm.BlockEditBaslandi = True Then
             ID = 0
         End If
-        AddEntity(New ObjLib.ArcEntity(2, ID, New ObjLib.Vector(center.X, center.Y, 0), r, start, [end], level, color, lineType, weight))
+        AddEntity(New ObjLib.Arc(2, ID, New ObjLib.Vector(center.X, center.Y, 0), r, start, [end], level, color, lineType, weight))
         RibbonSetup.MainForm.DrawingMode = 0
         RibbonSetup.MainForm.DrawingMode_alt = 0
         RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {}
@@ -506,7 +506,7 @@ Partial Module DrawingCommands
             If RibbonSetup.MainForm.BlockEditBaslandi = True Then
                 ID = 0
             End If
-            AddEntity(New ObjLib.ArcEntity(2, ID, New ObjLib.Vector(center.X, center.Y, 0), r, start, [end], level, color, lineType, weight))
+            AddEntity(New ObjLib.Arc(2, ID, New ObjLib.Vector(center.X, center.Y, 0), r, start, [end], level, color, lineType, weight))
         End If
         RibbonSetup.MainForm.DrawingMode = 0
         RibbonSetup.MainForm.DrawingMode_alt = 0
@@ -537,7 +537,7 @@ Partial Module DrawingCommands
         If RibbonSetup.MainForm.BlockEditBaslandi = True Then
             ID = 0
         End If
-        AddEntity(New ObjLib.ArcEntity(2, ID, New ObjLib.Vector(center.X, center.Y, 0), r, start, [end], level, color, lineType, weight))
+        AddEntity(New ObjLib.Arc(2, ID, New ObjLib.Vector(center.X, center.Y, 0), r, start, [end], level, color, lineType, weight))
 
         RibbonSetup.MainForm.DrawingMode = 0
         RibbonSetup.MainForm.DrawingMode_alt = 0
@@ -566,7 +566,7 @@ Partial Module DrawingCommands
         If RibbonSetup.MainForm.BlockEditBaslandi = True Then
             ID = 0
         End If
-        AddEntity(New ObjLib.ArcEntity(2, ID, New ObjLib.Vector(center.X, center.Y, 0), r, start, [end], level, color, lineType, weight))
+        AddEntity(New ObjLib.Arc(2, ID, New ObjLib.Vector(center.X, center.Y, 0), r, start, [end], level, color, lineType, weight))
 
         RibbonSetup.MainForm.DrawingMode = 0
         RibbonSetup.MainForm.DrawingMode_alt = 0

@@ -43,7 +43,7 @@ Partial Module DrawingCommands
                 glid = 0
             End If
             ' The picked Z is dropped, and the arc is always placed at Z = 0.
-            Dim arc As New ObjLib.ArcEntity(2, glid, New ObjLib.Vector(center.X, center.Y, 0), radius, startAngle, endAngle, Layer, AktifRenk, CizgiTipi, cizgikalinligi)
+            Dim arc As New ObjLib.Arc(2, glid, New ObjLib.Vector(center.X, center.Y, 0), radius, startAngle, endAngle, Layer, AktifRenk, CizgiTipi, cizgikalinligi)
             AddEntity(arc)
         End If
         RibbonSetup.MainForm.DrawingMode = ObjLib.DrawingMode.none
@@ -332,7 +332,7 @@ Partial Module DrawingCommands
             RibbonSetup.MainForm.glControlPaint()
             RibbonSetup.MainForm.DrawingMode = 0
             RibbonSetup.MainForm.SecimKaresiCizilebilir = False
-            Dim acikkapali As Boolean = EntityCommands.BuildDisplayList()
+            EntityCommands.BuildDisplayList()
             ' The line width is reset to 1 before the selection is drawn.
             Gl.glLineWidth(1)
             SceneRenderer.DrawSelection()

@@ -58,7 +58,7 @@ Partial Module EntityCommands
         If entity.Type = 12 Then
             Dim solid As ObjLib.Solid3d = CType(entity, ObjLib.Solid3d)
             ' Elements 12 to 14 of the solid's matrix are taken as its position.
-            MainForm.PosOk = New ObjLib.Vector(solid.matrix.Item(12), solid.matrix.Item(13), solid.matrix.Item(14))
+            MainForm.PosOk = New ObjLib.Vector(solid.matrix(12), solid.matrix(13), solid.matrix(14))
             MainForm.secilen3dObjeler.Add(solid) 'Seçili 3d objelere ekleniyor'
         End If
 

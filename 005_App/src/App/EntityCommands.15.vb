@@ -344,7 +344,7 @@ Partial Module EntityCommands
                                 RibbonSetup.MainForm.SecimGrips.Add(GripNoktasi)
                             Next
                         Case 44 ' Arc
-                            Dim Secim As ObjLib.ArcEntity = w
+                            Dim Secim As ObjLib.Arc = w
                             Dim StartPt As New ObjLib.Vector
                             Dim MidPt As New ObjLib.Vector
                             Dim EndPt As New ObjLib.Vector

@@ -242,7 +242,7 @@ Partial Module EntityCommands
                             CallByName(inspectedentobj, StringTable.CachedString542(), CallType.Get) = CType(4, EntityType)) Then
                             Dim findede As Boolean = False
                             Dim Point As Vector
-                            SnapEngine.SnapToEntityIntersections(pointarr, inspectedentobj, mousex, mousey, Point, findedobject, findede, findedtype)
+                            SnapEngine.SnapToEntityIntersections(pointarr, inspectedentobj, mousex, mousey, Point, findedobject, findede, findedtype, New RectangleF())
                             If findede Then MatrixHistory.Add({Point.X, Point.Y, Point.Z, 7})
                         End If
                     ElseIf inspectedobjtype = CType(44, EntityType) Then
@@ -273,7 +273,7 @@ Partial Module EntityCommands
                             CallByName(inspectedentobj, StringTable.CachedString542(), CallType.Get) = CType(4, EntityType)) Then
                             Dim findede As Boolean = False
                             Dim Point As Vector
-                            SnapEngine.SnapToEntityIntersections(pointarr, inspectedentobj, mousex, mousey, Point, findedobject, findede, findedtype)
+                            SnapEngine.SnapToEntityIntersections(pointarr, inspectedentobj, mousex, mousey, Point, findedobject, findede, findedtype, New RectangleF())
                             If findede Then MatrixHistory.Add({Point.X, Point.Y, Point.Z, 7})
                         End If
                     ElseIf inspectedobjtype = CType(10, EntityType) Then

@@ -40,7 +40,7 @@ Partial Module EntityCommands
             End If
             ' An arc counts as a full circle with the same center and radius.
             If Entity.Type = ObjLib.Entity.EntityType.ARC Then
-                Dim arc = DirectCast(Entity, ObjLib.ArcEntity)
+                Dim arc = DirectCast(Entity, ObjLib.Arc)
                 Dim circle = New ObjLib.Circle
                 circle.Center = arc.Center
                 circle._radius = arc._Radius
@@ -98,7 +98,7 @@ Partial Module EntityCommands
                 Dim norm = (Line1.EndPt - Line1.StartPt).norm
                 ' Crossing with +Z gives the in-plane perpendicular to the line.
                 Dim cross = norm.crossProduct(norm, New ObjLib.Vector(0, 0, 1))
-                For a = 1 To 2
+                For a As Integer = 1 To 2
                     Dim b As Integer
                     If a = 1 Then
                         b = 1

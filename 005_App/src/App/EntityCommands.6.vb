@@ -114,7 +114,7 @@ Partial Module EntityCommands
                         RibbonSetup.MainForm.KomutCollection.Add(StringTable.StringAt2639() & Math.Round(radiusCircle._radius * 2, 4))
                     End If
                     If entity.Type = 44 Then
-                        Dim radiusArc As ObjLib.ArcEntity = CType(entity, ObjLib.ArcEntity)
+                        Dim radiusArc As ObjLib.Arc = CType(entity, ObjLib.Arc)
                         RibbonSetup.MainForm.KomutCollection.Add(StringTable.StringAt2638() & Math.Round(radiusArc._Radius, 4))
                         RibbonSetup.MainForm.KomutCollection.Add(StringTable.StringAt2639() & Math.Round(radiusArc._Radius * 2, 4))
                     End If
@@ -137,7 +137,7 @@ Partial Module EntityCommands
                         CadCommandHelper.HandleCommand(StringTable.EmptyCommandText())
                         Return 1
                     Case 44
-                        Dim dimArc As ObjLib.ArcEntity = CType(entity, ObjLib.ArcEntity)
+                        Dim dimArc As ObjLib.Arc = CType(entity, ObjLib.Arc)
                         RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(2) {}
                         RibbonSetup.MainForm.CadPolylinePoints(1).Location = dimArc.Center
                         RibbonSetup.MainForm.CadPolylinePoints(2).Location = dimArc.Center + dimArc._Radius * (RibbonSetup.MainForm.newMousePt - dimArc.Center).norm()
@@ -323,7 +323,7 @@ Partial Module EntityCommands
                                 Return 1
                         End Select
                     Case 44
-                        Dim angleArc As ObjLib.ArcEntity = CType(entity, ObjLib.ArcEntity)
+                        Dim angleArc As ObjLib.Arc = CType(entity, ObjLib.Arc)
                         Dim endAngle, startAngle As Double
                         ' A single arc pick gives both rays, so the step jumps straight to
                         ' CachedString533.

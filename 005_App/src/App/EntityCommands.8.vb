@@ -282,7 +282,7 @@ devam14:
 
         If HitHandles.Count > 0 AndAlso RibbonSetup.MainForm.TesisatDrawing = True Then
             If My.Forms.B.TesisatObj IsNot Nothing Then
-                CanvasDrawing.A(RibbonSetup.MainForm.newMousePt)
+                CanvasDrawing.DrawCursorOverlay(RibbonSetup.MainForm.newMousePt)
             End If
         End If
         ' BestDistance starts huge so that the first snap candidate always replaces it.

@@ -425,7 +425,7 @@ Module EntitySegmenter
 
             Case ObjLib.EntityType.Arc
                 Dim segmentsayisi = ObjLib.GeometryHelpers.segmentsayisi
-                Dim Arc = CType(w, ObjLib.ArcEntity)
+                Dim Arc = CType(w, ObjLib.Arc)
                 Dim paralelKesisimler As New Collection
                 Dim kesisimSayisi As Integer = 0
                 For Each shared_trimpt As ObjLib.EntityPoint In SelectionOps.ScratchCollection
@@ -831,7 +831,7 @@ Module EntitySegmenter
                                                 Dim line2 As ObjLib.Circle = h
                                                 EntityCommands.AddLineCircleIntersections(line, line2, line, -1)
                                             Case ObjLib.EntityType.Arc
-                                                Dim line2 As ObjLib.ArcEntity = h
+                                                Dim line2 As ObjLib.Arc = h
                                                 EntityCommands.AddArcIntersections(line, line2, line, -1)
                                             Case ObjLib.EntityType.Spline
                                                 Dim line2 As ObjLib.Spline = h
@@ -948,7 +948,7 @@ Module EntitySegmenter
 
 
                                             Case ObjLib.EntityType.Arc
-                                                Dim line2 As ObjLib.ArcEntity = h
+                                                Dim line2 As ObjLib.Arc = h
 
                                                 Dim tempLine As New ObjLib.Line()
                                                 For i = 0 To svert.Count - 2
@@ -1081,7 +1081,7 @@ Module EntitySegmenter
                                                 ' into edges.
                                                 EntityCommands.AddIntersectionPoints(paralel1, line, paralel1)
                                             Case ObjLib.EntityType.Arc
-                                                Dim line As ObjLib.ArcEntity = h
+                                                Dim line As ObjLib.Arc = h
                                                 EntityCommands.AddIntersectionPoints(paralel1, line, paralel1)
 
                                             Case ObjLib.EntityType.Spline
@@ -1195,7 +1195,7 @@ Module EntitySegmenter
                                                 Dim line2 As ObjLib.Circle = h
                                                 EntityCommands.AddLineCircleIntersections(tempLine, line2, RayLine, -1)
                                             Case ObjLib.EntityType.Arc
-                                                Dim line2 As ObjLib.ArcEntity = h
+                                                Dim line2 As ObjLib.Arc = h
                                                 EntityCommands.AddArcIntersections(tempLine, line2, RayLine, -1)
                                             Case ObjLib.EntityType.Spline
                                                 Dim line2 As ObjLib.Spline = h
@@ -1286,7 +1286,7 @@ Module EntitySegmenter
                                                 Dim line As ObjLib.Circle = h
                                                 EntityCommands.AddLineCircleIntersections(tempLine, line, ConstLine, -1)
                                             Case ObjLib.EntityType.Arc
-                                                Dim line As ObjLib.ArcEntity = h
+                                                Dim line As ObjLib.Arc = h
                                                 EntityCommands.AddArcIntersections(tempLine, line, ConstLine, -1)
 
                                             Case ObjLib.EntityType.Spline
@@ -1308,7 +1308,7 @@ Module EntitySegmenter
                     End If
                 Next
             Case ObjLib.EntityType.Arc
-                Dim paralel1 = CType(w, ObjLib.ArcEntity)
+                Dim paralel1 = CType(w, ObjLib.Arc)
                 For Each aa In RibbonSetup.MainForm.activePage.LayerCollection.Values
                     If aa.IsVisible = True And aa.isFrozen = False Then
 
@@ -1392,7 +1392,7 @@ Module EntitySegmenter
                                                 EntityCommands.AddIntersectionPoints(paralel1, line, paralel1)
 
                                             Case ObjLib.EntityType.Arc
-                                                Dim line As ObjLib.ArcEntity = h
+                                                Dim line As ObjLib.Arc = h
                                                 EntityCommands.AddIntersectionPoints(paralel1, line, paralel1)
 
                                             Case ObjLib.EntityType.Spline
@@ -1527,7 +1527,7 @@ Module EntitySegmenter
 
                                                 Next
                                             Case ObjLib.EntityType.Arc
-                                                Dim line As ObjLib.ArcEntity = h
+                                                Dim line As ObjLib.Arc = h
                                                 Dim tempLine As New ObjLib.Line()
 
                                                 For i = 0 To svert.Count - 2
@@ -1661,7 +1661,7 @@ Module EntitySegmenter
 
                                                 Next
                                             Case ObjLib.EntityType.Arc
-                                                Dim line As ObjLib.ArcEntity = h
+                                                Dim line As ObjLib.Arc = h
                                                 Dim tempLine As New ObjLib.Line()
 
                                                 For i = 0 To svert.Count - 2

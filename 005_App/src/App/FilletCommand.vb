@@ -129,15 +129,15 @@ Module FilletCommand
                 ' at (0,2), the centre is (2,2) and this point is about (0.586,0.586).
                 Dim FilletCircleCenter As O.Vector = intsctn1 + (aalpha * kose_B)
                 Dim FilletCircleID As Integer = GeometryHelpers.GetGlID
-                Dim yay As O.ArcEntity = Nothing
+                Dim yay As O.Arc = Nothing
                 If A.SelectedObject.Type = ObjType.LINE Then
                     Dim l As O.Line = A.SelectedObject
                     ' The arc takes its layer, colour, line type and weight from the first
                     ' selected object.
-                    yay = New O.ArcEntity(ObjType.ARC, FilletCircleID, CircleCenter, aalpha, 0, 0, l._Layer, l._Color, l.MyLineType, l._LineWeight)
+                    yay = New O.Arc(ObjType.ARC, FilletCircleID, CircleCenter, aalpha, 0, 0, l._Layer, l._Color, l.MyLineType, l._LineWeight)
                 Else
                     Dim PL As O.PolyLineObj = A.SelectedObject
-                    yay = New O.ArcEntity(ObjType.ARC, FilletCircleID, CircleCenter, aalpha, 0, 0, PL._Layer, PL._Color, PL.MyLineType, PL._LineWeight)
+                    yay = New O.Arc(ObjType.ARC, FilletCircleID, CircleCenter, aalpha, 0, 0, PL._Layer, PL._Color, PL.MyLineType, PL._LineWeight)
                 End If
                 RibbonSetup.MainForm.UndoClass.Ekle(yay, yay, Nothing, UndoRedoEvent._nesne_ekle, RibbonSetup.MainForm.UndoClass.SiraNo)
                 Dim ett As O.Vector = f2 - f1

@@ -60,7 +60,7 @@ Partial Module GripMover
                     Gl.glLineStipple(4, &HAAAA)
                 Case 44
                     Gl.glLineStipple(1, &HAAAA)
-                    Dim AktifNesneArc As ObjLib.ArcEntity = CType(AktifNesne, ObjLib.ArcEntity)
+                    Dim AktifNesneArc As ObjLib.Arc = CType(AktifNesne, ObjLib.Arc)
                     Dim stpt As New Vector
                     Dim jrpt As New Vector
                     Dim eptpt As New Vector
@@ -246,7 +246,7 @@ Partial Module GripMover
 
                     cirrr.Center = cirrr.Center + New Vector(deltax, deltaY, deltaz)
 
-                    Dim layr As Layer = RibbonSetup.MainForm.ActivePages.Item(RibbonSetup.MainForm.ActiveTab.ToString).LayerCollection.Item(CType(cirrr, Entity).Layer)
+                    Dim layr As Layers = RibbonSetup.MainForm.ActivePages.Item(RibbonSetup.MainForm.ActiveTab.ToString).LayerCollection.Item(CType(cirrr, Entity).Layer)
                     cirrr.regen()
 
                     cirrr.BBoxupdate()
@@ -386,7 +386,7 @@ Partial Module GripMover
 
                     eli.m_center = eli.m_center + New Vector(deltax, deltaY, deltaz)
 
-                    Dim layr As Layer = RibbonSetup.MainForm.ActivePages.Item(RibbonSetup.MainForm.ActiveTab.ToString).LayerCollection.Item(CType(eli, Entity).Layer)
+                    Dim layr As Layers = RibbonSetup.MainForm.ActivePages.Item(RibbonSetup.MainForm.ActiveTab.ToString).LayerCollection.Item(CType(eli, Entity).Layer)
 
                     eli.BBoxupdate()
                     eli.regen()

@@ -167,7 +167,7 @@ Partial Module GripMover
                                     PL.Points(secim.Gripno2).Location.X += moveVec.X
                                     PL.Points(secim.Gripno2).Location.Y += moveVec.Y
                                 Else
-                                    Dim arcTmp As New ObjLib.ArcEntity
+                                    Dim arcTmp As New ObjLib.Arc
                                     arcTmp.FindCircleFrom3p(_polyLineObj.Points(secim.GripNo).Location, p, _polyLineObj.Points(secim.Gripno2).Location)
                                     Dim startAng As Double = arcTmp._StartAngle
                                     Dim endAng As Double = arcTmp._EndAngle
@@ -695,10 +695,10 @@ Partial Module GripMover
                             End Select
                         Case 44
 
-                            Dim ARK As New ObjLib.ArcEntity
-                            ARK = CType(CizimTemp, ObjLib.ArcEntity)
+                            Dim ARK As New ObjLib.Arc
+                            ARK = CType(CizimTemp, ObjLib.Arc)
                             Dim newCenter As New ObjLib.Vector
-                            Dim oldarc As ObjLib.ArcEntity = Nothing
+                            Dim oldarc As ObjLib.Arc = Nothing
                             ' oldarc is filled before any field changes and goes into the Uarc
                             ' undo entry.
                             ARK.Clone(oldarc)

@@ -171,14 +171,14 @@ Partial Module GripMover
                                                 line1 = CType(ent, PolyLineObj)
                                                 ' Only the first and last vertices are checked, so
                                                 ' interior vertices of a line are never moved.
-                                                If Abs(line1.Points.Item(0).Location.X - blokyeriOld.X) < 0.01 AndAlso Abs(line1.Points.Item(0).Location.Y - blokyeriOld.Y) < 0.01 Then
+                                                If Abs(line1.Points(0).Location.X - blokyeriOld.X) < 0.01 AndAlso Abs(line1.Points(0).Location.Y - blokyeriOld.Y) < 0.01 Then
                                                     Dim ptNew As Vector
                                                     ' The delta has to be taken before the vertex is
                                                     ' overwritten, because undo stores it together with
                                                     ' the vertex index 0.
-                                                    ptNew = pt - line1.Points.Item(0).Location
+                                                    ptNew = pt - line1.Points(0).Location
 
-                                                    line1.Points.Item(0).Location = pt
+                                                    line1.Points(0).Location = pt
                                                     line1.BBoxupdate()
                                                     line1.direk_etiket_guncelle()
                                                     line1.regen()
@@ -193,13 +193,13 @@ Partial Module GripMover
 
                                                 ' The last vertex gets the same treatment and is
                                                 ' recorded under its own index.
-                                                If Abs(line1.Points.Item(line1.Points.Count - 1).Location.X - blokyeriOld.X) < 0.01 AndAlso Abs(line1.Points.Item(line1.Points.Count - 1).Location.Y - blokyeriOld.Y) < 0.01 Then
+                                                If Abs(line1.Points(line1.Points.Count - 1).Location.X - blokyeriOld.X) < 0.01 AndAlso Abs(line1.Points(line1.Points.Count - 1).Location.Y - blokyeriOld.Y) < 0.01 Then
 
                                                     Dim ptNew As Vector
-                                                    ptNew = pt - line1.Points.Item(line1.Points.Count - 1).Location
+                                                    ptNew = pt - line1.Points(line1.Points.Count - 1).Location
 
 
-                                                    line1.Points.Item(line1.Points.Count - 1).Location = pt
+                                                    line1.Points(line1.Points.Count - 1).Location = pt
                                                     line1.BBoxupdate()
                                                     line1.direk_etiket_guncelle()
                                                     line1.regen()

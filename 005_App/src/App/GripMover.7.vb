@@ -32,7 +32,7 @@ Partial Module GripMover
                 ' late-bound at run time.
                 Dim pntr As GCHandle = GCHandle.FromIntPtr(CType(RibbonSetup.MainForm.SecimGrips(RibbonSetup.MainForm.SelectedGlListNo(i)).Nesne, IntPtr))
                 Dim nesne As Object = pntr.Target
-                Dim layer As Layer = RibbonSetup.MainForm.ActivePages(RibbonSetup.MainForm.ActiveTab.ToString).LayerCollection(nesne.LayerName)
+                Dim layer As Layers = RibbonSetup.MainForm.ActivePages(RibbonSetup.MainForm.ActiveTab.ToString).LayerCollection(nesne.LayerName)
 
                 Dim gripno As Integer = CInt(RibbonSetup.MainForm.SecimGrips(RibbonSetup.MainForm.SelectedGlListNo(i)).GripNo)
 

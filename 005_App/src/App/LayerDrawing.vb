@@ -141,7 +141,7 @@ Module LayerDrawing
         SayfaSB.SecilenCizgiler = New List(Of IntPtr)
 
         Dim ltype As CizgiTipi = CType(sender.LineTypesCollection.Item(StringTable.CachedString1480()), CizgiTipi)
-        Dim layer1 As New Layers(StringTable.DefaultLayerName(), New AciColor(7), False, False, True, ltype, LineWeight.ByLWDefault, True)
+        Dim layer1 As New Layers(StringTable.DefaultLayerName(), New AciColor(7), False, False, True, ltype, ObjLib.LineWeight.ByLWDefault, True)
 
         ' LG_Layercount is a running counter on sender. Incrementing it before the assignment
         ' gives each new layer a fresh GlID.
@@ -155,7 +155,7 @@ Module LayerDrawing
         ' ShowColorDialog handle it apart from real colors.
         SayfaSB.ActiveColorIndex = New AciColor(256)
         SayfaSB.ActiveLayerIndex = SayfaSB.LayerCollection.Item(StringTable.DefaultLayerName())
-        SayfaSB.ActiveLineWeight = LineWeight.ByLayer
+        SayfaSB.ActiveLineWeight = ObjLib.LineWeight.ByLayer
         SayfaSB.ActiveLineType = CType(sender.LineTypesCollection.Item(StringTable.GetString855()), CizgiTipi)
         SayfaSB.ActiveLineTypeScale = 1
         SayfaSB.id = sender.SF_Count

@@ -401,7 +401,7 @@ Module OffsetTool
             Gl.glDisable(Gl.GL_LINE_STIPPLE)
         Else
             Dim results As ObjLib.Layers = RibbonSetup.MainForm.activePage.LayerCollection(entityObj.Layer)
-            Dim newCIR As New ObjLib.ArcEntity
+            Dim newCIR As New ObjLib.Arc
             entityObj.Clone(newCIR)
             entityObj.Selected = False
             newCIR.Selected = True

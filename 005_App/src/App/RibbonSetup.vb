@@ -316,7 +316,7 @@ Module RibbonSetup
         MainWindow.Ribbon.ToolStripClipboard.BackgroundImage = CreateGradientImage(MainWindow.Ribbon.ToolStripClipboard.Width, MainWindow.Ribbon.ToolStripClipboard.Height)
     End Sub
     Public Sub LayoutInsertPanels()
-        MainWindow.Ribbon.PanelInsertInsert.initialSize(MainWindow.Ribbon.ToolStripInsertInsert, 0, 97, StringTable.CachedString1578(), StringTable.CachedString1579(), ImageResources.GetBitmap55())
+        MainWindow.Ribbon.PanelInsertInsert.initialSize(MainWindow.Ribbon.ToolStripInsertBlock, 0, 97, StringTable.CachedString1578(), StringTable.CachedString1579(), ImageResources.GetBitmap55())
         MainWindow.Ribbon.PanelInsertReference.initialSize(MainWindow.Ribbon.ToolStripInsertReference, 0, 97, StringTable.CachedString1580(), StringTable.CachedString1580(), ImageResources.GetBitmap44())
         MainWindow.Ribbon.PanelInsertBlockDef.initialSize(MainWindow.Ribbon.ToolStripInsertBlockDef, 0, 97, StringTable.CachedString1581(), StringTable.CachedString1582(), ImageResources.GetBitmap55())
         MainWindow.Ribbon.PanelInsertDesignCenter.initialSize(MainWindow.Ribbon.ToolStripInsertDesignCenter, 0, 97, StringTable.CachedString1583(), StringTable.CachedString1584(), ImageResources.GetBitmap55())
@@ -365,9 +365,9 @@ Module RibbonSetup
                 End If
             Next
         End If
-        MainWindow.Ribbon.ToolStripInsertInsert.Renderer = GeometryHelpers.ColorClass
-        MainWindow.Ribbon.ToolStripInsertInsert.Width += 200
-        MainWindow.Ribbon.ToolStripInsertInsert.BackgroundImage = CreateGradientImage(MainWindow.Ribbon.ToolStripInsertInsert.Width, MainWindow.Ribbon.ToolStripInsertInsert.Height)
+        MainWindow.Ribbon.ToolStripInsertBlock.Renderer = GeometryHelpers.ColorClass
+        MainWindow.Ribbon.ToolStripInsertBlock.Width += 200
+        MainWindow.Ribbon.ToolStripInsertBlock.BackgroundImage = CreateGradientImage(MainWindow.Ribbon.ToolStripInsertBlock.Width, MainWindow.Ribbon.ToolStripInsertBlock.Height)
         MainWindow.Ribbon.ToolStripInsertReference.Renderer = GeometryHelpers.ColorClass
         MainWindow.Ribbon.ToolStripInsertReference.Width += 200
         MainWindow.Ribbon.ToolStripInsertReference.BackgroundImage = CreateGradientImage(MainWindow.Ribbon.ToolStripInsertReference.Width, MainWindow.Ribbon.ToolStripInsertReference.Height)
@@ -380,7 +380,7 @@ Module RibbonSetup
         MainWindow.Ribbon.ToolStripInsertPlugin.Renderer = GeometryHelpers.ColorClass
         MainWindow.Ribbon.ToolStripInsertPlugin.Width += 200
         MainWindow.Ribbon.ToolStripInsertPlugin.BackgroundImage = CreateGradientImage(MainWindow.Ribbon.ToolStripInsertPlugin.Width, MainWindow.Ribbon.ToolStripInsertDesignCenter.Height)
-        WalkToolStripItems(MainWindow.Ribbon.ToolStripInsertInsert)
+        WalkToolStripItems(MainWindow.Ribbon.ToolStripInsertBlock)
         WalkToolStripItems(MainWindow.Ribbon.ToolStripInsertBlockDef)
         WalkToolStripItems(MainWindow.Ribbon.ToolStripInsertDesignCenter)
         GeometryHelpers.panellerResize(CType(MainWindow.Ribbon.PageTabs, TabControl).SelectedTab)

@@ -621,7 +621,7 @@ Namespace App
                     End If
                 ElseIf tip = ObjLib.EntityType.ARCCAD Then
                     If snapModes.Endpoint Then
-                        Dim arcObj As ObjLib.ArcEntity = CType(objnesne, ObjLib.ArcEntity)
+                        Dim arcObj As ObjLib.Arc = CType(objnesne, ObjLib.Arc)
                         Dim startPt As New ObjLib.Vector
                         Dim endPt As New ObjLib.Vector
                         ' The arc angles go straight into Math.Cos and Math.Sin, so _StartAngle
@@ -666,7 +666,7 @@ Namespace App
                         End If
                     End If
                     If snapModes.Midpoint Then
-                        Dim arcMid As ObjLib.ArcEntity = CType(objnesne, ObjLib.ArcEntity)
+                        Dim arcMid As ObjLib.Arc = CType(objnesne, ObjLib.Arc)
                         Dim midPt As New ObjLib.Vector
                         ' Example: angles 0 and π/2 give π/4, the point at 45 degrees on the arc.
                         midPt.X = arcMid.Center.X + arcMid._Radius * Math.Cos((arcMid._StartAngle + arcMid._EndAngle) / 2)
@@ -710,7 +710,7 @@ Namespace App
                         End If
                     End If
                     If snapModes.Tangent Then
-                        Dim arcTan As ObjLib.ArcEntity = CType(objnesne, ObjLib.ArcEntity)
+                        Dim arcTan As ObjLib.Arc = CType(objnesne, ObjLib.Arc)
                         Dim tan1, tan2 As ObjLib.Vector
                         Dim lastPt As ObjLib.Vector = RibbonSetup.MainForm.CadPolylinePoints(RibbonSetup.MainForm.CadPolylinePoints.Count - 1).Location
                         If GetTangentPoints(arcTan.Center, CSng(arcTan._Radius), lastPt, tan1, tan2) Then
@@ -831,8 +831,8 @@ Namespace App
                         Gl.glColor3f(1, 1, 0)
                         Gl.glLineWidth(4.0F)
                         Gl.glBegin(Gl.GL_LINES)
-                        Gl.glVertex2d(My.Forms.Form1.TesisatObj.P1YouTesisatDialog.X, My.Forms.Form1.TesisatObj.P1YouTesisatDialog.Y)
-                        Gl.glVertex2d(My.Forms.Form1.TesisatObj.P1EndYouTesisatDialog.X, My.Forms.Form1.TesisatObj.P1EndYouTesisatDialog.Y)
+                        Gl.glVertex2d(My.Forms.MainForm.TesisatObj.P1YouTesisatDialog.X, My.Forms.MainForm.TesisatObj.P1YouTesisatDialog.Y)
+                        Gl.glVertex2d(My.Forms.MainForm.TesisatObj.P1EndYouTesisatDialog.X, My.Forms.MainForm.TesisatObj.P1EndYouTesisatDialog.Y)
                         Gl.glEnd()
                         Exit Sub
                     End If
@@ -1134,7 +1134,7 @@ Namespace App
                         RibbonSetup.MainForm.OsnapCoord = RibbonSetup.MainForm.SecimGrips(i).GripPoint
                         RibbonSetup.MainForm.RawCoord = RibbonSetup.MainForm.SecimGrips(i).GripPoint
                         RibbonSetup.MainForm.newMousePt = RibbonSetup.MainForm.SecimGrips(i).GripPoint
-                        My.Forms.Form1.RedrawTimer.Enabled = True
+                        My.Forms.MainForm.RedrawTimer.Enabled = True
                         ResolveSnapPoint = True
 
                         Exit Function
@@ -1158,7 +1158,7 @@ Namespace App
 
                     RibbonSetup.MainForm.OTrackPtler.Clear()
                     If RibbonSetup.MainForm.DrawingMode <> 0 Then
-                        My.Forms.Form1.RedrawTimer.Enabled = True
+                        My.Forms.MainForm.RedrawTimer.Enabled = True
                     End If
 
                 End If
@@ -1171,7 +1171,7 @@ Namespace App
                     ResolveSnapPoint = True
                     RibbonSetup.MainForm.OTrackPtler.Clear()
                     If RibbonSetup.MainForm.DrawingMode <> 0 Then
-                        My.Forms.Form1.RedrawTimer.Enabled = True
+                        My.Forms.MainForm.RedrawTimer.Enabled = True
                     End If
                 End If
             End If
@@ -1305,7 +1305,7 @@ Namespace App
                             ResolveSnapPoint = True
                             RibbonSetup.MainForm.OsnapCoord = snap_current_point
                             RibbonSetup.MainForm.OTrackPtler.Clear()
-                            My.Forms.Form1.RedrawTimer.Enabled = True
+                            My.Forms.MainForm.RedrawTimer.Enabled = True
                             Exit Function
                         End If
 
@@ -1376,7 +1376,7 @@ Namespace App
                                 ResolveSnapPoint = True
                                 RibbonSetup.MainForm.OsnapCoord = snap_current_point
                                 RibbonSetup.MainForm.OTrackPtler.Clear()
-                                My.Forms.Form1.RedrawTimer.Enabled = True
+                                My.Forms.MainForm.RedrawTimer.Enabled = True
                                 Exit Function
                             End If
 

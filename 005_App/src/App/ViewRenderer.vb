@@ -244,7 +244,7 @@ Module ViewRenderer
                                         ' A solid with its own weight overrides the layer width
                                         ' only when the two differ. Otherwise the layer width set
                                         ' above stays.
-                                        If entityy._LineWeight <> EnmLineWeight.ByLayer Then
+                                        If entityy._LineWeight <> ObjLib.LineWeight.ByLayer Then
 
                                             If entityy.kalinlik <> entityy._Layer.Kalinlik Then
                                                 ObjLib.GeometryHelpers.colorActivedrawingWidth = entityy.kalinlik
@@ -357,7 +357,7 @@ Module ViewRenderer
                                         End If
                                     End If
                                     If hali3dSecili Then
-                                        If entityy._LineWeight <> EnmLineWeight.ByLayer Then
+                                        If entityy._LineWeight <> ObjLib.LineWeight.ByLayer Then
 
                                             If entityy.kalinlik <> entityy._Layer.Kalinlik Then
                                                 ObjLib.GeometryHelpers.colorActivedrawingWidth = entityy.kalinlik

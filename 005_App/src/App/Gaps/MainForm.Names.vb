@@ -18,369 +18,377 @@ Partial Public Class MainForm
     Friend Function B() As MainForm
         Return Me
     End Function
-    Friend ReadOnly Property CommandInput As TextBox
+    Friend ReadOnly Property CommandInput As System.Windows.Forms.TextBox
         Get
             Return TextBoxKomutGirisi
         End Get
     End Property
-    Friend ReadOnly Property CommandLineBox As TextBox
+    Friend ReadOnly Property CommandLineBox As System.Windows.Forms.TextBox
         Get
             Return TextBoxKomutGirisi
         End Get
     End Property
-    Friend ReadOnly Property CommandLinePanel As Panel
+    Friend ReadOnly Property CommandLinePanel As System.Windows.Forms.Panel
         Get
             Return PanelCommand
         End Get
     End Property
-    Friend ReadOnly Property CommandLineT As TextBox
+    Friend ReadOnly Property CommandLineT As System.Windows.Forms.TextBox
         Get
             Return TextBoxKomutGirisi
         End Get
     End Property
-    Friend ReadOnly Property DockingManager1 As DockPanel
+    Friend ReadOnly Property DockingManager1 As WeifenLuo.WinFormsUI.Docking.DockPanel
         Get
             Return dockPanel
         End Get
     End Property
-    Friend ReadOnly Property FrmPropertiesWindow As Panel
+    Friend ReadOnly Property FrmPropertiesWindow As System.Windows.Forms.Panel
         Get
             Return PanelStarting
         End Get
     End Property
-    Friend ReadOnly Property InputTextBox As TextBox
+    Friend ReadOnly Property G As System.Windows.Forms.Timer
+        Get
+            Return timer1
+        End Get
+    End Property
+    Friend ReadOnly Property InputTextBox As System.Windows.Forms.TextBox
         Get
             Return TextBoxKomutGirisi
         End Get
     End Property
-    Friend ReadOnly Property PageTab As TabPage
+    Friend ReadOnly Property PageTab As System.Windows.Forms.TabPage
         Get
             Return tabHome
         End Get
     End Property
-    Friend ReadOnly Property PageTabs As Vs2010TabControl
+    Friend ReadOnly Property PageTabs As ObjLib.Controls.Vs2010TabControl
         Get
             Return MainTabControl
         End Get
     End Property
-    Friend ReadOnly Property StartDrawButton As Button
+    Friend ReadOnly Property RedrawTimer As System.Windows.Forms.Timer
+        Get
+            Return timer1
+        End Get
+    End Property
+    Friend ReadOnly Property StartDrawButton As System.Windows.Forms.Button
         Get
             Return StartButtonStarDrawing
         End Get
     End Property
-    Friend ReadOnly Property StartingPanel As Panel
+    Friend ReadOnly Property StartingPanel As System.Windows.Forms.Panel
         Get
             Return PanelStarting
         End Get
     End Property
-    Friend ReadOnly Property StartNewLabel As Label
+    Friend ReadOnly Property StartNewLabel As System.Windows.Forms.Label
         Get
             Return StartLabelNew
         End Get
     End Property
-    Friend ReadOnly Property StartNewsLabel As Label
+    Friend ReadOnly Property StartNewsLabel As System.Windows.Forms.Label
         Get
             Return StartLabelNews
         End Get
     End Property
-    Friend ReadOnly Property StartOpenButton As Button
+    Friend ReadOnly Property StartOpenButton As System.Windows.Forms.Button
         Get
             Return StartButtonOpen
         End Get
     End Property
-    Friend ReadOnly Property StartRecentProjectLabel As Label
+    Friend ReadOnly Property StartRecentProjectLabel As System.Windows.Forms.Label
         Get
             Return StartLabelRecentProject
         End Get
     End Property
-    Friend ReadOnly Property ToolFormatLineType As ToolStripButton
+    Friend ReadOnly Property ToolFormatLineType As System.Windows.Forms.ToolStripButton
         Get
             Return ToolFormatLType
         End Get
     End Property
-    Friend ReadOnly Property ToolFormatLineWeight As ToolStripButton
+    Friend ReadOnly Property ToolFormatLineWeight As System.Windows.Forms.ToolStripButton
         Get
             Return ToolFormatLWeight
         End Get
     End Property
-    Friend ReadOnly Property ToolLwtButton As ToolStripButton
+    Friend ReadOnly Property ToolLwtButton As System.Windows.Forms.ToolStripButton
         Get
             Return ToolLWT
         End Get
     End Property
-    Friend ReadOnly Property ToolStripCoordinatStatusLabelCurrent As ToolStripLabel
+    Friend ReadOnly Property ToolStripCoordinatStatusLabelCurrent As System.Windows.Forms.ToolStripLabel
         Get
             Return CoordinateLabel
         End Get
     End Property
-    Friend ReadOnly Property ViewBlocksButton As ToolStripButton
+    Friend ReadOnly Property ToolStripFormatFormat As System.Windows.Forms.ToolStrip
+        Get
+            Return ToolStripFormat
+        End Get
+    End Property
+    Friend ReadOnly Property ToolStripInsertBlockDef As System.Windows.Forms.ToolStrip
+        Get
+            Return ToolStripBlockDefinition
+        End Get
+    End Property
+    Friend ReadOnly Property ToolStripInsertDesignCenter As System.Windows.Forms.ToolStrip
+        Get
+            Return ToolStripDesignCenter
+        End Get
+    End Property
+    Friend ReadOnly Property ToolStripInsertPlugin As System.Windows.Forms.ToolStrip
+        Get
+            Return ToolStripPlugins
+        End Get
+    End Property
+    Friend ReadOnly Property ToolStripInsertReference As System.Windows.Forms.ToolStrip
+        Get
+            Return ToolStripInsertReferance
+        End Get
+    End Property
+    Friend ReadOnly Property ViewBlocksButton As System.Windows.Forms.ToolStripButton
         Get
             Return ToolStripViewBlocks
         End Get
     End Property
-    Friend ReadOnly Property ViewDropDown As ToolStripDropDownButton
+    Friend ReadOnly Property ViewDropDown As System.Windows.Forms.ToolStripDropDownButton
         Get
             Return ToolStripStatusLabel4
         End Get
     End Property
-    Friend ReadOnly Property Vs2010TabControl1 As Vs2010TabControl
+    Friend ReadOnly Property Vs2010TabControl1 As ObjLib.Controls.Vs2010TabControl
         Get
             Return MainTabControl
         End Get
     End Property
-    Friend Function get_DynButton() As ToolStripButton
-        Return DynButton
-    End Function
-    Friend Function get_GridButton() As ToolStripButton
-        Return GridButton
-    End Function
-    Friend Function get_MainFileContextMenu() As ContextMenuStrip
-        Return MainFileContextMenu
-    End Function
-    Friend Function get_OrthoButton() As ToolStripButton
-        Return OrthoButton
-    End Function
-    Friend Function get_OsnapContextMenu() As ContextMenuStrip
-        Return OsnapContextMenu
-    End Function
-    Friend Function get_OtrackButton() As ToolStripButton
-        Return OtrackButton
-    End Function
-    Friend Function get_PolarButton() As ToolStripButton
-        Return PolarButton
-    End Function
-    Friend Function get_SnapButton() As ToolStripButton
-        Return SnapButton
-    End Function
-    Friend Function get_StatusStrip() As ToolStrip
-        Return StatusStrip
-    End Function
-    Friend Function GetAnnotationTextMoreButton() As ToolStripDropDownButton
+    Friend Function GetAnnotationTextMoreButton() As System.Windows.Forms.ToolStripDropDownButton
         Return AnnotationTextMoreButton
     End Function
-    Friend Function GetContextAddVertex() As ContextMenuStrip
+    Friend Function GetContextAddVertex() As System.Windows.Forms.ContextMenuStrip
         Return ContextAddVertex
     End Function
-    Friend Function GetContextMenu04() As ContextMenuStrip
+    Friend Function GetContextMenu04() As System.Windows.Forms.ContextMenuStrip
         Return contextMenuPolar
     End Function
-    Friend Function GetDrawingPanel() As CustomPanel
-        Return PanelDrawing
+    Friend Function GetDrawingPanel() As Panel
+        Return DrawingPanel
     End Function
-    Friend Function GetFifthMenuItem() As ToolStripMenuItem
+    Friend Function GetFifthMenuItem() As System.Windows.Forms.ToolStripMenuItem
         Return ContexPolarMenu5
     End Function
-    Friend Function GetFile4ToolStripMenuItem() As ToolStripMenuItem
+    Friend Function GetFile4ToolStripMenuItem() As System.Windows.Forms.ToolStripMenuItem
         Return File4ToolStripMenuItem
     End Function
-    Friend Function GetFile5ToolStripMenuItem() As ToolStripMenuItem
+    Friend Function GetFile5ToolStripMenuItem() As System.Windows.Forms.ToolStripMenuItem
         Return File5ToolStripMenuItem
     End Function
-    Friend Function GetFirstComboBox() As ToolStripComboBox
+    Friend Function GetFirstComboBox() As System.Windows.Forms.ToolStripComboBox
         Return FirstComboBox
     End Function
-    Friend Function GetFirstMenuItem() As ToolStripMenuItem
+    Friend Function GetFirstMenuItem() As System.Windows.Forms.ToolStripMenuItem
         Return ContexPolarMenu22
     End Function
-    Friend Function GetFourthMenuItem() As ToolStripMenuItem
+    Friend Function GetFourthMenuItem() As System.Windows.Forms.ToolStripMenuItem
         Return ContexPolarMenu10
     End Function
-    Friend Function GetHelpActivateButton() As ToolStripButton
+    Friend Function GetHelpActivateButton() As System.Windows.Forms.ToolStripButton
         Return HelpActivateButton
     End Function
-    Friend Function GetHelpTabPage() As TabPage
+    Friend Function GetHelpTabPage() As System.Windows.Forms.TabPage
         Return HelpTabPage
     End Function
-    Friend Function GetHelpToolStrip() As ToolStrip
+    Friend Function GetHelpToolStrip() As System.Windows.Forms.ToolStrip
         Return HelpToolStrip
     End Function
-    Friend Function GetHelpToolTip() As ToolTip
+    Friend Function GetHelpToolTip() As System.Windows.Forms.ToolTip
         Return ToolTip1
     End Function
-    Friend Function GetInputTextBox() As TextBox
+    Friend Function GetInputTextBox() As System.Windows.Forms.TextBox
         Return TextBoxKomutGirisi
     End Function
-    Friend Function GetInsertImageButton() As ToolStripButton
+    Friend Function GetInsertImageButton() As System.Windows.Forms.ToolStripButton
         Return InsertImageButton
     End Function
-    Friend Function GetInsertionToolStripMenuItem() As ToolStripMenuItem
+    Friend Function GetInsertionToolStripMenuItem() As System.Windows.Forms.ToolStripMenuItem
         Return InsertionToolStripMenuItem
     End Function
-    Friend Function GetLabelRibbonResize() As Label
+    Friend Function GetLabelRibbonResize() As System.Windows.Forms.Label
         Return LabelRibbonResize
     End Function
-    Friend Function GetLanguageComboBox() As ComboBox
+    Friend Function GetLanguageComboBox() As System.Windows.Forms.ComboBox
         Return ComboBoxLanguage
     End Function
-    Friend Function GetMainMenuStrip() As MenuStrip
+    Friend Function GetMainMenuStrip() As System.Windows.Forms.MenuStrip
         Return MainMenuStrip
     End Function
-    Friend Function GetMenuItem37() As ToolStripMenuItem
+    Friend Function GetMenuItem37() As System.Windows.Forms.ToolStripMenuItem
         Return contexPolarMenu90
     End Function
-    Friend Function GetMenuItem38() As ToolStripMenuItem
+    Friend Function GetMenuItem38() As System.Windows.Forms.ToolStripMenuItem
         Return contexPolarMenu45
     End Function
-    Friend Function GetMenuItem39() As ToolStripMenuItem
+    Friend Function GetMenuItem39() As System.Windows.Forms.ToolStripMenuItem
         Return contexPolarMenu30
     End Function
-    Friend Function GetMonitorTimer() As Timer
+    Friend Function GetMonitorTimer() As System.Windows.Forms.Timer
         Return timer1
     End Function
-    Friend Function GetMove3DButton() As ToolStripButton
+    Friend Function GetMove3DButton() As System.Windows.Forms.ToolStripButton
         Return Move3DButton
     End Function
-    Friend Function GetPageTab() As TabPage
+    Friend Function GetPageTab() As System.Windows.Forms.TabPage
         Return tabHome
     End Function
-    Friend Function GetPolarButton() As ToolStripButton
+    Friend Function GetPolarButton() As System.Windows.Forms.ToolStripButton
         Return PolarButton
     End Function
-    Friend Function GetRecentFilesListBox() As ListBox
+    Friend Function GetRecentFilesListBox() As System.Windows.Forms.ListBox
         Return ListBoxFileRecent
     End Function
-    Friend Function GetRotate3DButton() As ToolStripButton
+    Friend Function GetRotate3DButton() As System.Windows.Forms.ToolStripButton
         Return Rotate3DButton
     End Function
-    Friend Function GetScale3DButton() As ToolStripButton
+    Friend Function GetScale3DButton() As System.Windows.Forms.ToolStripButton
         Return Scale3DButton
     End Function
-    Friend Function GetSecondComboBox() As ToolStripComboBox
+    Friend Function GetSecondComboBox() As System.Windows.Forms.ToolStripComboBox
         Return SecondComboBox
     End Function
-    Friend Function GetSecondMenuItem() As ToolStripMenuItem
+    Friend Function GetSecondMenuItem() As System.Windows.Forms.ToolStripMenuItem
         Return TanTanTanToolStripMenuItem
     End Function
-    Friend Function GetSecondMenuItem2() As ToolStripMenuItem
+    Friend Function GetSecondMenuItem2() As System.Windows.Forms.ToolStripMenuItem
         Return ContexPolarMenu18
     End Function
-    Friend Function GetStartingPanel() As Panel
+    Friend Function GetStartingPanel() As System.Windows.Forms.Panel
         Return PanelStarting
     End Function
-    Friend Function GetTabFormat() As TabPage
+    Friend Function GetTabFormat() As System.Windows.Forms.TabPage
         Return TabFormat
     End Function
-    Friend Function GetTabOutput() As TabPage
+    Friend Function GetTabOutput() As System.Windows.Forms.TabPage
         Return TabOutput
     End Function
-    Friend Function GetTabView() As TabPage
+    Friend Function GetTabView() As System.Windows.Forms.TabPage
         Return TabView
     End Function
-    Friend Function GetTangentToolStripMenuItem() As ToolStripMenuItem
+    Friend Function GetTangentToolStripMenuItem() As System.Windows.Forms.ToolStripMenuItem
         Return TangentToolStripMenuItem
     End Function
-    Friend Function GetTanTanRadiusMenuItem() As ToolStripMenuItem
+    Friend Function GetTanTanRadiusMenuItem() As System.Windows.Forms.ToolStripMenuItem
         Return TanTanRadiusMenuItem
     End Function
-    Friend Function GetThirdMenuItem() As ToolStripMenuItem
+    Friend Function GetThirdMenuItem() As System.Windows.Forms.ToolStripMenuItem
         Return ContexPolarMenu15
     End Function
-    Friend Function GetToolAnnotationText() As ToolStripButton
+    Friend Function GetToolAnnotationText() As System.Windows.Forms.ToolStripButton
         Return ToolAnnotationText
     End Function
-    Friend Function GetToolDrawArc() As ToolStripButton
+    Friend Function GetToolDrawArc() As System.Windows.Forms.ToolStripButton
         Return ToolDrawArc
     End Function
-    Friend Function GetToolDrawArc3P() As ToolStripMenuItem
+    Friend Function GetToolDrawArc3P() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawArc3P
     End Function
-    Friend Function GetToolDrawArcCSA() As ToolStripMenuItem
+    Friend Function GetToolDrawArcCSA() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawArcCSA
     End Function
-    Friend Function GetToolDrawArcCSE() As ToolStripMenuItem
+    Friend Function GetToolDrawArcCSE() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawArcCSE
     End Function
-    Friend Function GetToolDrawArcCSL() As ToolStripMenuItem
+    Friend Function GetToolDrawArcCSL() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawArcCSL
     End Function
-    Friend Function GetToolDrawArcMore() As ToolStripDropDownButton
+    Friend Function GetToolDrawArcMore() As System.Windows.Forms.ToolStripDropDownButton
         Return ToolDrawArcMore
     End Function
-    Friend Function GetToolDrawArcSCA() As ToolStripMenuItem
+    Friend Function GetToolDrawArcSCA() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawArcSCA
     End Function
-    Friend Function GetToolDrawArcSCE() As ToolStripMenuItem
+    Friend Function GetToolDrawArcSCE() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawArcSCE
     End Function
-    Friend Function GetToolDrawArcSCL() As ToolStripMenuItem
+    Friend Function GetToolDrawArcSCL() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawArcSCL
     End Function
-    Friend Function GetToolDrawArcSEA() As ToolStripMenuItem
+    Friend Function GetToolDrawArcSEA() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawArcSEA
     End Function
-    Friend Function GetToolDrawArcSED() As ToolStripMenuItem
+    Friend Function GetToolDrawArcSED() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawArcSED
     End Function
-    Friend Function GetToolDrawArcSER() As ToolStripMenuItem
+    Friend Function GetToolDrawArcSER() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawArcSER
     End Function
-    Friend Function GetToolDrawCircle() As ToolStripButton
+    Friend Function GetToolDrawCircle() As System.Windows.Forms.ToolStripButton
         Return ToolDrawCircle
     End Function
-    Friend Function GetToolDrawCircle2P() As ToolStripMenuItem
+    Friend Function GetToolDrawCircle2P() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawCircle2P
     End Function
-    Friend Function GetToolDrawCircle3P() As ToolStripMenuItem
+    Friend Function GetToolDrawCircle3P() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawCircle3P
     End Function
-    Friend Function GetToolDrawCircleCD() As ToolStripMenuItem
+    Friend Function GetToolDrawCircleCD() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawCircleCD
     End Function
-    Friend Function GetToolDrawCircleCR() As ToolStripMenuItem
+    Friend Function GetToolDrawCircleCR() As System.Windows.Forms.ToolStripMenuItem
         Return ToolDrawCircleCR
     End Function
-    Friend Function GetToolDrawCircleMore() As ToolStripDropDownButton
+    Friend Function GetToolDrawCircleMore() As System.Windows.Forms.ToolStripDropDownButton
         Return ToolDrawCircleMore
     End Function
-    Friend Function GetToolLwtButton() As ToolStripButton
+    Friend Function GetToolLwtButton() As System.Windows.Forms.ToolStripButton
         Return ToolLWT
     End Function
-    Friend Function GetToolOSNAP() As ToolStripButton
+    Friend Function GetToolOSNAP() As System.Windows.Forms.ToolStripButton
         Return ToolOSNAP
     End Function
-    Friend Function GetToolStripAnnotation() As ToolStrip
+    Friend Function GetToolStripAnnotation() As System.Windows.Forms.ToolStrip
         Return ToolStripAnnotation
     End Function
-    Friend Function GetToolStripButtonDesignCenter() As ToolStripButton
+    Friend Function GetToolStripButtonDesignCenter() As System.Windows.Forms.ToolStripButton
         Return ToolStripButtonDesignCenter
     End Function
-    Friend Function GetToolStripClipboard() As ToolStrip
+    Friend Function GetToolStripClipboard() As System.Windows.Forms.ToolStrip
         Return ToolStripClipboard
     End Function
-    Friend Function GetToolStripDrawing() As ToolStrip
+    Friend Function GetToolStripDrawing() As System.Windows.Forms.ToolStrip
         Return ToolStripDrawing
     End Function
-    Friend Function GetToolStripInsert() As ToolStrip
+    Friend Function GetToolStripInsert() As System.Windows.Forms.ToolStrip
         Return ToolStripInsert
     End Function
-    Friend Function GetToolStripInsertBlockEditor() As ToolStripButton
+    Friend Function GetToolStripInsertBlockEditor() As System.Windows.Forms.ToolStripButton
         Return ToolStripInsertBlockEditor
     End Function
-    Friend Function GetToolStripInsertCreateBlock() As ToolStripButton
+    Friend Function GetToolStripInsertCreateBlock() As System.Windows.Forms.ToolStripButton
         Return ToolStripInsertCreateBlock
     End Function
-    Friend Function GetToolStripInsertDefineAttributes() As ToolStripButton
+    Friend Function GetToolStripInsertDefineAttributes() As System.Windows.Forms.ToolStripButton
         Return ToolStripInsertDefineAttributes
     End Function
-    Friend Function GetToolStripInsertEditAttribute() As ToolStripButton
+    Friend Function GetToolStripInsertEditAttribute() As System.Windows.Forms.ToolStripButton
         Return ToolStripInsertEditAttribute
     End Function
-    Friend Function GetToolStripInsertInsert() As ToolStripButton
+    Friend Function GetToolStripInsertInsert() As System.Windows.Forms.ToolStripButton
         Return ToolStripInsertInsert
     End Function
-    Friend Function GetToolStripLayer() As ToolStrip
+    Friend Function GetToolStripLayer() As System.Windows.Forms.ToolStrip
         Return ToolStripLayer
     End Function
-    Friend Function GetToolStripModify() As ToolStrip
+    Friend Function GetToolStripModify() As System.Windows.Forms.ToolStrip
         Return ToolStripModify
     End Function
-    Friend Function GetToolStripProperties() As ToolStrip
+    Friend Function GetToolStripProperties() As System.Windows.Forms.ToolStrip
         Return ToolStripProperties
     End Function
-    Friend Function GetViewportPerspectiveButton() As ToolStripButton
+    Friend Function GetViewportPerspectiveButton() As System.Windows.Forms.ToolStripButton
         Return ToolStripViewportPers
     End Function
-    Friend Function GetViewportTopButton() As ToolStripButton
+    Friend Function GetViewportTopButton() As System.Windows.Forms.ToolStripButton
         Return ToolStripViewportTop
     End Function
 
@@ -438,6 +446,15 @@ Partial Public Class MainForm
     Friend WithEvents PanButton As New ToolStripButton
     Friend WithEvents RibbonGridButton As New ToolStripButton
     Friend WithEvents RibbonSnapButton As New ToolStripButton
+    Friend WithEvents gcAlan As New ToolStripButton
+    Friend WithEvents STOPWATCH As New System.Windows.Forms.Timer
+
+    ''' <summary>The layer list popup's control that closes the colour picker popup when it loses focus.</summary>
+    Private ReadOnly Property custoncolorpanel1 As CustomPanelControl
+        Get
+            Return New CustomPanelControl(custoncolorform)
+        End Get
+    End Property
 
 End Class
 End Namespace

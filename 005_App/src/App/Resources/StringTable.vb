@@ -767,7 +767,7 @@ Namespace App.Resources
         Public Shared ReadOnly Property GetString949 As String = "Width"
         Public Shared ReadOnly Property GetString950 As String = "promptRectWidth"
         Public Shared ReadOnly Property GetString951 As String = "stateRectWidth"
-        Public Shared ReadOnly Property GetString953 As String = "CadDrawing"
+        Public Shared ReadOnly Property GetString953 As String = "AlnoRen PC"
         Public Shared ReadOnly Property GetString954 As String = "Settings"
         Public Shared ReadOnly Property GetString955 As String = "ClearSelectionAfterCommand"
         Public Shared ReadOnly Property GetString956 As String = "polygoncenter"

@@ -1,0 +1,171 @@
+Imports ObjLib
+Imports Tao.OpenGl
+Imports App.Resources
+
+Namespace App
+''' <summary>
+''' The drawing document's GL view events (wired by Form1's InitializeComponent and routed by Form1's handlers).
+''' Each handler works on the document that owns the control and hands the work to the routines that hold it:
+''' painting and the saved background (Form1), snapping (SnapEngine), the command chain (CadCommandHelper),
+''' picking and window selection (EntityCommands, CanvasDrawing), panning (Form1.panMiddle) and zoom (ZoomHelper).
+''' </summary>
+Module CanvasEventHandlers
+    ''' <summary>A press that moved more than this many pixels is a window drag, not a click.</summary>
+    Private Const DragPixels As Integer = 3
+    Private _dragged As Boolean
+
+    Private Function DocOf(ByVal sender As Object) As AlnoRen.Form1
+        Dim c As Control = TryCast(sender, Control)
+        Dim f As AlnoRen.Form1 = If(c Is Nothing, Nothing, TryCast(c.FindForm(), AlnoRen.Form1))
+        Return If(f, RibbonSetup.MainForm)
+    End Function
+
+    ''' <summary>True while a click should pick objects rather than give a point: no command, or a command asking for objects.</summary>
+    Private Function PicksObjects(ByVal doc As AlnoRen.Form1) As Boolean
+        If doc.DrawingMode = 0 Then Return True
+        Dim s As String = RibbonSetup.EmptySetting
+        Return s = StringTable.StateAwaitSelection() OrElse s = StringTable.GetModeString() OrElse s = StringTable.CachedString430()
+    End Function
+
+    ''' <summary>GL setup when the control is created: states the drawing code expects, then the first layout and paint.</summary>
+    Public Sub InitializeGl(ByVal sender As Object, ByVal e As EventArgs)
+        Dim doc As AlnoRen.Form1 = DocOf(sender)
+        If doc Is Nothing Then Exit Sub
+        doc.ActiveGlControl = doc.SimpleOpenGlControl1
+        doc.ActiveGlControl.MakeCurrent()
+        Gl.glShadeModel(Gl.GL_SMOOTH)
+        Gl.glEnable(Gl.GL_BLEND)
+        Gl.glBlendFunc(Gl.GL_SRC_ALPHA, Gl.GL_ONE_MINUS_SRC_ALPHA)
+        Gl.glEnable(Gl.GL_DEPTH_TEST)
+        doc.glInitialized = True
+        doc.resizeForm()
+    End Sub
+
+    Public Sub OnGlControlResize(ByVal sender As Object, ByVal e As EventArgs)
+        Dim doc As AlnoRen.Form1 = DocOf(sender)
+        If doc IsNot Nothing Then doc.resizeForm()
+    End Sub
+
+    ''' <summary>Paint: the scene, then the background copy that the cursor overlay is drawn on.</summary>
+    Public Sub OnGlControlIdle(ByVal sender As Object, ByVal e As EventArgs)
+        Dim doc As AlnoRen.Form1 = DocOf(sender)
+        If doc Is Nothing OrElse Not doc.glInitialized OrElse doc.activePage Is Nothing Then Exit Sub
+        If Not doc Is RibbonSetup.MainForm Then Exit Sub
+        doc.ActiveGlControl.MakeCurrent()
+        doc.glControlPaint()
+        doc.savebackgroundimage()
+    End Sub
+
+    Public Sub OnMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Dim doc As AlnoRen.Form1 = DocOf(sender)
+        If doc Is Nothing Then Exit Sub
+        doc.ActiveGlControl.Focus()
+        doc.GlControlActive = True
+        doc.MouseWinPt = New Vector(e.X, e.Y, 0)
+        doc.CurMouseWinPt = e.Location
+        doc.MousePt = CanvasDrawing.PickWorldPoint(e.X, e.Y, doc.activePage.activeViewPort)
+        _dragged = False
+    End Sub
+
+    Public Sub OnMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Dim doc As AlnoRen.Form1 = DocOf(sender)
+        If doc Is Nothing OrElse Not doc.glInitialized OrElse doc.activePage Is Nothing Then Exit Sub
+        doc.CurMouseWinPt = e.Location
+        doc.CadPointWin = e.Location
+        Dim p As Vector = CanvasDrawing.PickWorldPoint(e.X, e.Y, doc.activePage.activeViewPort)
+        doc.RawCoord = p
+        doc.newMousePt = p
+        If e.Button = MouseButtons.Middle OrElse (doc.pan AndAlso e.Button = MouseButtons.Left) Then
+            doc.panMiddle(e)
+            Exit Sub
+        End If
+        Dim snapPt As Vector = p
+        doc.OsnapNoktaVar = SnapEngine.ResolveSnapPoint(e.X, e.Y, p, doc.OsnapType, snapPt)
+        If doc.OsnapNoktaVar Then doc.newMousePt = snapPt
+        If e.Button = MouseButtons.Left AndAlso PicksObjects(doc) AndAlso
+           (Math.Abs(e.X - doc.MouseWinPt.X) > DragPixels OrElse Math.Abs(e.Y - doc.MouseWinPt.Y) > DragPixels) Then
+            _dragged = True
+            CanvasDrawing.DrawSelectionWindow(e)
+            Exit Sub
+        End If
+        doc.CoordinatStatusGoster(1)
+        CanvasDrawing.DrawOverlay(e.Location, doc.newMousePt)
+    End Sub
+
+    ''' <summary>The end of a press: a window drag selects what the window holds; a pan leaves the new view saved.</summary>
+    Public Sub OnMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Dim doc As AlnoRen.Form1 = DocOf(sender)
+        If doc Is Nothing OrElse Not doc.glInitialized Then Exit Sub
+        If doc.IsPanning Then
+            doc.IsPanning = False
+            doc.CizimListUpdate(0)
+            doc.glControlPaint()
+            doc.savebackgroundimage()
+        ElseIf _dragged AndAlso e.Button = MouseButtons.Left Then
+            doc.CurMouseWinPt = e.Location
+            CanvasDrawing.HandleMouseWheelZoom(e)
+        End If
+    End Sub
+
+    ''' <summary>Left click: picks objects when no point is asked for, else gives the (snapped) point to the command.
+    ''' Right click: Enter during a command, else the selection's context menu.</summary>
+    Public Sub OnMouseClick(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Dim doc As AlnoRen.Form1 = DocOf(sender)
+        If doc Is Nothing OrElse Not doc.glInitialized Then Exit Sub
+        If e.Button = MouseButtons.Left Then
+            If _dragged OrElse doc.pan Then Exit Sub
+            If PicksObjects(doc) Then
+                Dim box As Integer = Math.Max(1, RibbonSetup.GlobalSettings.Selection_PickboxSize)
+                EntityCommands.SelectInRegion(e.X, e.Y, box, box, False, Control.ModifierKeys = Keys.Shift)
+            Else
+                doc.CadPolyPtEkle(doc.newMousePt)
+                CadCommandHelper.HandleCommand(StringTable.BJ())
+            End If
+        ElseIf e.Button = MouseButtons.Right Then
+            If doc.DrawingMode <> 0 Then
+                doc.KomutDetayaGonder(StringTable.BJ())
+            ElseIf doc.activePage.SecilenCizgiler.Count > 0 Then
+                My.Forms.MainForm.contextMenuSelected.Show(doc.ActiveGlControl, e.Location)
+            Else
+                My.Forms.MainForm.contextMenuNoSelected.Show(doc.ActiveGlControl, e.Location)
+            End If
+        End If
+    End Sub
+
+    ''' <summary>Zooms in (wheel forward) or out by a quarter about the point under the cursor.</summary>
+    Public Sub OnMouseWheel(ByVal e As MouseEventArgs)
+        Dim doc As AlnoRen.Form1 = RibbonSetup.MainForm
+        If doc Is Nothing OrElse Not doc.glInitialized OrElse e.Delta = 0 Then Exit Sub
+        Dim vp As ViewPortStructure = doc.activePage.activeViewPort
+        Dim c As Vector = CanvasDrawing.PickWorldPoint(e.X, e.Y, vp)
+        Dim a As Vector = CanvasDrawing.PickWorldPoint(0, 0, vp)
+        Dim b As Vector = CanvasDrawing.PickWorldPoint(doc.ActiveGlControl.Width, doc.ActiveGlControl.Height, vp)
+        Dim f As Double = If(e.Delta > 0, 0.8, 1.25)
+        ZoomHelper.ZoomToExtents(c + (a - c) * f, c + (b - c) * f)
+    End Sub
+
+    Public Sub OnKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+        If RibbonSetup.MainForm Is Nothing Then Exit Sub
+        CadCommandHelper.HandleKeyDown(e)
+    End Sub
+
+    ''' <summary>Key releases change nothing on the canvas.</summary>
+    Public Sub OnKeyUp(ByVal sender As Object, ByVal e As KeyEventArgs)
+    End Sub
+
+    ''' <summary>The drafting-aid function keys (F1 to F12) from any box of the document; other keys are left alone.</summary>
+    Public Sub ToggleStatusKeys(ByVal e As KeyEventArgs)
+        If RibbonSetup.MainForm Is Nothing Then Exit Sub
+        If e.KeyCode >= Keys.F1 AndAlso e.KeyCode <= Keys.F12 Then CadCommandHelper.HandleKeyDown(e)
+    End Sub
+
+    ''' <summary>Files dragged over the view are accepted as a copy.</summary>
+    Public Sub OnDragOver(ByVal sender As Object, ByVal e As DragEventArgs)
+        If e.Data IsNot Nothing AndAlso e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            e.Effect = DragDropEffects.Copy
+        Else
+            e.Effect = DragDropEffects.None
+        End If
+    End Sub
+End Module
+End Namespace
