@@ -268,7 +268,7 @@ Partial Public Class DxfMain
 
         Dim WY As New Vector(0, 1, 0)
         Dim WZ As New Vector(0, 0, 1)
-        a.norm()
+        a = a.norm()
 
         ' This is the arbitrary axis rule from the DXF format. A normal within 1/64 of the Z axis
         ' in both X and Y builds its X axis from world Y instead of world Z, so the cross product
@@ -279,11 +279,11 @@ Partial Public Class DxfMain
             newAX = WY.crossProduct(WZ, a)
         End If
 
-        newAX.norm()
+        newAX = newAX.norm()
 
         newAY = newAX.crossProduct(a, newAX)
 
-        newAY.norm()
+        newAY = newAY.norm()
 
         Return New Matrix3(newAX.X, newAY.X, a.X, newAX.Y, newAY.Y, a.Y, newAX.Z, newAY.Z, a.Z)
     End Function

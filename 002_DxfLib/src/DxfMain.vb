@@ -308,7 +308,7 @@ Partial Public Class DxfMain
                     readRecord()
                     newHeaderVariables.CMLStyle = _currentValue
 
-                Case ObjLib.DocumentContext.DimStyleAction_2
+                Case ObjLib.DocumentContext.DimStyleAction
 
                     ' read next line for value
                     readRecord()

@@ -2293,7 +2293,7 @@ Public Module ReadBlockList
     ''' </summary>
     Private Function AxisAlgorithm(ByVal Normal As Vector) As Matrix3
 
-        Normal.norm()
+        Normal = Normal.norm()
 
         Dim ax As New Vector(0, 1, 0)
         Dim az As New Vector(0, 0, 1)
@@ -2306,10 +2306,10 @@ Public Module ReadBlockList
             Basepoint = Basepoint.crossProduct(az, Normal)
         End If
 
-        Basepoint.norm()
+        Basepoint = Basepoint.norm()
 
         Dim Npoint As Vector = Basepoint.crossProduct(Normal, Basepoint)
-        Npoint.norm()
+        Npoint = Npoint.norm()
 
         Dim vt As New Matrix3(Basepoint.X, Npoint.X, Normal.X, _
                         Basepoint.Y, Npoint.Y, Normal.Y, _

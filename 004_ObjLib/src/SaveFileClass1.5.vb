@@ -21,9 +21,9 @@ Partial Public Class SaveFileClass1
     Public Sub save_multilinestyles(ByVal FileNo As Integer)
         MultilineStyles = New Collection
         Dim MultilineStylesN As Integer
-        FilePut(FileNo, 11, Position:=-1)
+        FilePut(FileNo, 11, RecordNumber:=-1)
         MultilineStylesN = ActiveDocument.MultilineStyles.Count
-        FilePut(FileNo, MultilineStylesN, Position:=-1)
+        FilePut(FileNo, MultilineStylesN, RecordNumber:=-1)
         Dim ID = 0
         For Each _MultilineStyle As MultilineStructure In ActiveDocument.MultilineStyles
             ID += 1
@@ -64,16 +64,16 @@ Partial Public Class SaveFileClass1
                 multilinestyleelement.Color.T = _MultilineStyle.Elements(i).Color.UseTrueColor
                 multilinestyle.Elements(i) = multilinestyleelement
             Next
-            FilePut(FileNo, Say, Position:=-1)
-            FilePut(FileNo, multilinestyle, Position:=-1)
+            FilePut(FileNo, Say, RecordNumber:=-1)
+            FilePut(FileNo, multilinestyle, RecordNumber:=-1)
             ' Keyed by name, so a second style with the same name makes Collection.Add throw. The
             ' collection is rebuilt on each call.
             MultilineStyles.Add(multilinestyle, _MultilineStyle.Name, Nothing, Nothing)
         Next
         ' A 0 where the next length would be ends the list, and the marker after it closes the
         ' section.
-        FilePut(FileNo, 0, Position:=-1)
-        FilePut(FileNo, 11, Position:=-1)
+        FilePut(FileNo, 0, RecordNumber:=-1)
+        FilePut(FileNo, 11, RecordNumber:=-1)
 
     End Sub
 
@@ -86,9 +86,9 @@ Partial Public Class SaveFileClass1
     ''' its PNG length and bytes. It ends with 0 and 12.
     ''' </summary>
     Public Sub save_image_styles(ByVal FileNo As Integer)
-        FilePut(FileNo, 12, Position:=-1)
+        FilePut(FileNo, 12, RecordNumber:=-1)
 
-        FilePut(FileNo, 1, Position:=-1)
+        FilePut(FileNo, 1, RecordNumber:=-1)
         Dim imageID As Integer = 0
         For Each ImageStyle As InstalledImageStructure In Class1.InstalledImages
             imageID += 1
@@ -114,23 +114,23 @@ Partial Public Class SaveFileClass1
             End If
             ' There is no per-field tag, so the read side must take these fields in exactly this
             ' order.
-            FilePut(FileNo, Say, Position:=-1)
-            FilePut(FileNo, MyCodes, Position:=-1)
-            FilePut(FileNo, ImageStyle.ID, Position:=-1)   'imageStyleID
-            FilePut(FileNo, ImageStyle.MapImage, Position:=-1) 'MapImage
-            FilePut(FileNo, ImageStyle.zoom, Position:=-1) 'Zoom
-            FilePut(FileNo, ImageStyle.PixelCoordX, Position:=-1) 'PixelCoordX
-            FilePut(FileNo, ImageStyle.PixelCoordY, Position:=-1) 'PixelCoordY
-            FilePut(FileNo, ImageStyle.TileWidth, Position:=-1) 'TileWidth
-            FilePut(FileNo, ImageStyle.TileHeight, Position:=-1)    'TileHeight 
-            FilePut(FileNo, ImageStyle.MapProvider, Position:=-1)    'MapProvider
-            FilePut(FileNo, ImageStyle.MapType, Position:=-1) 'MapType
-            FilePut(FileNo, Say123, Position:=-1)
-            FilePut(FileNo, test1, Position:=-1)
+            FilePut(FileNo, Say, RecordNumber:=-1)
+            FilePut(FileNo, MyCodes, RecordNumber:=-1)
+            FilePut(FileNo, ImageStyle.ID, RecordNumber:=-1)   'imageStyleID
+            FilePut(FileNo, ImageStyle.MapImage, RecordNumber:=-1) 'MapImage
+            FilePut(FileNo, ImageStyle.zoom, RecordNumber:=-1) 'Zoom
+            FilePut(FileNo, ImageStyle.PixelCoordX, RecordNumber:=-1) 'PixelCoordX
+            FilePut(FileNo, ImageStyle.PixelCoordY, RecordNumber:=-1) 'PixelCoordY
+            FilePut(FileNo, ImageStyle.TileWidth, RecordNumber:=-1) 'TileWidth
+            FilePut(FileNo, ImageStyle.TileHeight, RecordNumber:=-1)    'TileHeight 
+            FilePut(FileNo, ImageStyle.MapProvider, RecordNumber:=-1)    'MapProvider
+            FilePut(FileNo, ImageStyle.MapType, RecordNumber:=-1) 'MapType
+            FilePut(FileNo, Say123, RecordNumber:=-1)
+            FilePut(FileNo, test1, RecordNumber:=-1)
 
         Next
-        FilePut(FileNo, 0, Position:=-1)
-        FilePut(FileNo, 12, Position:=-1)
+        FilePut(FileNo, 0, RecordNumber:=-1)
+        FilePut(FileNo, 12, RecordNumber:=-1)
 
     End Sub
 #End Region
@@ -152,9 +152,9 @@ Partial Public Class SaveFileClass1
     ''' </summary>
     Public Sub save_materials(ByVal FileNo As Integer)
 
-        FilePut(FileNo, 22, Position:=-1)
+        FilePut(FileNo, 22, RecordNumber:=-1)
 
-        FilePut(FileNo, 1, Position:=-1)
+        FilePut(FileNo, 1, RecordNumber:=-1)
 
         Dim ID As Integer = 0
         For I = 1 To Class1.SurfacesMats.Count
@@ -189,38 +189,38 @@ Partial Public Class SaveFileClass1
 
                 ' A fixed 3 heads this layout for all three types, unlike the glass record, which
                 ' writes its own Type.
-                FilePut(FileNo, 3, Position:=-1)
-                FilePut(FileNo, MyMaterialK.ID, Position:=-1)     'ID
-                FilePut(FileNo, Say, Position:=-1)
-                FilePut(FileNo, MyCodes, Position:=-1)
+                FilePut(FileNo, 3, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterialK.ID, RecordNumber:=-1)     'ID
+                FilePut(FileNo, Say, RecordNumber:=-1)
+                FilePut(FileNo, MyCodes, RecordNumber:=-1)
 
-                FilePut(FileNo, New Vector(MyMaterial.Ambient.R, MyMaterial.Ambient.G, MyMaterial.Ambient.B), Position:=-1) 'Ambient
-                FilePut(FileNo, New Vector(MyMaterial.Diffuse.R, MyMaterial.Diffuse.G, MyMaterial.Diffuse.B), Position:=-1) 'Diffuse
-                FilePut(FileNo, New Vector(MyMaterial.Specular.R, MyMaterial.Specular.G, MyMaterial.Specular.B), Position:=-1) 'Specular
+                FilePut(FileNo, New Vector(MyMaterial.Ambient.R, MyMaterial.Ambient.G, MyMaterial.Ambient.B), RecordNumber:=-1) 'Ambient
+                FilePut(FileNo, New Vector(MyMaterial.Diffuse.R, MyMaterial.Diffuse.G, MyMaterial.Diffuse.B), RecordNumber:=-1) 'Diffuse
+                FilePut(FileNo, New Vector(MyMaterial.Specular.R, MyMaterial.Specular.G, MyMaterial.Specular.B), RecordNumber:=-1) 'Specular
 
-                FilePut(FileNo, MyMaterial.AmbientFactor, Position:=-1)
-                FilePut(FileNo, MyMaterial.Freshnel, Position:=-1)
-                FilePut(FileNo, MyMaterial.Reflection, Position:=-1)
-                FilePut(FileNo, MyMaterial.Alpha, Position:=-1)
-                FilePut(FileNo, MyMaterial.Ior, Position:=-1)
-                FilePut(FileNo, MyMaterial.shinees, Position:=-1)
-                FilePut(FileNo, MyMaterial.Roughness, Position:=-1)
+                FilePut(FileNo, MyMaterial.AmbientFactor, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.Freshnel, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.Reflection, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.Alpha, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.Ior, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.shinees, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.Roughness, RecordNumber:=-1)
 
-                FilePut(FileNo, MyMaterial.Emissive, Position:=-1)
+                FilePut(FileNo, MyMaterial.Emissive, RecordNumber:=-1)
                 ' 0 stands for no texture, so a real texture ID must be nonzero to be told apart.
                 If Not MyMaterial.MyTexture Is Nothing Then
-                    FilePut(FileNo, MyMaterial.MyTexture.ID, Position:=-1)
+                    FilePut(FileNo, MyMaterial.MyTexture.ID, RecordNumber:=-1)
                 Else
-                    FilePut(FileNo, 0, Position:=-1)
+                    FilePut(FileNo, 0, RecordNumber:=-1)
                 End If
 
                 If Not MyMaterial.MyBumpTexture Is Nothing Then
-                    FilePut(FileNo, MyMaterial.MyBumpTexture.ID, Position:=-1)
+                    FilePut(FileNo, MyMaterial.MyBumpTexture.ID, RecordNumber:=-1)
                 Else
-                    FilePut(FileNo, 0, Position:=-1)
+                    FilePut(FileNo, 0, RecordNumber:=-1)
                 End If
 
-                FilePut(FileNo, MyMaterial.BumpMap, Position:=-1)
+                FilePut(FileNo, MyMaterial.BumpMap, RecordNumber:=-1)
             End If
 
             If MyMaterialK.GetMaterialType = MaterialTypes.Glass Then
@@ -233,28 +233,28 @@ Partial Public Class SaveFileClass1
 
                 ' The glass record stops after Roughness: no Emissive, texture IDs or BumpMap
                 ' follow.
-                FilePut(FileNo, MyMaterial.Type, Position:=-1)
-                FilePut(FileNo, MyMaterialK.ID, Position:=-1)     'ID
-                FilePut(FileNo, Say, Position:=-1)
+                FilePut(FileNo, MyMaterial.Type, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterialK.ID, RecordNumber:=-1)     'ID
+                FilePut(FileNo, Say, RecordNumber:=-1)
 
-                FilePut(FileNo, MyCodes, Position:=-1)
+                FilePut(FileNo, MyCodes, RecordNumber:=-1)
 
-                FilePut(FileNo, New Vector(MyMaterial.Ambient.R, MyMaterial.Ambient.G, MyMaterial.Ambient.B), Position:=-1) 'Ambient
-                FilePut(FileNo, New Vector(MyMaterial.Diffuse.R, MyMaterial.Diffuse.G, MyMaterial.Diffuse.B), Position:=-1) 'Diffuse
-                FilePut(FileNo, New Vector(MyMaterial.Specular.R, MyMaterial.Specular.G, MyMaterial.Specular.B), Position:=-1) 'Specular
+                FilePut(FileNo, New Vector(MyMaterial.Ambient.R, MyMaterial.Ambient.G, MyMaterial.Ambient.B), RecordNumber:=-1) 'Ambient
+                FilePut(FileNo, New Vector(MyMaterial.Diffuse.R, MyMaterial.Diffuse.G, MyMaterial.Diffuse.B), RecordNumber:=-1) 'Diffuse
+                FilePut(FileNo, New Vector(MyMaterial.Specular.R, MyMaterial.Specular.G, MyMaterial.Specular.B), RecordNumber:=-1) 'Specular
 
-                FilePut(FileNo, MyMaterial.AmbientFactor, Position:=-1)
-                FilePut(FileNo, MyMaterial.Freshnel, Position:=-1)
-                FilePut(FileNo, MyMaterial.Reflection, Position:=-1)
-                FilePut(FileNo, MyMaterial.Alpha, Position:=-1)
-                FilePut(FileNo, MyMaterial.Ior, Position:=-1)
-                FilePut(FileNo, MyMaterial.shinees, Position:=-1)
-                FilePut(FileNo, MyMaterial.Roughness, Position:=-1)
+                FilePut(FileNo, MyMaterial.AmbientFactor, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.Freshnel, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.Reflection, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.Alpha, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.Ior, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.shinees, RecordNumber:=-1)
+                FilePut(FileNo, MyMaterial.Roughness, RecordNumber:=-1)
             End If
         Next
 
-        FilePut(FileNo, 0, Position:=-1)
-        FilePut(FileNo, 22, Position:=-1)
+        FilePut(FileNo, 0, RecordNumber:=-1)
+        FilePut(FileNo, 22, RecordNumber:=-1)
 
 
     End Sub
@@ -267,9 +267,9 @@ Partial Public Class SaveFileClass1
     ''' </summary>
     Public Sub save_attributes(ByVal FileNo As Integer)
 
-        FilePut(FileNo, 15, Position:=-1)
+        FilePut(FileNo, 15, RecordNumber:=-1)
 
-        FilePut(FileNo, 1, Position:=-1) ' MaxID=1
+        FilePut(FileNo, 1, RecordNumber:=-1) ' MaxID=1
         Dim ID As Integer = 0
 
         For Each MyAttribute As AttributeStructure In Class1.ActiveDoc1.Attributes
@@ -299,18 +299,18 @@ Partial Public Class SaveFileClass1
 
             ' The three upper bounds come first so the reader can size Name, DefaultValue and
             ' Promt before reading the structure that holds them.
-            FilePut(FileNo, Attribute.Name.Count - 1, Position:=-1)
-            FilePut(FileNo, Attribute.DefaultValue.Count - 1, Position:=-1)
-            FilePut(FileNo, Attribute.Promt.Count - 1, Position:=-1)
+            FilePut(FileNo, Attribute.Name.Count - 1, RecordNumber:=-1)
+            FilePut(FileNo, Attribute.DefaultValue.Count - 1, RecordNumber:=-1)
+            FilePut(FileNo, Attribute.Promt.Count - 1, RecordNumber:=-1)
 
-            FilePut(FileNo, MyCodes2.Count - 1, Position:=-1)
-            FilePut(FileNo, MyCodes2, Position:=-1)
-            FilePut(FileNo, Attribute, Position:=-1)
+            FilePut(FileNo, MyCodes2.Count - 1, RecordNumber:=-1)
+            FilePut(FileNo, MyCodes2, RecordNumber:=-1)
+            FilePut(FileNo, Attribute, RecordNumber:=-1)
             Attribute = Nothing
         Next
-        FilePut(FileNo, 0, Position:=-1)
+        FilePut(FileNo, 0, RecordNumber:=-1)
 
-        FilePut(FileNo, 15, Position:=-1)
+        FilePut(FileNo, 15, RecordNumber:=-1)
 
     End Sub
 
@@ -324,9 +324,9 @@ Partial Public Class SaveFileClass1
     ''' rather than renumbered.
     ''' </summary>
     Public Sub save_dimention_styles(ByVal FileNo As Integer)
-        FilePut(FileNo, 13, Position:=-1)
+        FilePut(FileNo, 13, RecordNumber:=-1)
         Dim max_ID As Integer = Class1.ActiveDoc1.DimensionStyles.Count
-        FilePut(FileNo, max_ID, Position:=-1)
+        FilePut(FileNo, max_ID, RecordNumber:=-1)
         Dim i, j, k, l As Integer
         For Each dimstyle As DimensionStyle In Class1.ActiveDoc1.DimensionStyles
             Dim YaziliyaziName As String = dimstyle.name & ClassActiveDoc1.pp
@@ -419,16 +419,16 @@ Partial Public Class SaveFileClass1
 
             ' The written order is name, prefix, suffix, decimal separator, then dimpost (p before
             ' l). The reader must size the arrays in this same order.
-            FilePut(FileNo, i, Position:=-1)
-            FilePut(FileNo, j, Position:=-1)
-            FilePut(FileNo, k, Position:=-1)
-            FilePut(FileNo, p, Position:=-1)
-            FilePut(FileNo, l, Position:=-1)
-            FilePut(FileNo, _dimensiontyle, Position:=-1)
+            FilePut(FileNo, i, RecordNumber:=-1)
+            FilePut(FileNo, j, RecordNumber:=-1)
+            FilePut(FileNo, k, RecordNumber:=-1)
+            FilePut(FileNo, p, RecordNumber:=-1)
+            FilePut(FileNo, l, RecordNumber:=-1)
+            FilePut(FileNo, _dimensiontyle, RecordNumber:=-1)
             _dimensiontyle = Nothing
         Next
-        FilePut(FileNo, 0, Position:=-1)
-        FilePut(FileNo, 13, Position:=-1)
+        FilePut(FileNo, 0, RecordNumber:=-1)
+        FilePut(FileNo, 13, RecordNumber:=-1)
 
     End Sub
 

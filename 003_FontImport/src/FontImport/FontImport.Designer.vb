@@ -21,6 +21,7 @@ Partial Class FontImport
         Me.LabelStyles = New System.Windows.Forms.Label()
         Me.ListStyles = New System.Windows.Forms.ListBox()
         Me.LabelCurrent = New System.Windows.Forms.Label()
+        Me.TextNewName = New System.Windows.Forms.TextBox()
         Me.ButtonNew = New System.Windows.Forms.Button()
         Me.ButtonDelete = New System.Windows.Forms.Button()
         Me.ButtonSetCurrent = New System.Windows.Forms.Button()
@@ -50,13 +51,15 @@ Partial Class FontImport
         Me.LabelStyles.Name = "LabelStyles" : Me.LabelStyles.Text = "Text styles:"
         Me.ListStyles.Location = New System.Drawing.Point(12, 30) : Me.ListStyles.Size = New System.Drawing.Size(150, 216)
         Me.ListStyles.Name = "ListStyles"
-        Me.LabelCurrent.Location = New System.Drawing.Point(12, 250) : Me.LabelCurrent.Size = New System.Drawing.Size(300, 18)
+        Me.LabelCurrent.Location = New System.Drawing.Point(12, 250) : Me.LabelCurrent.Size = New System.Drawing.Size(150, 18)
         Me.LabelCurrent.Name = "LabelCurrent" : Me.LabelCurrent.Text = "Current style:"
-        Me.ButtonNew.Location = New System.Drawing.Point(12, 276) : Me.ButtonNew.Size = New System.Drawing.Size(72, 26)
-        Me.ButtonNew.Name = "ButtonNew" : Me.ButtonNew.Text = "New..."
-        Me.ButtonDelete.Location = New System.Drawing.Point(90, 276) : Me.ButtonDelete.Size = New System.Drawing.Size(72, 26)
+        Me.TextNewName.Location = New System.Drawing.Point(12, 279) : Me.TextNewName.Size = New System.Drawing.Size(88, 20)
+        Me.TextNewName.Name = "TextNewName"
+        Me.ButtonNew.Location = New System.Drawing.Point(106, 276) : Me.ButtonNew.Size = New System.Drawing.Size(56, 26)
+        Me.ButtonNew.Name = "ButtonNew" : Me.ButtonNew.Text = "New"
+        Me.ButtonDelete.Location = New System.Drawing.Point(12, 306) : Me.ButtonDelete.Size = New System.Drawing.Size(72, 26)
         Me.ButtonDelete.Name = "ButtonDelete" : Me.ButtonDelete.Text = "Delete"
-        Me.ButtonSetCurrent.Location = New System.Drawing.Point(12, 306) : Me.ButtonSetCurrent.Size = New System.Drawing.Size(150, 26)
+        Me.ButtonSetCurrent.Location = New System.Drawing.Point(90, 306) : Me.ButtonSetCurrent.Size = New System.Drawing.Size(72, 26)
         Me.ButtonSetCurrent.Name = "ButtonSetCurrent" : Me.ButtonSetCurrent.Text = "Set current"
         Me.LabelFont.Location = New System.Drawing.Point(176, 12) : Me.LabelFont.Size = New System.Drawing.Size(90, 18)
         Me.LabelFont.Name = "LabelFont" : Me.LabelFont.Text = "Font:"
@@ -78,15 +81,15 @@ Partial Class FontImport
         Me.NumericOblique.Location = New System.Drawing.Point(270, 94) : Me.NumericOblique.Size = New System.Drawing.Size(90, 20)
         Me.NumericOblique.Name = "NumericOblique"
         Me.NumericOblique.DecimalPlaces = 1 : Me.NumericOblique.Minimum = -85 : Me.NumericOblique.Maximum = 85
-        Me.CheckBold.Location = New System.Drawing.Point(176, 122) : Me.CheckBold.Size = New System.Drawing.Size(90, 22)
+        Me.CheckBold.Location = New System.Drawing.Point(176, 122) : Me.CheckBold.Size = New System.Drawing.Size(84, 22)
         Me.CheckBold.Name = "CheckBold" : Me.CheckBold.Text = "Bold"
-        Me.CheckItalic.Location = New System.Drawing.Point(270, 122) : Me.CheckItalic.Size = New System.Drawing.Size(90, 22)
+        Me.CheckItalic.Location = New System.Drawing.Point(262, 122) : Me.CheckItalic.Size = New System.Drawing.Size(100, 22)
         Me.CheckItalic.Name = "CheckItalic" : Me.CheckItalic.Text = "Italic"
         Me.CheckUnderline.Location = New System.Drawing.Point(364, 122) : Me.CheckUnderline.Size = New System.Drawing.Size(110, 22)
         Me.CheckUnderline.Name = "CheckUnderline" : Me.CheckUnderline.Text = "Underline"
-        Me.CheckStrikeout.Location = New System.Drawing.Point(176, 146) : Me.CheckStrikeout.Size = New System.Drawing.Size(90, 22)
+        Me.CheckStrikeout.Location = New System.Drawing.Point(176, 146) : Me.CheckStrikeout.Size = New System.Drawing.Size(84, 22)
         Me.CheckStrikeout.Name = "CheckStrikeout" : Me.CheckStrikeout.Text = "Strike-out"
-        Me.CheckUpsideDown.Location = New System.Drawing.Point(270, 146) : Me.CheckUpsideDown.Size = New System.Drawing.Size(94, 22)
+        Me.CheckUpsideDown.Location = New System.Drawing.Point(262, 146) : Me.CheckUpsideDown.Size = New System.Drawing.Size(100, 22)
         Me.CheckUpsideDown.Name = "CheckUpsideDown" : Me.CheckUpsideDown.Text = "Upside down"
         Me.CheckBackwards.Location = New System.Drawing.Point(364, 146) : Me.CheckBackwards.Size = New System.Drawing.Size(110, 22)
         Me.CheckBackwards.Name = "CheckBackwards" : Me.CheckBackwards.Text = "Backwards"
@@ -110,7 +113,7 @@ Partial Class FontImport
         '
         Me.CancelButton = Me.ButtonClose
         Me.ClientSize = New System.Drawing.Size(488, 342)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.LabelStyles, Me.ListStyles, Me.LabelCurrent, Me.ButtonNew, Me.ButtonDelete, Me.ButtonSetCurrent, Me.LabelFont, Me.ComboFont, Me.LabelHeight, Me.NumericHeight, Me.LabelWidth, Me.NumericWidth, Me.LabelOblique, Me.NumericOblique, Me.CheckBold, Me.CheckItalic, Me.CheckUnderline, Me.CheckStrikeout, Me.CheckUpsideDown, Me.CheckBackwards, Me.PanelPreview, Me.ButtonApply, Me.ButtonApplySelected, Me.ButtonInstall, Me.LabelProgress, Me.ButtonClose})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.LabelStyles, Me.ListStyles, Me.LabelCurrent, Me.TextNewName, Me.ButtonNew, Me.ButtonDelete, Me.ButtonSetCurrent, Me.LabelFont, Me.ComboFont, Me.LabelHeight, Me.NumericHeight, Me.LabelWidth, Me.NumericWidth, Me.LabelOblique, Me.NumericOblique, Me.CheckBold, Me.CheckItalic, Me.CheckUnderline, Me.CheckStrikeout, Me.CheckUpsideDown, Me.CheckBackwards, Me.PanelPreview, Me.ButtonApply, Me.ButtonApplySelected, Me.ButtonInstall, Me.LabelProgress, Me.ButtonClose})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -124,6 +127,7 @@ Partial Class FontImport
     Friend WithEvents LabelStyles As System.Windows.Forms.Label
     Friend WithEvents ListStyles As System.Windows.Forms.ListBox
     Friend WithEvents LabelCurrent As System.Windows.Forms.Label
+    Friend WithEvents TextNewName As System.Windows.Forms.TextBox
     Friend WithEvents ButtonNew As System.Windows.Forms.Button
     Friend WithEvents ButtonDelete As System.Windows.Forms.Button
     Friend WithEvents ButtonSetCurrent As System.Windows.Forms.Button

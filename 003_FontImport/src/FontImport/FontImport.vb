@@ -90,7 +90,7 @@ Public Class FontImport
     End Sub
 
     Private Sub ButtonNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonNew.Click
-        Dim name As String = Trim(InputBox("Name of the new text style:", Text, "Style" & (ListStyles.Items.Count + 1)))
+        Dim name As String = Trim(TextNewName.Text)
         If name = "" Then Return
         If Document.TextStyles.ContainsKey(name) Then
             MsgBox("A text style named " & name & " exists already.", MsgBoxStyle.Exclamation, Text)
@@ -99,6 +99,7 @@ Public Class FontImport
         Dim ts As New TextStylesInfo With {.Name = name}
         StoreSettings(ts)
         Document.TextStyles.Add(name, ts)
+        TextNewName.Text = ""
         FillStyles(name)
     End Sub
 

@@ -460,49 +460,6 @@ Public NotInheritable Class TriangulateEarClipping
 End Class
 
 Partial Public Class SaveFileClass1
-    ' FilePut as save_multilinestyles and the other writers of SaveFileClass1.5 call it, with the record position named
-    ' Position: the overloads of Microsoft.VisualBasic.FileSystem.FilePut (which a member of this name hides in the
-    ' class), each handing on to it.
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As ValueType, Optional ByVal Position As Long = -1)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As Array, Optional ByVal Position As Long = -1, Optional ByVal ArrayIsDynamic As Boolean = False, Optional ByVal StringIsFixedLength As Boolean = False)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position, ArrayIsDynamic, StringIsFixedLength)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As Boolean, Optional ByVal Position As Long = -1)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As Byte, Optional ByVal Position As Long = -1)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As Short, Optional ByVal Position As Long = -1)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As Integer, Optional ByVal Position As Long = -1)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As Long, Optional ByVal Position As Long = -1)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As Char, Optional ByVal Position As Long = -1)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As Single, Optional ByVal Position As Long = -1)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As Double, Optional ByVal Position As Long = -1)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As Decimal, Optional ByVal Position As Long = -1)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As String, Optional ByVal Position As Long = -1, Optional ByVal StringIsFixedLength As Boolean = False)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position, StringIsFixedLength)
-    End Sub
-    Private Sub FilePut(ByVal FileNumber As Integer, ByVal Value As Date, Optional ByVal Position As Long = -1)
-        Microsoft.VisualBasic.FileSystem.FilePut(FileNumber, Value, Position)
-    End Sub
-
     Private Sub CreateDimArrows(ByVal dimName As String)
         DimentionModule.CreateDimArrows(dimName)
     End Sub
@@ -994,6 +951,7 @@ Public Class ThemeColorPicker
     End Sub
 
     Private Function Bul(ByVal p As Point) As Integer
+        If Hucreler.Count = 0 Then HucreleriKur()
         For n As Integer = 0 To Hucreler.Count - 1
             If Hucreler(n).Key.Contains(p) Then Return n
         Next

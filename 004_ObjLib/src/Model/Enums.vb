@@ -60,7 +60,7 @@ Public NotInheritable Class ObjectType
 End Class
 
 Public Enum EntTypes
-    Point = 2 : ent_Text = 7 : Text = 7 : blkInsert = 9 : Leader = 18
+    Point = 2 : ent_Text = 7 : Text = 7 : blkInsert = 9 : Blockinsert = 9 : Leader = 18
     AG1_Hat = 756 : AG1_direk = 761 : EtiketDirek = 769
 End Enum
 
