@@ -1,4 +1,4 @@
-Partial Class DimentionOption
+Partial Class CoordinateDrawingOption
     Inherits System.Windows.Forms.Form
 
     <System.Diagnostics.DebuggerStepThrough()>
