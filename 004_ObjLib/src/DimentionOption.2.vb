@@ -42,7 +42,7 @@ Partial Public Class DimentionOption
 
         Dim texts As TextStylesInfo
 
-        For Each texts In ActiveDoc1.TextStylesInfos
+        For Each texts In ActiveDoc1.TextStyles.Values
             ComboTextStyle.Items.Add(texts.Name)
 
         Next

@@ -71,8 +71,8 @@ Partial Public Class Class1
     ' Strings of the ObjLib entity files.
     ''' <summary>The value a property slot holds when the selected entities differ; SetProperties leaves it unchanged.</summary>
     Public Const Farkli As String = "*"
-    ''' <summary>A dimension user text equal to this shows the measured value.</summary>
-    Public Const Sabit_Yazi As String = "<>", Bosluk As String = " "
+    ''' <summary>A dimension user text equal to this (none: Nothing or empty) shows the measured value.</summary>
+    Public Const Sabit_Yazi As String = "", Bosluk As String = " "
     Public Const PrefixDiameter As String = "%%c", SuffixDiameter As String = ""
     Public Const BilesenAdı As String = "BilesenAdi", BilesenNiteligi As String = "BilesenNiteligi", BilesenNo As String = "BilesenNo"
     Public Const BaglantiBilesenNo As String = "BaglantiBilesenNo", Gerilim As String = "Gerilim", cnf As String = "Cnf"

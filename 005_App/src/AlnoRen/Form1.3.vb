@@ -23,7 +23,7 @@ Partial Public Class Form1
 
         Try
             If epsg_code <> 4326 And epsg_code <> 0 Then
-                My.Forms.MainForm.MapObj_itrf()
+                CallByName(My.Forms.MainForm.MapObj_itrf, StringTable.CachedString1424, CallType.Method)
             Else
                 ' Push and pop keep the caller's modelview matrix unchanged.
                 Gl.glPushMatrix()
@@ -32,7 +32,7 @@ Partial Public Class Form1
                 ' gives 0.0025, so 400 units become 1.
                 Gl.glScalef(2 / viewport1.width, 2 / viewport1.Height, 1.0F)
                 Gl.glTranslated(0, 0, 0)
-                My.Forms.MainForm.MapObj()
+                CallByName(My.Forms.MainForm.MapObj, StringTable.CachedString1424, CallType.Method)
 
                 Gl.glPopMatrix()
             End If
