@@ -38,7 +38,7 @@ Public Class ImageForm
             Dim s As InstalledImageStructure = CType(o, InstalledImageStructure)
             If Not s.MapImage AndAlso s.image IsNot Nothing Then ListImages.Items.Add(s.imageName)
         Next
-        If ListImages.Items.Contains(activeImage) Then
+        If activeImage IsNot Nothing AndAlso ListImages.Items.Contains(activeImage) Then
             ListImages.SelectedItem = activeImage
         ElseIf ListImages.Items.Count > 0 Then
             ListImages.SelectedIndex = 0

@@ -20,8 +20,8 @@ Partial Class PrintPreview
         Me.PanelOptions = New System.Windows.Forms.Panel() With {.Name = "PanelOptions", .Dock = System.Windows.Forms.DockStyle.Left, .Width = 210}
         Me.LabelPaper = New System.Windows.Forms.Label() With {.Name = "LabelPaper", .Text = "Paper size:", .Location = New System.Drawing.Point(8, 10), .AutoSize = True}
         Me.ComboPaper = New System.Windows.Forms.ComboBox() With {.Name = "ComboPaper", .DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList, .Location = New System.Drawing.Point(8, 28), .Size = New System.Drawing.Size(190, 21), .TabIndex = 0}
-        Me.RadioPortrait = New System.Windows.Forms.RadioButton() With {.Name = "RadioPortrait", .Text = "Portrait", .Location = New System.Drawing.Point(8, 56), .AutoSize = True, .Checked = True, .TabIndex = 1}
-        Me.RadioLandscape = New System.Windows.Forms.RadioButton() With {.Name = "RadioLandscape", .Text = "Landscape", .Location = New System.Drawing.Point(100, 56), .AutoSize = True, .TabIndex = 2}
+        Me.RadioPortrait = New System.Windows.Forms.RadioButton() With {.Name = "RadioPortrait", .Text = "Portrait", .Location = New System.Drawing.Point(8, 56), .Size = New System.Drawing.Size(85, 20), .Checked = True, .TabIndex = 1}
+        Me.RadioLandscape = New System.Windows.Forms.RadioButton() With {.Name = "RadioLandscape", .Text = "Landscape", .Location = New System.Drawing.Point(100, 56), .Size = New System.Drawing.Size(95, 20), .TabIndex = 2}
         Me.GroupArea = New System.Windows.Forms.GroupBox() With {.Name = "GroupArea", .Text = "Plot area", .Location = New System.Drawing.Point(8, 84), .Size = New System.Drawing.Size(190, 100)}
         Me.RadioExtents = New System.Windows.Forms.RadioButton() With {.Name = "RadioExtents", .Text = "Extents", .Location = New System.Drawing.Point(10, 20), .AutoSize = True, .Checked = True, .TabIndex = 0}
         Me.RadioDisplay = New System.Windows.Forms.RadioButton() With {.Name = "RadioDisplay", .Text = "Display", .Location = New System.Drawing.Point(10, 44), .AutoSize = True, .TabIndex = 1}

@@ -841,12 +841,12 @@ Partial Public Class MainForm
         AddHandler Me.MalzemeListesiHesaplaToolStripMenuItem.Click, AddressOf Me.OnApplyMaterialClick
         AddHandler Me.ToolClipboardCut.Click, AddressOf Me.OnZoomAllClick
         AddHandler Me.ToolClipboardCopy.Click, AddressOf Me.OnZoomWindowClick
-        AddHandler Me.PasteToolStripMenuItem1.Click, AddressOf Me.OnZoomExtentsClick
+        AddHandler Me.PasteToolStripMenuItem1.Click, AddressOf Me.OnCenterViewClick
         AddHandler Me.PasteToOriginalCoordinatesToolStripMenuItem1.Click, AddressOf Me.OnZoomPreviousClick
         AddHandler Me.CutToolStripMenuItem.Click, AddressOf Me.OnZoomAllClick
         AddHandler Me.CopyToolStripMenuItem.Click, AddressOf Me.OnZoomWindowClick
-        AddHandler Me.PasteToolStripMenuItem.Click, AddressOf Me.OnZoomExtentsClick
-        AddHandler Me.PasteAsBlockToolStripMenuItem.Click, AddressOf Me.OnZoomOneClick
+        AddHandler Me.PasteToolStripMenuItem.Click, AddressOf Me.OnZoomOneClick
+        AddHandler Me.PasteAsBlockToolStripMenuItem.Click, AddressOf Me.OnZoomExtentsClick
         AddHandler Me.PasteToOriginalCoordinatesToolStripMenuItem.Click, AddressOf Me.OnZoomPreviousClick
         AddHandler Me.PanToolStripMenuItem.Click, AddressOf Me.OnPanControlClick
         AddHandler Me.ToolCommandButton.Click, AddressOf Me.OnToolCommandClick
