@@ -11,7 +11,8 @@ Partial Module CadCommandHelper
     ''' <summary>
     ''' Starts the editing commands in the mode and state that DispatchDrawingCommand,
     ''' ProcessDrawingMode, RouteEntityCommand and Menuentergirisi finish them from, and returns 1
-    ''' for them. Case Else returns 0, so StartCommand goes on to ExecuteCommand.
+    ''' for them (and for the measure, zoom, hatch edit and dialog words whose routines exist). Case Else returns 0, so
+    ''' StartCommand goes on to ExecuteCommand.
     ''' Commands that act on a selection take the selected objects at once (StateAwaitSelection,
     ''' passed on through HandleCommand); with nothing selected they ask for objects first
     ''' (StateAwaitValue), and Enter (Menuentergirisi) turns that into StateAwaitSelection.
@@ -83,6 +84,28 @@ Partial Module CadCommandHelper
                     RibbonSetup.MainForm.CizimListUpdate(0) : RibbonSetup.MainForm.glControlPaint() : RibbonSetup.MainForm.savebackgroundimage()
                 End If
                 SetCommandLineText(StringTable.CachedString143(), Keys.None, StringTable.CachedString122())
+            Case StringTable.CachedString372()
+                ' As the measure menu item: the picks that follow measure (mode 2091).
+                RibbonSetup.MainForm.DrawingMode = 2091 : RibbonSetup.MainForm.DrawingMode_alt = 1 : RibbonSetup.MainForm.LastCommandEkle(w)
+                RibbonSetup.EmptySetting = StringTable.CachedString375()
+                SetCommandLineText(StringTable.AppNameText(), Keys.None, GetStr(StringTable.EnterTextPrompt()) + StringTable.CommandPromptSuffix())
+            Case StringTable.CachedString366()
+                ZoomHelper.ZoomToLayer(StringTable.GetAllLayersKey())
+            Case StringTable.CachedString395()
+                ' The hatch tab, filled from the hatch that the click put in HatchSecimID, edits that hatch.
+                RibbonSetup.MainForm.LastCommandEkle(w)
+                Dim tabs As TabControl = My.Forms.MainWindow.Vs2010TabControl1
+                If Not tabs.TabPages.ContainsKey(StringTable.GetString209()) Then ObjLib.GeometryHelpers.HatchTabPageAdd(tabs)
+                tabs.SelectedTab = tabs.TabPages(StringTable.GetString209())
+                ObjLib.GeometryHelpers.HatchSecimisle()
+            Case StringTable.CachedString401()
+                My.Forms.MainWindow.ltypedialog()
+            Case StringTable.DirectCommandTag()
+                ObjLib.GeometryHelpers.UnitForm = New ObjLib.UnitForm() : ObjLib.GeometryHelpers.UnitForm.ShowDialog()
+            Case StringTable.SettingsCommandText()
+                ObjLib.GeometryHelpers.ShowGeneralSettingForm()
+            Case StringTable.RecentCommandText()
+                DrawingCommands2.OpenDrawingWithCheck()
             Case Else
                 Return 0
         End Select

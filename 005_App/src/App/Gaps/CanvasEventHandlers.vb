@@ -24,7 +24,13 @@ Module CanvasEventHandlers
     Private Function PicksObjects(ByVal doc As AlnoRen.Form1) As Boolean
         If doc.DrawingMode = 0 Then Return True
         Dim s As String = RibbonSetup.EmptySetting
-        Return s = StringTable.StateAwaitSelection() OrElse s = StringTable.GetModeString() OrElse s = StringTable.CachedString430()
+        Return s = StringTable.StateAwaitSelection() OrElse s = StringTable.GetModeString() OrElse s = StringTable.CachedString430() OrElse
+            s = StringTable.CachedString433() OrElse s = StringTable.CachedString649() OrElse s = StringTable.CachedString543() OrElse s = StringTable.CachedString533()
+    End Function
+
+    ''' <summary>The entity of EntityCommands.HitHandles(i): the pick under the cursor, or a hit of the window.</summary>
+    Private Function HitEntity(ByVal i As Integer) As Entity
+        Return CType(Runtime.InteropServices.GCHandle.FromIntPtr(EntityCommands.HitHandles(i)).Target, Entity)
     End Function
 
     ''' <summary>GL setup when the control is created: states the drawing code expects, then the first layout and paint.</summary>
@@ -89,10 +95,13 @@ Module CanvasEventHandlers
             Exit Sub
         End If
         doc.CoordinatStatusGoster(1)
+        ' Extend previews and extends the entity under the cursor (SnapEngine picks it only for the other single-pick modes).
+        If RibbonSetup.EmptySetting = StringTable.CachedString433() Then EntityCommands.PickEntitiesAt(e.X, e.Y, RibbonSetup.GlobalSettings.Selection_PickboxSize, RibbonSetup.GlobalSettings.Selection_PickboxSize, 0, 0, False, Nothing, 0)
         CanvasDrawing.DrawOverlay(e.Location, doc.newMousePt)
     End Sub
 
-    ''' <summary>The end of a press: a window drag selects what the window holds; a pan leaves the new view saved.</summary>
+    ''' <summary>The end of a press: a window drag selects what the window holds (extend: extends each entity it crosses);
+    ''' a pan leaves the new view saved.</summary>
     Public Sub OnMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
         Dim doc As AlnoRen.Form1 = DocOf(sender)
         If doc Is Nothing OrElse Not doc.glInitialized Then Exit Sub
@@ -103,27 +112,38 @@ Module CanvasEventHandlers
             doc.savebackgroundimage()
         ElseIf _dragged AndAlso e.Button = MouseButtons.Left Then
             doc.CurMouseWinPt = e.Location
-            CanvasDrawing.HandleMouseWheelZoom(e)
+            If RibbonSetup.EmptySetting = StringTable.CachedString433() Then
+                Dim releasePt As Vector = CanvasDrawing.PickWorldPoint(e.X, e.Y, doc.activePage.activeViewPort)
+                For i As Integer = 0 To EntityCommands.HitHandles.Count - 1
+                    SelectionPicker.PickEntityInWindow(doc.MousePt, releasePt, HitEntity(i), False)
+                Next
+            Else
+                CanvasDrawing.DrawSelectionRectangle(e.Location)
+            End If
         End If
     End Sub
 
-    ''' <summary>Left click: picks objects when no point is asked for, else gives the (snapped) point to the command.
-    ''' Right click: Enter during a command, else the selection's context menu.</summary>
+    ''' <summary>Left click: picks objects when no point is asked for (trim: cuts the piece picked; extend: extends the
+    ''' entity picked), else gives the (snapped) point to the command. Right click: Enter during a command, else the
+    ''' selection's context menu.</summary>
     Public Sub OnMouseClick(ByVal sender As Object, ByVal e As MouseEventArgs)
         Dim doc As AlnoRen.Form1 = DocOf(sender)
         If doc Is Nothing OrElse Not doc.glInitialized Then Exit Sub
         If e.Button = MouseButtons.Left Then
             If _dragged OrElse doc.pan Then Exit Sub
-            If PicksObjects(doc) Then
+            If RibbonSetup.EmptySetting = StringTable.CachedString433() Then
+                If EntityCommands.HitHandles.Count > 0 Then SelectionPicker.PreviewEntityDirection(doc.newMousePt, doc.newMousePt, HitEntity(0), False)
+            ElseIf PicksObjects(doc) Then
                 Dim box As Integer = Math.Max(1, RibbonSetup.GlobalSettings.Selection_PickboxSize)
                 EntityCommands.SelectInRegion(e.X, e.Y, box, box, False, Control.ModifierKeys = Keys.Shift)
+                If doc.DrawingMode = 1508 AndAlso RibbonSetup.EmptySetting = StringTable.CachedString430() Then SelectionOps.TrimSelectedEntities()
             Else
                 doc.CadPolyPtEkle(doc.newMousePt)
                 CadCommandHelper.HandleCommand(StringTable.BJ())
             End If
         ElseIf e.Button = MouseButtons.Right Then
             If doc.DrawingMode <> 0 Then
-                doc.KomutDetayaGonder(StringTable.BJ())
+                My.Forms.MainForm.Menuentergirisi()
             ElseIf doc.activePage.SecilenCizgiler.Count > 0 Then
                 My.Forms.MainForm.contextMenuSelected.Show(doc.ActiveGlControl, e.Location)
             Else

@@ -249,7 +249,7 @@ Namespace App.Resources
         Public Shared ReadOnly Property CachedString1458 As String = "_map"
         Public Shared ReadOnly Property CachedString1459 As String = "Error while starting the drawing window: "
         Public Shared ReadOnly Property CachedString1460 As String = "TextDegerGirisi"
-        Public Shared ReadOnly Property CachedString1461 As String = "ByLayer"
+        Public Shared ReadOnly Property CachedString1461 As String = "ByBlock"
         Public Shared ReadOnly Property CachedString1462 As String = "Red"
         Public Shared ReadOnly Property CachedString1463 As String = "Yellow"
         Public Shared ReadOnly Property CachedString1464 As String = "Green"
