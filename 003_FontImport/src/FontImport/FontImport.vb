@@ -235,7 +235,7 @@ Public Class FontImport
                     YeniFontimportClass.harfOku(code, prefixes(s), ttf.Advance(g) / em, ascent, 0, mf.Fontlar, False, Glyphs.FontFactory.GlyphPath, s = 2)
                 Next
             End Using
-            LabelProgress.Text = name & ": " & ((s + 1) * 25) & " %"
+            LabelProgress.Text = ((s + 1) * 25) & " %"
             Application.DoEvents()
         Next
         IO.Directory.CreateDirectory(Application.StartupPath & FontsFolder)

@@ -228,3 +228,12 @@ Partial Public Class Images
     ''' <summary>Draws the text elements of the outline's line type.</summary>
     Friend TextObj As New TextObj
 End Class
+
+Partial Public Class Arc
+    ''' <summary>The radius, under the name the PDF export reads from a hatch boundary.</summary>
+    Public ReadOnly Property radius As Double
+        Get
+            Return _Radius
+        End Get
+    End Property
+End Class

@@ -783,7 +783,7 @@ Namespace App.Resources
         Public Shared ReadOnly Property GetString954 As String = "Settings"
         Public Shared ReadOnly Property GetString955 As String = "ClearSelectionAfterCommand"
         Public Shared ReadOnly Property GetString956 As String = "polygoncenter"
-        Public Shared ReadOnly Property GetString957 As String = "PageScale"
+        Public Shared ReadOnly Property GetString957 As String = "scalepage"
         Public Shared ReadOnly Property GetString958 As String = "PageOri"
         Public Shared ReadOnly Property GetString959 As String = "PageSizeWidth"
         Public Shared ReadOnly Property GetString960 As String = "PageSizeHeight"
