@@ -238,10 +238,10 @@ Partial Public Class DxfMain
         Dim MyColor = Ent1._Color
         Dim MyTextStyle As TextStylesInfo = Nothing
         ' An unknown style name falls back to the standard style.
-        If Database.TextStyles.Exist(TextStyle) Then
-            MyTextStyle = Database.TextStyles.Find(TextStyle)
+        If Database.CollectionTextStyles.Exist(TextStyle) Then
+            MyTextStyle = Database.CollectionTextStyles.Find(TextStyle)
         Else
-            MyTextStyle = Database.TextStyles.Find(DocumentContext.StandartString)
+            MyTextStyle = Database.CollectionTextStyles.Find(DocumentContext.StandartString)
         End If
 
         ' Objects inside a block get ID 0 instead of a new global ID.
@@ -344,10 +344,10 @@ Partial Public Class DxfMain
             TextStyle = DocumentContext.StandartString
         End If
         Dim MyTextStyle As TextStylesInfo = Nothing
-        If Database.TextStyles.Exist(TextStyle) Then
-            MyTextStyle = Database.TextStyles.Find(TextStyle)
+        If Database.CollectionTextStyles.Exist(TextStyle) Then
+            MyTextStyle = Database.CollectionTextStyles.Find(TextStyle)
         Else
-            MyTextStyle = Database.TextStyles.Find(DocumentContext.StandartString)
+            MyTextStyle = Database.CollectionTextStyles.Find(DocumentContext.StandartString)
         End If
         If BlockAktif Then GlID = 0
         ' Empty text creates no object at all.
@@ -416,7 +416,7 @@ Partial Public Class DxfMain
     Public Sub ReadEntity_Attribute(ByVal Ent1 As Line, ByVal BlockAktif As Boolean)
         Dim TempAttStruct As New AttributeStructure
         ' The default style comes from ActiveDoc1, not from Database.
-        Dim TempTextStyle = CType(DocumentContext.ActiveDoc1.TextStyles.Find(DocumentContext.StandartString), TextStylesInfo)
+        Dim TempTextStyle = CType(DocumentContext.ActiveDoc1.CollectionTextStyles.Find(DocumentContext.StandartString), TextStylesInfo)
         TempAttStruct.TextStyle = TempTextStyle
         TempAttStruct.TextJustification = 0
         Dim FieldLength As Integer
@@ -454,8 +454,8 @@ Partial Public Class DxfMain
                     TempAttStruct.TextRotation = Me.ParseDouble(_currentValue)
                     readRecord() : Continue While
                 Case 7
-                    If DocumentContext.ActiveDoc1.TextStyles.Exist(_currentValue) Then
-                        TempAttStruct.TextStyle = CType(DocumentContext.ActiveDoc1.TextStyles.Find(_currentValue), TextStylesInfo)
+                    If DocumentContext.ActiveDoc1.CollectionTextStyles.Exist(_currentValue) Then
+                        TempAttStruct.TextStyle = CType(DocumentContext.ActiveDoc1.CollectionTextStyles.Find(_currentValue), TextStylesInfo)
                     End If
                     readRecord() : Continue While
                 Case 70

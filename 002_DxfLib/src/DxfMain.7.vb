@@ -226,10 +226,10 @@ Partial Public Class DxfMain
             Dim ins1 As Vector
             ' The rotation is carried in the Z component, in the units the file gives.
             ins1 = New Vector(0, 0, Rotate1)
-            Dim bl12 As New BlockInsert(p1, scale1, ins1, blocknametmp, newidins, Ent1._Layer, ColorLine, Ent1.MyLineType(), Ent1._LineWeight)
+            Dim bl12 As New BlockInsert(p1, scale1, ins1, blocknametmp, newidins, Ent1._Layer, ColorLine, Ent1.MyLineType, Ent1._LineWeight)
             bl12._LineTypeScale = Ent1._LineTypeScale
             If att IsNot Nothing Then
-                bl12.Attributes = att
+                For Each a As AttributeStructureShort In att : bl12.AddAttribute(a) : Next
             End If
 
 

@@ -32,7 +32,6 @@ Public Class BlockInsert
     ''' Filled by BBoxupdate with the rotated corners, relative to the insertion point.
     ''' </summary>
     Public RealBoundingPts(3) As Vector
-    Public Attributes As ArrayList
     Private drawnFlag As Boolean
     Private customAttributes As CustomClass
 
@@ -61,7 +60,7 @@ Public Class BlockInsert
         Me._Layer = LayerName
         Me._Color = colors
         MyLineType = CizgiTip
-        _LineTypeScale = ActiveDoc1.ActVariables.CELTSCALE
+        _LineTypeScale = ActiveDoc1.activePage.ActiveLineTypeScale
         Me._LineWeight = lineweight1
         Me.ID = ID
         regen()
@@ -70,14 +69,14 @@ Public Class BlockInsert
     End Sub
 
     ''' <summary>
-    ''' Attributes is created on first use. Duplicates are kept, and drawing uses the first whose
-    ''' DefaultValue matches.
+    ''' Attributes is created on first use and keyed by the tag (Name); a second attribute with
+    ''' the same tag is not added, so the first one stays.
     ''' </summary>
     Public Sub AddAttribute(ByVal Object1 As AttributeStructureShort)
         If Attributes Is Nothing Then
-            Attributes = New ArrayList
+            Attributes = New Dictionary(Of String, AttributeStructureShort)
         End If
-        Attributes.Add(Object1)
+        If Not Attributes.ContainsKey(Object1.Name) Then Attributes.Add(Object1.Name, Object1)
     End Sub
 
     ''' <summary>
@@ -190,7 +189,7 @@ Public Class BlockInsert
         ' width instead of Scale. FixsHeight 10 at width 500 gives 0.02.
         If blok1.Fixscale Then
             Dim scale1 As Double = blok1.FixsHeight
-            Gl.glScalef(scale1 / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width, scale1 / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width, 1)
+            Gl.glScalef(scale1 / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, scale1 / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, 1)
         Else
             Gl.glScalef(Me.Scale.X, Me.Scale.Y, 1)
         End If
@@ -220,7 +219,7 @@ Public Class BlockInsert
                 Dim t1 As New TextObj
                 For i As Integer = 0 To Attributes.Count - 1
                     If i = GripNo - 1 Then
-                        Dim AttrObj As AttributeStructureShort = Attributes(i)
+                        Dim AttrObj As AttributeStructureShort = Attributes.Values.ElementAt(i)
                         Dim attrO As AttributeStructure = ActiveDoc1.GetAttribute(AttrObj.Name)
                         t1.textStr = AttrObj.DefaultValue
                         t1.TextStyle = attrO.TextStyle
@@ -268,7 +267,7 @@ Public Class BlockInsert
         Gl.glPushMatrix()
         Gl.glTranslated(Me.Origin.X, Me.Origin.Y, Me.Origin.Z)
         If fixscale <> 0 Then
-            Gl.glScalef(fixscale / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width, fixscale / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width, fixscale / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width)
+            Gl.glScalef(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X)
         Else
             Gl.glScalef(Me.Scale.X, Me.Scale.Y, Me.Scale.Z)
         End If
@@ -336,7 +335,7 @@ Public Class BlockInsert
         Gl.glPushMatrix()
         Gl.glTranslated(Me.Origin.X, Me.Origin.Y, Me.Origin.Z)
         If fixscale <> 0 Then
-            Gl.glScalef(fixscale / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width, fixscale / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width, fixscale / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width)
+            Gl.glScalef(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X)
         Else
             Gl.glScalef(Me.Scale.X, Me.Scale.Y, Me.Scale.Z)
         End If
@@ -416,8 +415,8 @@ Public Class BlockInsert
 
         ' An insert built without a line type takes line type 1 and the current layer.
         If Me.MyLineType Is Nothing Then
-            Me.MyLineType = ActiveDoc1.GetLineType(1)
-            Me._Layer = ActiveDoc1.GetLayer(CurrentLayer)
+            Me.MyLineType = ActiveDoc1.LineTypesCollection(1)
+            Me._Layer = ActiveDoc1.activePage.LayerCollection(CurrentLayer)
         End If
         If ID <> Nothing Then
             Gl.glDeleteLists(ID, 1)
@@ -443,7 +442,7 @@ Public Class BlockInsert
             Gl.glTranslated(Me.Origin.X, Me.Origin.Y, Me.Origin.Z)
             If Me.Angle.Z <> 0 Then Gl.glRotated(Me.Angle.Z, 0, 0, 1)
             If fixscale <> 0 Then
-                Gl.glScalef(fixscale / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width, fixscale / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width, fixscale / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width)
+                Gl.glScalef(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X)
             Else
                 Gl.glScalef(Me.Scale.X, Me.Scale.Y, 1)
             End If
@@ -453,7 +452,7 @@ Public Class BlockInsert
         If Me.Angle.Z <> 0 Then Gl.glRotated(Me.Angle.Z, 0, 0, 1)
         If blok1.Fixscale Then
             Dim scale1 As Double = blok1.FixsHeight
-            Gl.glScalef(scale1 / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width, scale1 / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width, 1)
+            Gl.glScalef(scale1 / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, scale1 / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, 1)
         Else
             Gl.glScalef(Me.Scale.X, Me.Scale.Y, 1)
         End If
@@ -529,15 +528,15 @@ Public Class BlockInsert
                     If TxtObj.AttributeName <> "Insert" Then
                         If Attributes Is Nothing = False Then
                             Dim AttrObj As AttributeStructure = ActiveDoc1.GetAttribute(TxtObj.AttributeName)
-                            For i As Integer = 0 To Attributes.Count - 1
-                                ' DefaultValue holds the tag compared here. The first match wins,
-                                ' and an Invisible definition ends the search. Text with no match
-                                ' is not drawn.
-                                If Attributes(i).DefaultValue = TxtObj.AttributeName Then
+                            For Each att As AttributeStructureShort In Attributes.Values
+                                ' Name holds the tag compared here and DefaultValue the value. The
+                                ' first match wins, and an Invisible definition ends the search.
+                                ' Text with no match is not drawn.
+                                If att.Name = TxtObj.AttributeName Then
                                     If AttrObj.Invisible = True Then
                                         Exit For
                                     End If
-                                    TxtObj.textStr = Attributes(i).Value
+                                    TxtObj.textStr = att.DefaultValue
                                     ' FontSize carries the insert scale while a text scale of
                                     ' 1/Scale cancels the enclosing glScalef. Scale 2 and
                                     ' TextHeight 2.5 give FontSize 5 and text scale 0.5.
@@ -545,7 +544,7 @@ Public Class BlockInsert
                                     TxtObj.Angle.X = 0
                                     TxtObj.Angle.Y = 0
                                     TxtObj.Angle.Z = AttrObj.TextRotation
-                                    TxtObj.Origin = Attributes(i).InsertPt
+                                    TxtObj.Origin = att.InsertPt
                                     TxtObj.Scale = New Vector(1 / Scale.X, 1 / Scale.Y, 1)
                                     TxtObj.BBoxupdate()
                                     ' Codes 2–9 shift the origin left by half or full width and
@@ -684,11 +683,11 @@ Public Class BlockInsert
                 If TxtObj.AttributeName <> "Insert" Then
                     Dim AttrObj As AttributeStructure = ActiveDoc1.GetAttribute(TxtObj.AttributeName)
                     If Attributes Is Nothing = False Then
-                        For i As Integer = 0 To Attributes.Count - 1
+                        For Each att As AttributeStructureShort In Attributes.Values
                             ' Same first-match rule as drawing. With no match, the block's own
                             ' text string is printed.
-                            If Attributes(i).DefaultValue = TxtObj.AttributeName Then
-                                TxtObj.textStr = Attributes(i).Value
+                            If att.Name = TxtObj.AttributeName Then
+                                TxtObj.textStr = att.DefaultValue
                                 TxtObj.Height = AttrObj.TextHeight
                                 Exit For
                             End If
@@ -696,7 +695,7 @@ Public Class BlockInsert
                     End If
                     Dim scale2 As Vector
                     If Me.fixscale <> 0 Then
-                        Dim s1 As Double = Me.fixscale / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width
+                        Dim s1 As Double = Me.fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X
                         scale2 = New Vector(s1, s1, s1)
                     Else
                         scale2 = Scale
@@ -723,7 +722,7 @@ Public Class BlockInsert
     Public Sub printinsertalt(ByVal Gr As Graphics, ByVal pen1 As Pen, ByVal Panpt As Vector, ByVal scale1 As Vector, ByVal insert1 As BlockInsert)
         Dim scale2 As Vector
         If insert1.fixscale <> 0 Then
-            Dim s1 As Double = insert1.fixscale / ActiveDoc1.ActVariables.DocumentDisplaySettings.Actwsize.Width
+            Dim s1 As Double = insert1.fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X
             scale2 = New Vector(s1, s1, s1)
         Else
             scale2 = insert1.Scale

@@ -473,7 +473,7 @@ Public Class BlockPrev
                     If ent1.fixscale = 0 Then
                         Gl.glScalef(CType(ent1.Scale.X, Single), CType(ent1.Scale.Y, Single), CType(ent1.Scale.Z, Single))
                     Else
-                        Gl.glScalef(ent1.fixscale / ActiveDoc1.ActLayOut.PaperRectangle.Width, ent1.fixscale / ActiveDoc1.ActLayOut.PaperRectangle.Width, ent1.fixscale / ActiveDoc1.ActLayOut.PaperRectangle.Width)
+                        Gl.glScalef(ent1.fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, ent1.fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, ent1.fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X)
                     End If
 
                     ' Here the rotations come after the scale in the matrix, so vertices are

@@ -31,7 +31,7 @@ Public Class BumpMap
             ' folder. If that also fails, FromFile throws and the error is swallowed, leaving
             ' BumpData unchanged.
             If Not System.IO.File.Exists(FileName) Then
-                Dim strnewFileName As String = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(ActiveDoc1.DosyaYolu)) & ada.adp.Bd() & System.IO.Path.GetFileName(FileName)
+                Dim strnewFileName As String = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(ActiveDoc1.ProjeAdi)) & ada.adp.Bd() & System.IO.Path.GetFileName(FileName)
                 If System.IO.File.Exists(strnewFileName) Then
                     FileName = strnewFileName
                 End If

@@ -25,7 +25,7 @@ Public Class CameraObj
         Me.TypeAlt = EntityTypeDik.EnvCamera_700
         Me.ID = ID
         Me._Color = New AciColor(1, 1, 1)
-        Me.MyLineType = ActiveDoc1.CizgiSec(1)
+        Me.MyLineType = ActiveDoc1.LineTypesCollection(1)
         Me.Layer = ada.adp.Bt() '"LightWeight"
         ' Looks up the layer object through late-bound property calls on the active document,
         ' keyed by the same value assigned to Layer above.

@@ -204,7 +204,7 @@ Public Class Class1
     ''' stored on layers as GCHandle IntPtr values and turned back into objects here.
     ''' </summary>
     Public Shared Sub NesneCizgiTipiGuncelle(cizgitipiname As String)
-        For Each layer1 In ActiveDoc1.Layers.CollectionLayers
+        For Each layer1 In ActiveDoc1.activePage.LayerCollection.Values
             For Each CHandle In layer1.CollectionEntities
                 ' Each stored value must be a handle to an Entity; a zero value makes FromIntPtr
                 ' throw InvalidOperationException.
@@ -1887,9 +1887,9 @@ Public Class Class1
             ' The hatch's name, angle and scale go both to ActiveDoc1's temporary hatch settings
             ' and to the tab's text boxes, where the numbers appear as current-culture text.
             If Not Hatchobj Is Nothing Then
-                ActiveDoc1.GeciciHatcPatternName = Hatchobj._PatternName
-                ActiveDoc1.GeciciHatcAngle = Hatchobj.HatchAngle
-                ActiveDoc1.GeciciHatcScale = Hatchobj.HatchScale
+                ActiveDoc1.Default_HatchPattern = Hatchobj._PatternName
+                ActiveDoc1.Default_HatchAngle = Hatchobj.HatchAngle
+                ActiveDoc1.Default_HatchScale = Hatchobj.HatchScale
                 hatcform.ControlHatchPattern().Text = Hatchobj._PatternName
                 hatcform.ControlFHattchAngle().Text = Hatchobj.HatchAngle
                 hatcform.ControlHatcScale().Text = Hatchobj.HatchScale
@@ -2813,11 +2813,11 @@ Public Class Class1
     ''' what the caller passed, and YeniObjeYap then has no layer to add to.
     ''' </summary>
     Private Shared Sub YeniNesneOzelikleriniAta(ByRef Layer1 As Layers, ByRef Color1 As AciColor, ByRef cizgitipii As CizgiTipi, ByRef Widht1 As LineWeight)
-        If Not ActiveDoc1.Layers.CollectionLayers Is Nothing Then
-            Layer1 = ActiveDoc1.Layers.CollectionLayers.Item(ActiveDoc1.Layers.DefaultLayer.Name)
-            Color1 = ActiveDoc1.Layers.Color
-            cizgitipii = ActiveDoc1.Layers.LineType
-            Widht1 = ActiveDoc1.Layers.LineWeightLayer
+        If Not ActiveDoc1.activePage.LayerCollection Is Nothing Then
+            Layer1 = ActiveDoc1.activePage.LayerCollection.Item(ActiveDoc1.activePage.ActiveLayerIndex.Name)
+            Color1 = ActiveDoc1.activePage.ActiveColorIndex
+            cizgitipii = ActiveDoc1.activePage.ActiveLineType
+            Widht1 = ActiveDoc1.activePage.ActiveLineWeight
         End If
     End Sub
     ''' <summary>

@@ -296,8 +296,8 @@ Public Class DimentionAligned : Inherits Entity
         ' Without a line type, default line-type and layer values are filled in before geometry is
         ' rebuilt.
         If MyLineType Is Nothing Then
-            MyLineType = ActiveDoc1.getCizgiTipi(1)
-            _Layer = ActiveDoc1.Document.Layers.getLayer(CStr(""))
+            MyLineType = ActiveDoc1.LineTypesCollection(1)
+            _Layer = ActiveDoc1.activePage.LayerCollection("0")
         End If
         DimDataUpdate()
 
@@ -379,7 +379,7 @@ Public Class DimentionAligned : Inherits Entity
         Gl.glEnd()
 
         'oklar:
-        If MyDimStyle.ArrowSize * MyDimStyle.DimScaleOverall * ActiveDoc1.Document.View.Camera.Zoom > 0.5 Then
+        If MyDimStyle.ArrowSize * MyDimStyle.DimScaleOverall * ActiveDoc1.activePage.activeViewPort.ScaleFactor.X > 0.5 Then
             Gl.glPushMatrix()
             Gl.glTranslatef(CSng(DimP1.X), CSng(DimP1.Y), CSng(DimP1.Z))
             ' DimAngle runs from the first to the second reference point, so the first arrow is

@@ -342,7 +342,7 @@ Public Class DimentionAngular
         ' An entity without a line type gets the document's line type 1 and the Tanimsiz layer.
         If MyLineType Is Nothing Then
             MyLineType = ActiveDoc1.LineTypes(1)
-            _Layer = ActiveDoc1.Document.Layers.Item(Tanimsiz)
+            _Layer = ActiveDoc1.activePage.LayerCollection("0")
         End If
         ' Must run before the list is compiled, since drawalt only reads the points and angles
         ' computed here.
@@ -391,7 +391,7 @@ Public Class DimentionAngular
         Gl.glEnd()
         ' Arrows and text are drawn only when the arrow size on screen, after the viewport scale
         ' factor, exceeds 0.5. When zoomed out, only the arc and extension lines remain.
-        If MyDimStyle.ArrowSize * MyDimStyle.DimScaleOverall * ActiveDoc1.Document.ViewportProperties.viewsize.scalefactor > 0.5 Then
+        If MyDimStyle.ArrowSize * MyDimStyle.DimScaleOverall * ActiveDoc1.activePage.activeViewPort.ScaleFactor.X > 0.5 Then
             Gl.glPushMatrix()
             Gl.glTranslatef(DimP1.X, DimP1.Y, DimP1.Z)
             ' The arrow block is turned a further 180 degrees from the stored direction.

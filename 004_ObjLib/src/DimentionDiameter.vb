@@ -226,8 +226,8 @@ Public Class DimentionDiameter : Inherits Entity
         ' An entity built with the parameterless constructor gets CizgiTipleri(1) and layer "0"
         ' here before its first compile.
         If MyLineType Is Nothing Then
-            MyLineType = ActiveDoc1.CizgiTipleri(1)
-            _Layer = ActiveDoc1.Drawing.Catmanlari.Item("0")
+            MyLineType = ActiveDoc1.LineTypesCollection(1)
+            _Layer = ActiveDoc1.activePage.LayerCollection("0")
         End If
         Me.DimDataUpdate() 'updates all dimension finer data for current style
         ' ID 0 means no display list, and the entity is then drawn only directly.
@@ -251,7 +251,7 @@ Public Class DimentionDiameter : Inherits Entity
                         Gl.glColor3f(MyDimStyle.ExtLineColor.gl_r, MyDimStyle.ExtLineColor.gl_g, MyDimStyle.ExtLineColor.gl_b)
                 End Select
             End If
-            If ActiveDoc1.pLineWeight = True Then
+            If ActiveDoc1.ShowLineWeight = True Then
                 Select Case MyDimStyle.ExtLineLineweight
                     ' Lineweights -1 and -2 defer to the layer thickness.
                     Case -1, -2
@@ -272,7 +272,7 @@ Public Class DimentionDiameter : Inherits Entity
         ' regen compiles drawalt into the display list that Draw replays, so arrows and text
         ' follow the zoom in effect at the last regen. Example: ArrowSize 2.5, DimScaleOverall 1
         ' and zoom 0.1 give 0.25, and only the two lines are drawn.
-        If (MyDimStyle.ArrowSize * MyDimStyle.DimScaleOverall) * ActiveDoc1.Drawing.View.Camera.Zoom > 0.5 Then
+        If (MyDimStyle.ArrowSize * MyDimStyle.DimScaleOverall) * ActiveDoc1.activePage.activeViewPort.ScaleFactor.X > 0.5 Then
             Gl.glPushMatrix()
             Gl.glTranslatef(secondreferencepoint.X, secondreferencepoint.Y, secondreferencepoint.Z)
             ' Arrow 1 at secondreferencepoint is turned 180 degrees from arrow 2 at

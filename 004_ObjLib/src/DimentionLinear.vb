@@ -376,7 +376,7 @@ Public Class DimentionLinear
     Public Overrides Sub regen()
         If MyLineType Is Nothing Then
             MyLineType = Class1.ActiveDoc1.Cizgiler(1)
-            _Layer = Class1.ActiveDoc1.Drawing.Layers.Item("0")
+            _Layer = Class1.ActiveDoc1.activePage.LayerCollection("0")
         End If
         DimDataUpdate()
         If ID Then
@@ -451,7 +451,7 @@ Public Class DimentionLinear
 
         ' Arrows and text are drawn only when the arrow would be over 0.5 units after zoom.
         ' Example: ArrowSize 0.18, scale 1 and zoom 2 give 0.36, which is skipped.
-        If MyDimStyle.ArrowSize * MyDimStyle.DimScaleOverall * Class1.ActiveDoc1.Drawing.ActiveViewport.View.Zoom > 0.5 Then
+        If MyDimStyle.ArrowSize * MyDimStyle.DimScaleOverall * Class1.ActiveDoc1.activePage.activeViewPort.ScaleFactor.X > 0.5 Then
             If Class1.ColorDrawing = False Then
                 Gl.glColor3f(_Layer.color.gl_r, _Layer.color.gl_g, _Layer.color.gl_b)
                 ' Here only index 256 falls back to the layer colour. The print path also treats 0

@@ -166,9 +166,9 @@ Partial Public Class DimentionOption
                         tEnt.Move(-Blok1.Origin.X, -Blok1.Origin.Y, -Blok1.Origin.Z)
                         Gl.glPopMatrix()
                     Else
-                        If ActiveDoc1.BlockAttributes.ContainsKey(tEnt2.AttributeName) Then
+                        If ActiveDoc1.Attributes.Contains(tEnt2.AttributeName) Then
                             'tag görünmez
-                            If CType(ActiveDoc1.BlockAttributes.Item(tEnt2.AttributeName), AttributeStructure).Invisible = False Then
+                            If CType(ActiveDoc1.Attributes.Item(tEnt2.AttributeName), AttributeStructure).Invisible = False Then
                                 Gl.glPushMatrix()
                                 tEnt.Move(-Blok1.Origin.X, -Blok1.Origin.Y, -Blok1.Origin.Z)
                                 Gl.glPopMatrix()
@@ -468,7 +468,7 @@ Partial Public Class DimentionOption
             tDimlin.TextObj.textStr = tDimlin.DimText
             ' TextHeight 2.5 with overall scale 1 gives a font size of 2.5.
             tDimlin.TextObj.FontSize = arv.TextHeight * arv.DimScaleOverall
-            tDimlin.TextObj._Layer = ActiveDoc1.Tables.Layers.CurrentLayer(LanguageStrings.ByLayerSpecialTerm)
+            tDimlin.TextObj._Layer = ActiveDoc1.activePage.LayerCollection(LanguageStrings.ByLayerSpecialTerm)
 
             tDimlin.TextObj._Color = New AciColor(256)
 

@@ -77,10 +77,10 @@ Public Class DimentionRadius
         Me.midTextPoint = midtextPoint1
         '======================
         'set dimension style
-        If (ActiveDoc1.tables.BAZ(style1)) Then
-            Me.MyDimStyle = ActiveDoc1.tables.BB(style1)
+        If (ActiveDoc1.DimStyles.Exists(style1)) Then
+            Me.MyDimStyle = ActiveDoc1.DimStyles.Item(style1)
         Else
-            Me.MyDimStyle = ActiveDoc1.tables.BB(ada.adp.HH)
+            Me.MyDimStyle = ActiveDoc1.DimStyles.Item(ada.adp.HH)
         End If
 
         Me.TextObj.TextStyle = MyDimStyle.TextStyle
@@ -289,7 +289,7 @@ Public Class DimentionRadius
         'Line Thickness problem
         If Me.MyLineType Is Nothing Then
             Me.MyLineType = ActiveDoc1.cizgiler(1)
-            Me._Layer = ActiveDoc1.Layers.LayerList.Item(ada.adp.Bt)
+            Me._Layer = ActiveDoc1.activePage.LayerCollection(ada.adp.Bt)
         End If
         DimDataUpdate()
 
@@ -316,7 +316,7 @@ Public Class DimentionRadius
                 End Select
             End If
 
-            If ActiveDoc1.Display_Lineweight = True Then
+            If ActiveDoc1.ShowLineWeight = True Then
                 Select Case MyDimStyle.ExtLineLineweight
                     Case LineWeight.kLnWtByBlock, LineWeight.kLnWtByLayer
                         Gl.glLineWidth(_Layer.Kalinlik)
@@ -337,7 +337,7 @@ Public Class DimentionRadius
         Gl.glEnd()
 
         ' Check whether there is enough room to display the arrow.
-        If (((Me.MyDimStyle.ArrowSize * Me.MyDimStyle.DimScaleOverall) * ActiveDoc1.Layers.Sayfa.TextStyle.FontSize) > 0.5) Then
+        If (((Me.MyDimStyle.ArrowSize * Me.MyDimStyle.DimScaleOverall) * ActiveDoc1.activePage.activeViewPort.ScaleFactor.X) > 0.5) Then
             ' Draw the arrowhead.
             Gl.glPushMatrix()
             Gl.glTranslatef(Me.secondreferencepoint.X, Me.secondreferencepoint.Y, Me.secondreferencepoint.Z)
@@ -718,7 +718,7 @@ Public Class DimentionRadius
             Return (MyDimStyle.name)
         End Get
         Set(ByVal value As String)
-            Me.MyDimStyle = ActiveDoc1.tables.BB(value)
+            Me.MyDimStyle = ActiveDoc1.DimStyles.Item(value)
             DimDataUpdate()
         End Set
     End Property

@@ -72,7 +72,7 @@ Public Class ENH_profil
         Me.ID = ID
         Me._Layer = LayerName
         Me._Color = colors
-        Me._LineTypeScale = ActiveDoc1.HEC.ltsca
+        Me._LineTypeScale = ActiveDoc1.activePage.ActiveLineTypeScale
 
         Me._LineWeight = lineweight1
 
@@ -462,7 +462,7 @@ Public Class ENH_profil
             For i As Integer = 0 To YeniPt.Count - 1
 
                 Dim Yazi As Object = ActiveDoc1.AddText
-                CallByName(Yazi, ada.adp.abG, CallType.Let, New Vector(YeniPt(i).X + 1 * CallByName(CallByName(ActiveDoc1.HEC, ada.adp.BK, CallType.Get), ada.adp.Bk_2, CallType.Get).X, YeniPt(i).Y, 0))
+                CallByName(Yazi, ada.adp.abG, CallType.Let, New Vector(YeniPt(i).X + 1 * CallByName(CallByName(ActiveDoc1.activePage, ada.adp.BK, CallType.Get), ada.adp.Bk_2, CallType.Get).X, YeniPt(i).Y, 0))
                 Yazi.AlignmentPoint = 7
                 Yazi.Text = i
                 Yazi.Add()

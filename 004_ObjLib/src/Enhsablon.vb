@@ -48,7 +48,7 @@ Public Class Enhsablon
         Me.ID = ID
         Me._Layer = LayerName
         Me._Color = colors
-        Me._LineTypeScale = Class1.ActiveDoc1.ModelSpace.CizgiTipiOlcegi
+        Me._LineTypeScale = Class1.ActiveDoc1.activePage.ActiveLineTypeScale
         Me._LineWeight = lineweight1
         YatayOlcek = yatayolcek1
         DikeyOlcek = dikeyolcek1

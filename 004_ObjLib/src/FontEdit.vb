@@ -99,7 +99,7 @@ Public Class FontEdit
         On Error Resume Next
 
         FontEditTextStyle.Items.Clear()
-        For Each TextSt In ActiveDoc1.TextStyles
+        For Each TextSt In ActiveDoc1.TextStyles.Values
             FontEditTextStyle.Items.Add(TextSt.name)
         Next
 
@@ -166,7 +166,7 @@ Public Class FontEdit
                 TextStyleEditor.ShowEditor()
 
                 FontEditTextStyle.Items.Clear()
-                For Each TextSt In ActiveDoc1.TextStyles
+                For Each TextSt In ActiveDoc1.TextStyles.Values
                     FontEditTextStyle.Items.Add(TextSt.name)
                 Next
                 FontEditTextStyle.Items.Add(GetStr("519"))

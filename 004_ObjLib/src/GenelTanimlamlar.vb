@@ -201,12 +201,12 @@ Public Class LightIesInfoSpot
 End Class
 Public Class SayfaStructure
     Public SayfaAdi As String
-    Public SecilenCizgiler As Collection
-    Public LayerCollection As Collection
+    Public SecilenCizgiler As List(Of IntPtr)
+    Public LayerCollection As Dictionary(Of String, Layers)
     ''' <summary>
-    ''' This is a Microsoft.VisualBasic.Collection, so its items are indexed from 1, not 0.
+    ''' Keyed by the undo counter as text.
     ''' </summary>
-    Public UndoRedoCollection As New Collection
+    Public UndoRedoCollection As New Dictionary(Of String, EventItem)
     Public UndoRedoDuzey As Integer
     Public ByLayerColor As AciColor
     Public ByBlockColor As AciColor

@@ -1827,7 +1827,7 @@ ayni1:  Dim kullanildi As Boolean
     ''' </summary>
     Public Overrides Sub regen()
         If Me.MyLineType Is Nothing Then
-            Me.MyLineType = ActiveDoc1.LineTypeGetir(1)
+            Me.MyLineType = ActiveDoc1.LineTypesCollection(1)
         End If
         ' Index 256 (ByLayer in the AutoCAD color index) takes the layer's color.
         If Me._Color.Index = 256 Then
@@ -1840,7 +1840,7 @@ ayni1:  Dim kullanildi As Boolean
             colorActivedrawingcolor.gl_b = Me.Color.gl_b
 
         End If
-        colorActivedrawingcoloralpha = 1
+        colorActivedrawingcoloralpha = _alpha
         If _PatternName = ada.adp.abY() Then
             _PatternName = ada.adp.aby_2()
 

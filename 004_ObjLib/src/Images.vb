@@ -918,8 +918,8 @@ cizgisonu2:
     ''' </summary>
     Public Overrides Sub regen()
         If MyLineType Is Nothing Then
-            MyLineType = ActiveDoc1.LTypes(1)
-            _Layer = ActiveDoc1.Tables.Layers.Item(LayerName01)
+            MyLineType = ActiveDoc1.LineTypesCollection(1)
+            _Layer = ActiveDoc1.activePage.LayerCollection(LayerName01)
         End If
         drawalt()
     End Sub

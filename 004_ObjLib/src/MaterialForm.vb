@@ -22,7 +22,7 @@ Public Class MaterialForm
     Private Sub MaterialForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Clearing first keeps one entry per material even if Load runs more than once.
         ListBox1.Items.Clear()
-        For Each ob In Class1.ActiveDoc1.DCMaterials
+        For Each ob In Class1.SurfacesMats
             ListBox1.Items.Add(ob.name)
         Next
 
@@ -35,7 +35,7 @@ Public Class MaterialForm
 
         ' The lookup goes by the shown name, so two materials sharing a name cannot be told
         ' apart here. Only mouse clicks reach this handler.
-        Dim ob = Class1.ActiveDoc1.DCMaterials.DCMaterialGet(ListBox1.Text)
+        Dim ob = Class1.SurfacesMats(ListBox1.Text)
 
         PropertyGrid1.SelectedObject = ob
         PropertyGrid1.Refresh()

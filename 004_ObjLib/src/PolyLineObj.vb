@@ -482,7 +482,7 @@ Public Class PolyLineObj
         Me.Points = Points
         Me._Layer = LayerName
         Me._Color = colors
-        Me._LineTypeScale = ActiveDoc1.CurrentLinetype.LtScale
+        Me._LineTypeScale = ActiveDoc1.activePage.ActiveLineTypeScale
         Me._LineWeight = LineWeight1
         Me.MyLineType = CizgiTip
         _Filled = False
@@ -578,8 +578,8 @@ Public Class PolyLineObj
     Public Overrides Sub regen()
         If Me.MyLineType Is Nothing Then
             ' When no linetype is set, MyLineType and _Layer are both taken from ActiveDoc1.
-            Me.MyLineType = ActiveDoc1.CJ(1)
-            Me._Layer = ActiveDoc1.CurrentLayers.CH.Dt(Bt)
+            Me.MyLineType = ActiveDoc1.LineTypesCollection(1)
+            Me._Layer = ActiveDoc1.activePage.LayerCollection(Bt)
 
         End If
         regenVertex()
@@ -1185,9 +1185,9 @@ Public Class PolyLineObj
         End If
     End Sub
     Public Sub Drawaltfilled()
-
+        DolguBasla()
         TriangleDraw()
-
+        DolguBitir()
     End Sub
 
     ''' <summary>
@@ -1499,7 +1499,7 @@ Public Class PolyLineObj
     ''' </summary>
     Public Function GetClosestIndex(testPt As Vector) As Integer
 
-        Dim Gripboxsize As Object = (Class1.ActiveGlobalSettings.Selection_PickboxSize * 4) / ActiveDoc1.CurrentLayers.Matbaski.Dt.Dg
+        Dim Gripboxsize As Object = (Class1.ActiveGlobalSettings.Selection_PickboxSize * 4) / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X
         Dim Dist0 As Double = 1.0E+09
         Dim noRep As Integer = 0
         Dim v9 As Vector

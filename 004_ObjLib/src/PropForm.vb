@@ -353,11 +353,11 @@ Public Class PropForm
                                 Dim bnc As Integer = blockdefincomponent.Attributes.Count - 1
                                 Dim dataN As AttributeStructureShort
                                 For iw = 0 To bnc
-                                    dataN = CType(blockdefincomponent.Attributes(iw), AttributeStructureShort)
-                                    If CallByName(blockdefincomponent.Attributes(iw), ReplacerSharp.Replacer.BH(), CallType.Get) = e.ChangedItem.Label Then
+                                    dataN = blockdefincomponent.Attributes.Values.ElementAt(iw)
+                                    If CallByName(dataN, ReplacerSharp.Replacer.BH(), CallType.Get) = e.ChangedItem.Label Then
                                         dataN.DefaultValue = e.ChangedItem.Value
 
-                                        blockdefincomponent.Attributes(iw) = dataN
+                                        blockdefincomponent.Attributes(dataN.Name) = dataN
                                         blockdefincomponent.regen()
                                         Exit For
                                     End If

@@ -103,8 +103,8 @@ Partial Public Class SaveFileClass1
             If sec.id > bxi.aAz Then bxi.aAz = sec.id + 1
             ' Layers, selection, colour, line weight and line type scale are not in the sheet
             ' record, so every loaded sheet starts from these fixed defaults.
-            sec.LayerCollection = New Microsoft.VisualBasic.Collection
-            sec.SecilenCizgiler = New Microsoft.VisualBasic.Collection
+            sec.LayerCollection = New Dictionary(Of String, Layers)
+            sec.SecilenCizgiler = New List(Of IntPtr)
             sec.ActiveColorIndex = New AciColor(256)
             sec.ActiveLineWeight = LineWeight.ByLayer
             sec.ActiveLineTypeScale = 1

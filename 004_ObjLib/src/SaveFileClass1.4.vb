@@ -409,7 +409,7 @@ Partial Public Class SaveFileClass1
         FilePut(Fileno, 20)
         FilePut(Fileno, CameraName)
         For Each olay As SayfaStructure In host.Layouts
-            For Each kat As Layers In olay.LayerCollection
+            For Each kat As Layers In olay.LayerCollection.Values
                 Dim myvercolor As New Ver1AciColor
                 myvercolor.R = kat.color.R
                 myvercolor.G = kat.color.G

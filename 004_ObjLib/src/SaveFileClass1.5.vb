@@ -510,7 +510,7 @@ Partial Public Class SaveFileClass1
             ' Each layer gets the next value of the document-wide counter.
             ActiveDocument.GlIDCounter += 1
             Layer.GlID = ActiveDocument.GlIDCounter
-            MySayfa.LayerCollection.Add(Layer, Layer.Name)
+            MySayfa.LayerCollection.Add(Layer.Name, Layer)
 
             Dim gc As New GCHandle
             ' A normal handle keeps Layer from being collected until Free is called. Resetting gc

@@ -23,7 +23,7 @@ Partial Public Class SaveFileClass1
         FilePut(Fileno, 20)
         FilePut(Fileno, GetLong)
         For Each sk As SayfaStructure In bxi.sayfa
-            For Each Lay As Layers In sk.LayerCollection
+            For Each Lay As Layers In sk.LayerCollection.Values
                 Dim color001 As New Ver1AciColor
                 color001.R = Lay.color.R
                 color001.G = Lay.color.G
@@ -192,10 +192,11 @@ Partial Public Class SaveFileClass1
         FilePut(Fileno, 0)
 
         For Each scy As SayfaStructure In bxi.sayfa
-            For Each Layerr In scy.LayerCollection
-                For Each obje As IntPtr In Layerr.Objects
+            For Each Layerr In scy.LayerCollection.Values
+                For Each obje As IntPtr In Layerr.CollectionEntities
                     Dim gch As GCHandle = GCHandle.FromIntPtr(obje)
                     Dim obje1 As Entity = gch.Target
+                    If Not Kaydedilsin(Layerr, obje1) Then Continue For
                     Select Case obje1.Type
                         Case 1 'entLine
                             ' Page shapes use the page id as owner and get the MyMatrix offset,

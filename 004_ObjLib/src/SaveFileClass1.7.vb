@@ -68,8 +68,8 @@ Partial Public Class SaveFileClass1
             If obj.AttributeName <> ada.adp.BF Then
                 ' AttributeNameID is set only when BI.[Bi] accepts the name; otherwise it keeps
                 ' its default.
-                If Class1.ActiveDoc1.BI.[Bi](obj.AttributeName) Then
-                    yaz.AttributeNameID = Class1.ActiveDoc1.BI.BJ(obj.AttributeName).Nb
+                If Class1.ActiveDoc1.Attributes.Contains(obj.AttributeName) Then
+                    yaz.AttributeNameID = Class1.ActiveDoc1.Attributes.Item(obj.AttributeName).ID
                 End If
             End If
             yaz.MLineWidth = obj.MLineWidth

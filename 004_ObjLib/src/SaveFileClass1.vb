@@ -179,8 +179,8 @@ Partial Public Class SaveFileClass1
         With Page1.BaseViewPort
             .Left = 0
             .Top = 0
-            .width = Doc1.DrawingArea1.TotalWidth
-            .Height = Doc1.DrawingArea1.TotalHeight
+            .width = Doc1.ActiveGlControl.Width
+            .Height = Doc1.ActiveGlControl.Height
             .PanPt = New Vector(0, 0, 0)
             ' New pages start with a scale factor of 20 on every axis.
             .ScaleFactor = New Vector(20, 20, 20)
@@ -194,8 +194,8 @@ Partial Public Class SaveFileClass1
             With Page1.ViewPort(0)
                 .Left = 0
                 .Top = 0
-                .width = Doc1.DrawingArea1.TotalWidth
-                .Height = Doc1.DrawingArea1.TotalHeight
+                .width = Doc1.ActiveGlControl.Width
+                .Height = Doc1.ActiveGlControl.Height
                 .PanPt = New Vector(0, 0, 0)
                 .ScaleFactor = New Vector(20, 20, 20)
                 .View = ViewPortName.Top
@@ -265,10 +265,10 @@ Partial Public Class SaveFileClass1
         Loop
         ' The document's styles are replaced only after the whole section has been read, so a
         ' failed read leaves the old ones in place.
-        ActiveDoc.drawingcontrol1.TextStyles.Clear()
+        ActiveDoc.TextStyles.Clear()
 
         For Each ts1 As TextStylesInfo In tsCol
-            ActiveDoc.drawingcontrol1.TextStyles.Add(ts1, ts1.Name)
+            ActiveDoc.TextStyles.Add(ts1.Name, ts1)
         Next
     End Sub
 
@@ -327,9 +327,9 @@ Partial Public Class SaveFileClass1
 
             msCol.Add(ms2, ms2.id.ToString)
         Loop
-        ActiveDoc.MlManager.Styles.Clear()
+        ActiveDoc.multilineCollection.Clear()
         For Each ms4 As MultilineStructure In msCol
-            ActiveDoc.MlManager.Styles.Add(ms4, ms4.Name)
+            ActiveDoc.multilineCollection.Add(ms4, ms4.Name)
         Next
     End Sub
 
@@ -445,12 +445,12 @@ Partial Public Class SaveFileClass1
             atCol.Add(at, at.ID.ToString)
         Loop
 
-        ActiveDoc.BIModel.Attributes.Clear()
+        ActiveDoc.Attributes.Clear()
 
         For Each at As AttributeStructure In atCol
             ' Keyed by name, while atCol is keyed by id. Duplicate names throw even when the ids
             ' differ.
-            ActiveDoc.BIModel.Attributes.Add(at, at.Name)
+            ActiveDoc.Attributes.Add(at, at.Name)
 
         Next
     End Sub

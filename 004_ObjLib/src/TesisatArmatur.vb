@@ -61,7 +61,7 @@ Public Class TesisatArmatur
         BlockName = BlockName1
         ' BlockName must already be defined in the active document. Drawing and BBoxupdate
         ' both walk blok1.Objects.
-        blok1 = ActiveDoc1.BlockDefs.Item(BlockName)
+        blok1 = ActiveDoc1.BlokCollection.Item(BlockName)
         Select Case TypeAlt
             Case 0
 
@@ -191,7 +191,7 @@ Public Class TesisatArmatur
         If fixscale <> 0 Then
             ' A non-zero fixscale sizes the symbol relative to the view height instead of
             ' Scale, which keeps it a fixed size on screen.
-            Gl.glScalef(fixscale / ActiveDoc1.View1.GLControl1.ClientSize.Height, fixscale / ActiveDoc1.View1.GLControl1.ClientSize.Height, fixscale / ActiveDoc1.View1.GLControl1.ClientSize.Height)
+            Gl.glScalef(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X)
         Else
             Gl.glScalef(Scale.X, Scale.Y, Scale.Z)
         End If
@@ -233,7 +233,7 @@ Public Class TesisatArmatur
         Gl.glPushMatrix()
         Gl.glTranslated(Origin.X, Origin.Y, Origin.Z)
         If fixscale <> 0 Then
-            Gl.glScalef(fixscale / ActiveDoc1.View1.ModL1.Viewport.ScreenHeight, fixscale / ActiveDoc1.View1.ModL1.Viewport.ScreenHeight, fixscale / ActiveDoc1.View1.ModL1.Viewport.ScreenHeight)
+            Gl.glScalef(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X)
         Else
             Gl.glScalef(Scale.X, Scale.Y, Scale.Z)
         End If

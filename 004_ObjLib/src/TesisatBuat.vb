@@ -29,7 +29,7 @@ Public Class TesisatBuat
 
         Scale = New Vector(1, 1, 1)
         BlockName = BlockName1
-        blok1 = CType(ActiveDoc1.BlockEkle(BlockName), Block)
+        blok1 = CType(ActiveDoc1.BlokCollection(BlockName), Block)
         Select Case TypeAlt
             Case 0
             Case 1
@@ -168,9 +168,9 @@ Public Class TesisatBuat
         If fixscale <> 0 Then
             ' Bu kisim text objelerinin ekranda gorunurlugunu devam ettirmek icin
             ' Burasi onemli; cunku Pencere sekli cok uzadığı zaman X Y olanlar aynı Scale olmaz
-            Gl.glScalef(CSng(fixscale / ActiveDoc1.ActiveLayOut.View_Width().ViewPort.Zoom), _
-                        CSng(fixscale / ActiveDoc1.ActiveLayOut.View_Width().ViewPort.Zoom), _
-                        CSng(fixscale / ActiveDoc1.ActiveLayOut.View_Width().ViewPort.Zoom))
+            Gl.glScalef(CSng(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X), _
+                        CSng(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X), _
+                        CSng(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X))
         Else
             Gl.glScalef(Scale.X, Scale.Y, Scale.Z)
         End If
@@ -219,9 +219,9 @@ Public Class TesisatBuat
         If fixscale <> 0 Then
             ' Bu kisim text objelerinin ekranda gorunurlugunu devam ettirmek icin
             ' Burasi onemli; cunku Pencere sekli cok uzadığı zaman X Y olanlar aynı Scale olmaz
-            Gl.glScalef(CSng(fixscale / ActiveDoc1.ActiveLayOut.View_Height().ViewPort.Zoom), _
-                        CSng(fixscale / ActiveDoc1.ActiveLayOut.View_Height().ViewPort.Zoom), _
-                        CSng(fixscale / ActiveDoc1.ActiveLayOut.View_Height().ViewPort.Zoom))
+            Gl.glScalef(CSng(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X), _
+                        CSng(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X), _
+                        CSng(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X))
         Else
             Gl.glScalef(Scale.X, Scale.Y, Scale.Z)
         End If

@@ -24,7 +24,7 @@ Public Class TesisatKablo
         Me.Points = Points
         _Layer = LayerName
         _Color = colors
-        _LineTypeScale = ActiveDoc1.MainLayer.LineTypeScale
+        _LineTypeScale = ActiveDoc1.activePage.ActiveLineTypeScale
         _LineWeight = lineweight1
         MyLineType = CizgiTip
         _Filled = False

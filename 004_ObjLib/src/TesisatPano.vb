@@ -44,9 +44,9 @@ Public Class TesisatPano
         Origin = Origin1
         Scale = New Vector(1, 1, 1)
         BlockName = BlockName1
-        blok1 = ActiveDoc1.BlockInsertObj(BlockName)
-        bxt.MyLineType = ActiveDoc1.LayerList(1)
-        bxu.MyLineType = ActiveDoc1.LayerList(1)
+        blok1 = ActiveDoc1.BlokCollection(BlockName)
+        bxt.MyLineType = ActiveDoc1.LineTypesCollection(1)
+        bxu.MyLineType = ActiveDoc1.LineTypesCollection(1)
         _LinyeSayisi = 4
         ' Five slots hold the origin plus four stubs, matching the initial _LinyeSayisi of 4.
         ReDim GripPoints(4)
@@ -62,7 +62,7 @@ Public Class TesisatPano
         ' A non-zero fixscale holds the printed size constant across zoom levels. For example,
         ' fixscale 2 at zoom 4 gives a factor of 0.5.
         If fixscale <> 0 Then
-            Dim newscale As Double = fixscale / ActiveDoc1.pageSetup.Zoom
+            Dim newscale As Double = fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X
             ScaleF = New Vector(newscale, newscale, newscale)
         Else
             ScaleF = Scale
@@ -123,12 +123,12 @@ Public Class TesisatPano
                 If texto.AttributeName <> "" Then
                     Dim bul As AttributeStructure = CType(ActiveDoc1.getatt(texto.AttributeName), AttributeStructure)
                     Dim k As Integer = Attributes.Count - 1
-                    For ix = 0 To k
+                    For Each att As AttributeStructureShort In Attributes.Values
                         ' The first attribute with a matching name wins. If none matches, the
                         ' block's own text is printed unchanged.
-                        If Attributes(ix).AttributeName = texto.AttributeName Then
-                            texto.textStr = Attributes(ix).AttributeText
-                            texto.Origin = Attributes(ix).AttributeLocationopt
+                        If att.Name = texto.AttributeName Then
+                            texto.textStr = att.DefaultValue
+                            texto.Origin = att.InsertPt
                             texto.Height = bul.TextHeight
                             texto.Angle.Z = bul.TextRotation
                             Exit For

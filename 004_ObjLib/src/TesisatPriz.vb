@@ -132,7 +132,7 @@ Public Class TesisatPriz
             Gl.glTranslated(Origin.X, Origin.Y, Origin.Z)
             If Angle.Z <> 0 Then Gl.glRotated(Angle.Z, 0, 0, 1)
             If fixscale <> 0 Then
-                Gl.glScalef(fixscale / ActiveDoc1.GetActViewport.Viewer.winSize.Width, fixscale / ActiveDoc1.GetActViewport.Viewer.winSize.Width, fixscale / ActiveDoc1.GetActViewport.Viewer.winSize.Width)
+                Gl.glScalef(fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X, fixscale / ActiveDoc1.activePage.activeViewPort.ScaleFactor.X)
             Else
                 Gl.glScalef(CType(Scale.X, Single), CType(Scale.Y, Single), 1)
             End If
@@ -186,16 +186,16 @@ Public Class TesisatPriz
                             Exit Select
                         Else
                             Dim att As AttributeStructure = ActiveDoc1.GetAtt.Item(vartext.AttributeName)
-                            For i = 0 To Attributes.Count - 1
-                                If Attributes(i).TagStr = vartext.AttributeName AndAlso Not att.Invisible Then
-                                    vartext.textStr = Attributes(i).ValueStr
+                            For Each a As AttributeStructureShort In Attributes.Values
+                                If a.Name = vartext.AttributeName AndAlso Not att.Invisible Then
+                                    vartext.textStr = a.DefaultValue
                                     ' Height grows with |Scale.X| while the text scale undoes the
                                     ' insert scale, so the glyphs are not stretched.
                                     vartext.FontSize = att.TextHeight * Math.Abs(Scale.X)
                                     vartext.Angle.X = 0
                                     vartext.Angle.Y = 0
                                     vartext.Angle.Z = att.TextRotation
-                                    vartext.Origin = Attributes(i).Origin
+                                    vartext.Origin = a.InsertPt
                                     vartext.Scale = New Vector(1 / Scale.X, 1 / Scale.Y, 1)
                                     ' The text box must be current before the justification
                                     ' offsets below read it.

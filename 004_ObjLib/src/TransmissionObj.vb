@@ -31,7 +31,7 @@ Public Class TransmissionObj
         Me._Color = colors
         ' The line type scale is read from the active drawing here, so an active document must
         ' exist at construction.
-        Me._LineTypeScale = Class1.ActiveDoc1.PenselDrawing.LTScale
+        Me._LineTypeScale = Class1.ActiveDoc1.activePage.ActiveLineTypeScale
 
         Me._LineWeight = lineweight1
         Me.MyLineType = CizgiTip
@@ -167,7 +167,7 @@ Public Class TransmissionObj
         ' scale1 turns screen sizes into world sizes. Example: at ZoomFaktor 2, scale1 is 0.5, so
         ' a bar thickness of 10 becomes 5 world units and keeps the same on-screen width at any
         ' zoom.
-        Dim scale1 As Double = (1 / Class1.ActiveDoc1.PenselDrawing.Camera.Zoom.ZoomFaktor)
+        Dim scale1 As Double = (1 / Class1.ActiveDoc1.activePage.activeViewPort.ScaleFactor.X)
         If scale1 = 0 Then scale1 = 1
         Dim linindex As Integer = Me.TypeAlt
         Select Case linindex
@@ -786,7 +786,7 @@ Public Class TransmissionObj
                     Dim startpointcontrol, endpointcontrol As Integer
                     startpointcontrol = 0
                     endpointcontrol = 0
-                    Dim scale1 As Double = (1 / Class1.ActiveDoc1.PenselDrawing.Camera.Zoom.ZoomFaktor)
+                    Dim scale1 As Double = (1 / Class1.ActiveDoc1.activePage.activeViewPort.ScaleFactor.X)
                     If scale1 = 0 Then scale1 = 1
 
                     ' Only bars in BarGrup are tested.

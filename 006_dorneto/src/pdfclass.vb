@@ -1997,8 +1997,8 @@ segmentlerBitti:
                         ' that way must not hold attribute text.
                         Dim att1 As AttributeStructure = ActiveDoc1.Attributes.Item(yaz.AttributeName)
                         For i9 As Integer = 0 To insert1.Attributes.Count - 1
-                            If insert1.Attributes(i9).TagString = yaz.AttributeName Then
-                                yaz.textStr = insert1.Attributes(i9).TextString
+                            If insert1.Attributes.Values(i9).Name = yaz.AttributeName Then
+                                yaz.textStr = insert1.Attributes.Values(i9).DefaultValue
                                 yaz.Height = att1.TextHeight
                                 yaz.Angle.Z = att1.TextRotation
                                 Exit For
@@ -2014,8 +2014,8 @@ segmentlerBitti:
                     Else
                         Dim att1 As AttributeStructure = ActiveDoc1.Attributes.Item(yaz.AttributeName)
                         For i9 As Integer = 0 To insert1.Attributes.Count - 1
-                            If insert1.Attributes(i9).TagString = yaz.AttributeName Then
-                                yaz.textStr = insert1.Attributes(i9).TextString
+                            If insert1.Attributes.Values(i9).Name = yaz.AttributeName Then
+                                yaz.textStr = insert1.Attributes.Values(i9).DefaultValue
                                 yaz.Height = att1.TextHeight
                                 yaz.Angle.Z = att1.TextRotation
                                 Exit For

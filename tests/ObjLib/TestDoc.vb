@@ -23,9 +23,9 @@ Public Class TestDoc
     Public Sub New()
         LayerManager = New Table(Me) With {.Layers = New Table(Me)}
         Layers = LayerManager.Layers
-        activePage.LayerCollection = New Collection
-        activePage.LayerCollection.Add(New ObjLib.Layers("0", New AciColor(7), False, False, True, Continuous, LineWeight.Default, True), "0")
-        activePage.LayerCollection.Add(New ObjLib.Layers("Walls", New AciColor(1), False, False, True, Continuous, LineWeight.Default, True), "Walls")
+        activePage.LayerCollection = New Dictionary(Of String, ObjLib.Layers)
+        activePage.LayerCollection.Add("0", New ObjLib.Layers("0", New AciColor(7), False, False, True, Continuous, LineWeight.Default, True))
+        activePage.LayerCollection.Add("Walls", New ObjLib.Layers("Walls", New AciColor(1), False, False, True, Continuous, LineWeight.Default, True))
         activePage.ActiveLayerIndex = activePage.LayerCollection("0")
         activePage.ActiveColorIndex = New AciColor(256)
         activePage.ActiveLineType = Continuous

@@ -68,3 +68,12 @@ End Class
 Public NotInheritable Class DIL1
     Public Shared ReadOnly DIL_Msg() As String = {"", "", "Hatch read error: "}
 End Class
+
+''' <summary>Flags of an attribute definition (group 70 of ATTDEF), as DxfMain.6 tests them.</summary>
+<Flags>
+Public Enum AttributeFlag
+    Invisible = 1
+    Constant = 2
+    Verify = 4
+    Preset = 8
+End Enum

@@ -43,7 +43,7 @@ Public Class AttributeForm
             Text = "Edit Attributes"
             GridValues.Rows.Clear()
             If BlockInsertSelected.Attributes IsNot Nothing Then
-                For Each o As Object In BlockInsertSelected.Attributes
+                For Each o As Object In BlockInsertSelected.Attributes.Values
                     Dim a As AttributeStructureShort = CType(o, AttributeStructureShort)
                     GridValues.Rows.Add(a.Name, a.DefaultValue)
                 Next
@@ -118,12 +118,12 @@ Public Class AttributeForm
 
     ''' <summary>Writes the grid's values into the insert's attributes (tag in Name, value in DefaultValue) and redraws it.</summary>
     Public Sub SaveValues()
-        Dim atts As ArrayList = BlockInsertSelected.Attributes
+        Dim atts As Dictionary(Of String, AttributeStructureShort) = BlockInsertSelected.Attributes
         If atts IsNot Nothing Then
             For i As Integer = 0 To Math.Min(atts.Count, GridValues.Rows.Count) - 1
-                Dim a As AttributeStructureShort = CType(atts(i), AttributeStructureShort)
+                Dim a As AttributeStructureShort = atts.Values.ElementAt(i)
                 a.DefaultValue = CStr(If(GridValues.Rows(i).Cells(1).Value, ""))
-                atts(i) = a
+                atts(a.Name) = a
             Next
         End If
         DialogDoc.MakeCurrent()

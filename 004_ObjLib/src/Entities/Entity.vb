@@ -26,6 +26,16 @@ Partial Public MustInherit Class Entity
         DimentionRadius = EntityType.DimentionRadius : DimentionDiameter = EntityType.DimentionDiameter : DimentionAngular = EntityType.DimentionAngular
         DIMENTION = EntityType.dimension : DIMENTION_LINEAR = EntityType.DimentionLinear : DIMENTION_ALIGNED = EntityType.DimentionAligned
         DIMENTION_ANGULAR = EntityType.DimentionAngular
+        ''' <summary>A compound of several entities (its kind in TypeAlt, PolyLineObj.Multilinetypes) and a group.</summary>
+        Compound = 80 : Grup = 81
+    End Enum
+    ''' <summary>TypeAlt of a polyline that is a path, and of one that clips an insert (PolyLineObj.spatial_filter_ref_handle).</summary>
+    Public Enum enmSubGroupEntity
+        Path = 790 : ClipPath = 791
+    End Enum
+    ''' <summary>TypeAlt of a planning closing object.</summary>
+    Public Enum tipAlt
+        KAPAMAOBJ = 792
     End Enum
     ''' <summary>
     ''' ObjLib.EntTypes reached through Entity, with the hatch and image numbers; inside entity
@@ -69,6 +79,13 @@ Partial Public MustInherit Class Entity
         Set(value As AciColor)
             _Color = value
         End Set
+    End Property
+
+    ''' <summary>The entity type, under the name the PDF export reads.</summary>
+    Public ReadOnly Property IsA As Integer
+        Get
+            Return Type
+        End Get
     End Property
 
     <DisplayName("Linetype scale"), Category("General"), DefaultValue("1.0"), [ReadOnly](False)>

@@ -289,4 +289,16 @@ Public Class Line
     Public Overrides Sub SetProperties(ByVal Prop As ArrayList)
         GenelOzellikleriAta(Prop)
     End Sub
+    ''' <summary>Writes the line into vertex and colour arrays from position tt (six values each: start and end), as PolyLineObj.vboHazirlik; ttyeni is the next free position.</summary>
+    Public Sub vboHazirlik(ByVal verticesArray() As Double, ByVal colorArray() As Double, ByVal tt As Integer, ByRef ttyeni As Integer)
+        Dim c As AciColor = If(_Color.Index = 256, _Layer.color, Me._Color)
+        Dim v() As Double = {StartPt.X, StartPt.Y, StartPt.Z, EndPt.X, EndPt.Y, EndPt.Z}
+        For k As Integer = 0 To 5
+            verticesArray(tt + k) = v(k)
+        Next
+        For k As Integer = 0 To 3 Step 3
+            colorArray(tt + k) = c.gl_r : colorArray(tt + k + 1) = c.gl_g : colorArray(tt + k + 2) = c.gl_b
+        Next
+        ttyeni = tt + 6
+    End Sub
 End Class

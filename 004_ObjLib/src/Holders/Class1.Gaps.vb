@@ -230,10 +230,13 @@ Partial Public Class Images
 End Class
 
 Partial Public Class Arc
-    ''' <summary>The radius, under the name the PDF export reads from a hatch boundary.</summary>
-    Public ReadOnly Property radius As Double
+    ''' <summary>The radius, under the name the PDF export and the App's hatch boundary code use.</summary>
+    <System.ComponentModel.Browsable(False)> Public Property radius As Double
         Get
             Return _Radius
         End Get
+        Set(value As Double)
+            _Radius = value
+        End Set
     End Property
 End Class

@@ -74,9 +74,10 @@ Namespace Global.A
         ''' <summary>After MemberwiseClone: gives the copy its own xData, attribute and grip collections.</summary>
         Public Sub copyentity(ByVal src As ObjLib.Entity, ByVal dst As ObjLib.Entity)
             If src.xData IsNot Nothing Then dst.xData = New Dictionary(Of String, ObjLib.AttributeStructureShort)(src.xData)
+            dst.mmID = ObjLib.Etiketler.YeniId()
             If src.GripPoints IsNot Nothing Then dst.GripPoints = CType(src.GripPoints.Clone(), ObjLib.Vector())
             Dim ins As ObjLib.BlockInsert = TryCast(dst, ObjLib.BlockInsert)
-            If ins IsNot Nothing AndAlso ins.Attributes IsNot Nothing Then ins.Attributes = CType(ins.Attributes.Clone(), ArrayList)
+            If ins IsNot Nothing AndAlso ins.Attributes IsNot Nothing Then ins.Attributes = New Dictionary(Of String, ObjLib.AttributeStructureShort)(ins.Attributes)
         End Sub
     End Module
 End Namespace

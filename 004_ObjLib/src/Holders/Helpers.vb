@@ -492,7 +492,8 @@ Partial Public Class SaveFileClass1
         FilePut(Fileno, 9)
         FilePut(Fileno, yaz.BlockName.Length - 1)
         FilePut(Fileno, yaz)
-        Dim atts As ArrayList = If(ins.Attributes, New ArrayList)
+        Dim atts As New List(Of AttributeStructureShort)
+        If ins.Attributes IsNot Nothing Then atts.AddRange(ins.Attributes.Values)
         FilePut(Fileno, atts.Count)
         For Each att As AttributeStructureShort In atts
             FilePut(Fileno, att.InsertPt)

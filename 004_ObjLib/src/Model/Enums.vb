@@ -111,6 +111,13 @@ Public Enum UndoRedoEvent
     UDaireYaricap = 23 : UArkYaricap = 24 : UEllipse = 25 : Uarc = 26
 End Enum
 
+''' <summary>How the cursor position is shown (Form1.KoordinatStyleChange: 0, 1, 2).</summary>
+Public Enum CoordType
+    Cartesian = 0
+    Polar = 1
+    Circular = 2
+End Enum
+
 ''' <summary>Viewport directions; stored as a number in the native file. 0 is the unset value.</summary>
 Public Enum ViewPortName
     UNDEFINED = 0
@@ -207,4 +214,35 @@ End Enum
 ''' <summary>DXF colour numbers: 0 ByBlock, 7 white, 256 ByLayer.</summary>
 Public Enum ACI_Internals
     ByBlock = 0 : white = 7 : ByLayer = 256
+End Enum
+
+''' <summary>The 3D solid edits whose previews the UCS gizmo draws (DrawingMode: 1500 move, 1501 rotate, 1505 scale) and the handle the drag follows (DrawingMode_alt: 0 free move from the base point, 1 to 3 along the UCS X, Y, Z axis, 4 in plan then up).</summary>
+Public Module GizmoModes
+    Public Const DIMENSIONAL As Integer = 1500, ROTATE As Integer = 1501, SCALE_3D As Integer = 1505
+    Public Const MOVE As Integer = 0, XMOVE As Integer = 1, YMOVE As Integer = 2, ZMOVE As Integer = 3, Move_GraphMove As Integer = 4
+End Module
+
+''' <summary>Form1.CoordinatUCSStyle: 0 takes the world unit axes as the UCS axes.</summary>
+Public Enum UCS_WCS
+    UCS = 0
+End Enum
+
+''' <summary>TypeAlt of a solid that carries a dimension's text.</summary>
+Public Enum ShapeType
+    DIM_TEXT_ALT = 802
+End Enum
+
+''' <summary>Type numbers of the attribute definition and image records (EntityType).</summary>
+Public Enum CadObjTypes
+    IMAGE = EntityType.Image : ATTDEF = EntityType.attdef
+End Enum
+
+''' <summary>How a transmission line runs; a cable line is not edited vertex by vertex.</summary>
+Public Enum TransmissionType
+    Kablo = 1
+End Enum
+
+''' <summary>Soil kind under a pole's foundation.</summary>
+Public Enum enhZeminTip
+    DiG_ZeminTipi = 0
 End Enum

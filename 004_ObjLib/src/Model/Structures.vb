@@ -57,3 +57,26 @@ End Class
 ''' <summary>Conductor kind of a transmission profile; no member is read yet.</summary>
 Public Class IletkenType
 End Class
+
+''' <summary>One undo/redo record.</summary>
+Public Class EventItem
+    Public No As Integer
+    Public index As Integer
+    Public EventType As UndoRedoEvent
+    Public ObjeType As Integer
+    Public ObjeLayer As String
+    Public ObjeID As Object
+    Public GripNo As Integer
+    Public DegisenObje As Object
+    Public DegisenObje2 As Object
+    Public Angle As Double
+    Public Angle2 As Double
+    Public RefPt As Vector
+    Public RefPt2 As Vector
+End Class
+
+''' <summary>A point of a transmission line profile: its drawn coordinate and, for a pole station, its station number (0 for other points).</summary>
+Public Structure KotPtStructure
+    Public Gercek_Coord As Vector
+    Public SomeNo As Integer
+End Structure

@@ -24,7 +24,7 @@ Partial Public Class Form1
 
         RibbonSetup.MainForm.activePage.ActiveLayerIndex = GeometryHelpers.ActiveDoc1.Layers.Item(0)
         RibbonSetup.MainForm.activePage.ActiveLineType = GeometryHelpers.ActiveDoc1.LineTypes(1)
-        RibbonSetup.MainForm.activePage.ActiveLineWeight = GeometryHelpers.ActiveDoc1.LineWeights.Item.Weight
+        RibbonSetup.MainForm.activePage.ActiveLineWeight = ObjLib.LineWeight.ByLayer
 
         RibbonSetup.MainForm.DrawingMode = 0
 

@@ -280,7 +280,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub RunStartupCommand(ByVal df As Object, ByVal dg As System.EventArgs)
-        ClipboardActions.RunAction(1)
+        ClipboardActions.doc_Refresh(1)
     End Sub
 
     ''' <summary>

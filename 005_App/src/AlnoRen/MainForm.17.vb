@@ -129,7 +129,7 @@ Partial Public Class MainForm
         For Each Layer As Layers In Layerlist
             ' String.Contains is case-sensitive even under Option Compare Text.
             If Layer.Name.Contains(StringTable.GetString1155()) Then Continue For
-            For Each ent In Layer.CollectionEntities
+            For Each ent As Entity In Layer.CollectionEntities.Select(Function(p) CType(Runtime.InteropServices.GCHandle.FromIntPtr(p).Target, Entity))
                 If ent.TypeAlt = EntityType.BLOCKINSERT Then
                     With CType(ent, BlockInsert)
                         ' Only selected blocks that carry attributes are considered.
@@ -226,7 +226,7 @@ Partial Public Class MainForm
 
         For Each Layer As Layers In Layerlist
             If Layer.Name.Contains(StringTable.GetString1155()) Then Continue For
-            For Each ent In Layer.CollectionEntities
+            For Each ent As Entity In Layer.CollectionEntities.Select(Function(p) CType(Runtime.InteropServices.GCHandle.FromIntPtr(p).Target, Entity))
                 If ent.TypeAlt = EntityType.BLOCKINSERT Then
                     With CType(ent, BlockInsert)
                         If (.Selected = True) AndAlso (.Attributes IsNot Nothing) Then

@@ -53,7 +53,7 @@ Partial Module CanvasDrawing
                     ' GCHandle, or FromIntPtr throws.
                     Dim gch As Runtime.InteropServices.GCHandle = Runtime.InteropServices.GCHandle.FromIntPtr(EntityCommands.HitHandles.Item(0))
                     Select Case CType(gch.Target, ObjLib.Entity).Type
-                        Case ObjLib.Entity.Entity_Type.HATCH, ObjLib.Entity.Entity_Type.CIRCLE, ObjLib.Entity.Entity_Type.ELLIPSE, ObjLib.Entity.Entity_Type.POLYLINE
+                        Case ObjLib.EntityType.HATCH, ObjLib.EntityType.CIRCLE, ObjLib.EntityType.ELLIPSE, ObjLib.EntityType.POLYLINE
 
                             Dim scl As Double = 20 / RibbonSetup.MainForm.activePage.activeViewPort.ScaleFactor.X
                             Gl.glColor3f(1, 1, 0)

@@ -101,7 +101,7 @@ Module RotateTool
             If cizgi.Selected = True And cizgi._Layer.IsLocked = False Then
                 ' 3D solids are handled in the loop below by changing their matrix, not through
                 ' RotateEnd.
-                If cizgi.Type <> EntTypes.EntityType.Solid3d Then
+                If cizgi.Type <> EntityType.Solid3d Then
                     ' 2D entities always turn about the world Z axis through the base point, by an
                     ' angle in radians.
                     cizgi.RotateEnd(RibbonSetup.MainForm.CadPolylinePoints(1).Location, New Vector(0, 0, 1), angle)
@@ -239,7 +239,7 @@ Module ScaleTool
             Dim indexhandle As GCHandle = GCHandle.FromIntPtr(objHandle)
             Dim cizgi As Entity = indexhandle.Target
             If cizgi.Selected = True And cizgi._Layer.IsLocked = False Then
-                If cizgi.Type <> EntTypes.EntityType.Solid3d Then
+                If cizgi.Type <> EntityType.Solid3d Then
                     ' 2D entities are scaled uniformly about the base point.
                     cizgi.ScaleEnd(RibbonSetup.MainForm.CadPolylinePoints(1).Location, New Vector(scalefactor, scalefactor, scalefactor))
                     RibbonSetup.MainForm.UndoClass.Ekle(cizgi, scalefactor, RibbonSetup.MainForm.CadPolylinePoints(1).Location, UndoRedoEvent.Scale, RibbonSetup.MainForm.UndoClass.SiraNo)
@@ -270,7 +270,7 @@ Module ScaleTool
                 For Each objHandle As IntPtr In lay.CollectionEntities
                     Dim indexhandle As GCHandle = GCHandle.FromIntPtr(objHandle)
                     Dim temp_entity As Entity = indexhandle.Target
-                    If temp_entity.Type = EntTypes.EntityType.Solid3d Then
+                    If temp_entity.Type = EntityType.Solid3d Then
                         Dim solid As Solid3d = temp_entity
                         If solid.Selected = True Then
                             Select Case RibbonSetup.MainForm.SELECTION_MODE

@@ -456,12 +456,12 @@ Namespace App
                 If RibbonSetup.MainForm.BlockEditBaslandi Then
                     If RibbonSetup.MainForm.BlokCollection.Contains(RibbonSetup.MainForm.selectedBlockName) Then
                         Dim blk = CType(RibbonSetup.MainForm.BlokCollection(RibbonSetup.MainForm.selectedBlockName), Block)
-                        Dim newlist = New List(Of IntPtr)
+                        Dim newlist = New Collection
                         For Each handle In blk.Objects
                             Dim t1 As GCHandle
                             t1 = GCHandle.FromIntPtr(handle)
                             Dim ent1 = CType(t1.Target, Entity)
-                            If ent1.Selected = False Then newlist.Add(ent1.Handle)
+                            If ent1.Selected = False Then newlist.Add(ent1.Handle, ent1.Handle.GetHashCode.ToString)
                         Next
                         blk.Objects = newlist
                         newlist = Nothing

@@ -575,7 +575,7 @@ fdsfd72:
                             End If
                         Next
                         Dim reginfo As New ObjLib.reginfo
-                        reginfo.segmentNolar = regionSegs
+                        reginfo.segmentNolar = New ArrayList(regionSegs)
                         reginfo.SegmentPtler = dsf41
                         reginfo.RegionArea = Math.Abs(areax)
                         EntityCommands.Texts.Add(reginfo)

@@ -151,22 +151,22 @@ Partial Module DrawingCommands
                 means = 0
                 ' The text point and rotation come from the rubber-band preview, so the dimension
                 ' lands where it was shown. The style is looked up by the current style's name.
-                AddEntity(New DimentionLinear(MainForm.CadPolylinePoints(1).Location, MainForm.CadPolylinePoints(2).Location, means, RubberBandPreview.LinearDimPreview.midTextPoint, RubberBandPreview.LinearDimPreview.Rotation, CID, layer, AciColor, cizgitipi, LWeight) With {.MyDimStyle = MainForm.DimentionStyles(MainForm.CurrentDimStyle.name)})
+                AddEntity(New DimentionLinear(MainForm.CadPolylinePoints(1).Location, MainForm.CadPolylinePoints(2).Location, means, RubberBandPreview.LinearDimPreview.midTextPoint, RubberBandPreview.LinearDimPreview.Rotation, style.name, CID, layer, AciColor, cizgitipi, LWeight) With {.MyDimStyle = MainForm.DimentionStyles(MainForm.CurrentDimStyle.name)})
             Case 2
                 means = 1
-                AddEntity(New DimentionAligned(MainForm.CadPolylinePoints(1).Location, MainForm.CadPolylinePoints(2).Location, means, RubberBandPreview.AlignedDimPreview.midTextPoint, RubberBandPreview.AlignedDimPreview.Rotation, CID, layer, AciColor, cizgitipi, LWeight) With {.MyDimStyle = MainForm.DimentionStyles(MainForm.CurrentDimStyle.name)})
+                AddEntity(New DimentionAligned(MainForm.CadPolylinePoints(1).Location, MainForm.CadPolylinePoints(2).Location, means, RubberBandPreview.AlignedDimPreview.midTextPoint, RubberBandPreview.AlignedDimPreview.Rotation, style.name, CID, layer, AciColor, cizgitipi, LWeight) With {.MyDimStyle = MainForm.DimentionStyles(MainForm.CurrentDimStyle.name)})
             Case 3
                 means = 4
-                AddEntity(New DimentionRadius(MainForm.CadPolylinePoints(1).Location, MainForm.CadPolylinePoints(2).Location, means, RubberBandPreview.RadiusDimPreview.midTextPoint, RubberBandPreview.RadiusDimPreview.Rotation, CID, layer, AciColor, cizgitipi, LWeight) With {.MyDimStyle = MainForm.DimentionStyles(MainForm.CurrentDimStyle.name)})
+                AddEntity(New DimentionRadius(MainForm.CadPolylinePoints(1).Location, MainForm.CadPolylinePoints(2).Location, means, RubberBandPreview.RadiusDimPreview.midTextPoint, RubberBandPreview.RadiusDimPreview.Rotation, style.name, CID, layer, AciColor, cizgitipi, LWeight) With {.MyDimStyle = MainForm.DimentionStyles(MainForm.CurrentDimStyle.name)})
             Case 4
                 means = 3
-                AddEntity(New DimentionDiameter(MainForm.CadPolylinePoints(1).Location, MainForm.CadPolylinePoints(2).Location, means, RubberBandPreview.DiameterDimPreview.midTextPoint, RubberBandPreview.DiameterDimPreview.Rotation, CID, layer, AciColor, cizgitipi, LWeight) With {.MyDimStyle = MainForm.DimentionStyles(MainForm.CurrentDimStyle.name)})
+                AddEntity(New DimentionDiameter(MainForm.CadPolylinePoints(1).Location, MainForm.CadPolylinePoints(2).Location, means, RubberBandPreview.DiameterDimPreview.midTextPoint, RubberBandPreview.DiameterDimPreview.Rotation, style.name, CID, layer, AciColor, cizgitipi, LWeight) With {.MyDimStyle = MainForm.DimentionStyles(MainForm.CurrentDimStyle.name)})
             Case 5
                 means = 2
                 ' Only two picks reach the constructor. The reference lines and offset are copied
                 ' from the preview after adding, and DimDataUpdate and regen must come after those
                 ' assignments.
-                Dim andim As New DimentionAngular(MainForm.CadPolylinePoints(1).Location, MainForm.CadPolylinePoints(2).Location, means, RubberBandPreview.AngularDimPreview.midTextPoint, RubberBandPreview.AngularDimPreview.Rotation, CID, layer, AciColor, cizgitipi, LWeight) With {.MyDimStyle = MainForm.DimentionStyles(MainForm.CurrentDimStyle.name)}
+                Dim andim As New DimentionAngular(MainForm.CadPolylinePoints(1).Location, MainForm.CadPolylinePoints(2).Location, means, RubberBandPreview.AngularDimPreview.midTextPoint, RubberBandPreview.AngularDimPreview.Rotation, style.name, CID, layer, AciColor, cizgitipi, LWeight) With {.MyDimStyle = MainForm.DimentionStyles(MainForm.CurrentDimStyle.name)}
 
 
                 AddEntity(andim)

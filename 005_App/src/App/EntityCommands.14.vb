@@ -269,8 +269,8 @@ Partial Module EntityCommands
                     Dim layername As String = entity._Layer.Name
                     ' The layer is looked up by the line's own layer name and is used only if this
                     ' check passes.
-                    If CallByName(CallByName(ObjLib.GeometryHelpers.ActiveDoc1, StringTable.GetString865(), CallType.Get), StringTable.GetString866(), CallType.Get).layercollectioncommand_id(layername) Then
-                        Dim layer As ObjLib.Layers = CallByName(CallByName(ObjLib.GeometryHelpers.ActiveDoc1, StringTable.GetString865(), CallType.Get), StringTable.GetString866(), CallType.Get).layercollectioncommand_entity(layername)
+                    If CallByName(CallByName(ObjLib.GeometryHelpers.ActiveDoc1, StringTable.GetString865(), CallType.Get), StringTable.GetString866(), CallType.Get).ContainsKey(layername) Then
+                        Dim layer As ObjLib.Layers = CallByName(CallByName(ObjLib.GeometryHelpers.ActiveDoc1, StringTable.GetString865(), CallType.Get), StringTable.GetString866(), CallType.Get).Item(layername)
                         For Each item As IntPtr In layer.CollectionEntities
                             Dim itemHandle As GCHandle = GCHandle.FromIntPtr(item)
                             Dim labelEntity As ObjLib.Entity = CType(itemHandle.Target, ObjLib.Entity)

@@ -249,7 +249,7 @@ Partial Module EntityCommands
                             GripNoktasi.Pt = Secim.Origin
                             RibbonSetup.MainForm.SecimGrips.Add(GripNoktasi)
                         Case 11 ' TableObject
-                            Dim Secim As ObjLib.TableObj = w
+                            Dim Secim As Object = w
                             Dim GripNoktasi As New ObjLib.SecimInfo
                             GripNoktasi.ObjeNo = Objeki
                             GripNoktasi.GripNo = 0

@@ -26,7 +26,7 @@ Partial Module EntityCommands
         ' Only the first two circles and the first two lines are kept. A third or later pick is
         ' counted but ignored, so the counts no longer match any branch.
         For Each Entity As ObjLib.Entity In Arcs
-            If Entity.Type = ObjLib.Entity.EntityType.CIRCLE Then
+            If Entity.Type = ObjLib.EntityType.CIRCLE Then
                 krgCount += 1
                 Select Case krgCount
                     Case 1
@@ -39,7 +39,7 @@ Partial Module EntityCommands
                 End Select
             End If
             ' An arc counts as a full circle with the same center and radius.
-            If Entity.Type = ObjLib.Entity.EntityType.ARC Then
+            If Entity.Type = ObjLib.EntityType.ARC Then
                 Dim arc = DirectCast(Entity, ObjLib.Arc)
                 Dim circle = New ObjLib.Circle
                 circle.Center = arc.Center
@@ -55,7 +55,7 @@ Partial Module EntityCommands
                 End Select
             End If
 
-            If Entity.Type = ObjLib.Entity.EntityType.LINE Then
+            If Entity.Type = ObjLib.EntityType.LINE Then
                 lineCount += 1
                 Select Case lineCount
                     Case 1

@@ -217,7 +217,7 @@ Partial Module GripMover
                                         ' box, tested in single precision, and within half the box
                                         ' width of its origin. Only this old-end search also
                                         ' requires the link attribute.
-                                        For Each lyr As ObjLib.Layers In ObjLib.GeometryHelpers.ActiveDoc1.Document.ActivePage.LayerCollection
+                                        For Each lyr As ObjLib.Layers In ObjLib.GeometryHelpers.ActiveDoc1.activePage.LayerCollection.Values
                                             If lyr.IsVisible And Not lyr.isFrozen Then
                                                 For Each entPtr As IntPtr In lyr.CollectionEntities
                                                     Dim entHandle As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.FromIntPtr(entPtr)
@@ -240,7 +240,7 @@ Partial Module GripMover
                                         Next
 
                                         Dim oldStartBlock As ObjLib.BlockInsert = Nothing
-                                        For Each lyr As ObjLib.Layers In ObjLib.GeometryHelpers.ActiveDoc1.Document.ActivePage.LayerCollection
+                                        For Each lyr As ObjLib.Layers In ObjLib.GeometryHelpers.ActiveDoc1.activePage.LayerCollection.Values
                                             If lyr.IsVisible And Not lyr.isFrozen Then
                                                 For Each entPtr As IntPtr In lyr.CollectionEntities
                                                     Dim entHandle As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.FromIntPtr(entPtr)
@@ -260,7 +260,7 @@ Partial Module GripMover
                                         Next
 
                                         Dim newEndBlock As ObjLib.BlockInsert = Nothing
-                                        For Each lyr As ObjLib.Layers In ObjLib.GeometryHelpers.ActiveDoc1.Document.ActivePage.LayerCollection
+                                        For Each lyr As ObjLib.Layers In ObjLib.GeometryHelpers.ActiveDoc1.activePage.LayerCollection.Values
                                             If lyr.IsVisible And Not lyr.isFrozen Then
                                                 For Each entPtr As IntPtr In lyr.CollectionEntities
                                                     Dim entHandle As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.FromIntPtr(entPtr)
@@ -280,7 +280,7 @@ Partial Module GripMover
                                         Next
 
                                         Dim newStartBlock As ObjLib.BlockInsert = Nothing
-                                        For Each lyr As ObjLib.Layers In ObjLib.GeometryHelpers.ActiveDoc1.Document.ActivePage.LayerCollection
+                                        For Each lyr As ObjLib.Layers In ObjLib.GeometryHelpers.ActiveDoc1.activePage.LayerCollection.Values
                                             If lyr.IsVisible And Not lyr.isFrozen Then
                                                 For Each entPtr As IntPtr In lyr.CollectionEntities
                                                     Dim entHandle As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.FromIntPtr(entPtr)

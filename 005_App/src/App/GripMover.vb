@@ -499,7 +499,7 @@ Namespace App
 
                         Select Case ent.Type
 
-                            Case ObjLib.Entity.tip.LINE
+                            Case ObjLib.EntityType.LINE
                                 Dim enth = CType(ent, ObjLib.Line)
                                 Dim yon As Vector
                                 yon = enth.StartPt

@@ -478,7 +478,7 @@ Module LayerDrawing
         If RibbonSetup.MainForm IsNot Nothing Then
             Dim newcol As New AciColor
             newcol = RibbonSetup.MainForm.activePage.ActiveColorIndex.Clone
-            For Each curlayer As Layers In GeometryHelpers.ActiveDoc1.ActivePage.LayersCollection.CollectionList
+            For Each curlayer As Layers In GeometryHelpers.ActiveDoc1.activePage.LayerCollection.Values
                 If curlayer.IsVisible = True And curlayer.isFrozen = False Then
                     For Each eHandle As IntPtr In curlayer.CollectionEntities
                         ' CollectionEntities holds GCHandle pointers whose Target is the Entity
@@ -500,7 +500,7 @@ Module LayerDrawing
     ''' </summary>
     Public Sub ApplyLineWeightToSelected()
         If RibbonSetup.MainForm IsNot Nothing Then
-            For Each curlayer As Layers In GeometryHelpers.ActiveDoc1.ActivePage.LayersCollection.CollectionList
+            For Each curlayer As Layers In GeometryHelpers.ActiveDoc1.activePage.LayerCollection.Values
                 If curlayer.IsVisible = True And curlayer.isFrozen = False Then
                     For Each eHandle As IntPtr In curlayer.CollectionEntities
                         Dim selectedHandle As GCHandle = GCHandle.FromIntPtr(eHandle)
@@ -521,7 +521,7 @@ Module LayerDrawing
     ''' </summary>
     Public Sub ApplyLineTypeToSelected()
         If RibbonSetup.MainForm IsNot Nothing Then
-            For Each curlayer As Layers In GeometryHelpers.ActiveDoc1.ActivePage.LayersCollection.CollectionList
+            For Each curlayer As Layers In GeometryHelpers.ActiveDoc1.activePage.LayerCollection.Values
                 If curlayer.IsVisible = True And curlayer.isFrozen = False Then
                     For Each eHandle As IntPtr In curlayer.CollectionEntities
                         Dim selectedHandle As GCHandle = GCHandle.FromIntPtr(eHandle)
@@ -586,7 +586,7 @@ Module LayerDrawing
             ' SiraNo is raised once, so every entity moved in this call is recorded under the same
             ' undo step.
             RibbonSetup.MainForm.UndoClass.SiraNo += 1
-            For Each curlayer As Layers In GeometryHelpers.ActiveDoc1.ActivePage.LayersCollection.CollectionList
+            For Each curlayer As Layers In GeometryHelpers.ActiveDoc1.activePage.LayerCollection.Values
                 If curlayer.IsVisible = True And curlayer.isFrozen = False Then
                     For Each eHandle As IntPtr In curlayer.CollectionEntities
                         Dim selectedHandle As GCHandle = GCHandle.FromIntPtr(eHandle)

@@ -601,7 +601,7 @@ Module UcsGizmoRenderer
                     End If
                     If RibbonSetup.MainForm.DrawingMode = ObjLib.ROTATE Then
                         Dim ANGLE_ As Double
-                        Dim smousepos As ObjLib.Vector = New ObjLib.Vector(viewPort.DrawingPoint(moveVector.X, moveVector.Y, moveVector.Z))
+                        Dim smousepos As ObjLib.Vector = viewPort.DrawingPoint(moveVector.X, moveVector.Y, moveVector.Z)
                         ' A horizontal drag sets the angle at 0.1 per pixel, divided by the view
                         ' scale: 100 pixels at scale 1 gives 10.
                         ANGLE_ = (RibbonSetup.MainForm.CurMouseWinPt.X - startPoint.X) * 0.1 / RibbonSetup.MainForm.activePage.activeViewPort.ScaleFactor.X

@@ -149,5 +149,525 @@ Partial Public Class Form1
         If need > TabTextControl.Width Then TabTextControl.Width = need
     End Sub
 
+    ' ---- The names ObjLib, DxfLib and the plug-ins reach the document by, late-bound (Class1.ActiveDoc1, DialogClass.ActiveDoc1, pdfclass.Document1) ----
+
+    ''' <summary>The drawing's file path.</summary>
+    Public Property FileName As String
+        Get
+            Return ProjeAdi
+        End Get
+        Set(ByVal value As String)
+            ProjeAdi = value
+        End Set
+    End Property
+    ''' <summary>The drawing has unsaved changes.</summary>
+    Public Property Change As Boolean
+        Get
+            Return DegisiklikVar
+        End Get
+        Set(ByVal value As Boolean)
+            DegisiklikVar = value
+        End Set
+    End Property
+    ''' <summary>A project file (.enp) that Save clears before writing; empty when none.</summary>
+    Public ClosedWithoutAsking As String = StringTable.BlankString
+    ''' <summary>The product entries DrawingCommands.ApplyObjectSettings stores.</summary>
+    Public Satis As Object
+
+    ''' <summary>The line types, by number or by name.</summary>
+    Public Function LineType() As CollectionTable
+        Return New CollectionTable(LineTypesCollection)
+    End Function
+    Public Function LineTypes() As CollectionTable
+        Return New CollectionTable(LineTypesCollection)
+    End Function
+    Public Function Cizgiler() As CollectionTable
+        Return New CollectionTable(LineTypesCollection)
+    End Function
+    Public Function GetLineTypeWithId() As CollectionTable
+        Return New CollectionTable(LineTypesCollection)
+    End Function
+
+    ''' <summary>The active page: its layers and its current layer, colour, line type and weight.</summary>
+    Public Function Layers() As SayfaStructure
+        Return activePage
+    End Function
+    Public Function Layers1() As SayfaStructure
+        Return activePage
+    End Function
+    Public Function ModelSpace() As SayfaStructure
+        Return activePage
+    End Function
+    Public Function ActiveView() As SayfaStructure
+        Return activePage
+    End Function
+    ''' <summary>The document keeps its own layers (LayerManager.Layers).</summary>
+    Public Function LayerManager() As Form1
+        Return Me
+    End Function
+
+    ''' <summary>The dimension styles (DimentionStyles) with the lookups the dimension entities call.</summary>
+    Public Function DimensionStyles() As NamedTable(Of DimensionStyle)
+        Return New NamedTable(Of DimensionStyle)(DimentionStyles)
+    End Function
+    Public Function DimStyles() As NamedTable(Of DimensionStyle)
+        Return New NamedTable(Of DimensionStyle)(DimentionStyles)
+    End Function
+    Public Function DimensionStyleTable() As NamedTable(Of DimensionStyle)
+        Return New NamedTable(Of DimensionStyle)(DimentionStyles)
+    End Function
+    ''' <summary>The text styles as a keyed collection (DXF reader).</summary>
+    Public Function CollectionTextStyles() As NamedTable(Of TextStylesInfo)
+        Return New NamedTable(Of TextStylesInfo)(TextStyles)
+    End Function
+    ''' <summary>The last id given to a dimension style (ID, the counter the DXF reader also raises).</summary>
+    Public Property NumberOfDimStyles As Integer
+        Get
+            Return ID
+        End Get
+        Set(ByVal value As Integer)
+            ID = value
+        End Set
+    End Property
+
+    ''' <summary>The block definitions by name.</summary>
+    Public Function BlockTable() As Collection
+        Return BlokCollection
+    End Function
+    Public Function Blocks() As Collection
+        Return BlokCollection
+    End Function
+    Public Function GetBlock() As Collection
+        Return BlokCollection
+    End Function
+    ''' <summary>The attribute definitions by name.</summary>
+    Public Function Attributes() As CollectionTable
+        Return New CollectionTable(AttributeCollection)
+    End Function
+    Public Function GetAttribute() As Collection
+        Return AttributeCollection
+    End Function
+    Public Function GetAtt() As Collection
+        Return AttributeCollection
+    End Function
+    ''' <summary>The multiline styles by name.</summary>
+    Public Function MultilineStyles() As Collection
+        Return multilineCollection
+    End Function
+    ''' <summary>Counter of layer GL ids.</summary>
+    Public Property GlIDCounter As Integer
+        Get
+            Return LG_Layercount
+        End Get
+        Set(ByVal value As Integer)
+            LG_Layercount = value
+        End Set
+    End Property
+
+    ''' <summary>The current text style's name.</summary>
+    Public Property ActiveTextStyleName As String
+        Get
+            Return CurrentTextStyle
+        End Get
+        Set(ByVal value As String)
+            CurrentTextStyle = value
+        End Set
+    End Property
+    ''' <summary>A text style by number (1 is the first) or by name.</summary>
+    Public Function GetTextStyle(ByVal key As Object) As TextStylesInfo
+        If TypeOf key Is String Then Return TextStyles(CStr(key))
+        Return TextStyles.Values.ElementAt(CInt(key) - 1)
+    End Function
+    ''' <summary>Text typed on the command line; a trailing Enter (Chr(13)) ends it.</summary>
+    Public Sub SendCommandSzkc(ByVal text As String)
+        KomutaGonder(text.TrimEnd(ChrW(13)))
+    End Sub
+
+    ''' <summary>The current line type scale new entities take.</summary>
+    Public Function CizgiOlcegi() As Double
+        Return activePage.ActiveLineTypeScale
+    End Function
+    ''' <summary>A point just inside the end of the last polyline arc: the direction the next segment continues from.</summary>
+    Public Property Entitydic As Vector
+        Get
+            Return PolyLineSonSegment
+        End Get
+        Set(ByVal value As Vector)
+            PolyLineSonSegment = value
+        End Set
+    End Property
+    ''' <summary>How points are drawn (a PointType, DXF PDMODE) and their size (PDSIZE).</summary>
+    Public Property PointDisplayMode As Integer
+        Get
+            Return PointStyle
+        End Get
+        Set(ByVal value As Integer)
+            PointStyle = value
+        End Set
+    End Property
+    Public Property ModelUnitScale As Double
+        Get
+            Return PointSize
+        End Get
+        Set(ByVal value As Double)
+            PointSize = value
+        End Set
+    End Property
+    ''' <summary>Object or face selection (Ribbon3Dtool).</summary>
+    Public Property Selecttype As secimTip
+        Get
+            Return SELECTION_MODE
+        End Get
+        Set(ByVal value As secimTip)
+            SELECTION_MODE = value
+        End Set
+    End Property
+    ''' <summary>How solids are drawn; ObjeYeni switches it while it draws a textured mesh.</summary>
+    Public RenderMode As RenderModes
+    ''' <summary>Number of solids created.</summary>
+    Public EntityCount As Integer
+    ''' <summary>A solid read from an OBJ file is drawn with phong fill.</summary>
+    Public Fillphong As Boolean
+    ''' <summary>New solids get no display list of their own (ID 0) while this is set.</summary>
+    Public bitbmp As Boolean
+    ''' <summary>Image borders also draw their corners as points.</summary>
+    Public fillarea As Boolean
+    ''' <summary>The drawing window the PDF export culls entities against.</summary>
+    Public Extents1 As RectangleF
+    ''' <summary>No external-reference layout is active in this document (the physics dialog then uses the page's layers).</summary>
+    Public ActiveLayoutXref As Object
+    ''' <summary>The solids (ObjeYeni) of the active page.</summary>
+    Public Function ObjDoc11() As List(Of ObjeYeni)
+        Return activePage.objects.OfType(Of ObjeYeni).ToList()
+    End Function
+
+    ''' <summary>Printing forces every colour to black (printPage's forceBlack).</summary>
+    Public Function MonochromePrint() As Boolean
+        Return MyforceBlack
+    End Function
+    Public Function BlackWhite() As Boolean
+        Return MyforceBlack
+    End Function
+    Public Function PaperSpace() As Boolean
+        Return MyforceBlack
+    End Function
+    Public Function workdraft() As Boolean
+        Return MyforceBlack
+    End Function
+    Public Function aBw() As Boolean
+        Return MyforceBlack
+    End Function
+    Public Function getwhiteasblack() As Boolean
+        Return MyforceBlack
+    End Function
+    Public Function AllBlack() As Boolean
+        Return MyforceBlack
+    End Function
+    ''' <summary>Line weights are shown (the LWT toggle).</summary>
+    Public Function LineweightOnOff() As Boolean
+        Return ShowLineWeight
+    End Function
+    Public Function UseLWeightt() As Boolean
+        Return ShowLineWeight
+    End Function
+    ''' <summary>The offset the native writer adds to the coordinates of entities outside blocks.</summary>
+    Public Function AAL() As Vector
+        Return kaydirvec
+    End Function
+    Public Function MyMatrix() As Vector
+        Return kaydirvec
+    End Function
+
+    ''' <summary>The hatch panel's pattern, angle and scale are the document's current ones; Os is an image hatch.</summary>
+    Public Property [On] As String
+        Get
+            Return Default_HatchPattern
+        End Get
+        Set(ByVal value As String)
+            Default_HatchPattern = value
+        End Set
+    End Property
+    Public Property Op As Double
+        Get
+            Return Default_HatchAngle
+        End Get
+        Set(ByVal value As Double)
+            Default_HatchAngle = value
+        End Set
+    End Property
+    Public Property UW As Double
+        Get
+            Return Default_HatchScale
+        End Get
+        Set(ByVal value As Double)
+            Default_HatchScale = value
+        End Set
+    End Property
+    Public Property Os As Boolean
+        Get
+            Return HatchImage
+        End Get
+        Set(ByVal value As Boolean)
+            HatchImage = value
+        End Set
+    End Property
+    ''' <summary>Closing the hatch panel ends the hatch command (EX = 0).</summary>
+    Public Property EX As Integer
+        Get
+            Return DrawingMode
+        End Get
+        Set(ByVal value As Integer)
+            DrawingMode = value
+        End Set
+    End Property
+    ''' <summary>The hatch panel's buttons: Ok picks the area, Or applies the panel to the selected hatch, Pt creates the hatch.</summary>
+    Public Sub El(ByVal code As String)
+        Select Case code
+            Case "Ok" : KomutaGonder(StringTable.GetString205)
+            Case "Or" : KomutaGonder(StringTable.GetString211)
+            Case "Pt" : KomutaGonder(StringTable.GetString210)
+        End Select
+    End Sub
+    ''' <summary>The steps that show the draft hatch again after its pattern, angle or scale changed.</summary>
+    Public Sub AF()
+        HatchTaslakList()
+    End Sub
+    Public Sub Dp(ByVal PanVar As Integer)
+        CizimListUpdate(PanVar)
+    End Sub
+    Public Sub EE()
+        glControlPaint()
+    End Sub
+    Public Sub CO()
+        savebackgroundimage()
+    End Sub
+    ''' <summary>Repaints the view.</summary>
+    Public Sub render()
+        glControlPaint()
+    End Sub
+    ''' <summary>Rebuilds the drawing lists and repaints after a native file was read.</summary>
+    Public Sub DrawArea()
+        CizimListUpdate(0)
+        glControlPaint()
+    End Sub
+    ''' <summary>Sets up the page's view (NewDocAfterOpen).</summary>
+    Public Sub SetTransform(ByVal page As SayfaStructure)
+        createViewPort(page)
+    End Sub
+    ' The DXF reader and writer (002 DxfMain, DxfSave2007) reach the document by these names.
+    Public Function Ltypes() As CollectionTable
+        Return New CollectionTable(LineTypesCollection)
+    End Function
+    Public Function cmbLineType() As CollectionTable
+        Return New CollectionTable(LineTypesCollection)
+    End Function
+    Public Function linetypeTablesi() As Collection
+        Return LineTypesCollection
+    End Function
+    ''' <summary>Id of the line type the reader makes current.</summary>
+    Public CurrentLtypeId As Integer
+    Public Function cmbBlock() As CollectionTable
+        Return New CollectionTable(BlokCollection)
+    End Function
+    Public Function cmbAttribute() As Collection
+        Return AttributeCollection
+    End Function
+    Public Function mDxflib() As CollectionTable
+        Return New CollectionTable(AttributeCollection)
+    End Function
+    ''' <summary>The document's tables (Tables.cmbLayer: the layers of the active page by name).</summary>
+    Public Function Tables() As Form1
+        Return Me
+    End Function
+    Public Function cmbLayer() As NamedTable(Of Layers)
+        Return New NamedTable(Of Layers)(activePage.LayerCollection)
+    End Function
+    Public Function [get]() As SayfaStructure
+        Return activePage
+    End Function
+    Public Function GWBDIMSTYLETablosunuGetir() As NamedTable(Of DimensionStyle)
+        Return New NamedTable(Of DimensionStyle)(DimentionStyles)
+    End Function
+    Public Function fontParentlari() As IEnumerable(Of TextStylesInfo)
+        Return TextStyles.Values
+    End Function
+    Public Property MLineStyles As Collection
+        Get
+            Return multilineCollection
+        End Get
+        Set(ByVal value As Collection)
+            multilineCollection = value
+        End Set
+    End Property
+    ''' <summary>The header variables read from a DXF file.</summary>
+    Public Property DetectedHeader As MyHeaderVariables
+        Get
+            Return DrawingVariable
+        End Get
+        Set(ByVal value As MyHeaderVariables)
+            DrawingVariable = value
+        End Set
+    End Property
+    ''' <summary>Grouped entities are picked as a group (ApplyDrawingDefaults turns it off).</summary>
+    Public AutoGroups As Boolean
+    Public Property Drawing_Properties As DrawingProperties
+        Get
+            Return DrawingProperties
+        End Get
+        Set(ByVal value As DrawingProperties)
+            DrawingProperties = value
+        End Set
+    End Property
+    Public Property ProjectProperties As DrawingProperties
+        Get
+            Return DrawingProperties
+        End Get
+        Set(ByVal value As DrawingProperties)
+            DrawingProperties = value
+        End Set
+    End Property
+    ''' <summary>The offset the DXF writer adds to coordinates (the same shift as the native writer's).</summary>
+    Public Function getEcsPos() As Vector
+        Return kaydirvec
+    End Function
+    Public Function OffsetUCS() As Vector
+        Return kaydirvec
+    End Function
+
+    ' The planning file import (MainForm.OnOpenFilesClick) reaches these.
+    Public Sub DocumentToScreen(ByVal rebuild As Boolean)
+        glControlPaint()
+    End Sub
+    Public Sub DocumentReload()
+        CizimListUpdate(0)
+    End Sub
+    Public Sub ZoomExtends()
+        ZoomHelper.ZoomToLayer(StringTable.GetAllLayersKey())
+    End Sub
+    ''' <summary>The layers by name that NewDocAfterOpen starts empty.</summary>
+    Public cmdOBJ As Dictionary(Of String, Layers)
+    Public Function Commands() As Form1
+        Return Me
+    End Function
+
+End Class
+
+''' <summary>A table of the document kept in a Collection keyed by name (line types, blocks, attribute definitions) with the
+''' lookups ObjLib and DxfLib call on it: by number or name, a name test, and Add with the item first.</summary>
+Public Class CollectionTable
+    Implements IEnumerable
+    Private ReadOnly col As Collection
+    Public Sub New(ByVal items As Collection)
+        col = items
+    End Sub
+    Default Public ReadOnly Property Item(ByVal key As Object) As Object
+        Get
+            Return col(key)
+        End Get
+    End Property
+    Public Function Contains(ByVal name As String) As Boolean
+        Return col.Contains(name)
+    End Function
+    Public Sub Add(ByVal value As Object, ByVal name As String)
+        col.Add(value, name)
+    End Sub
+    Public ReadOnly Property Count As Integer
+        Get
+            Return col.Count
+        End Get
+    End Property
+    Public Sub Clear()
+        col.Clear()
+    End Sub
+    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Return col.GetEnumerator()
+    End Function
+    ' The other names callers use for the same lookups.
+    Public Function GetLayerWithName(ByVal name As String) As Object
+        Return Item(name)
+    End Function
+    Public Function find1(ByVal name As String) As Object
+        Return Item(name)
+    End Function
+    Public Function GetByName(ByVal name As String) As Object
+        Return Item(name)
+    End Function
+    Public Function ContainsKey(ByVal name As String) As Boolean
+        Return Contains(name)
+    End Function
+    Public Function exists(ByVal name As String) As Boolean
+        Return Contains(name)
+    End Function
+    Public Function CheckName(ByVal name As String) As Boolean
+        Return Contains(name)
+    End Function
+    Public Sub AddToUsableList(ByVal value As Object, ByVal name As String)
+        Add(value, name)
+    End Sub
+End Class
+
+''' <summary>A table of the document (dimension or text styles, a Dictionary keyed by name) with the lookups ObjLib and DxfLib call:
+''' names match regardless of case, as in a Collection; Add takes the item first; For Each gives the items.</summary>
+Public Class NamedTable(Of T)
+    Implements IEnumerable
+    Private ReadOnly d As Dictionary(Of String, T)
+    Public Sub New(ByVal dict As Dictionary(Of String, T))
+        d = dict
+    End Sub
+    Private Function Key(ByVal name As String) As String
+        If d.ContainsKey(name) Then Return name
+        For Each k As String In d.Keys
+            If String.Equals(k, name, StringComparison.OrdinalIgnoreCase) Then Return k
+        Next
+        Return name
+    End Function
+    Public Function Exists(ByVal name As String) As Boolean
+        Return d.ContainsKey(Key(name))
+    End Function
+    Default Public ReadOnly Property Item(ByVal name As String) As T
+        Get
+            Return d(Key(name))
+        End Get
+    End Property
+    Public Sub Add(ByVal value As T, ByVal name As String)
+        d.Add(name, value)
+    End Sub
+    Public ReadOnly Property Count As Integer
+        Get
+            Return d.Count
+        End Get
+    End Property
+    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Return d.Values.GetEnumerator()
+    End Function
+    Public Sub DeleteStyle(ByVal name As String)
+        d.Remove(Key(name))
+    End Sub
+    ''' <summary>Empties the table before a file's styles are added (SaveFileClass1.open_dimstyles).</summary>
+    Public Sub SetuptheDimStyles()
+        d.Clear()
+    End Sub
+    ' The other names callers use for the same lookups.
+    Public Function Contains(ByVal name As String) As Boolean
+        Return Exists(name)
+    End Function
+    Public Function ContainsKey(ByVal name As String) As Boolean
+        Return Exists(name)
+    End Function
+    Public Function Haskey(ByVal name As String) As Boolean
+        Return Exists(name)
+    End Function
+    Public Function Exist(ByVal name As String) As Boolean
+        Return Exists(name)
+    End Function
+    Public Function GetStyle(ByVal name As String) As T
+        Return Item(name)
+    End Function
+    Public Function getDimStyle(ByVal name As String) As T
+        Return Item(name)
+    End Function
+    Public Function Find(ByVal name As String) As T
+        Return Item(name)
+    End Function
 End Class
 End Namespace

@@ -450,9 +450,9 @@ Partial Public Class MainForm
     Friend WithEvents STOPWATCH As New System.Windows.Forms.Timer
 
     ''' <summary>The layer list popup's control that closes the colour picker popup when it loses focus.</summary>
-    Private ReadOnly Property custoncolorpanel1 As CustomPanelControl
+    Private ReadOnly Property custoncolorpanel1 As ObjLib.CustomPanelControl
         Get
-            Return New CustomPanelControl(custoncolorform)
+            Return New ObjLib.CustomPanelControl(custoncolorform)
         End Get
     End Property
 

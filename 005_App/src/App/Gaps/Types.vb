@@ -136,23 +136,6 @@ Namespace Global.ObjLib
         Public YakinSegment As Integer
     End Class
 
-    ''' <summary>One undo/redo record.</summary>
-    Public Class EventItem
-        Public No As Integer
-        Public index As Integer
-        Public EventType As UndoRedoEvent
-        Public ObjeType As Integer
-        Public ObjeLayer As String
-        Public ObjeID As Object
-        Public GripNo As Integer
-        Public DegisenObje As Object
-        Public DegisenObje2 As Object
-        Public Angle As Double
-        Public Angle2 As Double
-        Public RefPt As Vector
-        Public RefPt2 As Vector
-    End Class
-
     ''' <summary>What the property palette shows when nothing is selected: the view's centre, size and scale.</summary>
     Public Class NoSelectionClass
         Public Property CenterX As Double
