@@ -86,7 +86,7 @@ Namespace Global.CadTools
         Public Shared ReadOnly Property [Bu_2] As String = "DimStyles"
         Public Shared ReadOnly Property [BV] As String = "id"
         Public Shared ReadOnly Property [Bv_2] As String = "DimStyles"
-        Public Shared ReadOnly Property [Bw] As String = "ClosedFilled"
+        Public Shared ReadOnly Property [Bw] As String = "_ClosedFilled"
         Public Shared ReadOnly Property [BW_2] As String = "Add"
         Public Shared ReadOnly Property [bX] As String = "1.0"
         Public Shared ReadOnly Property [BX_2] As String = ".shx"

@@ -128,7 +128,7 @@ Namespace Global.ada
         Public Shared ReadOnly Property [He_2] As String = "Light gray"
         Public Shared ReadOnly Property [hE_3] As String = "$TDUPDATE"
         Public Shared ReadOnly Property [he_4] As String = "$TDUUPDATE"
-        Public Shared ReadOnly Property [HF] As String = "ClosedFilled"
+        Public Shared ReadOnly Property [HF] As String = "_ClosedFilled"
         Public Shared ReadOnly Property [Hf_2] As String = "ClosedBlank"
         Public Shared ReadOnly Property [hF_3] As String = "$TDINDWG"
         Public Shared ReadOnly Property [hf_4] As String = "TABLE"

@@ -2,7 +2,7 @@
 Public Class MultilineStructure
     Public Name As String
     Public id As Integer
-    Public handle As IntPtr
+    Public handle As String
     Public Scale As Double
     Public Justification As Integer
     Public Caps_Line_Start, Caps_Line_End, Caps_Arc_Start, Caps_Arc_End, DisplayJoints As Boolean
