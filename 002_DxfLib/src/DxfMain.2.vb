@@ -16,6 +16,7 @@ Partial Public Class DxfMain
     Public Sub ReadLineType()
         ' The explicit line type's description holds the scale applied to each plain dash length.
         Dim scale As Double = ParseDouble(Database.GetByName(CadEnums.defLt.Explicit).Description) 'with getting lineType scale value
+        If scale = 0 Then scale = 1.0
         Dim obj As New CizgiTipi
         readRecord()
         ' The group code that reaches this value carries the line type name.
@@ -50,7 +51,7 @@ Partial Public Class DxfMain
         ' A record without a name adds nothing.
         If obj.name Is Nothing Then Exit Sub
         ' Only the first definition of a name is kept; later duplicates are dropped.
-        If Database.GetByName(obj.name) = False Then
+        If Database.GetByName(obj.name) Is Nothing Then
             obj.Lenght = 0
             ' An unset scale of 0 becomes 1.0.
             If obj.LineTypeScale = Nothing Then obj.LineTypeScale = 1.0
@@ -113,7 +114,7 @@ Partial Public Class DxfMain
         Loop
 
         'add layer to table
-        If Database.GetByName(CurrentLayer.Name) = False Then
+        If Database.GetByName(CurrentLayer.Name) Is Nothing Then
             'get layer's line type pattern
             If CurrentLayer.LineType Is Nothing Then CurrentLayer.LineType = Database.GetByName("Continuous")
             Database.id += 1
@@ -198,7 +199,7 @@ Partial Public Class DxfMain
         'do until entities section end
         Do Until _currentValue = CadEnums.Dxf.EndSec
             ReadEntity(False)
-            EntityObject.Handle = EntityHandle
+            EntityObject.Value = EntityHandle
             EntityCount += 1
         Loop
     End Sub

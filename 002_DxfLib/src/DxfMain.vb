@@ -75,7 +75,7 @@ Partial Public Class DxfMain
                 EntityObject.Maximum = _lineCount + 2
                 EntityObject.Value = 0
                 EntityObject.Step = _lineCount / 10
-                EntityObject.ProgressBarStyle = System.Windows.Forms.ProgressBarStyle.Continuous
+                EntityObject.Style = System.Windows.Forms.ProgressBarStyle.Continuous
 
                 EntityHandle = 0
                 ' True lets a byte order mark override the UTF8 default.

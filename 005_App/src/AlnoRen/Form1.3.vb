@@ -383,7 +383,7 @@ Partial Public Class Form1
         myBrush = New Bitmap(1, 1)
         Dim hicon As System.IntPtr
         hicon = myBrush.GetHicon()
-        Blankcursor = New Cursor(hicon)
+        Blankcursor = IconCursor.FromHicon(hicon)
         ' This nudges the zoom away from its starting value. If it started at 0, later divisions
         ' by ScaleFactor.X stay finite.
         activePage.activeViewPort.ScaleFactor.X += 0.001

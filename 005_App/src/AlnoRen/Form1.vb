@@ -71,11 +71,11 @@ Partial Public Class Form1
     ''' The icon handle is kept in its own field next to the cursor built from it.
     ''' </summary>
     Private _handCursorHandle As IntPtr = ImageResources.GetBitmap41().GetHicon()
-    Public handcursor As Cursor = New Cursor(_handCursorHandle)
+    Public handcursor As Cursor = IconCursor.FromHicon(_handCursorHandle)
     Private _zoomOutCursorHandle As IntPtr = ImageResources.GetBitmap121().GetHicon()
-    Public zoomoutcursor As Cursor = New Cursor(_zoomOutCursorHandle)
+    Public zoomoutcursor As Cursor = IconCursor.FromHicon(_zoomOutCursorHandle)
     Private _zoomInCursorHandle As IntPtr = ImageResources.GetBitmap120().GetHicon()
-    Public zoomincursor As Cursor = New Cursor(_zoomInCursorHandle)
+    Public zoomincursor As Cursor = IconCursor.FromHicon(_zoomInCursorHandle)
     Public Blankcursor As Cursor = Nothing
     Public KomutCollection As New Collection
     Public LastAxis As Vector

@@ -360,6 +360,7 @@ Partial Class MainForm
             Dim negafform As Form1 = MdiChild
             MdiChild.Width = Me.dockPanel.DocumentWindowBounds.Width - 5
             MdiChild.Height = Me.dockPanel.DocumentWindowBounds.Height - 5
+            MdiChild.Parent.BringToFront()
         Next
         If Not RibbonSetup.MainForm Is Nothing Then
             Dim EPGS As Integer = RibbonSetup.MainForm.epsg_code

@@ -585,6 +585,7 @@ Partial Public Class MainForm
                 ' would throw.
                 GeometryHelpers.GlobalSettingsCollection.Add(GeometryHelpers.ActiveGlobalSettings, GeometryHelpers.ActiveGlobalSettings.Name, Nothing, Nothing)
             End If
+            RibbonSetup.GlobalSettings = GeometryHelpers.ActiveGlobalSettings
             ' Automatic saving starts only when the active profile's value is nonzero.
             If GeometryHelpers.ActiveGlobalSettings.File_Safety_AutomaticSave <> 0 Then
                 GeometryHelpers.SaveFileStart(GeometryHelpers.ActiveGlobalSettings)

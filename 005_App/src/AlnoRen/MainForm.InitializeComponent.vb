@@ -751,6 +751,7 @@ Partial Public Class MainForm
         '
         'MainForm
         '
+        Me.CreateHandle()
         Me.AutoScaleDimensions = New SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = AutoScaleMode.Font
         Me.ClientSize = New Size(960, 700)

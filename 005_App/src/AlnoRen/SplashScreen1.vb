@@ -43,6 +43,7 @@ Public Class SplashScreen1
             My.Forms.MainWindow.Show()
             LoadTimer.Enabled = False
             Me.Hide()
+            If My.Forms.MainWindow.MdiChildren.Length = 0 Then App.DrawingCommands2.CreateNewDrawing(App.Resources.StringTable.GetDefaultDrawingName())
         Else
 
             Me.Close()
@@ -76,7 +77,7 @@ Public Class SplashScreen1
                 LabelProductName.Text = "Product Version: "
         End Select
 
-        If SetDllDirectory(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), If(IntPtr.Size = 8, "OpenAL\Win64", "OpenAL\Win32"))) = False Then
+        If Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso SetDllDirectory(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), If(IntPtr.Size = 8, "OpenAL\Win64", "OpenAL\Win32"))) = False Then
             Throw New ComponentModel.Win32Exception
         End If
 
@@ -84,13 +85,13 @@ Public Class SplashScreen1
         LabelCopyright.Text = My.Application.Info.Copyright.ToString
 
         Me.Icon = App.ImageResources.GetIcon33()
-        Dim langstr As String = GetSetting("AlnoRen PC", "Settings", "Language", "English")
+        Dim langstr As String = GetSetting("AlnoRen PC", "Settings", "Language", "en-US")
 
         If langstr = "" Then
             If System.Globalization.CultureInfo.CurrentCulture.ThreeLetterISOLanguageName = "ENU" Then
-                langstr = "English"
+                langstr = "en-US"
             Else
-                langstr = "German"
+                langstr = "de-DE"
 
             End If
         End If

@@ -27,7 +27,7 @@ Partial Module CadCommandHelper
                 CopySelectedEntityText() : Return 1
             Case StringTable.GetString150, StringTable.GetString151, StringTable.GetString152, StringTable.GetString153, StringTable.GetString154, StringTable.GetString155
                 ' PendingState is cleared only after the point command has been started.
-                PolylineCommandModule.RunEntityCommand(ObjLib.EntityType.Point, w, 0) : RibbonSetup.PendingState = Nothing : Return 1
+                PolylineCommandModule.RunEntityCommand(ObjLib.EntityType.Polyline, w, 0) : RibbonSetup.PendingState = Nothing : Return 1
             Case StringTable.GetString156, StringTable.GetString156, StringTable.GetString157
                 PolylineCommandModule.RunEntityCommand(ObjLib.EntityType.Circle, w, 0) : RubberBandPreview.PolylinePreview._Filled = False : RubberBandPreview.PolylinePreview._Closed = False : Return 1
             Case StringTable.GetString158, StringTable.GetString159

@@ -10,7 +10,7 @@ Namespace App
 
         Sub DrawSnapPreview(xhair As Point, ByVal outpt As Vector)
 
-            If (ActiveDrawing.OSNAP Or ActiveDrawing.OSNAP_GECICI) Then
+            If (ActiveDrawing.OSNAP Or ActiveDrawing.OSNAP_GECICI) AndAlso BlockInsertTool.blok1 IsNot Nothing Then
 
                 Dim allsnapmodes As Integer
 

@@ -466,6 +466,26 @@ Partial Public Class Form1
     End Function
     ''' <summary>Id of the line type the reader makes current.</summary>
     Public CurrentLtypeId As Integer
+    ''' <summary>A line type, else a layer of the active page, by name; Nothing when there is none (DXF reader).</summary>
+    Public Function GetByName(ByVal name As String) As Object
+        If LineTypesCollection.Contains(name) Then Return LineTypesCollection(name)
+        If activePage.LayerCollection.ContainsKey(name) Then Return activePage.LayerCollection(name)
+        Return Nothing
+    End Function
+    ''' <summary>Adds a line type or a layer read from a file (DXF reader).</summary>
+    Public Sub Add(ByVal item As Object, ByVal name As String)
+        If TypeOf item Is Layers Then
+            activePage.LayerCollection.Add(name, CType(item, Layers))
+        Else
+            LineTypesCollection.Add(item, name)
+        End If
+    End Sub
+    ''' <summary>Closes the other drawing windows that are still untitled (ProjeAdi = name) and unchanged: the file read takes their place.</summary>
+    Public Sub CloseUntitledProject(ByVal name As String)
+        For Each d As Form1 In My.Forms.MainForm.MdiChildren.OfType(Of Form1)().Where(Function(f) f IsNot Me AndAlso f.ProjeAdi = name AndAlso Not f.DegisiklikVar).ToList()
+            d.Close()
+        Next
+    End Sub
     Public Function cmbBlock() As CollectionTable
         Return New CollectionTable(BlokCollection)
     End Function
@@ -603,6 +623,10 @@ Public Class CollectionTable
     End Function
     Public Sub AddToUsableList(ByVal value As Object, ByVal name As String)
         Add(value, name)
+    End Sub
+    ''' <summary>Empties the table before a file's entries are added (DXF reader: the line types, which it then fills with its defaults and the file's).</summary>
+    Public Sub AddLayer()
+        col.Clear()
     End Sub
 End Class
 

@@ -221,7 +221,7 @@ Partial Public Class MainForm
         Return ComboBoxLanguage
     End Function
     Friend Function GetMainMenuStrip() As System.Windows.Forms.MenuStrip
-        Return MainMenuStrip
+        Return MenuStrip2
     End Function
     Friend Function GetMenuItem37() As System.Windows.Forms.ToolStripMenuItem
         Return contexPolarMenu90
@@ -453,6 +453,23 @@ Partial Public Class MainForm
     Private ReadOnly Property custoncolorpanel1 As ObjLib.CustomPanelControl
         Get
             Return New ObjLib.CustomPanelControl(custoncolorform)
+        End Get
+    End Property
+
+    ''' <summary>The hatch pattern previews (HatcPreview adds one per pattern name; the hatch tab lists them) and the picture hatches, reached late-bound from ObjLib.</summary>
+    Public ReadOnly Property Hatchos As System.Windows.Forms.ImageList
+        Get
+            Return ImageList1
+        End Get
+    End Property
+    Public ReadOnly Property Har00001 As System.Windows.Forms.ImageList
+        Get
+            Return ImageList1
+        End Get
+    End Property
+    Public ReadOnly Property Har00002 As System.Windows.Forms.ImageList
+        Get
+            Return imageList2
         End Get
     End Property
 
