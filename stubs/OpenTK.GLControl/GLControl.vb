@@ -15,6 +15,7 @@ Public Class GLControl
     Private Declare Sub glXDestroyContext Lib "libGL.so.1" (dpy As IntPtr, ctx As IntPtr)
     Private Declare Function glXGetCurrentContext Lib "libGL.so.1" () As IntPtr
     Private Declare Function glXGetCurrentDrawable Lib "libGL.so.1" () As IntPtr
+    Private Declare Sub glReadPixels Lib "libGL.so.1" (x As Integer, y As Integer, width As Integer, height As Integer, format As Integer, type As Integer, pixels As Byte())
     Private Declare Function glXGetProcAddressARB Lib "libGL.so.1" (name As String) As IntPtr
     Private Declare Function XCreateColormap Lib "libX11.so.6" (dpy As IntPtr, w As IntPtr, visual As IntPtr, alloc As Integer) As IntPtr
     Private Declare Function XFree Lib "libX11.so.6" (data As IntPtr) As Integer
@@ -23,7 +24,7 @@ Public Class GLControl
     Private Shared ReadOnly Attribs As Integer() = {4, 5, 8, 8, 9, 8, 10, 8, 12, 24, 13, 8, 0}
     Private Shared ReadOnly X11 As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUIX11")
     Private Shared sharedCtx As IntPtr
-    Private display, ctx As IntPtr
+    Private display, ctx, vi As IntPtr
     Private gc As GraphicsContext
 
     Public Sub New()
@@ -46,7 +47,7 @@ Public Class GLControl
     Protected Overrides Sub CreateHandle()
         If DesignMode Then MyBase.CreateHandle() : Return
         display = CType(XField("DisplayHandle").GetValue(Nothing), IntPtr)
-        Dim vi = glXChooseVisual(display, CInt(XField("ScreenNo").GetValue(Nothing)), Attribs)
+        vi = glXChooseVisual(display, CInt(XField("ScreenNo").GetValue(Nothing)), Attribs)
         If vi = IntPtr.Zero Then Throw New NotSupportedException("No GLX visual with RGBA, double buffer, depth 24 and stencil 8.")
         Dim visual = Marshal.ReadIntPtr(vi)
         XField("CustomVisual").SetValue(Nothing, visual)
@@ -56,12 +57,20 @@ Public Class GLControl
         Finally
             XField("CustomVisual").SetValue(Nothing, IntPtr.Zero)
             XField("CustomColormap").SetValue(Nothing, IntPtr.Zero)
+            XFree(vi)
+            vi = IntPtr.Zero
         End Try
-        ctx = glXCreateContext(display, vi, sharedCtx, True)
-        XFree(vi)
-        If sharedCtx = IntPtr.Zero Then sharedCtx = ctx
-        MakeCurrent()
-        gc = New GraphicsContext(New ContextHandle(ctx), Function(f) glXGetProcAddressARB(f), Function() New ContextHandle(glXGetCurrentContext()))
+    End Sub
+
+    ' The context is made as soon as the window exists, as OpenTK's control does: an MDI child is shown (and its Load raised) inside CreateHandle.
+    Protected Overrides Sub OnHandleCreated(e As EventArgs)
+        If vi <> IntPtr.Zero Then
+            ctx = glXCreateContext(display, vi, sharedCtx, True)
+            If sharedCtx = IntPtr.Zero Then sharedCtx = ctx
+            MakeCurrent()
+            gc = New GraphicsContext(New ContextHandle(ctx), Function(f) glXGetProcAddressARB(f), Function() New ContextHandle(glXGetCurrentContext()))
+        End If
+        MyBase.OnHandleCreated(e)
     End Sub
 
     Protected Overrides Sub OnHandleDestroyed(e As EventArgs)
@@ -75,12 +84,14 @@ Public Class GLControl
         MyBase.OnHandleDestroyed(e)
     End Sub
 
-    ' Mesa's software GLX reads the window size again only after a swap; without it the first frame after a resize keeps the old size.
+    ' Mesa's software GLX reads the window size again only after a swap, and clips glReadPixels by the old size until a read or draw
+    ' takes the new one (a read past the new size then runs off the buffer): without both, the first frame or read after a resize uses the old size.
     Protected Overrides Sub OnResize(e As EventArgs)
         If ctx <> IntPtr.Zero Then
             Dim prevCtx = glXGetCurrentContext(), prevDrawable = glXGetCurrentDrawable()
             MakeCurrent()
             glXSwapBuffers(display, Handle)
+            glReadPixels(0, 0, 1, 1, &H1908, &H1401, New Byte(3) {})
             If prevCtx <> ctx Then glXMakeCurrent(display, prevDrawable, prevCtx)
         End If
         MyBase.OnResize(e)
