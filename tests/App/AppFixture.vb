@@ -3,6 +3,9 @@ Imports System.Threading
 Imports System.Runtime.InteropServices
 Imports ObjLib
 
+' One program and one document at a time: ObjLib's Class1.ActiveDoc1 is shared by every test.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The program started by its entry point on a thread of its own (splash screen, then the main window), as
 ''' `mono App.exe` starts it. Every step of a test runs on that thread through <see cref="Run"/>; the App's
@@ -42,17 +45,33 @@ Public Class AppFixture
         If Main IsNot Nothing Then Run(Sub() Application.DoEvents())
     End Sub
 
-    ''' <summary>Runs a step on the program's thread; an exception it throws is thrown here.</summary>
+    ''' <summary>Runs a step on the program's thread; an exception it throws is thrown here. A step that has not
+    ''' returned after half a minute waits on a window it opened (a message box): the window's text is reported and it is
+    ''' closed, so that the program goes on for the other tests.</summary>
     Public Sub Run(ByVal a As Action)
         If Main Is Nothing Then Throw New InvalidOperationException("the main window did not open: " & String.Join(" | ", Errors.Select(Function(e) e.ToString())))
         Dim err As Exception = Nothing
-        Main.Invoke(New MethodInvoker(Sub()
-                                          Try
-                                              a()
-                                          Catch ex As Exception
-                                              err = ex
-                                          End Try
-                                      End Sub))
+        Dim r As IAsyncResult = Main.BeginInvoke(New MethodInvoker(Sub()
+                                                                       Try
+                                                                           a()
+                                                                       Catch ex As Exception
+                                                                           err = ex
+                                                                       End Try
+                                                                   End Sub))
+        If Not r.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30)) Then
+            Dim shown As New List(Of String)
+            Dim c As IAsyncResult = Main.BeginInvoke(New MethodInvoker(
+                Sub()
+                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible).ToList()
+                        Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                        shown.Add(f.Text & ": " & If(t Is Nothing, f.Name, CStr(t.GetValue(f))))
+                        f.Close()
+                    Next
+                End Sub))
+            c.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(10))
+            r.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30))
+            Throw New TimeoutException("the step did not return; windows it waited on: " & String.Join(" | ", shown))
+        End If
         If err IsNot Nothing Then Throw New Exception(err.Message, err)
     End Sub
 
@@ -100,6 +119,12 @@ Public Class AppFixture
     ''' <summary>Enter (or a right click) during a command: MainForm.Menuentergirisi.</summary>
     Public Sub Enter()
         Run(Sub() Main.Menuentergirisi())
+    End Sub
+
+    ''' <summary>Esc pressed in the drawing (the canvas key handler): ends a command, and with none running clears the
+    ''' editor's state (selection, tracking points).</summary>
+    Public Sub Esc()
+        Run(Sub() CallApp("App.CanvasEventHandlers", "OnKeyDown", Doc.ActiveGlControl, New KeyEventArgs(Keys.Escape)))
     End Sub
 
     ''' <summary>The window pixel of a drawing point, from the inverse of CanvasDrawing.PickWorldPoint.</summary>
