@@ -6,6 +6,26 @@ Imports Tao.OpenGl
 ''' scale): the Layer property and the dashed-line drawing every entity uses.
 ''' </summary>
 Partial Public MustInherit Class Entity
+    ''' <summary>The type number (Type, also as EK), the identity (the display list ID) and, as eYapi, 1 for a cutting edge (a
+    ''' selected entity) that the trim code asks late-bound.</summary>
+    Public Function enttype() As Integer
+        Return Type
+    End Function
+    Public Function EK() As Integer
+        Return Type
+    End Function
+    <Browsable(False)>
+    Public ReadOnly Property eid As Integer
+        Get
+            Return ID
+        End Get
+    End Property
+    <Browsable(False)>
+    Public ReadOnly Property eYapi As Integer
+        Get
+            Return If(Selected, 1, 0)
+        End Get
+    End Property
     ''' <summary>
     ''' Name of the entity's layer. Setting it looks the layer up in the active page and moves the
     ''' entity's handle from the old layer's list to the new one.

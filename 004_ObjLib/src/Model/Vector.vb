@@ -22,6 +22,20 @@ Public Structure Vector
         Return norm2()
     End Function
 
+    ''' <summary>X, Y, Z and the length under the names the trim and grip code reaches them by late binding.</summary>
+    Public Function Ih() As Double
+        Return X
+    End Function
+    Public Function HO() As Double
+        Return Y
+    End Function
+    Public Function II() As Double
+        Return Z
+    End Function
+    Public Function EK() As Double
+        Return norm2()
+    End Function
+
     ''' <summary>Unit vector in the same direction; a zero vector stays zero.</summary>
     Public Function norm() As Vector
         Dim l As Double = norm2()

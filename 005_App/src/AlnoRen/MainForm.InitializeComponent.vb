@@ -751,6 +751,7 @@ Partial Public Class MainForm
         '
         'MainForm
         '
+        ' The window first: Mono never moves a child whose window was made before its parent's into it (ArrangeControls and the DockPanel layout make some below).
         Me.CreateHandle()
         Me.AutoScaleDimensions = New SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = AutoScaleMode.Font

@@ -160,7 +160,7 @@ Partial Module EntityCommands
 
                 ' The inverse of the colour coding: id = R + G·256 + B·65536 − 1000000. Ids at or
                 ' below 0 are not objects, except that 0 marks the polyline.
-                renk = Palette(i) + (Palette(i + 1) << 8) + (Palette(i + 2) << 16) - 1000000
+                renk = CInt(Palette(i)) + (CInt(Palette(i + 1)) << 8) + (CInt(Palette(i + 2)) << 16) - 1000000
 
                 If renk = 0 Then
                     mtsok = True
@@ -383,7 +383,7 @@ devam14:
         Gl.glReadPixels(w - y / 2, PickViewport(3) - x - z / 2, y, z, Gl.GL_RGB, Gl.GL_UNSIGNED_BYTE, veri)
         For i As Integer = 0 To y * z * bytes * 3 - 3 Step 3
             If Not (veri(i) = renk2.X And veri(i + 1) = renk2.Y And veri(i + 2) = renk2.Z) Then
-                renk = veri(i) + (veri(i + 1) << 8) + (veri(i + 2) << 16) - 1000000
+                renk = CInt(veri(i)) + (CInt(veri(i + 1)) << 8) + (CInt(veri(i + 2)) << 16) - 1000000
                 If renk > 0 Then
                     If aa.Contains(renk) = False Then
                         aa.Add(renk)

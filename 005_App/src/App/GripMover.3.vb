@@ -31,7 +31,7 @@ Partial Module GripMover
             Dim delY As Double = (RibbonSetup.MainForm.newMousePt.Y - GpBasePt.Y) ' ilk sürüklemeye göre farktalk.
             Dim delz As Double = (RibbonSetup.MainForm.newMousePt.Z - GpBasePt.Z) ' ilk sürüklemeye göre farktalk.
 
-            Select Case CType(AktifNesne, Object).Entitytype
+            Select Case CType(AktifNesne, Object).Type
                 Case 1
                     Dim lineObj As ObjLib.Line = CType(AktifNesne, ObjLib.Line)
                     Dim linepstpt As Vector = lineObj.StartPt
@@ -215,7 +215,7 @@ Partial Module GripMover
             Dim deltaY As Double = eSonrakinokta.Y - ebasinokta.Y ' ilk sürüklemeye göre farktalk.
             Dim deltaz As Double = eSonrakinokta.Z - ebasinokta.Z ' ilk sürüklemeye göre farktalk.
 
-            Select Case CType(AktifNesne, Object).Entitytype
+            Select Case CType(AktifNesne, Object).Type
                 Case 1
 
                     Dim lineObj As ObjLib.Line = CType(AktifNesne, ObjLib.Line)

@@ -32,13 +32,13 @@ Partial Module GripMover
                 ' late-bound at run time.
                 Dim pntr As GCHandle = GCHandle.FromIntPtr(CType(RibbonSetup.MainForm.SecimGrips(RibbonSetup.MainForm.SelectedGlListNo(i)).Nesne, IntPtr))
                 Dim nesne As Object = pntr.Target
-                Dim layer As Layers = RibbonSetup.MainForm.ActivePages(RibbonSetup.MainForm.ActiveTab.ToString).LayerCollection(nesne.LayerName)
+                Dim layer As Layers = RibbonSetup.MainForm.ActivePages(RibbonSetup.MainForm.ActiveTab.ToString).LayerCollection(nesne.Layer)
 
                 Dim gripno As Integer = CInt(RibbonSetup.MainForm.SecimGrips(RibbonSetup.MainForm.SelectedGlListNo(i)).GripNo)
 
                 ' Entities with Entitytype 0 or less are not edited, reselected or regenerated.
-                If nesne.Entitytype > 0 Then
-                    Select Case nesne.Entitytype
+                If nesne.Type > 0 Then
+                    Select Case nesne.Type
                         Case EntityType.ARC
 
                             With nesne

@@ -592,9 +592,9 @@ Module SceneRenderer
                     ' are ignored.
                     Select Case CallByName(rhandle.Target, StringTable.CachedString542(), CallType.Get)
                         Case CType(45, EntityType)
-                            Selecteditem.GripCiz(Secim.GripNo)
+                            Selecteditem.gripDraw(Secim.GripNo)
                         Case EntityType.Line, EntityType.PolyLine, CType(4, EntityType), CType(44, EntityType), CType(13, EntityType), CType(14, EntityType), EntityType.Insert
-                            Selecteditem.GripCiz(Secim.GripNo)
+                            Selecteditem.gripDraw(Secim.GripNo)
                     End Select
                     Selecteditem = Nothing
                 Next

@@ -87,9 +87,16 @@ Partial Public Class Form1
         PageTabs.SelectedIndex = PageTabs.TabPages.Count - 2
     End Sub
 
-    ''' <summary>Appends a point to the points of the running command.</summary>
+    ''' <summary>Appends a point to the points of the running command. In a polyline's arc mode (Flag_Polyline 20) the
+    ''' segment to pt is the arc the preview draws, leaving the last vertex along the incoming direction: the last
+    ''' vertex takes its bulge (tan of a quarter of the included angle, positive counter-clockwise).</summary>
     Public Sub CadPolyPtEkle(ByVal pt As Vector)
         Dim q As Integer = CadPolylinePoints.Count
+        If Flag_Polyline = 20 AndAlso q > 1 Then
+            Dim s1 As Vector = CadPolylinePoints(q - 1).Location - If(CadPolylinePoints(q - 2).Bulge = 0, CadPolylinePoints(q - 2).Location, PolyLineSonSegment)
+            Dim c As Vector = pt - CadPolylinePoints(q - 1).Location
+            CadPolylinePoints(q - 1).Bulge = Math.Tan(Math.Atan2(s1.X * c.Y - s1.Y * c.X, s1.X * c.X + s1.Y * c.Y) / 2)
+        End If
         ReDim Preserve CadPolylinePoints(q)
         CadPolylinePoints(q).Location = pt
     End Sub

@@ -10,6 +10,9 @@ Namespace Global.ObjLib
         Public GripNo As Integer
         Public Gripno2 As Integer
         Public Type As Integer
+        ''' <summary>The grip's state as the view draws it (0 unselected, 1 a polyline or image segment grip) and, for 1,
+        ''' the vertex numbers of its segment.</summary>
+        Public IsSelected, PointNumberSegment, POintNumberGrip As Integer
         Public ReadOnly Property Position As Vector
             Get
                 Return Pt

@@ -1,0 +1,63 @@
+Imports ObjLib
+
+Namespace Files
+    ''' <summary>
+    ''' DXF import and export (issue 7, jobs 1.4/1.5): a file opened by DrawingCommands2.ImportCadFile, the App's path once the
+    ''' Import DXF dialog has given the name (a new drawing window, the reader loaded from the App's folder, okuprogress); a
+    ''' drawing written by DxfSave2007.dxfSaveModule.
+    ''' </summary>
+    <Collection("App")>
+    Public Class DxfTests
+        Private ReadOnly A As AppFixture
+
+        Public Sub New(ByVal f As AppFixture)
+            A = f
+        End Sub
+
+        ''' <summary>On the App's thread: the drawing the file is read into. The messages the App shows meanwhile go to shown
+        ''' (none are expected when it is not given).</summary>
+        Private Function Import(ByVal path As String, Optional ByVal shown As List(Of String) = Nothing) As AlnoRen.Form1
+            Dim msgs = Answer(Sub() AppFixture.CallApp("App.DrawingCommands2", "ImportCadFile", path, False), AddressOf Dismiss)
+            If shown Is Nothing Then Assert.Empty(msgs) Else shown.AddRange(msgs)
+            Return A.Doc
+        End Function
+
+        <Fact> Public Sub SampleFile_EntitiesLayersLineTypesAndBlock()
+            Dim doc As AlnoRen.Form1 = Nothing
+            A.Run(Sub() doc = Import(IO.Path.Combine(DataFolder, "sample.dxf")))
+            Assert.Equal({"0: CIRCLE 50,30 r12.5", "0: LINE 0,0 100,50", "0: PLINE closed 60,5 80,5 80,25 60,25", "0: TEXT 5,55 h2.5 Sample text",
+                          "Walls: ARC 20,40 r8 0-90", "Walls: INSERT Box 30,5", "Walls: LINE 10,10 90,10"}, Sigs(doc))
+            Dim walls As Layers = doc.activePage.LayerCollection("Walls")
+            Assert.Equal(1, walls.color.Index)
+            Assert.Equal("DASHED", walls.LineType.name)
+            Assert.Equal({0.5, -0.25}, walls.LineType.segments.Cast(Of CizgiTipiSegType)().Select(Function(s) s.Deger))
+            Dim dashedLine As Line = Ents(doc).OfType(Of Line)().Single(Function(l) l._Layer Is walls)
+            Assert.Equal(3, dashedLine._Color.Index)
+            Assert.Same(walls.LineType, dashedLine.MyLineType)
+            Dim box As Block = doc.BlokCollection("Box")
+            Assert.Equal(3, box.Objects.Count)
+        End Sub
+
+        <Fact> Public Sub WrittenByDxfSaveModule_ReadsBackTheSame()
+            Dim path As String = TempFile("written.dxf")
+            Dim doc As AlnoRen.Form1 = Nothing, back As AlnoRen.Form1 = Nothing
+            A.Run(Sub()
+                      doc = Import(IO.Path.Combine(DataFolder, "sample.dxf"))
+                      Call New DxfLib.DxfSave2007().dxfSaveModule(path, A.Main, doc, A.Main.MainProgressBar, 0)
+                      back = Import(path)
+                  End Sub)
+            Assert.Equal(Sigs(doc), Sigs(back))
+            Assert.Equal("DASHED", back.activePage.LayerCollection("Walls").LineType.name)
+            Assert.Equal(3, back.BlokCollection("Box").Objects.Count)
+        End Sub
+
+        <Fact> Public Sub BinaryDxf_RefusedWithAMessage_NothingRead()
+            Dim path As String = TempFile("binary.dxf")
+            IO.File.WriteAllBytes(path, Text.Encoding.ASCII.GetBytes("AutoCAD Binary DXF" & vbCrLf & ChrW(26) & ChrW(0) & "  more bytes"))
+            Dim doc As AlnoRen.Form1 = Nothing, shown As New List(Of String)
+            A.Run(Sub() doc = Import(path, shown))
+            Assert.Equal({"This is a binary DXF file. Only ASCII DXF files can be opened."}, shown)
+            Assert.Empty(Ents(doc))
+        End Sub
+    End Class
+End Namespace
