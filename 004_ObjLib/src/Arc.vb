@@ -283,6 +283,12 @@ Public Class Arc
     ''' The fill colour as GL red, green and blue in X, Y and Z.
     ''' </summary>
     Private c0 As Vector
+    Public Function getCenter() As Vector
+        Return Center
+    End Function
+    Public Function getOneratio() As Double
+        Return _Radius
+    End Function
     Public Sub New()
 
     End Sub

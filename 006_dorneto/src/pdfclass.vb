@@ -187,11 +187,11 @@ Public Class pdfclass
         ' sits at the lower-left corner of the page and larger y moves up the page.
         gfx.TranslateTransform(StartPt.X * scale1 * -1, page.Height.Millimeter + StartPt.Y * scale1)
 
-        For Each e1 As Object In Document1.modelSpace.objects
+        For Each e1 As Object In Document1.modelSpace.Layers
             ' Weights missing from the list below keep 0.1 mm. This table and the one in
             ' GetPenWidthPrint must stay in step.
             Dim myweight As Double = 0.1 'in milimeter
-            Select Case e1.lineweight
+            Select Case e1._LineWeight
                 Case LineWeight.ByLineWeightDefault
                     myweight = 0.25
 
@@ -285,7 +285,7 @@ Public Class pdfclass
             Dim linecolor1 As System.Drawing.Color = Nothing
             ' Each IntPtr is a GCHandle to an Entity. GCHandle.FromIntPtr throws for IntPtr.Zero,
             ' so every handle in the list must still be allocated.
-            For Each i2 As IntPtr In e1.BoundControl_with_BBox4Points
+            For Each i2 As IntPtr In e1.CollectionEntities
                 Dim myobj As Entity = CType(GCHandle.FromIntPtr(i2).Target, Entity)
                 Dim bcontrol1 As Boolean = False
 

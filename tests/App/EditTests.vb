@@ -76,6 +76,8 @@ Public Class EditTests
 
     <Fact> Public Sub Stretch_CrossingWindow_MovesTheEndInside()
         Lines(0, 0, 2, 0)
+        ' The window's corner is the snapped cursor: grid snap (F9, kept in the saved settings) would put it on the 10-unit grid.
+        A.Run(Sub() D.SNAP = False)
         A.Word("STRETCH") : A.Drag(1.5, -0.5, 2.5, 0.5) : A.Enter()
         A.Click(2, 0) : A.Click(3, 1)
         Seg(Assert.Single(A.Ents()), 0, 0, 3, 1)

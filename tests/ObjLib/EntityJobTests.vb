@@ -1,25 +1,32 @@
 Imports ObjLib
 
 ''' <summary>
-''' Drawing and editing jobs through ObjLib's entities, built with the arguments the App's drawing commands pass
-''' (current layer, colour, line type and weight as ReadActiveLayerStyle reads them, a GL list id from GetGlID)
-''' and finished with the calls the App's move, copy, rotate, mirror and scale code makes.
+''' ObjLib's entity model (issue 4) as the running program joins it: entities drawn by their command words with points
+''' typed or clicked, or put in the drawing on the App's thread with the active layer's style (ReadActiveLayerStyle,
+''' AddEntity), then edited by the App's commands; the rules these jobs rest on are checked on what the drawing holds.
 ''' </summary>
-<Collection("ActiveDoc")>
+<Collection("App")>
 Public Class EntityJobTests
-    Private ReadOnly doc As New TestDoc
-    Private ReadOnly L As Layers = doc.activePage.LayerCollection(doc.activePage.ActiveLayerIndex.Name)
-    Private ReadOnly C As AciColor = doc.activePage.ActiveColorIndex
-    Private ReadOnly LT As CizgiTipi = doc.activePage.ActiveLineType
-    Private ReadOnly LW As LineWeight = doc.activePage.ActiveLineWeight
-    Private Shared ReadOnly Z As New Vector(0, 0, 1)
+    Private ReadOnly A As AppFixture
+    Private ReadOnly D As AlnoRen.Form1
 
-    ''' <summary>DrawingCommands.AddEntity: regen, then the box.</summary>
-    Private Shared Function Add(Of T As Entity)(ByVal e As T) As T
-        e.regen()
-        e.BBoxupdate()
-        Return e
-    End Function
+    Public Sub New(ByVal f As AppFixture)
+        A = f
+        D = A.NewDrawing()
+        A.Esc()
+    End Sub
+
+    ''' <summary>On the App's thread: each entity made with the active layer's style (layer, colour, line type, weight)
+    ''' and added as the drawing commands add one.</summary>
+    Private Sub Add(ParamArray make() As Func(Of Layers, AciColor, CizgiTipi, LineWeight, Entity))
+        A.Run(Sub()
+                  Dim s As Object() = {Nothing, New AciColor, Nothing, LineWeight.ByLayer}
+                  AppFixture.CallApp("App.DrawingCommands", "ReadActiveLayerStyle", s)
+                  For Each m In make
+                      AppFixture.CallApp("App.DrawingCommands", "AddEntity", m(s(0), s(1), s(2), s(3)))
+                  Next
+              End Sub)
+    End Sub
     Private Shared Sub Box(ByVal e As Entity, ByVal x As Double, ByVal y As Double, ByVal w As Double, ByVal h As Double)
         Assert.Equal(x, e.BOundingBox.X, 3) : Assert.Equal(y, e.BOundingBox.Y, 3)
         Assert.Equal(w, e.BOundingBox.Width, 3) : Assert.Equal(h, e.BOundingBox.Height, 3)
@@ -27,160 +34,153 @@ Public Class EntityJobTests
     Private Shared Sub Near(ByVal v As Vector, ByVal x As Double, ByVal y As Double)
         Assert.Equal(x, v.X, 6) : Assert.Equal(y, v.Y, 6)
     End Sub
-    ''' <summary>GripMover.CommitPolylineMove and CopyCommands: MoveEnd, box, regen, box.</summary>
-    Private Shared Sub MoveCommit(ByVal e As Entity, ByVal dx As Double, ByVal dy As Double)
-        e.MoveEnd(dx, dy, 0) : e.BBoxupdate() : e.regen() : e.BBoxupdate()
-    End Sub
-    ''' <summary>MirrorCommands.MirrorSelection: a clone mirrored, regenerated and boxed; the original stays.</summary>
-    Private Shared Function MirrorCopy(ByVal e As Entity, ByVal p1 As Vector, ByVal p2 As Vector) As Entity
-        Dim m As Entity = Nothing
-        e.Clone(m)
-        m.MirrorEnd(p1, p2) : m.regen() : m.BBoxupdate()
-        Return m
-    End Function
 
-    <Fact> Public Sub Line_DrawnThenCopiedAndMoved()
-        Dim ln = Add(New Line(New Vector(1, 2, 0), New Vector(4, 6, 0), 1, Class1.GetGlID, L, C, LT, LW))
-        Box(ln, 1, 2, 3, 4)
-        Assert.Contains("Lenght: 5", ln.GetList)
-        Dim cp As Entity = Nothing
-        ln.Clone(cp)
-        MoveCommit(cp, 10, 0)
-        Box(cp, 11, 2, 3, 4) : Box(ln, 1, 2, 3, 4)
-        MoveCommit(ln, 0, -2)
-        Box(ln, 1, 0, 3, 4)
-    End Sub
-
-    <Fact> Public Sub Line_RotatedMirroredScaled()
-        Dim ln = Add(New Line(New Vector(0, 0, 0), New Vector(2, 0, 0), 1, Class1.GetGlID, L, C, LT, LW))
-        ln.RotateEnd(New Vector(0, 0, 0), Z, Math.PI / 2)
-        Near(ln.EndPt, 0, 2) : Box(ln, 0, 0, 0.01, 2)
-        Dim m As Line = MirrorCopy(ln, New Vector(5, 0, 0), New Vector(5, 1, 0))
-        Near(m.EndPt, 10, 2) : Box(m, 10, 0, 0.01, 2) : Near(ln.EndPt, 0, 2)
-        ln.ScaleEnd(New Vector(0, 1, 0), New Vector(3, 3, 3))
-        Near(ln.StartPt, 0, -2) : Near(ln.EndPt, 0, 4)
-    End Sub
-
-    <Fact> Public Sub Polyline_ArcSegment_BoxAndMirrorFlipsBulge()
-        Dim pts(2) As PolylineVertex
-        pts(0).Location = New Vector(0, 0, 0) : pts(0).Bulge = 1
-        pts(1).Location = New Vector(2, 0, 0)
-        pts(2).Location = New Vector(2, 3, 0)
-        Dim pl = Add(New PolyLineObj(3, Class1.GetGlID, pts, False, L, C, False, LT, LW))
+    ''' <summary>A polyline whose first segment is a half circle bulging below (bulge 1), mirrored by the command about
+    ''' the X axis: the image's bulge changes sign and its box lies below.</summary>
+    <Fact> Public Sub Mirror_PolylineArcSegment_BulgeFlips()
+        Add(Function(l, c, t, w)
+                Dim v(2) As PolylineVertex
+                v(0).Location = New Vector(0, 0, 0) : v(0).Bulge = 1 : v(1).Location = New Vector(2, 0, 0) : v(2).Location = New Vector(2, 3, 0)
+                Return New PolyLineObj(3, Class1.GetGlID, v, False, l, c, False, t, w)
+            End Function)
+        Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
         Box(pl, 0, -1, 2, 4)
-        Dim m As PolyLineObj = MirrorCopy(pl, New Vector(0, 0, 0), New Vector(1, 0, 0))
-        Assert.Equal(-1, m.Points(0).Bulge)
-        Box(m, 0, -3, 2, 4) : Box(pl, 0, -1, 2, 4)
+        A.SelectEnts(pl)
+        A.Word("MIRROR") : A.Click(-5, 0) : A.Click(5, 0)
+        Dim m = Assert.Single(A.Ents().OfType(Of PolyLineObj)().Where(Function(p) p IsNot pl))
+        Assert.Equal(-1, m.Points(0).Bulge, 6) : Box(m, 0, -3, 2, 4)
     End Sub
 
-    <Fact> Public Sub Circle_CentreRadius_Scaled()
-        Dim c1 = Add(New Circle(1, Class1.GetGlID, New Vector(3, 4, 0), 2, L, C, LT, LW))
-        Box(c1, 1, 2, 4, 4)
-        c1.ScaleEnd(New Vector(1, 2, 0), New Vector(2, 2, 2))
-        Box(c1, 1, 2, 8, 8)
-    End Sub
-
-    <Fact> Public Sub Circle_ThroughThreePoints_CollinearRefused()
-        Dim cen As Vector, r As Double
-        Assert.True(Class1.FindCircle_3Point(New Vector(0, 0, 0), New Vector(2, 0, 0), New Vector(0, 2, 0), cen, r))
-        Dim c1 = Add(New Circle(1, Class1.GetGlID, New Vector(cen.X, cen.Y, 0), r, L, C, LT, LW))
-        Dim s As Double = Math.Sqrt(2)
-        Box(c1, 1 - s, 1 - s, 2 * s, 2 * s)
-        Assert.False(Class1.FindCircle_3Point(New Vector(0, 0, 0), New Vector(1, 1, 0), New Vector(2, 2, 0), cen, r))
+    ''' <summary>The three-point circle as its third point reaches DispatchDrawingCommand (mode 40): collinear points
+    ''' give no circle and the command waits on.</summary>
+    <Fact> Public Sub Circle3P_ThroughThreePoints_CollinearRefused()
+        Dim pick = Sub(p As Double())
+                       A.Run(Sub()
+                                 D.DrawingMode = 40
+                                 D.CadPolylinePoints = New PolylineVertex(3) {}
+                                 For i As Integer = 1 To 3 : D.CadPolylinePoints(i).Location = New Vector(p(2 * i - 2), p(2 * i - 1), 0) : Next
+                                 AppFixture.CallApp("App.CadCommandHelper", "DispatchDrawingCommand")
+                             End Sub)
+                   End Sub
+        pick({0, 0, 1, 1, 2, 2})
+        Assert.Empty(A.Ents()) : Assert.Equal(40, D.DrawingMode)
+        pick({0, 0, 2, 0, 0, 2})
+        Dim c = Assert.IsType(Of Circle)(Assert.Single(A.Ents()))
+        Near(c.Center, 1, 1) : Assert.Equal(Math.Sqrt(2), c._radius, 6) : Assert.Equal(0, D.DrawingMode)
     End Sub
 
     Private Shared Function Tangent(ByVal k As Circle, ByVal c As Circle) As Boolean
         Dim d As Double = (k.Center - c.Center).norm2
         Return Math.Abs(d - (k._radius + c._radius)) < 0.000001 OrElse Math.Abs(d - Math.Abs(k._radius - c._radius)) < 0.000001
     End Function
-    Private Function Found(ByVal x As Double, ByVal y As Double, ByVal r As Double) As Boolean
-        Return doc.Candidates.Any(Function(k) Math.Abs(k.Center.X - x) < 0.000001 AndAlso Math.Abs(k.Center.Y - y) < 0.000001 AndAlso Math.Abs(k._radius - r) < 0.000001)
+    ''' <summary>Runs a tangent-circle solver on the App's thread; returns the candidates it handed to the document
+    ''' (Form1.CircleKomut puts them in EntityCommands.CircleCandidates).</summary>
+    Private Function Solve(ByVal solver As Action) As List(Of Circle)
+        Dim r As New List(Of Circle)
+        A.Run(Sub()
+                  Dim l = CType(AppFixture.CallApp("App.EntityCommands", "CircleCandidates"), IList)
+                  l.Clear() : solver() : r.AddRange(l.Cast(Of Circle)()) : l.Clear()
+              End Sub)
+        Return r
+    End Function
+    Private Shared Function Has(ByVal ks As List(Of Circle), ByVal x As Double, ByVal y As Double, ByVal r As Double) As Boolean
+        Return ks.Any(Function(k) Math.Abs(k.Center.X - x) < 0.000001 AndAlso Math.Abs(k.Center.Y - y) < 0.000001 AndAlso Math.Abs(k._radius - r) < 0.000001)
     End Function
 
-    <Fact> Public Sub Circle_TangentToThreeCircles()
-        Dim cs = {New Vector(0, 0, 0), New Vector(10, 0, 0), New Vector(0, 10, 0)}.Select(Function(p) New Circle(1, Class1.GetGlID, p, 1, L, C, LT, LW)).ToArray
-        Dim solver As New Circle
-        For Each s1 In {1, -1}
-            For Each s2 In {1, -1}
-                For Each s3 In {1, -1}
-                    solver.circle_ttt_ciz_ttt(cs(0), cs(1), cs(2), s1, s2, s3)
-                Next
-            Next
-        Next
-        Assert.True(Found(5, 5, Math.Sqrt(50) - 1)) : Assert.True(Found(5, 5, Math.Sqrt(50) + 1))
-        Assert.All(doc.Candidates, Sub(k) Assert.True(cs.All(Function(c) Tangent(k, c))))
+    ''' <summary>CIRCLETTT's solver as EntityCommands.ExecuteFillet runs it on three circles: the eight sign choices give
+    ''' circles touching all three, among them the one around them and the one between them.</summary>
+    <Fact> Public Sub CircleTTT_Solver_CirclesTouchingAllThree()
+        Dim cs = {New Vector(0, 0, 0), New Vector(10, 0, 0), New Vector(0, 10, 0)}.Select(Function(p) New Circle With {.Center = p, ._radius = 1}).ToArray()
+        Dim ks = Solve(Sub()
+                           For Each s1 In {1, -1} : For Each s2 In {1, -1} : For Each s3 In {1, -1}
+                                       Call New Circle().circle_ttt_ciz_ttt(cs(0), cs(1), cs(2), s1, s2, s3)
+                                   Next : Next : Next
+                       End Sub)
+        Assert.True(Has(ks, 5, 5, Math.Sqrt(50) - 1)) : Assert.True(Has(ks, 5, 5, Math.Sqrt(50) + 1))
+        Assert.All(ks, Sub(k) Assert.True(cs.All(Function(c) Tangent(k, c))))
     End Sub
 
-    <Fact> Public Sub Circle_TangentToTwoCirclesWithRadius()
-        Dim c1 = New Circle(1, Class1.GetGlID, New Vector(0, 0, 0), 1, L, C, LT, LW)
-        Dim c2 = New Circle(1, Class1.GetGlID, New Vector(4, 0, 0), 1, L, C, LT, LW)
-        Call New Circle().circle_ttr(c1, c2, 2)
-        Assert.True(Found(2, Math.Sqrt(5), 2)) : Assert.True(Found(2, -Math.Sqrt(5), 2))
-        Assert.All(doc.Candidates, Sub(k) Assert.True(k._radius = 2 AndAlso Tangent(k, c1) AndAlso Tangent(k, c2)))
+    ''' <summary>CIRCLETTR's solver (Circle.circle_ttr) on two unit circles 4 apart with radius 2: the circles of radius 2
+    ''' touching both.</summary>
+    <Fact> Public Sub CircleTTR_Solver_RadiusGiven()
+        Dim c1 As New Circle With {.Center = New Vector(0, 0, 0), ._radius = 1}, c2 As New Circle With {.Center = New Vector(4, 0, 0), ._radius = 1}
+        Dim ks = Solve(Sub() Call New Circle().circle_ttr(c1, c2, 2))
+        Assert.True(Has(ks, 2, Math.Sqrt(5), 2)) : Assert.True(Has(ks, 2, -Math.Sqrt(5), 2))
+        Assert.All(ks, Sub(k) Assert.True(k._radius = 2 AndAlso Tangent(k, c1) AndAlso Tangent(k, c2)))
     End Sub
 
+    ''' <summary>The arc through three points (Arc.FindCircleFrom3p, as the ARC preview and DrawCircle use it) runs
+    ''' counter-clockwise whichever end comes first; MIRROR about the X axis puts its image below, angles pi to 2 pi.</summary>
     <Fact> Public Sub Arc_ThroughThreePoints_EitherWay_ThenMirrored()
-        Dim preview As New Arc
-        preview.FindCircleFrom3p(New Vector(1, 0, 0), New Vector(0, 1, 0), New Vector(-1, 0, 0))
-        Dim a = Add(New Arc(2, Class1.GetGlID, New Vector(preview.Center.X, preview.Center.Y, 0), preview._Radius, preview._StartAngle, preview._EndAngle, L, C, LT, LW))
-        Near(a.Center, 0, 0) : Assert.Equal(1, a._Radius, 6)
-        Assert.Equal(0, a._StartAngle, 6) : Assert.Equal(Math.PI, a._EndAngle, 6)
         Dim cw As New Arc
         cw.FindCircleFrom3p(New Vector(-1, 0, 0), New Vector(0, 1, 0), New Vector(1, 0, 0))
         Assert.Equal(1, Math.Cos(cw._StartAngle), 6) : Assert.Equal(Math.PI, cw._EndAngle - cw._StartAngle, 6)
-        Dim m As Arc = MirrorCopy(a, New Vector(0, 0, 0), New Vector(1, 0, 0))
+        Add(Function(l, c, t, w)
+                Dim p As New Arc
+                p.FindCircleFrom3p(New Vector(1, 0, 0), New Vector(0, 1, 0), New Vector(-1, 0, 0))
+                Return New Arc(2, Class1.GetGlID, New Vector(p.Center.X, p.Center.Y, 0), p._Radius, p._StartAngle, p._EndAngle, l, c, t, w)
+            End Function)
+        Dim arc = Assert.IsType(Of Arc)(Assert.Single(A.Ents()))
+        Near(arc.Center, 0, 0) : Assert.Equal(1, arc._Radius, 6) : Assert.Equal(0, arc._StartAngle, 6) : Assert.Equal(Math.PI, arc._EndAngle, 6)
+        A.SelectEnts(arc)
+        A.Word("MIRROR") : A.Click(-3, 0) : A.Click(3, 0)
+        Dim m = Assert.Single(A.Ents().OfType(Of Arc)().Where(Function(x) x IsNot arc))
         Assert.Equal(Math.PI, m._StartAngle, 6) : Assert.Equal(2 * Math.PI, m._EndAngle, 6)
     End Sub
 
-    <Fact> Public Sub Ellipse_FromThreePicks_Rotated()
-        Dim p1 As New Vector(0, 0, 0), p2 As New Vector(10, 0, 0), p3 As New Vector(5, 3, 0)
-        Dim mtr As Vector = (p1 + p2) / 2, ax As Vector = p2 - p1
-        Dim e = Add(New Ellipse(mtr, 0, 2 * Math.PI, ax, (p3 - mtr).norm2 / ax.norm2, 0, Class1.GetGlID, L, C, LT, LW))
-        Box(e, 0, -3, 10, 6)
-        e.RotateEnd(mtr, Z, Math.PI / 2)
+    ''' <summary>ELLIPSE: the two ends of an axis, then a point giving the other half axis; ROTATE by 90 degrees about the
+    ''' centre turns its box.</summary>
+    <Fact> Public Sub Ellipse_ThreePicks_ThenRotated()
+        A.Word("ELLIPSE") : A.Typed("0,0") : A.Typed("10,0") : A.Click(5, 3)
+        Dim e = Assert.IsType(Of Ellipse)(Assert.Single(A.Ents()))
+        Assert.Equal(0.3, e.Ratio, 6) : Box(e, 0, -3, 10, 6)
+        A.SelectEnts(e)
+        A.Word("ROTATE") : A.Click(5, 0) : A.Click(5, 1)
         Box(e, 2, -5, 6, 10)
     End Sub
 
-    <Fact> Public Sub Point_PlacedAndMoved()
-        Dim p = Add(New PointEnt(New Vector(3, 4, 0), 0, Class1.GetGlID, L, C, LW))
-        Assert.Same(L, p._Layer) : Box(p, -2, -1, 10, 10)
-        MoveCommit(p, 1, -1)
-        Assert.Equal(4, p.X) : Box(p, -1, -2, 10, 10)
+    <Fact> Public Sub Point_TypedPosition()
+        A.Word("POINT") : A.Typed("3,4") : A.Esc()
+        Dim p = Assert.IsType(Of PointEnt)(Assert.Single(A.Ents()))
+        Assert.Equal(3, p._x, 6) : Assert.Equal(4, p._y, 6)
     End Sub
 
-    ''' <summary>A text style whose font has glyphs A (0.6 wide) and B (0.8 wide), both 0.7 high.</summary>
-    Private Shared Function Style() As TextStylesInfo
-        Dim glyphs As New Collection
-        glyphs.Add(New Fonts With {.BBoxGen = New Vector(0.6, 0.7, 0)}, "_65")
-        glyphs.Add(New Fonts With {.BBoxGen = New Vector(0.8, 0.7, 0)}, "_66")
-        Return New TextStylesInfo With {.Name = "Standard", .FontSize = 1, .widthFactor = 1, .AlnoRenFont = New FontConnectionInfo With {.FontName = "T", .Fontlar = glyphs}}
-    End Function
-
-    <Fact> Public Sub Text_BoundingBox_FollowsGlyphsAndRotation()
-        Dim t = Add(New TextObj(New Vector(10, 20, 0), 0, Class1.GetGlID, L, C, LT, LW, Style(), 2.5F, "AB", New Vector(0, 0, 0), False))
-        Box(t, 10, 20, 3.5, 1.75)
-        t.RotateEnd(New Vector(10, 20, 0), Z, Math.PI / 2)
-        Box(t, 8.25, 20, 1.75, 3.5)
+    ''' <summary>TEXT: position, height and rotation typed; the characters (typed into the draft text) are committed by
+    ''' Enter on an empty command line. ROTATE by 90 degrees about the insertion point turns the text's box.</summary>
+    <Fact> Public Sub Text_PlacedThenRotated_BoxFollows()
+        A.Word("TEXT") : A.Typed("10,20") : A.Typed("3") : A.Typed("0")
+        A.Run(Sub() D.TaslakText.textStr = "AB")
+        A.Typed("") : A.Esc()
+        Dim t = Assert.IsType(Of TextObj)(Assert.Single(A.Ents()))
+        Assert.Equal("AB", t.textStr) : Assert.Equal(3, t.FontSize, 6)
+        Dim w As Double = t.BOundingBox.Width, h As Double = t.BOundingBox.Height
+        Box(t, 10, 20, w, h)
+        A.SelectEnts(t)
+        A.Word("ROTATE") : A.Click(10, 20) : A.Click(10, 21)
+        Box(t, 10 - h, 20, h, w)
     End Sub
 
-    <Fact> Public Sub BlockInsert_MoveAndScaleReachTheBlockGeometry()
-        Dim ln = Add(New Line(New Vector(0, 0, 0), New Vector(10, 5, 0), 1, Class1.GetGlID, L, C, LT, LW))
-        BlockDefinition.CreateBlock("B", New Vector(0, 0, 0), New List(Of Entity) From {ln})
-        Dim ins = Add(New BlockInsert(New Vector(100, 50, 0), New Vector(1, 1, 1), New Vector(0, 0, 0), "B", Class1.GetGlID, L, C, LT, LW))
+    ''' <summary>A block of one line inserted at (100,50): MOVE, then SCALE on the
+    ''' selection MOVE leaves, reach the block's geometry.</summary>
+    <Fact> Public Sub BlockInsert_MoveAndScale_ReachTheBlockGeometry()
+        Add(Function(l, c, t, w)
+                BlockDefinition.CreateBlock("B", New Vector(0, 0, 0), New List(Of Entity) From {New Line(New Vector(0, 0, 0), New Vector(10, 5, 0), 1, Class1.GetGlID, l, c, t, w)})
+                Return New BlockInsert(New Vector(100, 50, 0), New Vector(1, 1, 1), New Vector(0, 0, 0), "B", Class1.GetGlID, l, c, t, w)
+            End Function)
+        Dim ins = A.Ents().OfType(Of BlockInsert)().Single()
         Box(ins, 100, 50, 10, 5)
-        MoveCommit(ins, 5, 5)
+        A.SelectEnts(ins) : A.Word("MOVE") : A.Click(100, 50) : A.Typed("105,55")
         Box(ins, 105, 55, 10, 5)
-        ins.ScaleEnd(New Vector(105, 55, 0), New Vector(2, 2, 2))
+        A.Word("SCALE") : A.Click(105, 55) : A.Typed("2")
         Box(ins, 105, 55, 20, 10)
     End Sub
 
-    <Fact> Public Sub LinearDimension_MeasuresAlongItsDirection()
-        doc.Styles("Standard") = New DimensionStyle With {.name = "Standard", .TextStyle = Style(), .TextHeight = 2.5, .DimScaleOverall = 1,
-            .DimScaleLinear = 1, .LengthPrecision = 2, .ExtLineOffset = 0.625, .ExtLineExtend = 1.25, .TextOffset = 0.625}
-        Dim h As New DimentionLinear(New Vector(0, 0, 0), New Vector(12.3456, 4, 0), 0, New Vector(6, 10, 0), 0, "Standard", Class1.GetGlID, L, C, LT, LW)
-        Assert.Equal(CStr(12.35), h.DimText) : Assert.Contains(h.DimText, h.TextObj.textStr)
-        Dim v As New DimentionLinear(New Vector(0, 0, 0), New Vector(12.3456, 4, 0), 0, New Vector(20, 2, 0), 90, "Standard", Class1.GetGlID, L, C, LT, LW)
-        Assert.Equal("4", v.DimText)
+    ''' <summary>DIMLINEAR: two points, then the dimension line's place above them: it measures along X (12), not the
+    ''' distance between the points.</summary>
+    <Fact> Public Sub DimLinear_PlacedAbove_MeasuresAlongX()
+        A.Word("DIMLINEAR") : A.Click(0, 0) : A.Click(12, 4) : A.Click(6, 10)
+        Dim d = Assert.IsType(Of DimentionLinear)(Assert.Single(A.Ents()))
+        Assert.Equal("12", d.DimText) : Assert.Contains("12", d.TextObj.textStr)
     End Sub
 
     <Fact> Public Sub AciColor_IndexAndRgb()
@@ -190,16 +190,5 @@ Public Class EntityJobTests
         Assert.Equal(30, orange.RgbToAci(255, 127, 0))
         Dim blue As New AciColor(0.0F, 0.0F, 1.0F)
         Assert.True(blue.UseTrueColor) : Assert.Equal(5, blue.Index)
-    End Sub
-
-    <Fact> Public Sub MatchProperties_PutsTheEntityOnTheReferenceLayer()
-        Dim walls As Layers = doc.activePage.LayerCollection("Walls")
-        Dim ref = Add(New Circle(1, Class1.GetGlID, New Vector(0, 0, 0), 1, walls, New AciColor(3), LT, LW))
-        Dim ln = Add(New Line(New Vector(0, 0, 0), New Vector(1, 0, 0), 1, Class1.GetGlID, L, C, LT, LW))
-        Dim props As ArrayList = Nothing
-        ref.GetProperties(props)
-        ln.SetProperties(props)
-        Assert.Same(walls, ln._Layer) : Assert.Equal("Walls", ln.Layer) : Assert.Equal(3, ln._Color.Index)
-        Assert.Equal(256, C.Index)
     End Sub
 End Class

@@ -143,7 +143,7 @@ Public Class FontImport
 
     Private Function TextsUsing(ByVal ts As TextStylesInfo) As List(Of TextObj)
         Dim texts As New List(Of TextObj)
-        For Each layer As Layers In Document.activePage.LayerCollection
+        For Each layer As Layers In Document.activePage.LayerCollection.Values
             For Each p As IntPtr In layer.CollectionEntities
                 Dim t As TextObj = TryCast(GCHandle.FromIntPtr(p).Target, TextObj)
                 If t IsNot Nothing AndAlso t.TextStyle Is ts Then texts.Add(t)

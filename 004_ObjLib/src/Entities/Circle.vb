@@ -118,6 +118,13 @@ Public Class Circle
 
     Public Sub New()
     End Sub
+    ''' <summary>Centre and radius as the intersection code (Class1.2) asks them late-bound.</summary>
+    Public Function getCenter() As Vector
+        Return Center
+    End Function
+    Public Function getOneratio() As Double
+        Return _radius
+    End Function
     ''' <summary>
     ''' Callers pass the drawing sub-mode as TypeAlt. The circle starts unfilled with fill colour 256
     ''' and is registered with its layer once its display list is compiled.

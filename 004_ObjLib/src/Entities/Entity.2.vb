@@ -26,6 +26,19 @@ Partial Public MustInherit Class Entity
             Return If(Selected, 1, 0)
         End Get
     End Property
+    ''' <summary>Selected and Type under the names the editor's deselect loop (Form1.secimiptal) reads late-bound.</summary>
+    <Browsable(False)>
+    Public ReadOnly Property SplineUnittteEditted As Boolean
+        Get
+            Return Selected
+        End Get
+    End Property
+    <Browsable(False)>
+    Public ReadOnly Property Dimension_Type As Integer
+        Get
+            Return Type
+        End Get
+    End Property
     ''' <summary>
     ''' Name of the entity's layer. Setting it looks the layer up in the active page and moves the
     ''' entity's handle from the old layer's list to the new one.

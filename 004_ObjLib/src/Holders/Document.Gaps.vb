@@ -54,7 +54,7 @@ Partial Public Class SayfaStructure
         Next
         Return l
     End Function
-    ''' <summary>The lower-left and upper-right corners of the bounding boxes of the page's entities.</summary>
+    ''' <summary>The upper-left and lower-right corners of the bounding boxes of the page's entities (as getScreenRect gives the view's).</summary>
     Public Sub Extents(ByRef p1 As Vector, ByRef p2 As Vector)
         p1 = New Vector(Double.MaxValue, Double.MaxValue, 0)
         p2 = New Vector(Double.MinValue, Double.MinValue, 0)
@@ -62,6 +62,7 @@ Partial Public Class SayfaStructure
             p1 = New Vector(Math.Min(p1.X, e.BOundingBox.Left), Math.Min(p1.Y, e.BOundingBox.Top), 0)
             p2 = New Vector(Math.Max(p2.X, e.BOundingBox.Right), Math.Max(p2.Y, e.BOundingBox.Bottom), 0)
         Next
+        Dim top As Double = p2.Y : p2.Y = p1.Y : p1.Y = top
     End Sub
 End Class
 

@@ -253,8 +253,8 @@ Partial Public Class MainForm
         Me.ToolStripMenuItem12 = New System.Windows.Forms.ToolStripSeparator() With {.Name = "ToolStripMenuItem12"}
         Me.ToolDrawCircleCD = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "ToolDrawCircleCD", .Text = "Center, Diameter", .Tag = StringTable.GetString247()}
         Me.ToolStripMenuItem13 = New System.Windows.Forms.ToolStripSeparator() With {.Name = "ToolStripMenuItem13"}
-        Me.ToolDrawCircle2P = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "ToolDrawCircle2P", .Text = "2-Point", .Tag = StringTable.GetString244()}
-        Me.ToolDrawCircle3P = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "ToolDrawCircle3P", .Text = "3-Point", .Tag = StringTable.GetString248()}
+        Me.ToolDrawCircle2P = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "ToolDrawCircle2P", .Text = "2-Point", .Tag = StringTable.GetString248()}
+        Me.ToolDrawCircle3P = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "ToolDrawCircle3P", .Text = "3-Point", .Tag = StringTable.GetString244()}
         Me.ToolDrawArc = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolDrawArc", .Text = "Arc", .Tag = StringTable.GetString126()}
         Me.ToolDrawArcMore = New System.Windows.Forms.ToolStripDropDownButton() With {.Name = "ToolDrawArcMore", .Text = "", .Tag = StringTable.NoCommandTag()}
         Me.ToolDrawArc3P = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "ToolDrawArc3P", .Text = "3-Point", .Tag = StringTable.GetString128()}
@@ -915,7 +915,7 @@ Partial Public Class MainForm
         AddHandler Me.ToolStripInsertBlockEditor.Click, AddressOf Me.OpenToolButtonFiveTarget
         AddHandler Me.ToolStripInsertImage.Click, AddressOf Me.OpenToolButtonSixTarget
         AddHandler Me.ToolStripOutputPrinter.Click, AddressOf Me.ShowPrintPreview
-        AddHandler Me.ToolStripButton19.Click, AddressOf Me.LoadPluginAssembly
+        AddHandler Me.ToolStripButton19.Click, AddressOf Me.ShowSupportPage
         AddHandler Me.ToolStripButtonPlugin.Click, AddressOf Me.OnLoadPluginClick
         AddHandler Me.ToolOutputButton.Click, AddressOf Me.ShowPrintPreviewAlternate
         AddHandler Me.ToolStripButton13.Click, AddressOf Me.RunFirstToolCommand

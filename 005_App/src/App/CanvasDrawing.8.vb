@@ -182,7 +182,7 @@ Namespace App
                 Select Case EmptySetting
                     Case StringTable.InsertModeText(), StringTable.CommonText()
                         BlockInsertTool.Origin = outpt
-
+                        BlockInsertTool.Angle.Z = GeometryHelpers.InsertForm.BlkAngle
                         BlockInsertTool.Scale.X = GeometryHelpers.InsertForm.BlkScaleX
                         BlockInsertTool.Scale.Y = GeometryHelpers.InsertForm.BlkScaleY
                         BlockInsertTool.Scale.Z = GeometryHelpers.InsertForm.BlkScaleZ

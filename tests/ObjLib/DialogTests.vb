@@ -1,0 +1,367 @@
+Imports System.Reflection
+Imports ObjLib
+
+Namespace ObjLibTests
+''' <summary>
+''' ObjLib's dialogs (issue 6), each opened the way the program opens it (a command word, a toolbar button), filled
+''' through its controls and confirmed; then the drawing is checked. A modal dialog is filled from a timer on the
+''' program's thread while ShowDialog waits, and is closed whatever happens.
+''' </summary>
+<Collection("App")>
+Public Class DialogTests
+    Private ReadOnly A As AppFixture
+    Private ReadOnly D As AlnoRen.Form1
+
+    Public Sub New(ByVal f As AppFixture)
+        A = f
+        D = A.NewDrawing()
+        A.Esc()
+    End Sub
+
+    Private Shared Function C(Of T As Control)(ByVal f As Control, ByVal name As String) As T
+        Return DirectCast(f.Controls.Find(name, True).Single(), T)
+    End Function
+    Private Shared Function Open(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+    End Function
+
+    ''' <summary>Runs show (which shows a modal T) with a timer that fills the dialog once it is up; it never stays open.</summary>
+    Private Sub Modal(Of T As Form)(ByVal show As Action, ByVal fill As Action(Of T))
+        Dim err As Exception = Nothing, seen As Boolean = False
+        A.Run(Sub()
+                  Dim tm As New Timer With {.Interval = 100}
+                  AddHandler tm.Tick, Sub()
+                                          Dim f As T = Open(Of T)()
+                                          If f Is Nothing Then Return
+                                          tm.Stop() : seen = True
+                                          Try
+                                              fill(f)
+                                          Catch ex As Exception
+                                              err = ex
+                                          Finally
+                                              If f.Visible Then f.Close()
+                                          End Try
+                                      End Sub
+                  tm.Start()
+                  Try
+                      show()
+                  Finally
+                      tm.Stop() : tm.Dispose()
+                  End Try
+              End Sub)
+        If err IsNot Nothing Then Throw New Exception(err.Message, err)
+        Assert.True(seen, GetType(T).Name & " was not shown")
+    End Sub
+
+    ''' <summary>A toolbar button of the main window clicked: its Click and its tool strip's ItemClicked handlers run.</summary>
+    Private Function Tool(ByVal name As String) As ToolStripItem
+        Return DirectCast(A.Main.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), ToolStripItem)
+    End Function
+    Private Sub FormatToolbar(ByVal name As String)
+        Dim it = Tool(name)
+        GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(it.Owner, {New ToolStripItemClickedEventArgs(it)})
+    End Sub
+
+    Private Function Lines(ParamArray c() As Double) As Line()
+        Dim r(c.Length \ 4 - 1) As Line
+        A.Run(Sub()
+                  Dim p = D.activePage
+                  For i As Integer = 0 To r.Length - 1
+                      r(i) = New Line(New Vector(c(4 * i), c(4 * i + 1), 0), New Vector(c(4 * i + 2), c(4 * i + 3), 0), 1, GeometryHelpers.GetGlID,
+                                      p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                      D.CizimNesnesiEkleGonder(r(i))
+                  Next
+              End Sub)
+        Return r
+    End Function
+
+    ''' <summary>BLOCK: the selected objects become a block with the typed name and base point.</summary>
+    Private Sub MakeBlock(ByVal name As String, ByVal x As Double, ByVal y As Double, ParamArray ents() As Entity)
+        A.SelectEnts(ents)
+        Modal(Of BlockDefinition)(Sub() CadStart("BLOCK"), Sub(f)
+                                                                C(Of TextBox)(f, "TextBox1").Text = name
+                                                                C(Of TextBox)(f, "TextX").Text = x.ToString
+                                                                C(Of TextBox)(f, "TextY").Text = y.ToString
+                                                                C(Of Button)(f, "ButtonOK").PerformClick()
+                                                            End Sub)
+    End Sub
+    Private Shared Sub CadStart(ByVal w As String)
+        AppFixture.CallApp("App.CadCommandHelper", "StartCommand", w)
+    End Sub
+
+    <Fact> Public Sub LayerManager_FromFormatToolbar_AddsRenamesSetsCurrentFreezes()
+        A.Run(Sub() FormatToolbar("ToolFormatLayer"))
+        A.Run(Sub()
+                  Dim f As LayerForm = Open(Of LayerForm)()
+                  Assert.NotNull(f)
+                  Try
+                      Dim name = C(Of TextBox)(f, "TextName")
+                      name.Text = "Walls" : C(Of Button)(f, "ButtonNew").PerformClick()
+                      name.Text = "Doors" : C(Of Button)(f, "ButtonRename").PerformClick()
+                      C(Of Button)(f, "ButtonCurrent").PerformClick()
+                      C(Of Button)(f, "ButtonFreeze").PerformClick()
+                      Dim l As Layers = D.activePage.LayerCollection("Doors")
+                      Assert.False(D.activePage.LayerCollection.ContainsKey("Walls"))
+                      Assert.Same(l, D.activePage.ActiveLayerIndex)
+                      Assert.True(l.isFrozen)
+                      ' a name in use is refused
+                      Dim n = D.activePage.LayerCollection.Count
+                      name.Text = "0" : C(Of Button)(f, "ButtonNew").PerformClick()
+                      Assert.Equal(n, D.activePage.LayerCollection.Count)
+                  Finally
+                      f.Close()
+                  End Try
+              End Sub)
+    End Sub
+
+    <Fact> Public Sub DimStyle_NewStyleSavedAndSetCurrent_UsedByTheNextDimension()
+        Modal(Of DimentionOption)(Sub() CadStart("DIMSTYLE"), Sub(f)
+                                                                   C(Of TextBox)(f, "TextBox1").Text = "Big"
+                                                                   C(Of Button)(f, "ButtonNew").PerformClick()
+                                                                   C(Of TextBox)(f, "TextBoxTextHeight").Text = "7"
+                                                                   C(Of Button)(f, "ButtonSetCurrent").PerformClick()
+                                                                   C(Of Button)(f, "ButtonOK").PerformClick()
+                                                               End Sub)
+        A.Word("DIMLINEAR") : A.Click(0, 0) : A.Click(10, 0) : A.Click(5, 5)
+        Dim d As DimentionLinear = Assert.Single(A.Ents().OfType(Of DimentionLinear)())
+        Assert.Equal("Big", d.MyDimStyle.name)
+        Assert.Equal(7, d.MyDimStyle.TextHeight, 6)
+    End Sub
+
+    ''' <summary>A style made in the dialog is deleted by its button; the first two (Standard, ISO-25) never are.</summary>
+    <Fact> Public Sub DimStyle_NewStyleDeleted_BuiltInStylesKept()
+        Dim builtIn As String = Nothing
+        Modal(Of DimentionOption)(Sub() CadStart("DIMSTYLE"), Sub(f)
+                                                                   Dim list = C(Of ListBox)(f, "ListBox1")
+                                                                   builtIn = CStr(list.Items(0))
+                                                                   C(Of TextBox)(f, "TextBox1").Text = "Tmp"
+                                                                   C(Of Button)(f, "ButtonNew").PerformClick()
+                                                                   list.SelectedItem = "Tmp"
+                                                                   C(Of Button)(f, "ButtonDelete").PerformClick()
+                                                                   Assert.False(f.DeleteStyle(builtIn))
+                                                                   C(Of Button)(f, "ButtonOK").PerformClick()
+                                                               End Sub)
+        A.Run(Sub()
+                  Assert.False(D.DimentionStyles.ContainsKey("Tmp"))
+                  Assert.True(D.DimentionStyles.ContainsKey(builtIn))
+              End Sub)
+    End Sub
+
+    <Fact> Public Sub DraftSettings_SnapAndGridWrittenToTheDrawing()
+        A.Word("DSETTINGS")
+        A.Run(Sub()
+                  Dim f As SnapGridSetting = Open(Of SnapGridSetting)()
+                  C(Of CheckBox)(f, "CheckSnap").Checked = True
+                  C(Of CheckBox)(f, "CheckGrid").Checked = True
+                  C(Of TextBox)(f, "TextGridX").Text = (2.5).ToString
+                  C(Of TextBox)(f, "TextGridY").Text = "4"
+                  C(Of CheckBox)(f, "CheckOrtho").Checked = True
+                  C(Of Button)(f, "ButtonOK").PerformClick()
+                  Assert.False(f.Visible)
+                  Assert.True(D.SNAP) : Assert.True(D.GRID) : Assert.True(D.ORTHO)
+                  Assert.Equal(2.5, D.GRID_SIZE.X, 6) : Assert.Equal(4, D.GRID_SIZE.Y, 6)
+              End Sub)
+    End Sub
+
+    <Fact> Public Sub Units_ChosenTypesWrittenToTheDrawing()
+        Modal(Of UnitForm)(Sub() CadStart("UNITS"), Sub(f)
+                                                          C(Of ComboBox)(f, "ComboLengthType").SelectedIndex = 3
+                                                          C(Of ComboBox)(f, "ComboLengthPrecision").SelectedIndex = 2
+                                                          C(Of ComboBox)(f, "ComboAngleType").SelectedIndex = 3
+                                                          C(Of Button)(f, "ButtonOK").PerformClick()
+                                                      End Sub)
+        A.Run(Sub()
+                  Assert.Equal(LinearUnitType.Architectural, D.DrawingProperties.DrawingUnits_LengtType)
+                  Assert.Equal(2, CInt(D.DrawingProperties.DrawingUnits_LenghtPrecision))
+                  Assert.Equal(AngleUnitType.Radians, D.DrawingProperties.DrawingUnits_AngleType)
+              End Sub)
+    End Sub
+
+    <Fact> Public Sub PointStyle_FromFormatToolbar_SetsTheDrawingsPointMode()
+        A.Run(Sub() FormatToolbar("ToolFormatPointStyle"))
+        A.Run(Sub()
+                  Dim f As PointStylesForm = Open(Of PointStylesForm)()
+                  C(Of ListBox)(f, "ListStyles").SelectedIndex = 3
+                  C(Of TextBox)(f, "TextSize").Text = "3"
+                  C(Of Button)(f, "ButtonOK").PerformClick()
+                  Assert.Equal(PointType.NOKTA_CARPI, CType(D.PointDisplayMode, PointType))
+                  Assert.Equal(3, CDbl(D.ModelUnitScale), 6)
+              End Sub)
+    End Sub
+
+    ''' <summary>Sides, radius and angle typed in the dialog: the polygon needs only its centre picked. (A pick in mode 2
+    ''' does not dispatch; Form1.CizimBitirGonder dispatches the points as the App's finish does.)</summary>
+    <Fact> Public Sub PolygonSettings_TypedSidesAndRadius_UsedByThePolygonCommand()
+        Dim old = {GeometryHelpers.PolygonSide, GeometryHelpers.PolygonRadius, GeometryHelpers.PolygonAngle}
+        Try
+            Modal(Of PolygonForm)(Sub() CadStart("POLYGONSET"), Sub(f)
+                                                                      C(Of NumericUpDown)(f, "NumericSides").Value = 7
+                                                                      C(Of CheckBox)(f, "CheckRadiusScreen").Checked = False
+                                                                      C(Of CheckBox)(f, "CheckAngleScreen").Checked = False
+                                                                      C(Of TextBox)(f, "TextRadius").Text = "2"
+                                                                      C(Of TextBox)(f, "TextAngle").Text = "90"
+                                                                      C(Of Button)(f, "ButtonOK").PerformClick()
+                                                                  End Sub)
+            A.Word("POLYGON") : A.Click(1, 1) : A.Run(Sub() D.CizimBitirGonder())
+            Dim p As PolyLineObj = Assert.Single(A.Ents().OfType(Of PolyLineObj)())
+            Assert.Equal(7, p.Points.Length)
+            Assert.Equal(1, p.Points(0).Location.X, 6) : Assert.Equal(3, p.Points(0).Location.Y, 6)
+        Finally
+            GeometryHelpers.PolygonSide = CInt(old(0)) : GeometryHelpers.PolygonRadius = old(1) : GeometryHelpers.PolygonAngle = old(2)
+            GeometryHelpers.PolygonRadiusScreenON = True : GeometryHelpers.PolygonAngleScreenON = True
+        End Try
+    End Sub
+
+    <Fact> Public Sub BlockDefinition_SelectionBecomesANamedBlock()
+        MakeBlock("B1", 1, 0, Lines(1, 0, 3, 0))
+        A.Run(Sub()
+                  Dim b As Block = D.BlokCollection("B1")
+                  Assert.Equal(1, b.Objects.Count)
+                  Assert.Equal(1, b.Origin.X, 6)
+              End Sub)
+    End Sub
+
+    <Fact> Public Sub Insert_BlockScaleRotationAndTypedPoint()
+        MakeBlock("B2", 0, 0, Lines(0, 0, 1, 0))
+        A.Word("INSERT")
+        Try
+            A.Run(Sub()
+                      Dim f As BlockInsertForm = Open(Of BlockInsertForm)()
+                      C(Of ComboBox)(f, "ComboBlocks").SelectedItem = "B2"
+                      C(Of CheckBox)(f, "CheckInsertScreen").Checked = False
+                      C(Of TextBox)(f, "TextX").Text = "5" : C(Of TextBox)(f, "TextY").Text = "6"
+                      For Each s In {"TextScaleX", "TextScaleY", "TextScaleZ"}
+                          C(Of TextBox)(f, s).Text = "2"
+                      Next
+                      C(Of TextBox)(f, "TextAngle").Text = "30"
+                      C(Of Button)(f, "ButtonOK").PerformClick()
+                  End Sub)
+            A.Click(20, 20)
+            Dim ins As BlockInsert = Assert.Single(A.Ents().OfType(Of BlockInsert)())
+            Assert.Equal("B2", ins.BlockName)
+            Assert.Equal(5, ins.Origin.X, 6) : Assert.Equal(6, ins.Origin.Y, 6)
+            Assert.Equal(2, ins.Scale.X, 6)
+            Assert.Equal(30, ins.Angle.Z, 6)
+        Finally
+            BlockInsertForm.InsertScreen = True : BlockInsertForm.BlkScaleX = 1 : BlockInsertForm.BlkScaleY = 1 : BlockInsertForm.BlkScaleZ = 1 : BlockInsertForm.BlkAngle = 0
+        End Try
+    End Sub
+
+    <Fact> Public Sub BlocksManager_UnusedBlockDeleted()
+        MakeBlock("B3", 0, 0, Lines(0, 0, 1, 0))
+        Modal(Of BlocksManager)(Sub() CadStart("BLOCKS"), Sub(f)
+                                                                Dim t = C(Of TreeView)(f, "TreeView1")
+                                                                t.SelectedNode = t.Nodes.Find("B3", True).Single()
+                                                                C(Of Button)(f, "ButtonDelete").PerformClick()
+                                                                C(Of Button)(f, "ButtonClose").PerformClick()
+                                                            End Sub)
+        A.Run(Sub() Assert.False(D.BlokCollection.Contains("B3")))
+    End Sub
+
+    <Fact> Public Sub AttributeDefinition_TypedPoint_PlacesTheTag()
+        A.Word("ATTDEF")
+        A.Run(Sub()
+                  Dim f As AttributeForm = Open(Of AttributeForm)()
+                  C(Of TextBox)(f, "TextTag").Text = "NO"
+                  C(Of TextBox)(f, "TextDefault").Text = "1"
+                  C(Of CheckBox)(f, "CheckSpecifyOnScreen").Checked = False
+                  C(Of TextBox)(f, "TextX").Text = "1" : C(Of TextBox)(f, "TextY").Text = "2"
+                  C(Of Button)(f, "ButtonOK").PerformClick()
+              End Sub)
+        Dim t As TextObj = Assert.Single(A.Ents().OfType(Of TextObj)())
+        Assert.Equal("NO", t.AttributeName)
+        Assert.Equal(1, t.Origin.X, 6) : Assert.Equal(2, t.Origin.Y, 6)
+    End Sub
+
+    <Fact> Public Sub AttributeEdit_PickedInsert_ValueWrittenBack()
+        Dim l = Lines(0, 0, 2, 0)(0)
+        MakeBlock("B5", 0, 0, l)
+        Dim ins As BlockInsert = Nothing
+        A.Run(Sub()
+                  ins = New BlockInsert(New Vector(10, 0, 0), New Vector(1, 1, 1), New Vector(0, 0, 0), "B5", GeometryHelpers.GetGlID, l._Layer, l._Color, l.MyLineType, l._LineWeight)
+                  ins.AddAttribute(New AttributeStructureShort With {.Name = "NO", .DefaultValue = "1", .InsertPt = New Vector(0, 0, 0)})
+                  D.CizimNesnesiEkleGonder(ins)
+              End Sub)
+        Dim p As Point = A.Pixel(11, 0)
+        Modal(Of AttributeForm)(Sub()
+                                    CadStart("ATTPLACE")
+                                    AppFixture.CallApp("App.CanvasEventHandlers", "OnMouseClick", D.ActiveGlControl, New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+                                End Sub,
+                                Sub(f)
+                                    Dim g = C(Of DataGridView)(f, "GridValues")
+                                    Assert.Equal("NO", g.Rows(0).Cells(0).Value)
+                                    g.Rows(0).Cells(1).Value = "2"
+                                    C(Of Button)(f, "ButtonOK").PerformClick()
+                                End Sub)
+        Assert.Equal("2", ins.Attributes("NO").DefaultValue)
+    End Sub
+
+    <Fact> Public Sub MTextBar_ShownDuringMText_PicksTheCurrentStyle()
+        A.Run(Sub()
+                  Dim st = D.TextStyles(D.CurrentTextStyle)
+                  D.TextStyles.Add("Notes", New TextStylesInfo With {.Name = "Notes", .FontName = st.FontName, .FontSize = st.FontSize})
+              End Sub)
+        A.Word("MTEXT") : A.Click(0, 0) : A.Click(10, -5)
+        A.Run(Sub()
+                  Dim f As MTextEdit = GeometryHelpers.MTextForm
+                  Try
+                      Dim cb = C(Of ComboBox)(f, "ComboStyle")
+                      cb.SelectedItem = "Notes"
+                      GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(cb, {EventArgs.Empty})
+                      Assert.Equal("Notes", D.CurrentTextStyle)
+                  Finally
+                      f.Hide()
+                  End Try
+              End Sub)
+        A.Esc()
+    End Sub
+
+    <Fact> Public Sub ImageManager_AttachedImagePlacedByTwoPicks()
+        Dim png = IO.Path.Combine(IO.Path.GetTempPath(), "dialogtests.png")
+        Using b As New Bitmap(4, 2) : b.Save(png) : End Using
+        A.Word("IMAGE")
+        A.Run(Sub()
+                  Dim f As ImageForm = Open(Of ImageForm)()
+                  f.AttachImage(png)
+                  C(Of Button)(f, "ButtonInsert").PerformClick()
+              End Sub)
+        A.Click(0, 0) : A.Click(4, 2)
+        Assert.Equal("dialogtests", Assert.Single(A.Ents().OfType(Of Images)())._ImageName)
+    End Sub
+
+    <Fact> Public Sub SymbolPalette_DoubleClickedBlock_OpensTheInsertDialogWithIt()
+        MakeBlock("B4", 0, 0, Lines(0, 0, 1, 0))
+        A.Run(Sub() Tool("ToolStripViewBlocks").PerformClick())
+        A.Run(Sub()
+                  Dim list = C(Of ListBox)(GeometryHelpers.SembollerForm, "ListSymbols")
+                  list.SelectedItem = "B4"
+                  GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {EventArgs.Empty})
+                  Dim f As BlockInsertForm = Open(Of BlockInsertForm)()
+                  Assert.Equal("B4", C(Of ComboBox)(f, "ComboBlocks").SelectedItem)
+                  f.Close()
+              End Sub)
+    End Sub
+
+    <Fact> Public Sub FilletTab_RadiusTyped_UsedByTheFillet()
+        Dim old = GeometryHelpers.FilletRadius
+        Try
+            Lines(-15, 0, -1, 0, 0, 1, 0, 15)
+            A.Word("FILLET")
+            A.Run(Sub()
+                      Dim tabs = DirectCast(A.Main.GetType().GetProperty("Vs2010TabControl1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), TabControl)
+                      C(Of TextBox)(tabs, "TextRadius").Text = "4"
+                  End Sub)
+            A.Click(-12, 0) : A.Click(0, 12)
+            Assert.Equal(4, Assert.Single(A.Ents().OfType(Of Arc)())._Radius, 6)
+        Finally
+            GeometryHelpers.FilletRadius = old
+        End Try
+    End Sub
+
+    <Fact> Public Sub About_FromHelpMenu_ShowsTheVersion()
+        Dim v As String = Nothing
+        Modal(Of AboutBox1)(Sub() Tool("ToolStripHelpAbout").PerformClick(), Sub(f) v = C(Of Label)(f, "LabelVersion").Text)
+        Assert.Contains(AppFixture.Asm.GetName().Version.ToString(), v)
+    End Sub
+End Class
+End Namespace
