@@ -1,6 +1,6 @@
 Imports System.Text
 Partial Public Class SaveFileClass1
-    Dim D As Collection
+    Dim D As New Collection
     Dim otherCollection As Collection
     ''' <summary>
     ''' Writes the sheet list as: Integer 4, sheet count, one record per sheet, then Integer 0 and
@@ -10,10 +10,10 @@ Partial Public Class SaveFileClass1
     Public Sub save_pages(ByVal Fileno As Integer)
         Dim i, k, l As Integer
         Dim byteDizi() As Byte
-        i = bxi.Ie.Count
+        i = ActiveDoc.ActivePages.Count
         FilePut(Fileno, CType(4, Integer))
         FilePut(Fileno, CInt(i))
-        For Each P As SayfaStructure In bxi.Ie
+        For Each P As SayfaStructure In ActiveDoc.ActivePages.Values
             ' The appended vbCrLf makes every name at least 2 bytes long. The length field below
             ' is therefore at least 1 and can never be the 0 that ends the list, even for an empty
             ' name.
@@ -52,7 +52,7 @@ Partial Public Class SaveFileClass1
     ''' the first sheet of bxi.Ie then becomes active.
     ''' </summary>
     Public Sub open_pages(ByVal Fileno As Integer)
-        bxi.Ie.Clear()
+        ActiveDoc.ActivePages.Clear()
         Dim dl, k, l As Integer
         dl = 4
         k = 0
@@ -86,7 +86,7 @@ Partial Public Class SaveFileClass1
             FileGet(Fileno, sec.id)
             ' Must run before the ViewPort(0) fields are read, because those reads write into
             ' ViewPort(0).
-            createViewPort(bxi, sec)
+            createViewPort(ActiveDoc, sec)
             FileGet(Fileno, sec.ViewPort(0).PanPt)
             FileGet(Fileno, sec.ViewPort(0).ScaleFactor)
             FileGet(Fileno, sec.ViewPort(0).RotationAngle)
@@ -100,7 +100,7 @@ Partial Public Class SaveFileClass1
             FileGet(Fileno, sec.ViewPort(0).GMapPan)
             ' Raises aAz past a loaded id larger than it. For example, with aAz at 5 and a sheet
             ' id of 9, aAz becomes 10.
-            If sec.id > bxi.aAz Then bxi.aAz = sec.id + 1
+            If sec.id >= ActiveDoc.lastPageCount Then ActiveDoc.lastPageCount = sec.id + 1
             ' Layers, selection, colour, line weight and line type scale are not in the sheet
             ' record, so every loaded sheet starts from these fixed defaults.
             sec.LayerCollection = New Dictionary(Of String, Layers)
@@ -116,18 +116,18 @@ Partial Public Class SaveFileClass1
         ' is.
         For Each Sayfa As SayfaStructure In D
             Sayfa.SayfaAdi = Sayfa.SayfaAdi.Trim
-            bxi.Ie.DrawingRename(Sayfa, Sayfa.SayfaAdi)
+            ActiveDoc.ActivePages.Add(Sayfa.SayfaAdi, Sayfa)
             ' Each loaded sheet starts with its first viewport active.
             Sayfa.activeViewPortSay = 0
             Sayfa.activeViewPort = Sayfa.ViewPort(0)
         Next
         ' Takes the first entry of bxi.Ie, so at least one sheet must be present at this point.
-        bxi.aaA = bxi.Ie(1).aaa
+        ActiveDoc.ActiveTab = D(1).SayfaAdi
 
         ' Cg is assigned before its members are set on the next lines.
-        bxi.Cg = bxi.Ie.Dt(bxi.aaA)
-        bxi.Cg.aaB = 0
-        bxi.Cg.iq = bxi.Cg.aab(0)
+        ActiveDoc.activePage = ActiveDoc.ActivePages(ActiveDoc.ActiveTab)
+        ActiveDoc.activePage.activeViewPortSay = 0
+        ActiveDoc.activePage.activeViewPort = ActiveDoc.activePage.ViewPort(0)
     End Sub
 
     ''' <summary>

@@ -358,10 +358,10 @@ Partial Public Class SaveFileClass1
         FilePut(FileNo, 5)
         ' host is typed Object, so these members resolve by late binding at run time, and a
         ' missing member fails only when it is reached.
-        Dim totalstyle As Integer = host.textStyles.count
+        Dim totalstyle As Integer = ActiveDoc.TextStyles.Values.count
         FilePut(FileNo, totalstyle)
         Dim idsa As Integer = 0
-        For Each mystyle As TextStylesInfo In host.textStyles
+        For Each mystyle As TextStylesInfo In ActiveDoc.TextStyles.Values
             idsa += 1
             ' Styles are renumbered 1..n in collection order. The new id is stored back on each
             ' style, replacing any earlier id.

@@ -22,10 +22,10 @@ Partial Public Class SaveFileClass1
         MultilineStyles = New Collection
         Dim MultilineStylesN As Integer
         FilePut(FileNo, 11, RecordNumber:=-1)
-        MultilineStylesN = ActiveDocument.MultilineStyles.Count
+        MultilineStylesN = ActiveDoc.multilineCollection.Count
         FilePut(FileNo, MultilineStylesN, RecordNumber:=-1)
         Dim ID = 0
-        For Each _MultilineStyle As MultilineStructure In ActiveDocument.MultilineStyles
+        For Each _MultilineStyle As MultilineStructure In ActiveDoc.multilineCollection
             ID += 1
             _MultilineStyle.id = ID
             Dim YazilacakYazi As String = _MultilineStyle.Name & ClassActiveDoc1.pp

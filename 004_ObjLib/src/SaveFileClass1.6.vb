@@ -19,10 +19,10 @@ Partial Public Class SaveFileClass1
     ''' of every page, and finally 0, 20.
     ''' </summary>
     Public Sub save_layers(ByVal Fileno As Integer)
-        Dim GetLong As Integer = bxi.ActiveDoc.Layers.Count
+        Dim GetLong As Integer = 0 : For Each sk As SayfaStructure In ActiveDoc.ActivePages.Values : GetLong += sk.LayerCollection.Count : Next
         FilePut(Fileno, 20)
         FilePut(Fileno, GetLong)
-        For Each sk As SayfaStructure In bxi.sayfa
+        For Each sk As SayfaStructure In ActiveDoc.ActivePages.Values
             For Each Lay As Layers In sk.LayerCollection.Values
                 Dim color001 As New Ver1AciColor
                 color001.R = Lay.color.R
@@ -41,7 +41,7 @@ Partial Public Class SaveFileClass1
                 Layer001.IsShowScale = Lay.IsShowScale
                 ' A double quote and "0" are added before UTF-8 encoding, so the byte array is two
                 ' bytes longer than the encoded name. For example, "A" gives 3 bytes.
-                Layer001.Name = System.Text.Encoding.UTF8.GetBytes(Lay.Name & Chr(34) & "0")
+                Layer001.Name = System.Text.Encoding.UTF8.GetBytes(Lay.Name & ClassActiveDoc1.pp)
                 Layer001.ID = Lay.GlID
                 ' The layer is tied to its page through the page id.
                 Layer001.owner = sk.id
@@ -64,19 +64,19 @@ Partial Public Class SaveFileClass1
     ''' 0, 14. The second is block member shapes, framed by 100, 0 and closed by 0, 100.
     ''' </summary>
     Public Sub save_blocks(ByVal Fileno As Integer)
-        Dim GetLong As Integer = bxi.Blocks.Count
+        Dim GetLong As Integer = ActiveDoc.BlokCollection.Count
         Try
             FilePut(Fileno, 14)
             FilePut(Fileno, GetLong)
-            For Each bl As Block In bxi.Blocks
+            For Each bl As Block In ActiveDoc.BlokCollection
 
                 ' An error in one block is shown in a message box, and the loop moves on to the
                 ' next block.
                 Try
                     Dim BL1 As New Ver1Block
                     ' Both strings get the same two-byte suffix as layer names.
-                    BL1.Name = System.Text.Encoding.UTF8.GetBytes(bl.Name & Chr(34) & "0")
-                    BL1.Cathegory = System.Text.Encoding.UTF8.GetBytes(bl.Cathegory & Chr(34) & "0")
+                    BL1.Name = System.Text.Encoding.UTF8.GetBytes(bl.Name & ClassActiveDoc1.pp)
+                    BL1.Cathegory = System.Text.Encoding.UTF8.GetBytes(bl.Cathegory & ClassActiveDoc1.pp)
                     BL1.ID = bl.ID
                     BL1.Fixscale = bl.Fixscale
                     BL1.Scale = bl.Scale
@@ -102,7 +102,7 @@ Partial Public Class SaveFileClass1
             ' bxj must be set before the member loop so every shape saver skips the document
             ' offset. It is cleared after the loop.
             bxj = True
-            For Each bl As Block In bxi.Blocks
+            For Each bl As Block In ActiveDoc.BlokCollection
                 ' Members are stored as GCHandle pointers. Target returns the Entity without
                 ' freeing the handle, so the block keeps ownership. A zero pointer makes
                 ' FromIntPtr throw.
@@ -191,7 +191,7 @@ Partial Public Class SaveFileClass1
         FilePut(Fileno, 100)
         FilePut(Fileno, 0)
 
-        For Each scy As SayfaStructure In bxi.sayfa
+        For Each scy As SayfaStructure In ActiveDoc.ActivePages.Values
             For Each Layerr In scy.LayerCollection.Values
                 For Each obje As IntPtr In Layerr.CollectionEntities
                     Dim gch As GCHandle = GCHandle.FromIntPtr(obje)
@@ -421,7 +421,7 @@ Partial Public Class SaveFileClass1
             End With
             ln001.TextStyle = EntLine.TextStyle.id
             ln001.FontSize = EntLine.FontSize
-            Dim EvtHndMetod As Byte() = System.Text.Encoding.UTF8.GetBytes(EntLine.textStr & Chr(34) & "0")
+            Dim EvtHndMetod As Byte() = System.Text.Encoding.UTF8.GetBytes(EntLine.textStr & ClassActiveDoc1.pp)
             ' Like block names, the length written is the byte count minus one. "Hi" encodes to 4
             ' bytes, so 3 is written.
             ggd = EvtHndMetod.Count - 1

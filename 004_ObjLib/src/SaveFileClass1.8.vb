@@ -274,8 +274,8 @@ Partial Public Class SaveFileClass1
         FilePut(FileNo, 23)
         FilePut(FileNo, 5)
         Dim lastheader As DrawingProperties
-        ' FaceInf is an Object, so MV is resolved at run time.
-        lastheader = FaceInf.MV
+        ' The document's drawing properties, which open_header2 reads back into DrawingProperties.
+        lastheader = ActiveDoc.DrawingProperties
         ' Each property follows its own Integer code, from 991 to 995, so the codes and values
         ' alternate.
         FilePut(FileNo, 991)

@@ -25,7 +25,7 @@ Partial Public Class SaveFileClass1
     ''' </summary>
     Public Sub SaveFile(ByVal FileName As String, Doc1 As Object)
         Try
-            ActiveDoc = Doc1
+            ActiveDoc = Doc1 : Materials1 = Doc1
             Dim FileNo As Integer = FreeFile()
             FileOpen(FileNo, FileName, OpenMode.Binary)
             save_header(FileNo)
@@ -47,7 +47,7 @@ Partial Public Class SaveFileClass1
         End Try
     End Sub
     Public Sub OpenFile(ByVal FileName As String, Doc1 As Object, ByVal ProgresBar As ProgressBar)
-        ActiveDoc = Doc1
+        ActiveDoc = Doc1 : Materials1 = Doc1 : _Document = Doc1 : ActiveDocument = Doc1
         Class1.ActiveDoc1 = Doc1
         Dim FileNo As Integer = FreeFile()
         tsCol = New Collection
@@ -56,6 +56,9 @@ Partial Public Class SaveFileClass1
         dimsCol = New Collection
         layercol = New Collection
         tcCol = New Collection
+        LineTypes = llCol : Ltypes = llCol : _LineTypes = llCol : lineTypeCollection = llCol : CizgiTipleri = llCol : SayfaCollection = D
+        Layers = layercol : _Layers = layercol : layerCollection = layercol : blok = blCol : _Blocks = blCol : blockCollection = blCol : blocks = blCol
+        _TextStyles = tsCol : textStyleCollection = tsCol : _DimStyles = dimsCol
 
         Dim leng As Long
         leng = FileLen(FileName)

@@ -626,7 +626,7 @@ End Class
 
 ''' <summary>
 ''' The line weight picker: the 27 weights (row 0 ByLayer, 1 ByBlock, 2 Default, then 0.00 to 2.11 mm) with a line of
-''' each width; OK or a double click makes the chosen one the active page's current line weight.
+''' each width; OK or a double click makes the chosen one the active page's current line weight, shown on the properties panel.
 ''' The Shared members give the list to the other forms.
 ''' </summary>
 Public Class LineWeightForm
@@ -708,6 +708,7 @@ Public Class LineWeightForm
             Dim lw As LineWeight = Agirliklar(Liste.SelectedIndex)
             ActiveDoc1.activePage.ActiveLineWeight = lw
             ActiveDoc1.activePage.ActiveLineWeightKalinlik = GetLayerLineKalinlik(ActiveDoc1.activePage.ActiveLayerIndex, lw)
+            If ActiveMainform1 IsNot Nothing Then ActiveMainform1.ToolstripLayerLayerUpdateCurrent(ActiveMainform1.ToolStripPropLWeight, 2, Nothing, Nothing, lw, Nothing)
             ActiveDoc1.glControlPaint()
         End If
         DialogResult = DialogResult.OK
@@ -867,10 +868,11 @@ Public Class LineTypeForm
         Doldur()
     End Sub
 
-    ''' <summary>The chosen line type becomes the active page's current one.</summary>
+    ''' <summary>The chosen line type becomes the active page's current one, shown on the properties panel.</summary>
     Private Sub Uygula(ByVal sender As Object, ByVal e As EventArgs)
         If Liste.SelectedItems.Count > 0 AndAlso ActiveDoc1 IsNot Nothing Then
             ActiveDoc1.activePage.ActiveLineType = DirectCast(Liste.SelectedItems(0).Tag, CizgiTipi)
+            If ActiveMainform1 IsNot Nothing Then ActiveMainform1.ToolstripLayerLayerUpdateCurrent(ActiveMainform1.ToolStripPropLType, 3, Nothing, Nothing, Nothing, ActiveDoc1.activePage.ActiveLineType)
             ActiveDoc1.glControlPaint()
         End If
         DialogResult = DialogResult.OK

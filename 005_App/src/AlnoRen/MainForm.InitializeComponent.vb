@@ -902,6 +902,14 @@ Partial Public Class MainForm
         AddHandler Me.ToolStripClipboard.ItemClicked, AddressOf Me.HandleViewToolClick
         AddHandler Me.ToolAnnotationTextMore.DropDownItemClicked, AddressOf Me.OnToolStripMenuItemClick
         AddHandler Me.ToolStripFormat.ItemClicked, AddressOf Me.HandleToolbarMenuAction
+        ' Under Mono a click on a button that the strip shows on its overflow raises the overflow's ItemClicked only.
+        AddHandler Me.ToolStripDrawing.OverflowButton.DropDown.ItemClicked, AddressOf Me.HandleDrawingToolClick
+        AddHandler Me.ToolStripModify.OverflowButton.DropDown.ItemClicked, AddressOf Me.HandleLayerToolClick
+        AddHandler Me.ToolStripLayer.OverflowButton.DropDown.ItemClicked, AddressOf Me.HandleSnapToolClick
+        AddHandler Me.ToolStripAnnotation.OverflowButton.DropDown.ItemClicked, AddressOf Me.HandleSplitMenuClick
+        AddHandler Me.ToolStripInsert.OverflowButton.DropDown.ItemClicked, AddressOf Me.HandleOptionToolClick
+        AddHandler Me.ToolStripClipboard.OverflowButton.DropDown.ItemClicked, AddressOf Me.HandleViewToolClick
+        AddHandler Me.ToolStripFormat.OverflowButton.DropDown.ItemClicked, AddressOf Me.HandleToolbarMenuAction
         AddHandler Me.tabHome.MouseUp, AddressOf Me.ShowContextMenuForActiveTab
         AddHandler Me.TabInsert.MouseUp, AddressOf Me.ShowContextMenuForLeftTab
         AddHandler Me.TabView.MouseUp, AddressOf Me.ShowContextMenuForRightTab

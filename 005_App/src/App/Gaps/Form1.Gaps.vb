@@ -70,13 +70,18 @@ Partial Public Class Form1
         End Get
     End Property
 
-    ''' <summary>Shows a page already in ActivePages as a tab before the add-page placeholder and makes it active.</summary>
+    ''' <summary>Shows a page already in ActivePages as a tab before the add-page placeholder (or its tab, when the
+    ''' document already has one by that name, as the designer's first layout) and makes it active.</summary>
     Public Sub addPage(ByVal page As SayfaStructure)
-        Dim placeholder As Integer = -1
+        Dim placeholder As Integer = -1, existing As Integer = -1
         For i As Integer = 0 To PageTabs.TabPages.Count - 1
             If PageTabs.TabPages(i).Text = StringTable.CachedString661() Then placeholder = i
+            If PageTabs.TabPages(i).Text = page.SayfaAdi Then existing = i
         Next
-        If placeholder >= 0 Then
+        If existing >= 0 Then
+            ActiveTab = page.SayfaAdi : activePage = page : PageTabs.SelectedIndex = existing
+            Exit Sub
+        ElseIf placeholder >= 0 Then
             PageTabs.TabPages(placeholder).Text = page.SayfaAdi
         Else
             PageTabs.TabPages.Add(page.SayfaAdi, page.SayfaAdi)

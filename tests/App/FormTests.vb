@@ -1,0 +1,159 @@
+Imports System.Reflection
+Imports ObjLib
+
+Namespace App
+''' <summary>
+''' The App's dialogs, each opened by its own caller in the running program (the Format ribbon tab's buttons, the
+''' LINETYPE word, the print preview's menu item), driven by a Timer on the program's thread that sets the controls and
+''' presses OK; then the document is checked.
+''' </summary>
+<Collection("App")>
+Public Class FormTests
+    Private ReadOnly A As AppFixture
+    Private ReadOnly D As AlnoRen.Form1
+
+    Public Sub New(ByVal f As AppFixture)
+        A = f
+        D = A.NewDrawing()
+        A.Esc()
+    End Sub
+
+    ''' <summary>Runs open on the program's thread; the first modal window it shows is handed to reply, which must close
+    ''' it (a window still open afterwards is closed). Returns that window.</summary>
+    Private Function Modal(ByVal open As Action, ByVal reply As Action(Of Form)) As Form
+        Dim shown As Form = Nothing, err As Exception = Nothing
+        A.Run(Sub()
+                  Dim t As New Timer With {.Interval = 100}
+                  AddHandler t.Tick, Sub()
+                                         Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Modal AndAlso x.Visible)
+                                         If f Is Nothing Then Exit Sub
+                                         t.Stop() : shown = f
+                                         Try
+                                             reply(f)
+                                         Catch ex As Exception
+                                             err = ex
+                                         End Try
+                                         If f.Visible Then f.Close()
+                                     End Sub
+                  t.Start()
+                  Try
+                      open()
+                  Finally
+                      t.Dispose()
+                  End Try
+              End Sub)
+        If err IsNot Nothing Then Throw New Exception(err.Message, err)
+        Return shown
+    End Function
+
+    ''' <summary>A button of the Format tab's toolbar clicked by the mouse, the tab shown and, for a button on the toolbar's
+    ''' overflow, the overflow opened: Mono raises ItemClicked on the strip under the mouse (ToolStrip.OnMouseUp), and
+    ''' MainForm.HandleToolbarMenuAction opens the button's dialog.</summary>
+    Private Sub Format(ByVal item As String)
+        Dim ts = DirectCast(A.Main.Controls.Find("ToolStripFormat", True).Single(), ToolStrip), tab As Control = ts
+        Do Until TypeOf tab Is TabPage : tab = tab.Parent : Loop
+        DirectCast(tab.Parent, TabControl).SelectedTab = DirectCast(tab, TabPage) : Application.DoEvents()
+        Dim it = ts.Items(item)
+        If it.IsOnOverflow Then ts.OverflowButton.ShowDropDown() : Application.DoEvents()
+        Dim strip = it.GetCurrentParent(), c As New Point(it.Bounds.X + it.Bounds.Width \ 2, it.Bounds.Y + it.Bounds.Height \ 2)
+        For Each m In {"OnMouseMove", "OnMouseUp"}
+            GetType(ToolStrip).GetMethod(m, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(strip, {New MouseEventArgs(If(m = "OnMouseUp", MouseButtons.Left, MouseButtons.None), 0, c.X, c.Y, 0)})
+        Next
+    End Sub
+
+    Private Shared Function Ctl(Of T As Control)(ByVal f As Form, ByVal name As String) As T
+        Return DirectCast(f.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ''' <summary>A line from LINE with two typed points: it takes the current colour, weight and type.</summary>
+    Private Function NewLine() As Line
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("3,0") : A.Enter()
+        Return A.Ents().OfType(Of Line)().Last()
+    End Function
+
+    <Fact> Public Sub Color_FormatButton_IndexColour_NewLinesTakeIt()
+        Dim f = Modal(Sub() Format("ToolFormatColor"),
+                      Sub(dlg)
+                          Dim p = Ctl(Of Panel)(dlg, "PanelIndex")
+                          p.GetType().GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p, {New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0)})
+                          Ctl(Of Button)(dlg, "ButtonOK").PerformClick()
+                      End Sub)
+        Assert.Equal("ColorForm", f.Name)
+        A.Run(Sub() Assert.Equal(1, CInt(D.activePage.ActiveColorIndex.Index)))
+        Dim c = NewLine()._Color
+        Assert.Equal(1, CInt(c.Index)) : Assert.False(c.UseTrueColor)
+    End Sub
+
+    <Fact> Public Sub Color_ByLayer_Index256()
+        A.Run(Sub() D.activePage.ActiveColorIndex = New AciColor(3))
+        Modal(Sub() Format("ToolFormatColor"), Sub(dlg)
+                                                 Ctl(Of Button)(dlg, "ButtonByLayer").PerformClick()
+                                                 Ctl(Of Button)(dlg, "ButtonOK").PerformClick()
+                                             End Sub)
+        Assert.Equal(256, CInt(NewLine()._Color.Index))
+    End Sub
+
+    <Fact> Public Sub LineWeight_FormatButton_ChosenRowIsCurrent()
+        Dim f = Modal(Sub() Format("ToolFormatLWeight"),
+                      Sub(dlg)
+                          dlg.Controls.OfType(Of ListBox)().Single().SelectedIndex = LineWeightForm.getindexfromType(LineWeight.Lw050)
+                          DirectCast(dlg.AcceptButton, Button).PerformClick()
+                      End Sub)
+        Assert.IsType(Of LineWeightForm)(f)
+        Assert.Equal(LineWeight.Lw050, NewLine()._LineWeight)
+    End Sub
+
+    <Fact> Public Sub LineType_Word_ChosenTypeIsCurrent()
+        Dim name As String = Nothing
+        Dim f = Modal(Sub() AppFixture.CallApp("App.CadCommandHelper", "StartCommand", "LINETYPE"),
+                      Sub(dlg)
+                          Dim lv = dlg.Controls.OfType(Of ListView)().Single()
+                          Dim it = lv.Items.Cast(Of ListViewItem)().Last()
+                          name = it.Text : it.Selected = True
+                          DirectCast(dlg.AcceptButton, Button).PerformClick()
+                      End Sub)
+        Assert.IsType(Of LineTypeForm)(f)
+        Assert.Equal(name, NewLine().MyLineType.name)
+    End Sub
+
+    <Fact> Public Sub MultilineStyle_FormatButton_NewStyleMadeCurrent()
+        Modal(Sub() Format("ToolFormatMlineStyle"),
+              Sub(dlg)
+                  Ctl(Of TextBox)(dlg, "TextName").Text = "WALL"
+                  Ctl(Of Button)(dlg, "ButtonNew").PerformClick()
+                  Ctl(Of Button)(dlg, "ButtonSetCurrent").PerformClick()
+                  Ctl(Of Button)(dlg, "ButtonOK").PerformClick()
+              End Sub)
+        A.Run(Sub()
+                  Assert.Equal("WALL", D.default_multilineStyle)
+                  Assert.True(D.multilineCollection.Contains("WALL"))
+              End Sub)
+    End Sub
+
+    <Fact> Public Sub PrintPreview_MenuItem_RefusedInDemoMode()
+        Dim f = Modal(Sub() DirectCast(A.Main.GetType().GetProperty("PrintPreviewToolStripMenuItem", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), ToolStripMenuItem).PerformClick(),
+                      Sub(m) m.Close())
+        Assert.NotNull(f)
+        A.Run(Sub() Assert.True(A.Main.ActivePrintPrev Is Nothing OrElse Not A.Main.ActivePrintPrev.Visible))
+    End Sub
+
+    ''' <summary>Past the demo check, printprevshow shows a new PrintPreview owned by the main window; its page is drawn by
+    ''' the document's printPage: the line, fitted to the A4 page's width, runs across its middle.</summary>
+    <Fact> Public Sub PrintPreview_PageDrawnByPrintPage()
+        NewLine()
+        A.Run(Sub()
+                  A.Main.ActivePrintPrev = New PrintPreview
+                  A.Main.ActivePrintPrev.Show(A.Main)
+                  Try
+                      Dim bmp = DirectCast(Ctl(Of PictureBox)(A.Main.ActivePrintPrev, "PicturePage").Image, Bitmap)
+                      Assert.NotNull(bmp)
+                      Dim inked = Function(x As Integer, y As Integer) Enumerable.Range(y - 3, 7).Any(Function(r) bmp.GetPixel(x, r).GetBrightness() < 0.9)
+                      Assert.True(Enumerable.Range(1, 9).All(Function(i) inked(bmp.Width * i \ 10, bmp.Height \ 2)), "the line across the middle of the page")
+                      Assert.False(Enumerable.Range(1, 9).Any(Function(i) inked(bmp.Width * i \ 10, bmp.Height \ 4)), "ink above the line")
+                  Finally
+                      A.Main.ActivePrintPrev.Close()
+                  End Try
+              End Sub)
+    End Sub
+End Class
+End Namespace
