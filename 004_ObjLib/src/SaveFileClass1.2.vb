@@ -27,7 +27,7 @@ Partial Public Class SaveFileClass1
                 Exit While
             End If
             Dim n_name As Integer
-            ReDim DimentionStyle_ver1.name(n_name)
+            ReDim DimentionStyle_ver1.name(n_DimentionStyle)
             Dim n_prefix As Integer
             FileGet(FileNo, n_prefix)
             ReDim DimentionStyle_ver1.Prefix(n_prefix)

@@ -180,10 +180,10 @@ Partial Public Class SaveFileClass1
                 ' Both arrays are sized from the stored bounds before the whole record is read
                 ' into cls.
                 ReDim cls.Name(Header)
-                FileGet(Fileno, Header)
+                FileGet(Fileno, length)
 
-                CheckFieldLength(Fileno, Header)
-                ReDim cls.Cathegory(Header)
+                CheckFieldLength(Fileno, length)
+                ReDim cls.Cathegory(length)
 
 
                 FileGet(Fileno, cls)

@@ -58,7 +58,15 @@ Public NotInheritable Class Gl
     Public Declare Sub glEnd Lib "libGL.so.1" ()
     Public Declare Sub glEndList Lib "libGL.so.1" ()
     Public Declare Sub glFrontFace Lib "libGL.so.1" (mode As Integer)
-    Public Declare Function glGenLists Lib "libGL.so.1" (range As Integer) As Integer
+    Private Declare Function GenLists Lib "libGL.so.1" Alias "glGenLists" (range As Integer) As Integer
+    Private Shared nextList As Integer = 1
+    ''' <summary>Mesa gives the highest list name in use + 1, negative as Integer past the code's fixed lists (glNewList(-430000)); then low names are given, as other drivers do.</summary>
+    Public Shared Function glGenLists(range As Integer) As Integer
+        Dim id As Integer = GenLists(range)
+        If id < 0 Then id = nextList
+        If id > 0 Then nextList = Math.Max(nextList, id + range)
+        Return id
+    End Function
     Public Declare Sub glGenTextures Lib "libGL.so.1" (n As Integer, ByRef textures As Integer)
     Public Declare Sub glGetDoublev Lib "libGL.so.1" (pname As Integer, <Out> params As Double())
     Public Declare Sub glGetIntegerv Lib "libGL.so.1" (pname As Integer, <Out> params As Integer())

@@ -1,0 +1,58 @@
+Imports ObjLib
+
+Namespace Files
+    ''' <summary>
+    ''' The native drawing file (.enh, jobs 1.2/1.3). Saving is blocked in demo mode, which the App is in without a
+    ''' licence: MainForm.saveFile stops at its check, and the drawing is written behind it with SaveFileClass1.SaveFile
+    ''' as saveFile calls it. It is opened with DrawingCommands2.openFile (recent files, startup argument).
+    ''' </summary>
+    <Collection("App")>
+    Public Class NativeFileTests
+        Private ReadOnly A As AppFixture
+
+        Public Sub New(ByVal f As AppFixture)
+            A = f
+        End Sub
+
+        ''' <summary>On the App's thread: a new drawing with a layer "Walls" (colour 1) made current and the sample on it.</summary>
+        Private Function Drawing(ByVal path As String) As AlnoRen.Form1
+            AppFixture.CallApp("App.DrawingCommands2", "CreateNewDrawing", "")
+            Dim doc As AlnoRen.Form1 = A.Doc
+            Dim walls As New Layers("Walls", New AciColor(1), False, False, True, doc.activePage.ActiveLineType, LineWeight.Default, True)
+            doc.activePage.LayerCollection.Add(walls.Name, walls)
+            doc.activePage.ActiveLayerIndex = walls
+            DrawSample(doc, False)
+            doc.FileName = path
+            Return doc
+        End Function
+
+        <Fact> Public Sub SavedThenOpened_SameGeometryAndLayers()
+            Dim path As String = TempFile("drawing.enh")
+            Dim doc As AlnoRen.Form1 = Nothing, back As AlnoRen.Form1 = Nothing
+            A.Run(Sub()
+                      doc = Drawing(path)
+                      Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
+                      Assert.Empty(Answer(Sub() AppFixture.CallApp("App.DrawingCommands2", "openFile", path), AddressOf Dismiss))
+                      back = A.Doc
+                  End Sub)
+            Assert.NotSame(doc, back)
+            Assert.Equal(path, back.ProjeAdi)
+            Assert.Equal(5, Sigs(back).Count)
+            Assert.Equal(Sigs(doc), Sigs(back))
+            Assert.Equal({"0", "Walls"}, back.activePage.LayerCollection.Keys.OrderBy(Function(k) k))
+            Assert.Equal(1, back.activePage.LayerCollection("Walls").color.Index)
+        End Sub
+
+        <Fact> Public Sub DemoMode_SaveShowsTheNoticeAndWritesNothing()
+            Dim path As String = TempFile("demo.enh")
+            Dim shown As List(Of String) = Nothing
+            A.Run(Sub()
+                      Dim doc = Drawing(path)
+                      shown = Answer(Sub() A.Main.saveFile(doc, False), AddressOf Dismiss)
+                  End Sub)
+            Assert.True(A.Main.demomode)
+            Assert.Single(shown)
+            Assert.False(IO.File.Exists(path))
+        End Sub
+    End Class
+End Namespace
