@@ -100,7 +100,7 @@ Partial Public Class DimentionOption
 
         ' The item index is shifted down by one before the label and thickness are looked up, so
         ' item 0 is passed as -1.
-        LineWeightForm.CizgiKalinlikCiz(e.Index - 1, LayerName, cizilcekKalinlik)
+        LineWeightForm.CizgiKalinlikCiz(e.Index, LayerName, cizilcekKalinlik)
         'draw line
         Dim MyPen As New Pen(Color.Black, cizilcekKalinlik * EkranKalinlikAyari * 1.68 / 2.645833333)
         Dim MyFont As Font

@@ -357,7 +357,7 @@ Partial Public Class DimentionOption
 
         If arw = True Then Exit Sub
 
-        arv.TextStyle = ActiveDoc1.bu.Dt(ComboBoxTextStyle.SelectedItem)
+        arv.TextStyle = ActiveDoc1.TextStyles(ComboBoxTextStyle.SelectedItem)
         dimlistUpdate(arv)
 
     End Sub

@@ -37,5 +37,25 @@ Public Class DrawTests
         Assert.Equal({0.0, 0, 2}, pl.Points.Select(Function(v) v.Location.Y))
         Assert.Equal(0, pl.Points(0).Bulge, 6) : Assert.Equal(1, pl.Points(1).Bulge, 6)
     End Sub
+
+    ''' <summary>Two clicked corners finish the rectangle: a closed polyline through the four corners.</summary>
+    <Fact> Public Sub Rectangle_TwoClicks()
+        A.Word("RECTANGLE")
+        A.Click(1, 2) : A.Click(4, 6)
+        Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
+        Assert.True(pl.Closed)
+        Assert.Equal({1.0, 4, 4, 1}, pl.Points.Select(Function(v) Math.Round(v.Location.X, 6)))
+        Assert.Equal({6.0, 6, 2, 2}, pl.Points.Select(Function(v) Math.Round(v.Location.Y, 6)))
+    End Sub
+
+    ''' <summary>Centre and corner clicked: the polygon (5 sides by default) through the second click.</summary>
+    <Fact> Public Sub Polygon_CentreAndCornerClicked()
+        A.Word("POLYGON")
+        A.Click(1, 1) : A.Click(3, 1)
+        Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
+        Assert.Equal(5, pl.Points.Length)
+        Assert.Equal(3, pl.Points(0).Location.X, 6) : Assert.Equal(1, pl.Points(0).Location.Y, 6)
+        Assert.True(pl.Points.All(Function(v) Math.Abs((v.Location - New Vector(1, 1, 0)).norm2 - 2) < 0.000001))
+    End Sub
 End Class
 End Namespace

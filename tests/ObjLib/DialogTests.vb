@@ -128,6 +128,31 @@ Public Class DialogTests
         Assert.Equal(7, d.MyDimStyle.TextHeight, 6)
     End Sub
 
+    ''' <summary>Edits typed before a list change survive the list handlers' refill; the group separator key is dropped.</summary>
+    <Fact> Public Sub DimStyle_ArrowColourAlignmentPrecisionAndOffsetSaved_UsedByTheNextDimension()
+        Modal(Of DimentionOption)(Sub() CadStart("DIMSTYLE"), Sub(f)
+                                                                   C(Of TextBox)(f, "TextBox1").Text = "Arr"
+                                                                   C(Of Button)(f, "ButtonNew").PerformClick()
+                                                                   Dim off = C(Of TextBox)(f, "TextExtLineOffset"), k As New KeyPressEventArgs(Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator(0))
+                                                                   GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(off, {k})
+                                                                   Assert.True(k.Handled)
+                                                                   off.Text = (1.5).ToString
+                                                                   C(Of ComboBox)(f, "ComboArrow1").SelectedIndex = 1
+                                                                   C(Of ComboBox)(f, "ComboDimLineColor").SelectedIndex = 2
+                                                                   C(Of ComboBox)(f, "ComboTextVertical").SelectedIndex = 0
+                                                                   C(Of ComboBox)(f, "TextUnitPrecision").SelectedIndex = 3
+                                                                   C(Of Button)(f, "ButtonSetCurrent").PerformClick()
+                                                                   C(Of Button)(f, "ButtonOK").PerformClick()
+                                                               End Sub)
+        A.Word("DIMLINEAR") : A.Click(0, 0) : A.Click(10, 0) : A.Click(5, 5)
+        Dim s = Assert.Single(A.Ents().OfType(Of DimentionLinear)()).MyDimStyle
+        Assert.Equal("Arr", s.name)
+        Assert.Equal(LanguageStrings.clsoedBlankArrowString & "Arr", s.DimArrow1.Name)
+        Assert.Equal(1, CInt(s.DimLineColor.Index))
+        Assert.Equal(0, s.DIMTAD) : Assert.Equal(3, CInt(s.LengthPrecision))
+        Assert.Equal(1.5, s.ExtLineOffset, 6)
+    End Sub
+
     ''' <summary>A style made in the dialog is deleted by its button; the first two (Standard, ISO-25) never are.</summary>
     <Fact> Public Sub DimStyle_NewStyleDeleted_BuiltInStylesKept()
         Dim builtIn As String = Nothing

@@ -47,7 +47,7 @@ Partial Public Class DimentionOption
         Me.GroupBoxDimentionLines.Controls.Add(Me.ComboDimLineColor)
         Me.LabelDimentionLinesLineweight = New System.Windows.Forms.Label() With {.Name = "LabelDimentionLinesLineweight", .Text = "Lineweight:", .Location = New System.Drawing.Point(8, 50), .AutoSize = True}
         Me.GroupBoxDimentionLines.Controls.Add(Me.LabelDimentionLinesLineweight)
-        Me.ComboLineWeight = New System.Windows.Forms.ComboBox() With {.Name = "ComboLineWeight", .DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList, .Location = New System.Drawing.Point(150, 47), .Size = New System.Drawing.Size(200, 21)}
+        Me.ComboLineWeight = New System.Windows.Forms.ComboBox() With {.Name = "ComboLineWeight", .DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList, .Location = New System.Drawing.Point(150, 47), .Size = New System.Drawing.Size(200, 21), .DrawMode = System.Windows.Forms.DrawMode.OwnerDrawFixed}
         Me.GroupBoxDimentionLines.Controls.Add(Me.ComboLineWeight)
         Me.LabelBaselineSpacing = New System.Windows.Forms.Label() With {.Name = "LabelBaselineSpacing", .Text = "Baseline spacing:", .Location = New System.Drawing.Point(8, 78), .AutoSize = True}
         Me.GroupBoxDimentionLines.Controls.Add(Me.LabelBaselineSpacing)
@@ -61,7 +61,7 @@ Partial Public Class DimentionOption
         Me.GroupBoxExtentionLines.Controls.Add(Me.ComboDimExLineColor)
         Me.LabelExtentionLinesLineWeight = New System.Windows.Forms.Label() With {.Name = "LabelExtentionLinesLineWeight", .Text = "Lineweight:", .Location = New System.Drawing.Point(8, 50), .AutoSize = True}
         Me.GroupBoxExtentionLines.Controls.Add(Me.LabelExtentionLinesLineWeight)
-        Me.ComboExLineWeight = New System.Windows.Forms.ComboBox() With {.Name = "ComboExLineWeight", .DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList, .Location = New System.Drawing.Point(150, 47), .Size = New System.Drawing.Size(200, 21)}
+        Me.ComboExLineWeight = New System.Windows.Forms.ComboBox() With {.Name = "ComboExLineWeight", .DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList, .Location = New System.Drawing.Point(150, 47), .Size = New System.Drawing.Size(200, 21), .DrawMode = System.Windows.Forms.DrawMode.OwnerDrawFixed}
         Me.GroupBoxExtentionLines.Controls.Add(Me.ComboExLineWeight)
         Me.LabelExtentionLinesExtent = New System.Windows.Forms.Label() With {.Name = "LabelExtentionLinesExtent", .Text = "Extend beyond dim lines:", .Location = New System.Drawing.Point(8, 78), .AutoSize = True}
         Me.GroupBoxExtentionLines.Controls.Add(Me.LabelExtentionLinesExtent)
@@ -277,6 +277,25 @@ Partial Public Class DimentionOption
         Me.AngularPrecisionComboBox = Me.ComboAngularPrecision
         Me.PreviewGlControl = Me.SimpleOpenGlControl1
         Me.GLControlPreview = Me.SimpleOpenGlControl1
+        AddHandler Me.ComboDimLineColor.DrawItem, AddressOf ComboBox1_DrawItem
+        AddHandler Me.ComboDimExLineColor.DrawItem, AddressOf ComboBox1_DrawItem
+        AddHandler Me.ComboTextColor.DrawItem, AddressOf ComboBox1_DrawItem
+        AddHandler Me.ComboArrow1.DrawItem, AddressOf MesafeCizgiCombo_DrawItem
+        AddHandler Me.ComboArrow2.DrawItem, AddressOf ExtEndArrowsHead_DrawItem
+        AddHandler Me.ComboLeader.DrawItem, AddressOf ArrowHeadCombo_DrawItem
+        AddHandler Me.ComboLineWeight.DrawItem, AddressOf DimLineWeightComboBox_DrawItem
+        AddHandler Me.ComboExLineWeight.DrawItem, AddressOf ExtLineWeightComboBox_DrawItem
+        AddHandler Me.ComboDimLineColor.SelectedIndexChanged, AddressOf DimLineColor_SelectedIndexChanged
+        AddHandler Me.ComboDimExLineColor.SelectedIndexChanged, AddressOf ExtLineColor_SelectedIndexChanged
+        AddHandler Me.ComboTextColor.SelectedIndexChanged, AddressOf TextColor_SelectedIndexChanged
+        AddHandler Me.ComboLineWeight.SelectedIndexChanged, AddressOf DecimalNumericUpDownDimLineLineweight_SelectedIndexChanged
+        AddHandler Me.ComboExLineWeight.SelectedIndexChanged, AddressOf ExtLineWeight_SelectedIndexChanged
+        AddHandler Me.ComboTextStyle.SelectedIndexChanged, AddressOf ComboBoxTextStyle_SelectedIndexChanged
+        AddHandler Me.ComboTextVertical.SelectedIndexChanged, AddressOf DimTextAliginHor_SelectedIndexChanged
+        AddHandler Me.ComboTextRotation.SelectedIndexChanged, AddressOf DimTextAliginVert_SelectedIndexChanged
+        AddHandler Me.TextBoxTextHeight.KeyPress, AddressOf LLYtextHeight_KeyPress
+        AddHandler Me.TextBoxTextOffset.KeyPress, AddressOf DimTextOffsetBox_KeyPress
+        AddHandler Me.TextExtLineOffset.KeyPress, AddressOf DimOffsettextBox_KeyPress
         Me.SuspendLayout()
         Me.TabControl1.SelectedIndex = 0
         '

@@ -12,12 +12,6 @@ Partial Public Class DimentionOption
     Private Shared ReadOnly Separators As String() = {".", ",", " "}
 
     Private Sub DimentionOption_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
-        For Each c As ComboBox In New ComboBox() {ComboDimLineColor, ComboDimExLineColor, ComboTextColor}
-            AddHandler c.DrawItem, AddressOf drawColorCombo
-        Next
-        For Each c As ComboBox In New ComboBox() {ComboArrow1, ComboArrow2, ComboLeader}
-            AddHandler c.DrawItem, AddressOf ArrowHeadCombo_DrawItem
-        Next
         StyleListUpdate(Nothing)
     End Sub
 
@@ -163,9 +157,10 @@ Partial Public Class DimentionOption
             TextUnitFormat.SelectedIndexChanged, TextUnitPrecision.SelectedIndexChanged, ComboUnitDecimalSep.SelectedIndexChanged, TextUnitRoundOff.TextChanged,
             TextUnitPrefix.TextChanged, TextUnitSuffix.TextChanged, TextUnitMeasurementScale.TextChanged, CheckBoxTextSupress.CheckedChanged,
             ComboAngularUnit.SelectedIndexChanged, ComboAngularPrecision.SelectedIndexChanged, CheckBoxAngularSupress.CheckedChanged
-        If loading OrElse arv.name Is Nothing Then Exit Sub
+        If loading OrElse arw OrElse arv.name Is Nothing Then Exit Sub
         isChanged = True
-        DrawPreview(ReadControls(arv))
+        arv = ReadControls(arv)
+        DrawPreview(arv)
     End Sub
 
     ''' <summary>

@@ -970,6 +970,12 @@ Partial Public Class MainForm
         AddHandler Me.ToolStripScale3D.Click, AddressOf Me.OnSetCoordModeTwoClick
         AddHandler Me.ToolStripComboBox1.SelectedIndexChanged, AddressOf Me.OnStoreSelectedIndexChanged
         AddHandler Me.ToolStripComboBox2.SelectedIndexChanged, AddressOf Me.ApplyGlStateForView
+        AddHandler Me.ToolClipboardPaste.Click, AddressOf Me.OnCenterViewIdleClick
+        AddHandler Me.ToolClipboardPaste.MouseEnter, AddressOf Me.OnPointerEnterPanel
+        AddHandler Me.ToolClipboardPaste.MouseLeave, AddressOf Me.OnPointerLeavePanel
+        AddHandler Me.ToolClipboardPaste.MouseMove, AddressOf Me.OnPanelMouseMove
+        AddHandler Me.ToolStripProperties.ItemClicked, AddressOf Me.HandleModeToolClick
+        AddHandler Me.ToolStripMenuItem34.Click, AddressOf Me.OpenRecentDocument
         Me.ToolStripHelp.ResumeLayout(False)
         Me.TabHelp.ResumeLayout(False)
         Me.ToolStripInsertReferance.ResumeLayout(False)

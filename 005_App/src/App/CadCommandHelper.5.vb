@@ -32,7 +32,7 @@ Partial Module CadCommandHelper
                 PolylineCommandModule.RunEntityCommand(EntityType.COLORSHADEDPOLYLINE, x, w)
                 Return 1
             Case 2
-                PolylineCommandModule.RunEntityCommand(EntityType.SPLINE, x, w)
+                PolylineCommandModule.RunEntityCommand(EntityType.Circle, x, w)
                 Return 1
             Case 3
 
