@@ -517,7 +517,7 @@ Partial Module CanvasDrawing
         ' The normal cursor is skipped when the rubber-band branch has already drawn the osnap
         ' cursor.
         If Not focusPanelObjectUCS Then
-            Call DrawSnapPreview(mousePt, worldPt)
+            Call DrawCursor(mousePt, worldPt)
         End If
 
         ' The buffers are swapped before blending is turned off, so the state reset below applies
