@@ -57,5 +57,93 @@ Public Class DrawTests
         Assert.Equal(3, pl.Points(0).Location.X, 6) : Assert.Equal(1, pl.Points(0).Location.Y, 6)
         Assert.True(pl.Points.All(Function(v) Math.Abs((v.Location - New Vector(1, 1, 0)).norm2 - 2) < 0.000001))
     End Sub
+
+    ''' <summary>ARC, the Centre keyword typed, then centre, start and end clicked: the arc about (1,0) of radius 2
+    ''' from the start's direction (0) counter-clockwise to the end's (pi/2).</summary>
+    <Fact> Public Sub Arc_CentreKeyword_CentreStartEndClicked()
+        A.Word("ARC")
+        A.Typed("C") : A.Click(1, 0) : A.Click(3, 0) : A.Click(1, 2)
+        Dim a1 = Assert.IsType(Of Arc)(Assert.Single(A.Ents()))
+        Assert.Equal(1, a1.Center.X, 6) : Assert.Equal(0, a1.Center.Y, 6) : Assert.Equal(2, a1._Radius, 6)
+        Assert.Equal(0, a1._StartAngle, 6) : Assert.Equal(Math.PI / 2, a1._EndAngle, 6)
+    End Sub
+
+    ''' <summary>LEADER, two clicks: the note asked for in the input box, and a leader through both points with its
+    ''' landing drawn on from the second.</summary>
+    <Fact> Public Sub Leader_TwoClicks_TextAsked()
+        Dim t As New Timer With {.Interval = 200}
+        A.Run(Sub()
+                  AddHandler t.Tick, Sub()
+                                         For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                             f.Controls.OfType(Of TextBox)().First().Text = "note" : f.DialogResult = DialogResult.OK
+                                         Next
+                                     End Sub
+                  t.Start()
+              End Sub)
+        A.Word("LEADER")
+        A.Click(0, 0) : A.Click(3, 3)
+        A.Run(Sub() t.Dispose())
+        Dim ld = Assert.IsType(Of Leader)(Assert.Single(A.Ents()))
+        Assert.Equal("note", ld.DimText)
+        Assert.Equal({0.0, 3}, ld.points.Take(2).Select(Function(v) v.Location.X))
+        Assert.Equal({0.0, 3, 3}, ld.points.Select(Function(v) v.Location.Y))
+        Assert.True(ld.points(2).Location.X > 3)
+    End Sub
+
+    <Fact> Public Sub Multiline_ThreeClicks_Enter()
+        A.Word("MLINE")
+        A.Click(0, 0) : A.Click(4, 0) : A.Click(4, 3) : A.Enter()
+        Dim ml = Assert.IsType(Of MultiLine)(Assert.Single(A.Ents()))
+        Assert.Equal({0.0, 4, 4}, ml.Points.Select(Function(v) v.Location.X))
+        Assert.Equal({0.0, 0, 3}, ml.Points.Select(Function(v) v.Location.Y))
+    End Sub
+
+    <Fact> Public Sub Spline_ThreeClicks_Enter()
+        A.Word("SPLINE")
+        A.Click(0, 0) : A.Click(2, 2) : A.Click(4, 0) : A.Enter()
+        Dim sp = Assert.IsType(Of Spline)(Assert.Single(A.Ents()))
+        Assert.Equal({0.0, 2, 4}, sp.Points.Select(Function(v) v.Location.X))
+        Assert.Equal({0.0, 2, 0}, sp.Points.Select(Function(v) v.Location.Y))
+    End Sub
+
+    ''' <summary>The other dimensions through their words: aligned from (0,0) to (3,4) measures 5; the radius and
+    ''' diameter of a picked circle of radius 2 measure 2 and 4; the angle between two picked lines measures 90.</summary>
+    <Fact> Public Sub DimAligned_ThreeClicks()
+        A.Word("DIMALIGNED")
+        A.Click(0, 0) : A.Click(3, 4) : A.Click(0, 5)
+        Dim d = Assert.IsType(Of DimentionAligned)(Assert.Single(A.Ents()))
+        Assert.Equal("5", d.DimText)
+    End Sub
+
+    <Fact> Public Sub DimRadius_CirclePicked()
+        A.Word("CIRCLE") : A.Typed("0,0") : A.Typed("2")
+        A.Word("DIMRADIUS")
+        A.Click(2, 0) : A.Click(3, 1)
+        Dim d = Assert.IsType(Of DimentionRadius)(A.Ents()(1))
+        Assert.Equal("2", d.DimText)
+    End Sub
+
+    <Fact> Public Sub DimDiameter_CirclePicked()
+        A.Word("CIRCLE") : A.Typed("0,0") : A.Typed("2")
+        A.Word("DIMDIAMETER")
+        A.Click(2, 0) : A.Click(3, 1)
+        Dim d = Assert.IsType(Of DimentionDiameter)(A.Ents()(1))
+        Assert.Equal("4", d.DimText)
+    End Sub
+
+    <Fact> Public Sub DimAngular_TwoLinesPicked()
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("4,0") : A.Enter()
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("0,4") : A.Enter()
+        A.Word("DIMANGULAR")
+        A.Click(2, 0) : A.Click(0, 2) : A.Click(1, 1)
+        Dim d = Assert.IsType(Of DimentionAngular)(A.Ents()(2))
+        Assert.Equal("90", d.DimText)
+    End Sub
+    <Fact> Public Sub Hatch_PickInsideClosedPolyline_EnterTyped()
+        A.Word("RECTANGLE") : A.Click(0, 0) : A.Click(4, 3)
+        A.Word("HATCH") : A.Click(2, 1) : A.Typed("")
+        Dim h = Assert.IsType(Of Hatch)(A.Ents()(1))
+        Assert.Equal(1, h.Regions.Count)
+    End Sub
 End Class
 End Namespace

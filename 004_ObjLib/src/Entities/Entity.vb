@@ -88,6 +88,14 @@ Partial Public MustInherit Class Entity
         End Get
     End Property
 
+    ''' <summary>The entity type, under the name the hatch boundary search reads.</summary>
+    <Browsable(False)>
+    Public ReadOnly Property EntityNameID As Integer
+        Get
+            Return Type
+        End Get
+    End Property
+
     <DisplayName("Linetype scale"), Category("General"), DefaultValue("1.0"), [ReadOnly](False)>
     Public Property LinetypeScale As Double
         Get

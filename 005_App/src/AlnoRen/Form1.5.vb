@@ -229,7 +229,7 @@ Partial Public Class Form1
             ' This fixed ID marks the hatch as a preview. Later calls detect it through the
             ' nonzero test above.
             .ID = -3487934
-            ._Layer = activePage.LayerCollection("Çizim")
+            ._Layer = activePage.LayerCollection(Global.App.Resources.StringTable.DefaultLayerName())
             ._Color = New AciColor(256)
             ._PatternName = RibbonSetup.MainForm.Default_HatchPattern
             .HatchScale = RibbonSetup.MainForm.Default_HatchScale
