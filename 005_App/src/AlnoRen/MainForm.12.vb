@@ -362,7 +362,7 @@ Partial Public Class MainForm
                     TabDrawingForms.SelectedTab.Text = file
                 End If
             ElseIf Strings.Right(file, 4) = ".dxf" Then
-
+                Document1.dxffsakla(file, 0, 0)
             End If
         End If
     End Sub

@@ -120,7 +120,7 @@ Partial Public Class MainForm
         Me.ImageList1 = New System.Windows.Forms.ImageList(Me._components)
         Me.toolStrip2 = New System.Windows.Forms.ToolStrip() With {.Name = "toolStrip2"}
         Me.contextMenuNoSelected = New System.Windows.Forms.ContextMenuStrip() With {.Name = "contextMenuNoSelected"}
-        Me.repeatToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "repeatToolStripMenuItem", .Text = "Repeat"}
+        Me.repeatToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "repeatToolStripMenuItem", .Text = "Repeat", .Tag = StringTable.GetString1286()}
         Me.toolStripMenuItem19 = New System.Windows.Forms.ToolStripSeparator() With {.Name = "toolStripMenuItem19"}
         Me.zoomExtentToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "zoomExtentToolStripMenuItem", .Text = "Zoom Extents", .Tag = StringTable.CachedString1606()}
         Me.zoomWindowToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "zoomWindowToolStripMenuItem", .Text = "Zoom Window"}
@@ -826,6 +826,7 @@ Partial Public Class MainForm
         AddHandler Me.OpenToolStripMenuItem.Click, AddressOf Me.OnRecentListClick
         AddHandler Me.SaveToolStripMenuItem.Click, AddressOf Me.OnSaveClick
         AddHandler Me.SaveAsToolStripMenuItem.Click, AddressOf Me.OnSaveAsClick
+        AddHandler Me.dsToolStripMenuItem.Click, AddressOf Me.OnSaveAsClick
         AddHandler Me.SaveAsSelectedToolStripMenuItem.Click, AddressOf Me.OnSaveAsClick2
         AddHandler Me.OpenCADFileDXFToolStripMenuItem.Click, AddressOf Me.OnRecentListRefreshClick
         AddHandler Me.PrintPreviewToolStripMenuItem.Click, AddressOf Me.OnPrintPreviewClick

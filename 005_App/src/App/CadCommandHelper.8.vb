@@ -476,7 +476,7 @@ Partial Module CadCommandHelper
 
             _helpTextBox.Text = TKText
             _helpTextBox.ReadOnly = True
-            HideCaret(_helpTextBox.Handle)
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then HideCaret(_helpTextBox.Handle)
 
             ' The window's bottom lands CommandLinePanel.Height - 32 pixels above Button1's top;
             ' with a 60 px panel that is 28.

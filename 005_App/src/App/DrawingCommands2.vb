@@ -700,7 +700,12 @@ Partial Module DrawingCommands2
     Public Sub DemoGuardPlot(ByVal dxfprojeadi As String, ByVal dwgprojeadi As String, ByVal ms_ps As Integer, ByVal cancel_count As Integer, ByVal is_enhextref As Boolean)
         If My.Forms.MainForm.demomode = True Then
             My.Forms.MainForm.DemoMessage()
+            Exit Sub
         End If
+        ' The writer comes from the same assembly as the reader in LoadDrawingCore.
+        Dim entityCount As Integer = 0
+        Dim dxfWriter As Object = Activator.CreateInstance(Reflection.Assembly.LoadFrom(Application.StartupPath & StringTable.CachedString1434).GetType(StringTable.DxfWriterTypeName))
+        dxfWriter.dxfSaveModule(dxfprojeadi, My.Forms.MainForm, RibbonSetup.MainForm, My.Forms.MainForm.MainProgressBar, entityCount)
     End Sub
     Public Sub DemoGuardPlotAlt(ByVal dxfprojeadi As String, ByVal dwgprojeadi As String, ByVal ms_ps As Integer, ByVal cancel_count As Integer, ByVal is_enhextref As Boolean)
         If My.Forms.MainForm.demomode = True Then

@@ -87,7 +87,7 @@ Module CanvasEventHandlers
         End If
         Dim snapPt As Vector = p
         doc.OsnapNoktaVar = SnapEngine.ResolveSnapPoint(e.X, e.Y, p, doc.OsnapType, snapPt)
-        If doc.OsnapNoktaVar Then doc.newMousePt = snapPt
+        If doc.OsnapNoktaVar OrElse snapPt <> p Then doc.newMousePt = snapPt
         If e.Button = MouseButtons.Left AndAlso PicksObjects(doc) AndAlso
            (Math.Abs(e.X - doc.MouseWinPt.X) > DragPixels OrElse Math.Abs(e.Y - doc.MouseWinPt.Y) > DragPixels) Then
             _dragged = True
@@ -147,6 +147,9 @@ Module CanvasEventHandlers
             ElseIf doc.activePage.SecilenCizgiler.Count > 0 Then
                 My.Forms.MainForm.contextMenuSelected.Show(doc.ActiveGlControl, e.Location)
             Else
+                ' The Repeat entry names the last command; HandleToolsMenuClick starts its second word.
+                Dim r As ToolStripMenuItem = My.Forms.MenuForm.RepeatLastCommandMenuItem
+                If doc.LastCommand.Count > 0 Then r.Text = Split(r.Text, " ")(0) & " " & doc.LastCommand(doc.LastCommand.Count)
                 My.Forms.MainForm.contextMenuNoSelected.Show(doc.ActiveGlControl, e.Location)
             End If
         End If

@@ -81,6 +81,7 @@ Namespace App.Resources
         Public Shared ReadOnly Property DirectionMemberName As String = "Konum"
         Public Shared ReadOnly Property DocumentMethodName As String = "Clear"
         Public Shared ReadOnly Property Du As String = "DIREK"
+        Public Shared ReadOnly Property DxfWriterTypeName As String = "DxfLib.DxfSave2007"
         Public Shared ReadOnly Property EllipseCommandText As String = "ELLIPSE"
         Public Shared ReadOnly Property EmptyCommandText As String = ""
         Public Shared ReadOnly Property EmptyTag As String = ""

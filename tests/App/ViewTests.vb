@@ -1,0 +1,162 @@
+Imports ObjLib
+
+Namespace App
+''' <summary>View, drafting aids and command line jobs, each through the handler a user reaches.</summary>
+<Collection("App")>
+Public Class ViewTests
+    Private ReadOnly A As AppFixture
+
+    Public Sub New(ByVal f As AppFixture)
+        A = f
+        A.NewDrawing()
+        A.Esc()
+    End Sub
+
+    Private Function InView(ByVal x As Double, ByVal y As Double) As Boolean
+        Dim p As Point = A.Pixel(x, y), s As Size
+        A.Run(Sub() s = A.Doc.ActiveGlControl.ClientSize)
+        Return p.X >= 0 AndAlso p.Y >= 0 AndAlso p.X <= s.Width AndAlso p.Y <= s.Height
+    End Function
+
+    Private Sub Mouse(ByVal handler As String, ByVal b As MouseButtons, ByVal p As Point)
+        A.Run(Sub() AppFixture.CallApp("App.CanvasEventHandlers", handler, A.Doc.ActiveGlControl, New MouseEventArgs(b, If(b = MouseButtons.None, 0, 1), p.X, p.Y, 0)))
+    End Sub
+
+    ''' <summary>A click as the mouse gives it (no exact point): moved there twice (hover, then settle), pressed, released.</summary>
+    Private Sub MouseClick(ByVal p As Point)
+        Mouse("OnMouseMove", MouseButtons.None, p) : Mouse("OnMouseMove", MouseButtons.None, p)
+        Mouse("OnMouseDown", MouseButtons.Left, p) : Mouse("OnMouseUp", MouseButtons.Left, p) : Mouse("OnMouseClick", MouseButtons.Left, p)
+    End Sub
+
+    Private Sub Key(ByVal k As Keys)
+        A.Run(Sub() AppFixture.CallApp("App.CanvasEventHandlers", "OnKeyDown", A.Doc.ActiveGlControl, New KeyEventArgs(k)))
+    End Sub
+
+    ''' <summary>A Friend item of the main window (menu item, status button).</summary>
+    Private Function Item(ByVal name As String) As ToolStripItem
+        Return CType(A.Main.GetType().GetProperty(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(A.Main), ToolStripItem)
+    End Function
+
+    ''' <summary>A right click in the view with no command (the context menu opens), then a click on one of its entries.</summary>
+    Private Sub ContextMenuClick(ByVal name As String)
+        Mouse("OnMouseClick", MouseButtons.Right, A.Pixel(0, 0))
+        A.Run(Sub()
+                  Dim r As ToolStripItem = Item(name)
+                  Assert.True(r.Owner.Visible AndAlso r.Visible)
+                  ' Under Mono a mouse click on an entry raises the menu's ItemClicked (PerformClick does not).
+                  r.Owner.GetType().GetMethod("OnItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(r.Owner, {New ToolStripItemClickedEventArgs(r)})
+                  r.Owner.Hide()
+              End Sub)
+    End Sub
+
+    Private Function Scale() As Double
+        Dim s As Double
+        A.Run(Sub() s = A.Doc.activePage.activeViewPort.ScaleFactor.X)
+        Return s
+    End Function
+
+    ''' <summary>ZOOMEXTENTS brings a far line into view; the context menu's Zoom Previous restores the view before it;
+    ''' the wheel forward zooms in about the cursor (the point under it stays).</summary>
+    <Fact> Public Sub Zoom_Extents_Previous_Wheel()
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("5000,1000") : A.Enter()
+        Dim before As Double = Scale()
+        Assert.False(InView(5000, 1000))
+        A.Word("ZOOMEXTENTS")
+        Assert.True(InView(5000, 1000)) : Assert.True(InView(0, 0))
+        ContextMenuClick("zoomPreviousToolStripMenuItem")
+        Assert.Equal(before, Scale(), 6)
+        Dim p As Point = A.Pixel(10, 10), s0 As Double = Scale()
+        A.Run(Sub() AppFixture.CallApp("App.CanvasEventHandlers", "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 120)))
+        Assert.True(Scale() > s0)
+        Dim q As Point = A.Pixel(10, 10)
+        Assert.InRange(q.X, p.X - 1, p.X + 1) : Assert.InRange(q.Y, p.Y - 1, p.Y + 1)
+    End Sub
+
+    ''' <summary>A middle-button drag moves the view with the mouse; a click afterwards still gives a point to LINE.</summary>
+    <Fact> Public Sub Pan_MiddleDrag_ThenClicksWork()
+        Dim p1 As Point = A.Pixel(0, 0), p2 As New Point(p1.X + 40, p1.Y + 30)
+        Mouse("OnMouseDown", MouseButtons.Middle, p1)
+        Mouse("OnMouseMove", MouseButtons.Middle, p2)
+        Mouse("OnMouseUp", MouseButtons.Middle, p2)
+        Dim q As Point = A.Pixel(0, 0)
+        Assert.InRange(q.X, p2.X - 1, p2.X + 1) : Assert.InRange(q.Y, p2.Y - 1, p2.Y + 1)
+        A.Word("LINE") : A.Click(1, 1) : A.Click(3, 1) : A.Enter()
+        Assert.IsType(Of Line)(Assert.Single(A.Ents()))
+    End Sub
+
+    ''' <summary>F8 and the status-strip ORTHO button flip ORTHO; with it on a LINE's second click goes horizontal.
+    ''' F3, F9, F10 flip OSNAP, SNAP, POLAR.</summary>
+    <Fact> Public Sub Toggles_FKeys_StatusButton_Ortho()
+        Dim d = A.Doc, o As Boolean = d.OSNAP, sn As Boolean = d.SNAP, po As Boolean = d.POLAR
+        Key(Keys.F3) : Key(Keys.F9) : Key(Keys.F10)
+        Assert.Equal(Not o, d.OSNAP) : Assert.Equal(Not sn, d.SNAP) : Assert.Equal(Not po, d.POLAR)
+        Key(Keys.F3) : Key(Keys.F9) : Key(Keys.F10)
+        Dim orth As Boolean = d.ORTHO
+        Key(Keys.F8) : Assert.Equal(Not orth, d.ORTHO)
+        A.Run(Sub() Item("ToolORTHO").PerformClick()) : Assert.Equal(orth, d.ORTHO)
+        If Not d.ORTHO Then Key(Keys.F8)
+        Try
+            A.Word("LINE") : A.Click(1, 1) : MouseClick(A.Pixel(6, 2)) : A.Enter()
+        Finally
+            Key(Keys.F8)
+        End Try
+        Dim ln = Assert.IsType(Of Line)(Assert.Single(A.Ents()))
+        Assert.InRange(ln.EndPt.X, 5.5, 6.5) : Assert.Equal(1, ln.EndPt.Y, 9)
+    End Sub
+
+    ''' <summary>OSNAP on with End point: the mouse moved near a line's end and clicked gives that end exactly.</summary>
+    <Fact> Public Sub Osnap_ClickNearEnd_GivesEnd()
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("10,0") : A.Enter()
+        A.Run(Sub()
+                  A.Doc.OSNAP = True
+                  A.Doc.OSNAP_MODES.Endpoint = True
+              End Sub)
+        A.Word("LINE")
+        Dim p As Point = A.Pixel(10, 0) : p.Offset(2, -2)
+        MouseClick(p)
+        A.Typed("20,5") : A.Enter()
+        Dim ln = A.Ents().OfType(Of Line)().Single(Function(l) l.EndPt.X = 20)
+        Assert.Equal(10, ln.StartPt.X, 9) : Assert.Equal(0, ln.StartPt.Y, 9)
+    End Sub
+
+    ''' <summary>A right click with no command offers to repeat the last one (LINE runs again); the history window
+    ''' lists the command.</summary>
+    <Fact> Public Sub CommandLine_RepeatLast_History()
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("1,1") : A.Enter()
+        Assert.Equal(0, A.Doc.DrawingMode)
+        ContextMenuClick("repeatToolStripMenuItem")
+        Assert.Equal(1, A.Doc.DrawingMode)
+        A.Typed("2,2") : A.Typed("3,2") : A.Enter()
+        Assert.Equal(2, A.Ents().OfType(Of Line)().Count())
+        Dim txt As String = Nothing
+        A.Run(Sub()
+                  Item("CommandHistoryToolStripMenuItem").PerformClick()
+                  Dim f As Form = Application.OpenForms.Cast(Of Form)().Single(Function(x) x.Text = "Command History")
+                  txt = f.Controls.OfType(Of TextBox)().Single().Text
+                  f.Close()
+              End Sub)
+        Assert.Contains("LINE", txt, StringComparison.OrdinalIgnoreCase)
+    End Sub
+
+    ''' <summary>Closing a changed drawing asks to save; No closes it without saving.</summary>
+    <Fact> Public Sub Close_ChangedDrawing_AsksToSave_No()
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("1,1") : A.Enter()
+        Dim d = A.Doc, asked As String = Nothing
+        A.Run(Sub()
+                  Dim t As New Timer With {.Interval = 200}
+                  AddHandler t.Tick, Sub()
+                                         Dim m As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Modal AndAlso x.Visible)
+                                         If m Is Nothing Then Exit Sub
+                                         t.Stop()
+                                         asked = m.Text
+                                         m.DialogResult = DialogResult.No
+                                     End Sub
+                  t.Start()
+                  d.Close()
+                  t.Dispose()
+              End Sub)
+        Assert.NotNull(asked)
+        Assert.True(d.IsDisposed)
+    End Sub
+End Class
+End Namespace
