@@ -56,7 +56,7 @@ Public Class ViewTests
     End Function
 
     ''' <summary>ZOOMEXTENTS brings a far line into view; the context menu's Zoom Previous restores the view before it;
-    ''' the wheel forward zooms in about the cursor (the point under it stays).</summary>
+    ''' the wheel forward zooms in about the cursor (the point under it stays); a zoom window fills the view.</summary>
     <Fact> Public Sub Zoom_Extents_Previous_Wheel()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("5000,1000") : A.Enter()
         Dim before As Double = Scale()
@@ -70,6 +70,14 @@ Public Class ViewTests
         Assert.True(Scale() > s0)
         Dim q As Point = A.Pixel(10, 10)
         Assert.InRange(q.X, p.X - 1, p.X + 1) : Assert.InRange(q.Y, p.Y - 1, p.Y + 1)
+        ' The navigator's Zoom Window, then a window dragged from (0,0) to (40,20): it fills the view.
+        A.Run(Sub()
+                  Dim nav As Form = Application.OpenForms.OfType(Of AlnoRen.NavigateForm)().First()
+                  CType(nav.GetType().GetProperty("ToolStripZoomWin", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(nav), ToolStripButton).PerformClick()
+              End Sub)
+        Dim s1 As Double = Scale()
+        A.Drag(0, 0, 40, 20)
+        Assert.True(InView(0, 0)) : Assert.True(InView(40, 20)) : Assert.False(InView(-40, 0))
     End Sub
 
     ''' <summary>A middle-button drag moves the view with the mouse; a click afterwards still gives a point to LINE.</summary>

@@ -276,8 +276,8 @@ Public Class Circle
         DolguluYaz(CevrePoints(Center), _Filled, _Border, _Fillcolor, False, Gr, pen1, Panpt, scale1)
     End Sub
     Public Overrides Function GetList() As String
-        Return ListeBasligi() & "Center: " & Center.ToString & vbCrLf & "Radius: " & _radius & vbCrLf &
-            "Circumference: " & 2 * Math.PI * _radius & vbCrLf & "Area: " & Math.PI * _radius * _radius & vbCrLf
+        Return ListeBasligi() & "Center: " & Center.ToString & Chr(9) & "Radius: " & _radius & Chr(9) &
+            "Circumference: " & 2 * Math.PI * _radius & Chr(9) & "Area: " & Math.PI * _radius * _radius & Chr(9)
     End Function
     Public Overrides Sub GetProperties(ByRef Prop As ArrayList)
         Prop = GenelOzellikler()

@@ -351,9 +351,9 @@ Public Class Ellipse
         DolguluYaz(Noktalar(New Vector), _Filled, _Border, _Fillcolor, False, Gr, pen1, Panpt, scale1)
     End Sub
     Public Overrides Function GetList() As String
-        Return ListeBasligi() & "Center: " & m_center.ToString & vbCrLf & "Major radius: " & m_MajorAxisPt.norm2 / 2 & vbCrLf &
-            "Minor radius: " & KucukYariEksen() & vbCrLf & "Start angle: " & m_startAngle * 180 / Math.PI & vbCrLf &
-            "End angle: " & m_endAngle * 180 / Math.PI & vbCrLf
+        Return ListeBasligi() & "Center: " & m_center.ToString & Chr(9) & "Major radius: " & m_MajorAxisPt.norm2 / 2 & Chr(9) &
+            "Minor radius: " & KucukYariEksen() & Chr(9) & "Start angle: " & m_startAngle * 180 / Math.PI & Chr(9) &
+            "End angle: " & m_endAngle * 180 / Math.PI & Chr(9)
     End Function
     Public Overrides Sub GetProperties(ByRef Prop As ArrayList)
         Prop = GenelOzellikler()

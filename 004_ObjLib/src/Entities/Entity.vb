@@ -169,10 +169,10 @@ Partial Public MustInherit Class Entity
         Return _Color
     End Function
     ''' <summary>
-    ''' First lines of GetList: the kind of entity and its layer.
+    ''' The start of GetList: the kind of entity and its layer, tab-separated as Arc's list (one history line).
     ''' </summary>
     Protected Function ListeBasligi() As String
-        Return Me.GetType.Name & vbCrLf & "Layer: " & If(_Layer Is Nothing, "", _Layer.Name) & vbCrLf
+        Return Me.GetType.Name & Chr(9) & "Layer: " & If(_Layer Is Nothing, "", _Layer.Name) & Chr(9)
     End Function
 
     Public MustOverride Sub Clone(ByRef Obj As Entity)

@@ -256,9 +256,9 @@ Public Class Leader
         If TextObj.TextStyle IsNot Nothing AndAlso Not String.IsNullOrEmpty(TextObj.textStr) Then TextObj.Print(Gr, pen1, Panpt, scale1)
     End Sub
     Public Overrides Function GetList() As String
-        Dim st As String = ListeBasligi() & "Text: " & DimText & vbCrLf
+        Dim st As String = ListeBasligi() & "Text: " & DimText & Chr(9)
         For i As Integer = 0 To points.Count - 1
-            st &= (i + 1) & ": " & points(i).Location.ToString & vbCrLf
+            st &= (i + 1) & ": " & points(i).Location.ToString & Chr(9)
         Next
         Return st
     End Function

@@ -280,8 +280,8 @@ Public Class Line
         PrintSegment(StartPt, EndPt, Gr, pen1, Panpt, scale1)
     End Sub
     Public Overrides Function GetList() As String
-        Return ListeBasligi() & "From point: " & StartPt.ToString & vbCrLf & "To point: " & EndPt.ToString & vbCrLf &
-            "Lenght: " & Lenght & vbCrLf & "Angle: " & Angle & vbCrLf
+        Return ListeBasligi() & "From point: " & StartPt.ToString & Chr(9) & "To point: " & EndPt.ToString & Chr(9) &
+            "Lenght: " & Lenght & Chr(9) & "Angle: " & Angle & Chr(9)
     End Function
     Public Overrides Sub GetProperties(ByRef Prop As ArrayList)
         Prop = GenelOzellikler()

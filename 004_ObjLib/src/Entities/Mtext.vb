@@ -517,7 +517,7 @@ Public Class Mtext
         Obj = m
     End Sub
     Public Overrides Function GetList() As String
-        Return ListeBasligi() & "Insertion point: " & Origin.ToString & vbCrLf & "Height: " & FontSize & vbCrLf &
-            "Contents: " & UnformattedText.Replace(vbCr, vbCrLf) & vbCrLf
+        Return ListeBasligi() & "Insertion point: " & Origin.ToString & Chr(9) & "Height: " & FontSize & Chr(9) &
+            "Contents: " & UnformattedText.Replace(vbCr, " ") & Chr(9)
     End Function
 End Class

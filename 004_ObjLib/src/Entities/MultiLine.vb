@@ -391,9 +391,9 @@ Public Class MultiLine
         Next
     End Sub
     Public Overrides Function GetList() As String
-        Dim st As String = ListeBasligi() & "Style: " & StyleName & vbCrLf
+        Dim st As String = ListeBasligi() & "Style: " & StyleName & Chr(9)
         For i As Integer = 0 To Points.Count - 1
-            st &= (i + 1) & ": " & Points(i).Location.ToString & vbCrLf
+            st &= (i + 1) & ": " & Points(i).Location.ToString & Chr(9)
         Next
         Return st
     End Function

@@ -74,7 +74,7 @@ Public Class RayLine
         Obj = DirectCast(Me.MemberwiseClone, Line)
     End Sub
     Public Overrides Function GetList() As String
-        Return ListeBasligi() & "Base point: " & StartPt.ToString & vbCrLf & "Second point: " & EndPt.ToString & vbCrLf &
-            "Angle: " & Angle & vbCrLf
+        Return ListeBasligi() & "Base point: " & StartPt.ToString & Chr(9) & "Second point: " & EndPt.ToString & Chr(9) &
+            "Angle: " & Angle & Chr(9)
     End Function
 End Class

@@ -218,7 +218,7 @@ Public Class Solid3d
         Next
     End Sub
     Public Overrides Function GetList() As String
-        Return ListeBasligi() & "Center: " & Center.ToString & vbCrLf & "Corners: " & If(pt Is Nothing, 0, pt.Count \ 3) & vbCrLf
+        Return ListeBasligi() & "Center: " & Center.ToString & Chr(9) & "Corners: " & If(pt Is Nothing, 0, pt.Count \ 3) & Chr(9)
     End Function
     Public Overrides Sub GetProperties(ByRef Prop As ArrayList)
         Prop = GenelOzellikler()

@@ -348,11 +348,11 @@ Public Class Spline
         DolguluYaz(Egri(New Vector), _Filled, _Border, _Fillcolor, False, Gr, pen1, Panpt, scale1)
     End Sub
     Public Overrides Function GetList() As String
-        Dim st As String = ListeBasligi() & If(TypeAlt = 1, "Control points: ", "Fit points: ") & Points.Count & vbCrLf
+        Dim st As String = ListeBasligi() & If(TypeAlt = 1, "Control points: ", "Fit points: ") & Points.Count & Chr(9)
         For i As Integer = 0 To Points.Count - 1
-            st &= (i + 1) & ": " & Points(i).Location.ToString & vbCrLf
+            st &= (i + 1) & ": " & Points(i).Location.ToString & Chr(9)
         Next
-        Return st & "Lenght: " & Lenght & vbCrLf
+        Return st & "Lenght: " & Lenght & Chr(9)
     End Function
     Public Overrides Sub GetProperties(ByRef Prop As ArrayList)
         Prop = GenelOzellikler()

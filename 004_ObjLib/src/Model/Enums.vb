@@ -94,8 +94,8 @@ End Enum
 
 ''' <summary>Undo records: 0 added and 1 deleted are also passed as numbers; other names share the event their undo handles.</summary>
 Public Enum UndoRedoEvent
-    Eklendi = 0 : Added = 0 : Add = 0 : EklenmisObje = 0 : _nesne_ekle = 0 : Yeni = 0 : Create = 0
-    Silindi = 1 : Deleted = 1 : Delete = 1 : ErasedObjesi = 1 : YaratmaGeriAlindi = 1
+    Eklendi = 0 : Added = 0 : Add = 0 : EklenmisObje = 0 : _nesne_ekle = 0 : Yeni = 0 : Create = 0 : YaratmaGeriAlindi = 0
+    Silindi = 1 : Deleted = 1 : Delete = 1 : ErasedObjesi = 1
     LayerDegisti = 2 : EntityLayerChanged = 2
     AttributeChange = 3 : ByBlock = 4 : BlockozetByInsert = 5 : BlockyapByInsert = 6
     GripDegisti = 7 : Grip = 7 : GripMove = 7 : UPoints = 7 : EditVertex = 7 : LineVertexChanged = 7 : ArcChanged = 7

@@ -588,7 +588,7 @@ Module LayerDrawing
             RibbonSetup.MainForm.UndoClass.SiraNo += 1
             For Each curlayer As Layers In GeometryHelpers.ActiveDoc1.activePage.LayerCollection.Values
                 If curlayer.IsVisible = True And curlayer.isFrozen = False Then
-                    For Each eHandle As IntPtr In curlayer.CollectionEntities
+                    For Each eHandle As IntPtr In curlayer.CollectionEntities.ToList()
                         Dim selectedHandle As GCHandle = GCHandle.FromIntPtr(eHandle)
                         Dim selent As Entity = CType(selectedHandle.Target, Entity)
                         If selent.Selected Then

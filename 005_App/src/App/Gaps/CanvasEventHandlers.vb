@@ -100,8 +100,8 @@ Module CanvasEventHandlers
         CanvasDrawing.DrawOverlay(e.Location, doc.newMousePt)
     End Sub
 
-    ''' <summary>The end of a press: a window drag selects what the window holds (extend: extends each entity it crosses);
-    ''' a pan leaves the new view saved.</summary>
+    ''' <summary>The end of a press: a window drag selects what the window holds (extend: extends each entity it crosses;
+    ''' zoom window: zooms to it); a pan leaves the new view saved.</summary>
     Public Sub OnMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
         Dim doc As AlnoRen.Form1 = DocOf(sender)
         If doc Is Nothing OrElse Not doc.glInitialized Then Exit Sub
@@ -112,7 +112,11 @@ Module CanvasEventHandlers
             doc.savebackgroundimage()
         ElseIf _dragged AndAlso e.Button = MouseButtons.Left Then
             doc.CurMouseWinPt = e.Location
-            If RibbonSetup.EmptySetting = StringTable.CachedString433() Then
+            If doc.ZOOM_OUT Then
+                ' Zoom window (Z, the navigator's button): the dragged window fills the view.
+                doc.ZOOM_OUT = False
+                ZoomHelper.ZoomToExtents(doc.MousePt, CanvasDrawing.PickWorldPoint(e.X, e.Y, doc.activePage.activeViewPort))
+            ElseIf RibbonSetup.EmptySetting = StringTable.CachedString433() Then
                 Dim releasePt As Vector = CanvasDrawing.PickWorldPoint(e.X, e.Y, doc.activePage.activeViewPort)
                 For i As Integer = 0 To EntityCommands.HitHandles.Count - 1
                     SelectionPicker.PickEntityInWindow(doc.MousePt, releasePt, HitEntity(i), False)

@@ -691,7 +691,7 @@ Namespace App.Resources
         Public Shared ReadOnly Property GetString813 As String = "Layers"
         Public Shared ReadOnly Property GetString818 As String = "Insert"
         Public Shared ReadOnly Property GetString820 As String = "Handle"
-        Public Shared ReadOnly Property GetString821 As String = "Clone"
+        Public Shared ReadOnly Property GetString821 As String = "_Layer"
         Public Shared ReadOnly Property GetString822 As String = "regen"
         Public Shared ReadOnly Property GetString824 As String = "regen"
         Public Shared ReadOnly Property GetString825 As String = "\FontImport.dll"

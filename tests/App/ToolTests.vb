@@ -1,0 +1,181 @@
+Imports System.Reflection
+Imports System.Runtime.InteropServices
+Imports ObjLib
+
+Namespace App
+''' <summary>
+''' Undo/redo from the quick access buttons, the layer tools from their words, the list and measure words and the
+''' properties colour drop-down, each as a user reaches it; then the drawing, its layers or the command history is checked.
+''' </summary>
+<Collection("App")>
+Public Class ToolTests
+    Private ReadOnly A As AppFixture
+    Private ReadOnly D As AlnoRen.Form1
+
+    Public Sub New(ByVal f As AppFixture)
+        A = f
+        D = A.NewDrawing()
+        A.Esc()
+    End Sub
+
+    ''' <summary>A line from x1,y1 to x2,y2 on the named layer (made when missing), added as the caller API adds it.</summary>
+    Private Function LineOn(ByVal layer As String, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Line
+        Dim l As Line = Nothing
+        A.Run(Sub()
+                  Dim p = D.activePage
+                  If Not p.LayerCollection.ContainsKey(layer) Then
+                      Dim k As New Layers(layer, New AciColor(7), False, False, True, p.ActiveLineType, LineWeight.Default, True)
+                      k.Handle = GCHandle.ToIntPtr(GCHandle.Alloc(k)) : k.Owner = p.id
+                      p.LayerCollection.Add(layer, k)
+                  End If
+                  l = New Line(New Vector(x1, y1, 0), New Vector(x2, y2, 0), 1, Class1.GetGlID, p.LayerCollection(layer), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                  D.CizimNesnesiEkleGonder(l)
+              End Sub)
+        Return l
+    End Function
+
+    Private Function Layer(ByVal name As String) As Layers
+        Return D.activePage.LayerCollection(name)
+    End Function
+
+    ''' <summary>A click on the quick access toolbar's button (it acts only while enabled).</summary>
+    Private Sub Button(ByVal name As String)
+        A.Run(Sub()
+                  Dim q = Application.OpenForms.OfType(Of AlnoRen.quickaccessform)().First()
+                  CType(q.GetType().GetField("_" & name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(q), ToolStripButton).PerformClick()
+              End Sub)
+    End Sub
+
+    ''' <summary>The command history's lines added since the count n.</summary>
+    Private Function HistoryFrom(ByVal n As Integer) As String
+        Dim r As String = ""
+        A.Run(Sub()
+                  For i As Integer = n + 1 To D.KomutCollection.Count
+                      r &= CStr(D.KomutCollection(i)) & vbLf
+                  Next
+              End Sub)
+        Return r
+    End Function
+
+    Private Shared Sub At(ByVal l As Line, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double)
+        Assert.Equal({x1, y1, x2, y2}, {Math.Round(l.StartPt.X, 6), Math.Round(l.StartPt.Y, 6), Math.Round(l.EndPt.X, 6), Math.Round(l.EndPt.Y, 6)})
+    End Sub
+
+    <Fact> Public Sub Undo_Line_RemovesIt_RedoBringsItBack()
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("2,0") : A.Enter()
+        Assert.Single(A.Ents())
+        Button("BtnUndo")
+        Assert.Empty(A.Ents())
+        Button("BtnRedo")
+        At(Assert.IsType(Of Line)(Assert.Single(A.Ents())), 0, 0, 2, 0)
+    End Sub
+
+    <Fact> Public Sub Undo_Move_PutsItBack_RedoMovesAgain()
+        Dim l = LineOn("0", 0, 0, 2, 0)
+        A.SelectEnts(l)
+        A.Word("MOVE") : A.Click(0, 0) : A.Typed("5,5")
+        At(l, 5, 5, 7, 5)
+        Button("BtnUndo")
+        At(l, 0, 0, 2, 0)
+        Button("BtnRedo")
+        At(l, 5, 5, 7, 5)
+    End Sub
+
+    <Fact> Public Sub Undo_Erase_RestoresIt_RedoErasesAgain()
+        Dim l = LineOn("0", 0, 0, 2, 0)
+        A.SelectEnts(l)
+        A.Word("ERASE")
+        Assert.Empty(A.Ents())
+        Button("BtnUndo")
+        Assert.Same(l, Assert.Single(A.Ents()))
+        Button("BtnRedo")
+        Assert.Empty(A.Ents())
+    End Sub
+
+    <Fact> Public Sub LayerOff_SelectionsLayerHidden_LayerOnShowsAll()
+        A.SelectEnts(LineOn("B", 0, 0, 2, 0))
+        A.Word("LAYOFF")
+        Assert.False(Layer("B").IsVisible) : Assert.True(Layer("0").IsVisible)
+        A.Word("LAYON")
+        Assert.True(Layer("B").IsVisible)
+    End Sub
+
+    <Fact> Public Sub LayerLock_SelectionsLayer_UnlockByPick()
+        Dim l = LineOn("B", 0, 0, 2, 0)
+        A.SelectEnts(l)
+        A.Word("LAYLCK")
+        Assert.True(Layer("B").IsLocked)
+        A.Word("LAYULK") : A.Click(1, 0)
+        Assert.False(Layer("B").IsLocked)
+    End Sub
+
+    <Fact> Public Sub LayerFreeze_SelectionsLayer_ThawAll()
+        A.SelectEnts(LineOn("B", 0, 0, 2, 0))
+        A.Word("LAYFRZ")
+        Assert.True(Layer("B").isFrozen)
+        A.Word("LAYTHW")
+        Assert.False(Layer("B").isFrozen)
+    End Sub
+
+    ''' <summary>Isolating the picked line's layer turns the other layers off; un-isolating turns them on again.</summary>
+    <Fact> Public Sub LayerIsolate_PickedLayerAlone_UnisolateRestores()
+        LineOn("0", 0, 3, 2, 3) : LineOn("B", 0, 0, 2, 0)
+        A.Word("LAYISO") : A.Click(1, 0) : A.Enter()
+        Assert.True(Layer("B").IsVisible) : Assert.False(Layer("0").IsVisible AndAlso Not Layer("0").IsLocked)
+        A.Word("LAYUNISO")
+        Assert.True(Layer("0").IsVisible AndAlso Not Layer("0").IsLocked)
+    End Sub
+
+    <Fact> Public Sub LayerMakeCurrent_PickedLinesLayer()
+        LineOn("B", 0, 0, 2, 0)
+        A.Word("LAYMCUR") : A.Click(1, 0)
+        Assert.Equal("B", D.activePage.ActiveLayerIndex.Name)
+    End Sub
+
+    ''' <summary>Objects picked, Enter, then a line on the target layer picked: the objects move to that layer.</summary>
+    <Fact> Public Sub LayerMoveTo_PickedObjectsGoToThePickedLinesLayer()
+        Dim l = LineOn("0", 0, 0, 2, 0)
+        LineOn("B", 0, 3, 2, 3)
+        A.Word("LAYMCH") : A.Click(1, 0) : A.Enter() : A.Click(1, 3)
+        Assert.Equal("B", l._Layer.Name)
+        Assert.Contains(l.Handle, Layer("B").CollectionEntities.Cast(Of IntPtr)())
+    End Sub
+
+    ''' <summary>The data of the selected arc (layer, centre, radius, angles) and line go to the command history.</summary>
+    <Fact> Public Sub List_SelectedArcAndLine_DataInTheHistory()
+        Dim ar As Arc = Nothing, ln As Line = Nothing
+        A.Run(Sub()
+                  Dim p = D.activePage
+                  ar = New Arc(44, Class1.GetGlID, New Vector(1, 2, 0), 7, 0, Math.PI / 2, p.LayerCollection("0"), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                  ln = New Line(New Vector(0, 0, 0), New Vector(3, 4, 0), 1, Class1.GetGlID, p.LayerCollection("0"), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                  D.CizimNesnesiEkleGonder(ar) : D.CizimNesnesiEkleGonder(ln)
+              End Sub)
+        A.SelectEnts(ar, ln)
+        Dim n As Integer = D.KomutCollection.Count
+        A.Word("LIST")
+        Dim h = HistoryFrom(n)
+        Assert.Contains("X=1 Y=2", h) : Assert.Contains(": 7" & vbTab, h) : Assert.Contains(": 90" & vbTab, h)
+        Assert.Contains("Lenght: 5", h)
+    End Sub
+
+    <Fact> Public Sub Dist_TwoPoints_LengthAndDeltasInTheHistory()
+        Dim n As Integer = D.KomutCollection.Count
+        A.Word("DIST") : A.Click(1, 1) : A.Click(4, 5)
+        Dim h = HistoryFrom(n)
+        Assert.Contains("Distance = 5, Angle = ", h) : Assert.Contains("Delta X = 3, Delta Y = 4, Delta Z = 0", h)
+    End Sub
+
+    ''' <summary>The properties panel's colour button opens the picker; a click on the red swatch colours the selection.</summary>
+    <Fact> Public Sub ColourDropDown_RedSwatch_ColoursTheSelection()
+        Dim l = LineOn("0", 0, 0, 2, 0)
+        A.SelectEnts(l)
+        A.Run(Sub()
+                  Dim m = A.Main
+                  m.GetType().GetMethod("OnCustomColorClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(m, {Nothing, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                  Dim picker = m.custoncolorform.Controls.OfType(Of ThemeColorPicker)().Single()
+                  picker.GetType().GetMethod("OnMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(picker, {New MouseEventArgs(MouseButtons.Left, 1, 8, 35, 0)})
+              End Sub)
+        Assert.Equal(1, l._Color.Index)
+    End Sub
+End Class
+End Namespace
