@@ -11,7 +11,7 @@ Public Class FontEdit
     Public FontEditCheckHeight1 As Boolean = False
     Public FontEditCheckRotation1 As Boolean = False
 
-    Public TaslakText As New TextObj
+    Public TaslakText As TextObj = ActiveDoc1.TaslakText
 
     Public FontEdit3D As Boolean
 

@@ -39,6 +39,24 @@ Partial Public MustInherit Class Entity
             Return Type
         End Get
     End Property
+    ''' <summary>Type and the layer name under the names the grip edit (GripMover.ApplyGripEdit) reads late-bound, the flag
+    ''' it sets on each entity it edits, and the mark a window selection (EntityCommands.SelectInRegion) sets on each hit.</summary>
+    <Browsable(False)>
+    Public ReadOnly Property nesneSM As Integer
+        Get
+            Return Type
+        End Get
+    End Property
+    <Browsable(False)>
+    Public ReadOnly Property LayerName As String
+        Get
+            Return Layer
+        End Get
+    End Property
+    <Browsable(False)>
+    Public Property Modified As Boolean
+    <Browsable(False)>
+    Public Property sirasirala As Integer
     ''' <summary>
     ''' Name of the entity's layer. Setting it looks the layer up in the active page and moves the
     ''' entity's handle from the old layer's list to the new one.

@@ -206,6 +206,13 @@ Public Class Line
         BBoxupdate()
         regen()
     End Sub
+    ''' <summary>
+    ''' A grip put on a point (the grip edit): grip 1 the start, grip 2 the end, grip 3 the midpoint (the line moves with
+    ''' it). Pt is the caller's zero vector and is not used.
+    ''' </summary>
+    Public Sub SetGripPointTo(ByVal GripNo As Integer, ByVal Pt As Vector, ByVal rawcoord As Vector)
+        MoveGripEnd(GripNo, (StartPt + EndPt) / 2, rawcoord)
+    End Sub
     Private Shared Sub GripUygula(ByVal GripNo As Integer, ByVal Pt As Vector, ByVal rawcoord As Vector, ByRef p1 As Vector, ByRef p2 As Vector)
         Select Case GripNo
             Case 1

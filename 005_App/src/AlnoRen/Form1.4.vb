@@ -235,8 +235,10 @@ Partial Public Class Form1
                                 ' Each undo entry holds GCHandles as IntPtr values. A handle is
                                 ' freed only while its target is still alive. The per-entry Try
                                 ' keeps one bad handle from stopping the rest of the loop.
+                                Dim freed As New HashSet(Of IntPtr)
                                 For Each kk4 As ObjLib.EventItem In el.UndoRedoCollection.Values
                                     Try
+                                        If Not freed.Add(kk4.ObjeID) Then Continue For
                                         Dim varGCH1 = System.Runtime.InteropServices.GCHandle.FromIntPtr(kk4.ObjeID)
                                         If Not CType(varGCH1.Target, ObjLib.Entity) Is Nothing Then
                                             varGCH1.Free()
@@ -247,6 +249,7 @@ Partial Public Class Form1
                                                 If kk4.EventType = ObjLib.UndoRedoEvent.Create Or kk4.EventType = ObjLib.UndoRedoEvent.Changed Then
                                                     Dim d = CallByName(kk4.DegisenObje, StringTable.GetString1136(), CallType.Get)
 
+                                                    If Not freed.Add(CType(d, IntPtr)) Then Continue For
                                                     Dim varGCH = System.Runtime.InteropServices.GCHandle.FromIntPtr(d)
                                                     If Not varGCH.Target Is Nothing Then varGCH.Free()
 

@@ -67,7 +67,7 @@ Partial Public Class Form1
             My.Forms.MainForm.TabDrawingForms.TabPages.Clear()
             My.Forms.MainForm.TabDrawingForms.TabPages.Add(GetStr(StringTable.CachedString1513()))
             Dim mdiFormWindow As System.Windows.Forms.Form
-            For Each mdiFormWindow In Me.MdiChildren
+            For Each mdiFormWindow In My.Forms.MainForm.MdiChildren
                 My.Forms.MainForm.TabDrawingForms.TabPages.Add(mdiFormWindow.Text)
             Next mdiFormWindow
             My.Forms.MainForm.TabDrawingForms.TabPages.Add(StringTable.CachedString661())

@@ -137,6 +137,8 @@ Module CanvasEventHandlers
             If _dragged OrElse doc.pan Then Exit Sub
             If RibbonSetup.EmptySetting = StringTable.CachedString433() Then
                 If EntityCommands.HitHandles.Count > 0 Then SelectionPicker.PreviewEntityDirection(doc.newMousePt, doc.newMousePt, HitEntity(0), False)
+            ElseIf doc.DrawingMode = 0 AndAlso EntityCommands.SelectGripsNear(e.X, e.Y, e.X, e.Y, Control.ModifierKeys = Keys.Control, doc.newMousePt, 0) Then
+                DrawingCommands.BeginPolylineDrawing()
             ElseIf PicksObjects(doc) Then
                 Dim box As Integer = Math.Max(1, RibbonSetup.GlobalSettings.Selection_PickboxSize)
                 EntityCommands.SelectInRegion(e.X, e.Y, box, box, False, Control.ModifierKeys = Keys.Shift)

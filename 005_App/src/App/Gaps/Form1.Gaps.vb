@@ -125,6 +125,7 @@ Partial Public Class Form1
             Case 6940 : Return "0.0000"
             Case 1516 : Return "<"
             Case 1488, 4831 : Return ", "
+            Case 5594 : Return "_TxtStyle"
             Case Else : Return StringTable.BlankString
         End Select
     End Function
@@ -139,6 +140,8 @@ Partial Public Class Form1
     Private Sub tabtextControlKeyDown1(sender As Object, e As KeyEventArgs)
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
+            ' The tab being renamed is the one the double click selected.
+            EditedTabIndex = PageTabs.SelectedIndex
             TabPageNameChange()
             ClearEditedTabIndex()
         ElseIf e.KeyCode = Keys.Escape Then

@@ -53,6 +53,16 @@ Namespace Global.ObjLib
                 Return ObjeNo
             End Get
         End Property
+        Public ReadOnly Property GetHandle As IntPtr
+            Get
+                Return ObjeNo
+            End Get
+        End Property
+        Public ReadOnly Property Location As Vector
+            Get
+                Return Pt
+            End Get
+        End Property
     End Class
 
     ''' <summary>An object-tracking point: the point, a second point, the surface normal, the tracking angles in

@@ -204,7 +204,7 @@ Namespace App.Resources
         Public Shared ReadOnly Property CachedString197 As String = "T"
         Public Shared ReadOnly Property GetString197 As String = "T"
         Public Shared ReadOnly Property GetString198 As String = "TEXTDIALOG"
-        Public Shared ReadOnly Property GetString199 As String = "TEXTPLACE"
+        Public Shared ReadOnly Property GetString199 As String = "GstlIşınla"
         Public Shared ReadOnly Property CachedString200 As String = "stateTextPlace"
         Public Shared ReadOnly Property GetString200 As String = "stateTextPlace"
         Public Shared ReadOnly Property GetString201 As String = "MTEXT"

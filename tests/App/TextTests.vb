@@ -1,0 +1,71 @@
+Imports System.Reflection
+Imports ObjLib
+
+Namespace App
+''' <summary>Registration: a made-up key refused from Help > Activate; text placed from the text dialog.</summary>
+<Collection("App")>
+Public Class TextTests
+    Private ReadOnly A As AppFixture
+
+    Public Sub New(ByVal f As AppFixture)
+        A = f
+        A.NewDrawing()
+        A.Esc()
+    End Sub
+
+    ''' <summary>Each modal window as it opens goes to act (on the program's thread) while step runs.</summary>
+    Private Sub WithModal(ByVal act As Action(Of Form), ByVal stepRun As Action)
+        A.Run(Sub()
+                  Dim t As New Timer With {.Interval = 200}
+                  AddHandler t.Tick, Sub()
+                                         For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible).ToList()
+                                             act(f)
+                                         Next
+                                     End Sub
+                  t.Start()
+                  Try
+                      stepRun()
+                  Finally
+                      t.Dispose()
+                  End Try
+              End Sub)
+    End Sub
+
+    ''' <summary>Help > Activate opens the registration form; a made-up licence key is refused (no licence server
+    ''' answers here: the refusal path) and the program stays in demo mode.</summary>
+    <Fact> Public Sub Activate_MadeUpKey_Refused_StaysDemo()
+        Dim seen As New List(Of String)
+        WithModal(Sub(f)
+                      If TypeOf f Is RegisterForm Then
+                          If seen.Contains("form") Then Exit Sub
+                          seen.Add("form")
+                          f.Controls.Find("txtGUID", True).Single().Text = "1234ABCD-0000-0000-0000-FEDCBA987654"
+                          ' Clicked after this tick returns, so that the next ticks close the message boxes it shows.
+                          f.BeginInvoke(New MethodInvoker(Sub() CType(f.Controls.Find("btnActivate", True).Single(), Button).PerformClick()))
+                      Else
+                          Dim t = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                          seen.Add(f.Text & ":" & If(t Is Nothing, "", CStr(t.GetValue(f)))) : f.Close()
+                      End If
+                  End Sub,
+                  Sub() CType(A.Main.GetType().GetProperty("ToolStripHelpActivate", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(A.Main), ToolStripItem).PerformClick())
+        ' Before it: the hardware ID (not available under Mono) and the licence server (unreachable) report their errors.
+        Assert.Equal("form", seen.First())
+        Assert.Equal("Registro:The licence could not be registered.", seen.Last())
+        Assert.True(A.Main.GetDemoMode())
+        Assert.Equal(String.Empty, GeometryHelpers.EvaluationStructureCollection(1).user_GUID)
+    End Sub
+    ''' <summary>TEXTDIALOG opens the text dialog; its OK hands the text to the placing step, and a click puts it there.</summary>
+    <Fact> Public Sub DialogText_OK_ThenClick_PlacesTheText()
+        A.Word("TEXTDIALOG")
+        A.Run(Sub()
+                  Dim fe As FontEdit = Application.OpenForms.OfType(Of FontEdit)().Single()
+                  fe.Controls.Find("FontEditText", True).Single().Text = "HELLO"
+                  CType(fe.Controls.Find("ButtonOK", True).Single(), Button).PerformClick()
+              End Sub)
+        A.Click(5, 5)
+        Dim t = Assert.IsType(Of TextObj)(Assert.Single(A.Ents()))
+        Assert.Equal("HELLO", t.textStr)
+        Assert.Equal(5, t.BOundingBox.X, 3) : Assert.Equal(5, t.BOundingBox.Y, 3)
+    End Sub
+End Class
+End Namespace
