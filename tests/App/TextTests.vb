@@ -67,5 +67,44 @@ Public Class TextTests
         Assert.Equal("HELLO", t.textStr)
         Assert.Equal(5, t.BOundingBox.X, 3) : Assert.Equal(5, t.BOundingBox.Y, 3)
     End Sub
+    ''' <summary>TEXT, a click for the insertion point, Enter for the height and for the rotation, letters typed on the canvas
+    ''' (CanvasEventHandlers.OnKeyDown), Enter: the text is in the drawing. The Standard style first gets glyphs as a user
+    ''' gives them: a TrueType font installed and set on it in the text style dialog.</summary>
+    <Fact> Public Sub Text_TypedOnTheCanvas()
+        Dim file As String = "", had As Boolean, std As String = A.Doc.CurrentTextStyle, stage As Integer = 0
+        WithModal(Sub(f)
+                      Dim all As New List(Of Control)(f.Controls.Cast(Of Control)()), i As Integer = 0
+                      Do While i < all.Count : all.AddRange(all(i).Controls.Cast(Of Control)()) : i += 1 : Loop
+                      If f.Name = "FontImport" AndAlso stage = 0 Then
+                          stage = 1 : file = IO.Path.Combine(Application.StartupPath, "Font", "DejaVu Sans.gfon") : had = IO.File.Exists(file)
+                          f.BeginInvoke(New MethodInvoker(Sub() CType(f.Controls.Find("ButtonInstall", True).Single(), Button).PerformClick()))
+                      ElseIf f.Name = "FontImport" AndAlso stage = 2 AndAlso Class1.FontCollections.Contains("DejaVu Sans") Then
+                          stage = 3
+                          CType(f.Controls.Find("ListStyles", True).Single(), ListBox).SelectedItem = std
+                          CType(f.Controls.Find("ComboFont", True).Single(), ComboBox).SelectedItem = "DejaVu Sans"
+                          CType(f.Controls.Find("ButtonApply", True).Single(), Button).PerformClick()
+                          CType(f.Controls.Find("ButtonClose", True).Single(), Button).PerformClick()
+                      ElseIf f.Name <> "FontImport" AndAlso stage = 1 Then
+                          ' The file dialog: the file name box (the empty one beside the filter box), then Open.
+                          stage = 2
+                          all.OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = "/usr/share/fonts/truetype/dejavu/DejaVuSans.ttf"
+                          all.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                      End If
+                  End Sub,
+                  Sub() AppFixture.CallApp("App.PluginLauncher", "LoadMainForm"))
+        If Not had AndAlso file <> "" Then IO.File.Delete(file)
+        Assert.Equal(3, stage)
+        A.Word("TEXT")
+        A.Click(5, 5)
+        A.Typed("") : A.Typed("")
+        A.Run(Sub()
+                  For Each k As Keys In {Keys.H Or Keys.Shift, Keys.I, Keys.Space, Keys.D2, Keys.X, Keys.Back, Keys.Enter}
+                      AppFixture.CallApp("App.CanvasEventHandlers", "OnKeyDown", A.Doc.ActiveGlControl, New KeyEventArgs(k))
+                  Next
+              End Sub)
+        Dim t = Assert.IsType(Of TextObj)(Assert.Single(A.Ents()))
+        Assert.Equal("Hi 2", t.textStr)
+        Assert.Equal(5, t.Origin.X, 3) : Assert.Equal(5, t.Origin.Y, 3)
+    End Sub
 End Class
 End Namespace

@@ -8,11 +8,11 @@ Namespace FontImport
 ''' Text styles of the drawing given to FontImportClass.ObjeAta (Glyphs.FontFactory.ActiveDocument, an AlnoRen.Form1
 ''' reached late-bound: TextStyles by name, CurrentTextStyle): list, new, delete, set current, edit and apply, apply
 ''' to the selected texts, a preview drawn with the style's own glyphs, and installing a TrueType font file as a
-''' drawing font (Class1.FontCollections, saved in the program's Fonts folder).
+''' drawing font (Class1.FontCollections, saved in the program's Font folder, where the App's FontLoader reads it at start).
 ''' </summary>
 Public Class FontImport
-    Private Const FontsFolder As String = "\Fonts\"
-    Private Const FontFileExtension As String = ".font"
+    Private Const FontsFolder As String = "\Font\"
+    Private Const FontFileExtension As String = ".gfon"
     Private Const PreviewText As String = "AaBbCc 123"
     Private loading As Boolean
 

@@ -173,8 +173,18 @@ Module CanvasEventHandlers
         ZoomHelper.ZoomToExtents(c + (a - c) * f, c + (b - c) * f)
     End Sub
 
+    ''' <summary>While a text waits for its letters (modes 2020 to 2024), letter, digit, space, Backspace and Delete keys
+    ''' edit the draft text and Enter ends it as in the command box; other keys go to the command keys.</summary>
     Public Sub OnKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         If RibbonSetup.MainForm Is Nothing Then Exit Sub
+        Dim m As Integer = RibbonSetup.MainForm.DrawingMode, k As Keys = e.KeyCode
+        If (m = 2020 Or m = 2022 Or m = 2023 Or m = 2024) AndAlso RibbonSetup.EmptySetting = StringTable.CachedString633() Then
+            If k = Keys.Enter Then My.Forms.MainWindow.TextBoxKomutGirisi_KeyDown(sender, e) : Exit Sub
+            If k = Keys.Back Or k = Keys.Delete Or k = Keys.Space Or (k >= Keys.D0 And k <= Keys.Z) Then
+                CadCommandHelper.SetCommandLineText(StringTable.CachedString661(), k, If(k = Keys.Back Or k = Keys.Delete, "", If(e.Shift, ChrW(k), LCase(ChrW(k)))))
+                e.SuppressKeyPress = True : Exit Sub
+            End If
+        End If
         CadCommandHelper.HandleKeyDown(e)
     End Sub
 
