@@ -63,10 +63,11 @@ Public Class Fonts
         Gl.glRotated(rotation, 0, 0, 1)
     End Sub
 
-    ''' <summary>Draws the glyph in GL at (x, y, z), turned by rotation degrees and scaled by sx, sy: single-line glyphs as their strokes, others filled.</summary>
+    ''' <summary>Draws the glyph in GL at (x, y, z), turned by rotation degrees and scaled by sx, sy: single-line glyphs as their strokes
+    ''' (point pairs, as FontLoader reads them), others filled.</summary>
     Public Sub Draw(ByVal rotation As Double, ByVal sx As Double, ByVal sy As Double)
         If SingleLine Then
-            DrawContours(rotation, sx, sy, Gl.GL_LINE_STRIP)
+            DrawContours(rotation, sx, sy, Gl.GL_LINES)
             Return
         End If
         Begin(rotation)
@@ -117,7 +118,10 @@ Public Class Fonts
             If Contours Is Nothing Then Return
             For i As Integer = 1 To Contours.Length - 1
                 If Contours(i) Is Nothing OrElse Contours(i).SegmentPtler Is Nothing OrElse Contours(i).SegmentPtler.Length < 2 Then Continue For
-                Gr.DrawLines(pen1, Contours(i).SegmentPtler.Select(toPage).ToArray)
+                Dim p As PointF() = Contours(i).SegmentPtler.Select(toPage).ToArray
+                For k As Integer = 0 To p.Length - 2 Step 2
+                    Gr.DrawLine(pen1, p(k), p(k + 1))
+                Next
             Next
         Else
             Using b As New SolidBrush(pen1.Color)
