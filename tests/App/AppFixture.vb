@@ -168,6 +168,20 @@ Public Class AppFixture
         CallApp("App.CanvasEventHandlers", handler, Doc.ActiveGlControl, New MouseEventArgs(b, If(b = MouseButtons.None, 0, 1), p.X, p.Y, 0))
     End Sub
 
+    ''' <summary>Lines (x1, y1, x2, y2 each) in the current layer and style, added to the active drawing as the caller API adds them.</summary>
+    Public Function Lines(ParamArray c() As Double) As Line()
+        Dim r(c.Length \ 4 - 1) As Line
+        Run(Sub()
+                Dim p = Doc.activePage
+                For i As Integer = 0 To r.Length - 1
+                    r(i) = New Line(New Vector(c(4 * i), c(4 * i + 1), 0), New Vector(c(4 * i + 2), c(4 * i + 3), 0), 1, Class1.GetGlID,
+                                    p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                    Doc.CizimNesnesiEkleGonder(r(i))
+                Next
+            End Sub)
+        Return r
+    End Function
+
     ''' <summary>A selection as a pick or window leaves it: the flag set and the handle in SecilenCizgiler.</summary>
     Public Sub SelectEnts(ParamArray ents() As Entity)
         Run(Sub()

@@ -17,20 +17,6 @@ Public Class EditTests
         A.Esc()
     End Sub
 
-    ''' <summary>Lines (x1, y1, x2, y2 each) in the current layer and style, added to the drawing.</summary>
-    Private Function Lines(ParamArray c() As Double) As Line()
-        Dim r(c.Length \ 4 - 1) As Line
-        A.Run(Sub()
-                  Dim p = D.activePage
-                  For i As Integer = 0 To r.Length - 1
-                      r(i) = New Line(New Vector(c(4 * i), c(4 * i + 1), 0), New Vector(c(4 * i + 2), c(4 * i + 3), 0), 1, Class1.GetGlID,
-                                      p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
-                      D.CizimNesnesiEkleGonder(r(i))
-                  Next
-              End Sub)
-        Return r
-    End Function
-
     Private Shared Sub Seg(ByVal e As Entity, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double)
         Dim l As Line = Assert.IsType(Of Line)(e)
         Dim ok = Function(p As Vector, x As Double, y As Double) Math.Abs(p.X - x) < 0.000001 AndAlso Math.Abs(p.Y - y) < 0.000001
@@ -43,39 +29,39 @@ Public Class EditTests
     End Function
 
     <Fact> Public Sub Move_BasePointClicked_SecondTyped()
-        A.SelectEnts(Lines(0, 0, 2, 0))
+        A.SelectEnts(A.Lines(0, 0, 2, 0))
         A.Word("MOVE") : A.Click(0, 0) : A.Typed("5,5")
         Seg(Assert.Single(A.Ents()), 5, 5, 7, 5)
     End Sub
 
     <Fact> Public Sub Copy_TwoPoints_KeepsTheOriginal()
-        A.SelectEnts(Lines(0, 0, 2, 0))
+        A.SelectEnts(A.Lines(0, 0, 2, 0))
         A.Word("COPY") : A.Click(0, 0) : A.Click(0, 3) : A.Enter()
         Dim l = LinesNow()
         Assert.Equal(2, l.Count) : Seg(l(0), 0, 0, 2, 0) : Seg(l(1), 0, 3, 2, 3)
     End Sub
 
     <Fact> Public Sub Rotate_BasePointAndDirection()
-        A.SelectEnts(Lines(0, 0, 2, 0))
+        A.SelectEnts(A.Lines(0, 0, 2, 0))
         A.Word("ROTATE") : A.Click(0, 0) : A.Click(0, 1)
         Seg(Assert.Single(A.Ents()), 0, 0, 0, 2)
     End Sub
 
     <Fact> Public Sub Mirror_TwoPointsOfTheMirrorLine_AddsTheImage()
-        A.SelectEnts(Lines(0, 0, 2, 0))
+        A.SelectEnts(A.Lines(0, 0, 2, 0))
         A.Word("MIRROR") : A.Click(0, 1) : A.Click(1, 1)
         Dim l = LinesNow()
         Assert.Equal(2, l.Count) : Seg(l(0), 0, 0, 2, 0) : Seg(l(1), 0, 2, 2, 2)
     End Sub
 
     <Fact> Public Sub Scale_BasePoint_TypedFactor()
-        A.SelectEnts(Lines(1, 0, 2, 0))
+        A.SelectEnts(A.Lines(1, 0, 2, 0))
         A.Word("SCALE") : A.Click(0, 0) : A.Typed("3")
         Seg(Assert.Single(A.Ents()), 3, 0, 6, 0)
     End Sub
 
     <Fact> Public Sub Stretch_CrossingWindow_MovesTheEndInside()
-        Lines(0, 0, 2, 0)
+        A.Lines(0, 0, 2, 0)
         ' The window's corner is the snapped cursor: grid snap (F9, kept in the saved settings) would put it on the 10-unit grid.
         A.Run(Sub() D.SNAP = False)
         A.Word("STRETCH") : A.Drag(1.5, -0.5, 2.5, 0.5) : A.Enter()
@@ -84,20 +70,20 @@ Public Class EditTests
     End Sub
 
     <Fact> Public Sub Array_TabOpens_EnterMakesTheCopies()
-        A.SelectEnts(Lines(0, 0, 1, 0))
+        A.SelectEnts(A.Lines(0, 0, 1, 0))
         A.Word("ARRAY") : A.Enter()
         Assert.True(LinesNow().Count > 1)
     End Sub
 
     <Fact> Public Sub Offset_TypedDistance_PickThenSide()
-        Lines(0, 0, 2, 0)
+        A.Lines(0, 0, 2, 0)
         A.Word("OFFSET") : A.Typed("1") : A.Click(1, 0) : A.Click(1, 3)
         Dim l = LinesNow()
         Assert.Equal(2, l.Count) : Seg(l(0), 0, 0, 2, 0) : Seg(l(1), 0, 1, 2, 1)
     End Sub
 
     <Fact> Public Sub Trim_SelectedEdge_PickedPieceGoes()
-        Dim ln = Lines(0, 0, 4, 0, 2, -1, 2, 1)
+        Dim ln = A.Lines(0, 0, 4, 0, 2, -1, 2, 1)
         A.SelectEnts(ln(1))
         A.Word("TRIM") : A.Click(3, 0)
         Dim l = LinesNow()
@@ -105,7 +91,7 @@ Public Class EditTests
     End Sub
 
     <Fact> Public Sub Extend_SelectedBoundary_PickedLineReachesIt()
-        Dim ln = Lines(0, 0, 2, 0, 3, -1, 3, 1)
+        Dim ln = A.Lines(0, 0, 2, 0, 3, -1, 3, 1)
         A.SelectEnts(ln(1))
         A.Word("EXTEND") : A.Click(1.8, 0)
         Dim l = LinesNow()
@@ -114,7 +100,7 @@ Public Class EditTests
 
     ''' <summary>Two lines short of their corner, picked near their far ends; the default radius is 10.</summary>
     <Fact> Public Sub Fillet_TwoLinesAtACorner_TrimmedToTheArc()
-        Lines(-15, 0, -1, 0, 0, 1, 0, 15)
+        A.Lines(-15, 0, -1, 0, 0, 1, 0, 15)
         A.Word("FILLET") : A.Click(-12, 0) : A.Click(0, 12)
         Dim l = LinesNow()
         Assert.Equal(2, l.Count) : Seg(l(0), -15, 0, -10, 0) : Seg(l(1), 0, 10, 0, 15)
@@ -124,7 +110,7 @@ Public Class EditTests
 
     ''' <summary>The same corner with the default distances 10 and 10: a chamfer line joins the trimmed ends.</summary>
     <Fact> Public Sub Chamfer_TwoLinesAtACorner_JoinedByAChamferLine()
-        Lines(-15, 0, -1, 0, 0, 1, 0, 15)
+        A.Lines(-15, 0, -1, 0, 0, 1, 0, 15)
         A.Word("CHAMFER") : A.Click(-12, 0) : A.Click(0, 12)
         Dim l = LinesNow()
         Assert.Equal(3, l.Count) : Seg(l(0), -15, 0, -10, 0) : Seg(l(1), -10, 0, 0, 10) : Seg(l(2), 0, 10, 0, 15)
@@ -146,21 +132,21 @@ Public Class EditTests
     End Sub
 
     <Fact> Public Sub Join_LinesEndToEnd_BecomeOnePolyline()
-        A.SelectEnts(Lines(0, 0, 2, 0, 2, 0, 2, 2))
+        A.SelectEnts(A.Lines(0, 0, 2, 0, 2, 0, 2, 2))
         A.Word("JOIN")
         Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
         Assert.Equal(3, pl.Points.Count)
     End Sub
 
     <Fact> Public Sub MatchProperties_SourceColourGoesToTheTarget()
-        Dim ln = Lines(0, 0, 2, 0, 0, 3, 2, 3)
+        Dim ln = A.Lines(0, 0, 2, 0, 0, 3, 2, 3)
         A.Run(Sub() ln(0)._Color = New AciColor(1))
         A.Word("MATCHPROP") : A.Click(1, 0) : A.Click(1, 3)
         Assert.Equal(1, ln(1)._Color.Index)
     End Sub
 
     <Fact> Public Sub Erase_Selection_IsRemoved()
-        Dim ln = Lines(0, 0, 2, 0, 0, 3, 2, 3)
+        Dim ln = A.Lines(0, 0, 2, 0, 0, 3, 2, 3)
         A.SelectEnts(ln(0))
         A.Word("ERASE")
         Seg(Assert.Single(A.Ents()), 0, 3, 2, 3)
@@ -169,7 +155,7 @@ Public Class EditTests
     ''' <summary>The mistake every selection path checks for: the command given with nothing selected asks for objects,
     ''' and Enter with none picked leaves the drawing as it was.</summary>
     <Fact> Public Sub NothingSelected_EachCommandAsksForObjects_DrawingUnchanged()
-        Lines(0, 0, 2, 0)
+        A.Lines(0, 0, 2, 0)
         For Each w In {"MOVE", "COPY", "ROTATE", "MIRROR", "SCALE", "TRIM", "EXTEND", "EXPLODE", "JOIN", "ERASE"}
             A.Word(w) : A.Enter() : A.Esc()
             Seg(Assert.Single(A.Ents()), 0, 0, 2, 0)

@@ -62,19 +62,6 @@ Public Class DialogTests
         GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(it.Owner, {New ToolStripItemClickedEventArgs(it)})
     End Sub
 
-    Private Function Lines(ParamArray c() As Double) As Line()
-        Dim r(c.Length \ 4 - 1) As Line
-        A.Run(Sub()
-                  Dim p = D.activePage
-                  For i As Integer = 0 To r.Length - 1
-                      r(i) = New Line(New Vector(c(4 * i), c(4 * i + 1), 0), New Vector(c(4 * i + 2), c(4 * i + 3), 0), 1, GeometryHelpers.GetGlID,
-                                      p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
-                      D.CizimNesnesiEkleGonder(r(i))
-                  Next
-              End Sub)
-        Return r
-    End Function
-
     ''' <summary>BLOCK: the selected objects become a block with the typed name and base point.</summary>
     Private Sub MakeBlock(ByVal name As String, ByVal x As Double, ByVal y As Double, ParamArray ents() As Entity)
         A.SelectEnts(ents)
@@ -238,7 +225,7 @@ Public Class DialogTests
     End Sub
 
     <Fact> Public Sub BlockDefinition_SelectionBecomesANamedBlock()
-        MakeBlock("B1", 1, 0, Lines(1, 0, 3, 0))
+        MakeBlock("B1", 1, 0, A.Lines(1, 0, 3, 0))
         A.Run(Sub()
                   Dim b As Block = D.BlokCollection("B1")
                   Assert.Equal(1, b.Objects.Count)
@@ -247,7 +234,7 @@ Public Class DialogTests
     End Sub
 
     <Fact> Public Sub Insert_BlockScaleRotationAndTypedPoint()
-        MakeBlock("B2", 0, 0, Lines(0, 0, 1, 0))
+        MakeBlock("B2", 0, 0, A.Lines(0, 0, 1, 0))
         A.Word("INSERT")
         Try
             A.Run(Sub()
@@ -273,7 +260,7 @@ Public Class DialogTests
     End Sub
 
     <Fact> Public Sub BlocksManager_UnusedBlockDeleted()
-        MakeBlock("B3", 0, 0, Lines(0, 0, 1, 0))
+        MakeBlock("B3", 0, 0, A.Lines(0, 0, 1, 0))
         Modal(Of BlocksManager)(Sub() CadStart("BLOCKS"), Sub(f)
                                                                 Dim t = C(Of TreeView)(f, "TreeView1")
                                                                 t.SelectedNode = t.Nodes.Find("B3", True).Single()
@@ -299,7 +286,7 @@ Public Class DialogTests
     End Sub
 
     <Fact> Public Sub AttributeEdit_PickedInsert_ValueWrittenBack()
-        Dim l = Lines(0, 0, 2, 0)(0)
+        Dim l = A.Lines(0, 0, 2, 0)(0)
         MakeBlock("B5", 0, 0, l)
         Dim ins As BlockInsert = Nothing
         A.Run(Sub()
@@ -355,7 +342,7 @@ Public Class DialogTests
     End Sub
 
     <Fact> Public Sub SymbolPalette_DoubleClickedBlock_OpensTheInsertDialogWithIt()
-        MakeBlock("B4", 0, 0, Lines(0, 0, 1, 0))
+        MakeBlock("B4", 0, 0, A.Lines(0, 0, 1, 0))
         A.Run(Sub() Tool("ToolStripViewBlocks").PerformClick())
         A.Run(Sub()
                   Dim list = C(Of ListBox)(GeometryHelpers.SembollerForm, "ListSymbols")
@@ -370,7 +357,7 @@ Public Class DialogTests
     <Fact> Public Sub FilletTab_RadiusTyped_UsedByTheFillet()
         Dim old = GeometryHelpers.FilletRadius
         Try
-            Lines(-15, 0, -1, 0, 0, 1, 0, 15)
+            A.Lines(-15, 0, -1, 0, 0, 1, 0, 15)
             A.Word("FILLET")
             A.Run(Sub()
                       Dim tabs = DirectCast(A.Main.GetType().GetProperty("Vs2010TabControl1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), TabControl)
