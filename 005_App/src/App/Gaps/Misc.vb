@@ -262,12 +262,13 @@ Namespace App
     End Module
 
     Partial Module DrawingCommands
-        ''' <summary>Starts placing the block named in the insert form (as the insert command does): the preview follows the cursor and a click inserts it.</summary>
+        ''' <summary>Starts placing the block named in the insert form with its scale and angle (as the insert command does): the preview follows the cursor and a click inserts it.</summary>
         Public Sub BeginBlockInsert()
             Dim name As String = BlockInsertForm.BlockName
             If Not RibbonSetup.MainForm.BlokCollection.Contains(name) Then Exit Sub
             CanvasDrawing.BlockInsertTool = New BlockInsert()
-            CanvasDrawing.BlockInsertTool.Scale = New Vector(1, 1, 1)
+            CanvasDrawing.BlockInsertTool.Scale = New Vector(BlockInsertForm.BlkScaleX, BlockInsertForm.BlkScaleY, BlockInsertForm.BlkScaleZ)
+            CanvasDrawing.BlockInsertTool.Angle.Z = BlockInsertForm.BlkAngle
             CanvasDrawing.BlockInsertTool.BlockName = name
             CanvasDrawing.BlockInsertTool.blok1 = CType(RibbonSetup.MainForm.BlokCollection(name), Block)
             CanvasDrawing.BlockInsertTool._Layer = RibbonSetup.MainForm.activePage.ActiveLayerIndex
