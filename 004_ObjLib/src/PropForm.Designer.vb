@@ -22,7 +22,7 @@ Partial Class PropForm
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.formPropGrid = New System.Windows.Forms.PropertyGrid()
+        Me.formPropGrid = New PaletteGrid()
         Me.SuspendLayout()
         '
         'formPropGrid
@@ -65,5 +65,5 @@ Partial Class PropForm
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents formPropGrid As System.Windows.Forms.PropertyGrid
+    Friend WithEvents formPropGrid As PaletteGrid
 End Class

@@ -155,5 +155,26 @@ Public Class FormTests
                   End Try
               End Sub)
     End Sub
+
+    ''' <summary>The properties palette, built and docked as the program does from a saved layout that holds it (its grid
+    ''' sets colours Mono's PropertyGrid lacks), shows the view of a drawing activated with nothing selected.</summary>
+    <Fact> Public Sub PropertiesPalette_Docked_ShowsTheViewOfTheActivatedDrawing()
+        A.Run(Sub()
+                  GeometryHelpers.ShowPropertyForm()
+                  GeometryHelpers.PropertyForm.Show(A.Main.dockPanel, WeifenLuo.WinFormsUI.Docking.DockState.DockRight)
+              End Sub)
+        Try
+            Dim d2 As AlnoRen.Form1 = A.NewDrawing()
+            A.Run(Sub()
+                      Dim v = Assert.IsType(Of NoSelectionClass)(GeometryHelpers.PropertyForm.selectedObject)
+                      Assert.Equal(d2.activePage.activeViewPort.ScaleFactor.X, v.Scale, 9)
+                  End Sub)
+        Finally
+            A.Run(Sub()
+                      GeometryHelpers.PropertyForm.Hide()
+                      GeometryHelpers.PropertyForm = Nothing
+                  End Sub)
+        End Try
+    End Sub
 End Class
 End Namespace
