@@ -27,6 +27,14 @@ Public Class DrawTests
         Assert.Equal(3, c.Center.X, 6) : Assert.Equal(4, c.Center.Y, 6) : Assert.Equal(2, c._radius, 6)
     End Sub
 
+    ''' <summary>The 2P keyword of CIRCLE: two clicks are the ends of a diameter.</summary>
+    <Fact> Public Sub Circle_2PKeyword_TwoClicks()
+        A.Word("CIRCLE") : A.Typed("2P")
+        A.Click(1, 1) : A.Click(5, 1)
+        Dim c = Assert.IsType(Of Circle)(Assert.Single(A.Ents()))
+        Assert.Equal(3, c.Center.X, 6) : Assert.Equal(1, c.Center.Y, 6) : Assert.Equal(2, c._radius, 6)
+    End Sub
+
     ''' <summary>Two typed points, the Arc keyword and a clicked end, then Enter: one polyline whose second vertex
     ''' starts the arc (bulge 1 for the half circle tangent to the line).</summary>
     <Fact> Public Sub Polyline_LineThenArcSegment_Enter()
