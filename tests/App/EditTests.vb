@@ -69,6 +69,26 @@ Public Class EditTests
         Seg(Assert.Single(A.Ents()), 0, 0, 3, 1)
     End Sub
 
+    <Fact> Public Sub Stretch_CrossingWindowOnAPolylineEnd_MovesThatVertex()
+        A.Run(Sub() D.SNAP = False)
+        A.Word("PLINE") : A.Typed("0,0") : A.Typed("2,0") : A.Typed("2,2") : A.Enter()
+        A.Word("STRETCH") : A.Drag(2.5, 2.5, 1.5, 1.5) : A.Enter()
+        A.Click(2, 2) : A.Click(3, 3)
+        Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
+        Assert.Equal({0.0, 2, 3}, pl.Points.Select(Function(v) Math.Round(v.Location.X, 6)))
+        Assert.Equal({0.0, 0, 3}, pl.Points.Select(Function(v) Math.Round(v.Location.Y, 6)))
+    End Sub
+
+    ''' <summary>A click where the exploded polyline's corner grip was picks no grip of it (no grip edit starts).</summary>
+    <Fact> Public Sub Explode_ClickedPolyline_ItsGripsGoWithIt()
+        A.Run(Sub() D.SNAP = False)
+        A.Word("PLINE") : A.Typed("0,0") : A.Typed("2,0") : A.Typed("2,2") : A.Enter() : A.Esc()
+        A.Click(1, 0) : A.Word("EXPLODE") : A.Click(2, 2)
+        Dim m As Integer : A.Run(Sub() m = D.DrawingMode)
+        Assert.Equal(0, m)
+        Assert.Equal({"Line", "Line"}, A.Ents().Select(Function(e) e.GetType().Name))
+    End Sub
+
     <Fact> Public Sub Array_TabOpens_EnterMakesTheCopies()
         A.SelectEnts(A.Lines(0, 0, 1, 0))
         A.Word("ARRAY") : A.Enter()

@@ -963,6 +963,8 @@ Partial Public Class MainForm
         AddHandler Me.ListBoxFileRecent.MouseMove, AddressOf Me.UpdateHoverItem
         AddHandler Me.TextBoxKomutGirisi.KeyDown, AddressOf Me.TextBoxKomutGirisi_KeyDown
         AddHandler Me.TextBoxKomutGirisi.TextChanged, AddressOf Me.UppercaseCommandText
+        ' Mono's TextBox undo (Ctrl+Z) throws on this box, whose text the program sets, and the exception ends the program.
+        AddHandler Me.TextBoxKomutGirisi.KeyDown, Sub(s, e) If e.KeyData = (Keys.Control Or Keys.Z) Then e.Handled = True
         AddHandler Me.ContextAddVertex.MouseLeave, AddressOf Me.CloseWhenCursorLeaves
         AddHandler Me.ToolStripViewportPers.Click, AddressOf Me.OnToggleViewClick
         AddHandler Me.ToolStripViewportTop.Click, AddressOf Me.OnSwapViewClick

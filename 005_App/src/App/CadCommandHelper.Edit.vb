@@ -56,6 +56,8 @@ Partial Module CadCommandHelper
                 BeginSelectionEdit(w, 1512, secili)
             Case StringTable.CachedString442()
                 BeginSelectionEdit(w, 1515, secili)
+                ' The exploded objects' grips would stay on screen and still start a grip edit.
+                If secili > 0 Then RibbonSetup.MainForm.SecimGrips.Clear() : RibbonSetup.MainForm.SelectedGrips.Clear() : RibbonSetup.MainForm.glControlPaint() : RibbonSetup.MainForm.savebackgroundimage()
             Case StringTable.CachedString444()
                 ' The first pick is the source (CachedString408), every later one a destination.
                 RibbonSetup.MainForm.LastCommandEkle(w) : RibbonSetup.MainForm.DrawingMode = 1520 : EntityAttributeSync.ReferenceEntity = Nothing

@@ -140,7 +140,7 @@ Partial Module EntityCommands
                                         ' and arc grips are numbered from 1.
                                         sif3.GripNo = CType(m, Integer)
                                         RibbonSetup.MainForm.SelectedGrips.Add(sif3)
-                                        sif3 = Nothing
+                                        sif3 = New SecimInfo
                                         sif3.ObjeNo = ent.Handle
                                         sif3.GripNo = CType(m, Integer)
                                         RibbonSetup.MainForm.SecimGrips.Add(sif3)
