@@ -166,5 +166,19 @@ Public Class ViewTests
         Assert.NotNull(asked)
         Assert.True(d.IsDisposed)
     End Sub
+
+    ''' <summary>A middle-button drag as the GL control raises it (its MouseDown, then MouseMove): the pan starts at the
+    ''' press, so the drawing point under it follows the mouse.</summary>
+    <Fact> Public Sub Pan_MiddleDragOnTheControl_FollowsTheMouse()
+        Dim p1 As Point = A.Pixel(0, 0), p2 As New Point(p1.X + 40, p1.Y + 30)
+        A.Run(Sub()
+                  Dim c As Control = A.Doc.ActiveGlControl
+                  For Each ev In {Tuple.Create("OnMouseDown", p1), Tuple.Create("OnMouseMove", p2), Tuple.Create("OnMouseUp", p2)}
+                      GetType(Control).GetMethod(ev.Item1, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New MouseEventArgs(MouseButtons.Middle, 1, ev.Item2.X, ev.Item2.Y, 0)})
+                  Next
+              End Sub)
+        Dim q As Point = A.Pixel(0, 0)
+        Assert.InRange(q.X, p2.X - 1, p2.X + 1) : Assert.InRange(q.Y, p2.Y - 1, p2.Y + 1)
+    End Sub
 End Class
 End Namespace

@@ -78,5 +78,27 @@ Public Class WiringTests
         Assert.NotNull(shown)
         Assert.Equal("Open", shown.Text)
     End Sub
+
+    ''' <summary>The ribbon's File tab (MainForm.OnTabDrawingFormsSelecting moves the selection on to Home at once), then the
+    ''' Format tab: only the Format page is shown, not the File tab's empty page over it.</summary>
+    <Fact> Public Sub RibbonFileTab_ThenFormat_ShowsTheFormatPage()
+        Dim tabs As TabControl = A.Main.MainTabControl
+        A.Run(Sub()
+                  tabs.SelectedIndex = 0
+                  tabs.SelectedTab = tabs.TabPages("TabFormat")
+                  Assert.Equal({"TabFormat"}, tabs.TabPages.Cast(Of TabPage)().Where(Function(p) p.Visible).Select(Function(p) p.Name))
+              End Sub)
+    End Sub
+
+    ''' <summary>The Format strip's Units button (tag UNITS, MainForm.HandleToolbarMenuAction) opens the units dialog.</summary>
+    <Fact> Public Sub FormatUnitsButton_OpensTheUnitsDialog()
+        Dim shown As List(Of String) = Nothing
+        A.Run(Sub()
+                  Dim strip As ToolStrip = CType(A.Main.GetType().GetProperty("ToolStripFormat", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(A.Main), ToolStrip)
+                  Dim units As ToolStripItem = strip.Items.Cast(Of ToolStripItem)().Single(Function(i) "UNITS".Equals(i.Tag))
+                  shown = Files.Answer(Sub() GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(strip, {New ToolStripItemClickedEventArgs(units)}), Sub(f) f.Close())
+              End Sub)
+        Assert.Equal({"UnitForm"}, shown)
+    End Sub
 End Class
 End Namespace

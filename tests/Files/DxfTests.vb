@@ -38,6 +38,24 @@ Namespace Files
             Assert.Equal(3, box.Objects.Count)
         End Sub
 
+        ''' <summary>As File > Open of a DXF file at the program's start: the untitled drawing, the only window, is closed by the
+        ''' reader (its GL context was the current one) and the file's entities are still read.</summary>
+        <Fact> Public Sub OpenedInPlaceOfTheOnlyUntitledDrawing_EntitiesRead()
+            A.Run(Sub()
+                      For Each f As AlnoRen.Form1 In A.Main.MdiChildren.OfType(Of AlnoRen.Form1)().ToList()
+                          f.DegisiklikVar = False
+                          f.Close()
+                      Next
+                  End Sub)
+            Dim untitled As AlnoRen.Form1 = A.NewDrawing(), doc As AlnoRen.Form1 = Nothing
+            A.Run(Sub()
+                      untitled.glControlPaint()
+                      doc = Import(IO.Path.Combine(DataFolder, "sample.dxf"))
+                  End Sub)
+            Assert.True(untitled.IsDisposed)
+            Assert.Equal(7, Ents(doc).Count)
+        End Sub
+
         <Fact> Public Sub WrittenByDxfSaveModule_ReadsBackTheSame()
             Dim path As String = TempFile("written.dxf")
             Dim doc As AlnoRen.Form1 = Nothing, back As AlnoRen.Form1 = Nothing
@@ -46,7 +64,7 @@ Namespace Files
                       Call New DxfLib.DxfSave2007().dxfSaveModule(path, A.Main, doc, A.Main.MainProgressBar, 0)
                       back = Import(path)
                   End Sub)
-            Assert.Equal(Sigs(doc), Sigs(back))
+            Assert.NotEmpty(Sigs(doc)) : Assert.Equal(Sigs(doc), Sigs(back))
             Assert.Equal("DASHED", back.activePage.LayerCollection("Walls").LineType.name)
             Assert.Equal(3, back.BlokCollection("Box").Objects.Count)
         End Sub

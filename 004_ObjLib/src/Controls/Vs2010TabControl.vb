@@ -13,5 +13,13 @@ Namespace Controls
                 If value Then Invalidate()
             End Set
         End Property
+        ''' <summary>Mono shows the new page after raising Selected: a handler that selects another page there (the File tab)
+        ''' left the first page shown over every page. Only the selected page stays shown.</summary>
+        Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
+            For Each p As Control In TabPages
+                p.Visible = p Is SelectedTab
+            Next
+            MyBase.OnSelectedIndexChanged(e)
+        End Sub
     End Class
 End Namespace

@@ -39,7 +39,9 @@ Partial Public Class Form1
         AddHandler Me.SimpleOpenGlControl1.Resize, AddressOf Me.OnGlControlClick
         AddHandler Me.SimpleOpenGlControl1.KeyDown, AddressOf Me.RouteKeyEvent
         AddHandler Me.SimpleOpenGlControl1.KeyUp, AddressOf Me.RouteKeyEvent2
-        AddHandler Me.SimpleOpenGlControl1.MouseDown, AddressOf Me.CanvasMouseDown
+        ' CanvasMouseDown zooms to the extents on the middle button: it answers a double click; a press (the middle one starts a pan) is the canvas's.
+        AddHandler Me.SimpleOpenGlControl1.MouseDown, AddressOf Global.App.CanvasEventHandlers.OnMouseDown
+        AddHandler Me.SimpleOpenGlControl1.MouseDoubleClick, AddressOf Me.CanvasMouseDown
         AddHandler Me.SimpleOpenGlControl1.MouseUp, AddressOf Me.RouteMouseAction
         AddHandler Me.SimpleOpenGlControl1.MouseClick, AddressOf Me.RouteMouseEvent
         AddHandler Me.SimpleOpenGlControl1.MouseMove, AddressOf Me.ActiveGlControl_MouseMove

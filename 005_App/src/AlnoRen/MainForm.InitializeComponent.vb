@@ -601,7 +601,7 @@ Partial Public Class MainForm
         '
         'ToolStripFormat
         '
-        Me.ToolStripFormat.Items.AddRange(New ToolStripItem() {Me.ToolFormatLayer, Me.ToolFormatColor, Me.ToolFormatLType, Me.ToolFormatLWeight, Me.ToolFormatTextStyle, Me.ToolFormatDimStyle, Me.ToolFormatPointStyle, Me.ToolFormatMlineStyle})
+        Me.ToolStripFormat.Items.AddRange(New ToolStripItem() {Me.ToolFormatLayer, Me.ToolFormatColor, New ToolStripButton() With {.Name = "ToolFormatUnits", .Text = "Units", .Tag = StringTable.DirectCommandTag()}, Me.ToolFormatLType, Me.ToolFormatLWeight, Me.ToolFormatTextStyle, Me.ToolFormatDimStyle, Me.ToolFormatPointStyle, Me.ToolFormatMlineStyle})
         '
         'ToolStripOutputPrint
         '
@@ -904,6 +904,10 @@ Partial Public Class MainForm
         AddHandler Me.ToolAnnotationTextMore.DropDownItemClicked, AddressOf Me.OnToolStripMenuItemClick
         AddHandler Me.ToolStripFormat.ItemClicked, AddressOf Me.HandleToolbarMenuAction
         ' Under Mono a click on a button that the strip shows on its overflow raises the overflow's ItemClicked only.
+        ' Mono leaves the overflow open (and holding the keys) when the button opens a dialog: it is closed first.
+        For Each ts As ToolStrip In {ToolStripDrawing, ToolStripModify, ToolStripLayer, ToolStripAnnotation, ToolStripInsert, ToolStripClipboard, ToolStripFormat}
+            AddHandler ts.OverflowButton.DropDown.ItemClicked, Sub(s, e) CType(s, ToolStripDropDown).Close()
+        Next
         AddHandler Me.ToolStripDrawing.OverflowButton.DropDown.ItemClicked, AddressOf Me.HandleDrawingToolClick
         AddHandler Me.ToolStripModify.OverflowButton.DropDown.ItemClicked, AddressOf Me.HandleLayerToolClick
         AddHandler Me.ToolStripLayer.OverflowButton.DropDown.ItemClicked, AddressOf Me.HandleSnapToolClick

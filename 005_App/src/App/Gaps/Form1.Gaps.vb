@@ -500,6 +500,8 @@ Partial Public Class Form1
         For Each d As Form1 In My.Forms.MainForm.MdiChildren.OfType(Of Form1)().Where(Function(f) f IsNot Me AndAlso f.ProjeAdi = name AndAlso Not f.DegisiklikVar).ToList()
             d.Close()
         Next
+        ' A closed window's GL context, when current, leaves none: the reader's display lists (glGenLists) are this drawing's.
+        ActiveGlControl.MakeCurrent()
     End Sub
     Public Function cmbBlock() As CollectionTable
         Return New CollectionTable(BlokCollection)
