@@ -79,6 +79,25 @@ Public Class WiringTests
         Assert.Equal("Open", shown.Text)
     End Sub
 
+    ''' <summary>The Home tab at start: its panels side by side (a panel that no code sets up, Map, must not stop the layout).</summary>
+    <Fact> Public Sub HomeTab_PanelsSideBySide()
+        Dim l As Integer = 0
+        A.Run(Sub() l = A.Main.PanelModify.Left)
+        Assert.True(l > 0, "the Modify panel lies over the Draw panel")
+    End Sub
+
+    ''' <summary>The Format panel holds all its tools, with their texts in the current language, none on the overflow.</summary>
+    <Fact> Public Sub FormatPanel_ShowsAllItsTools()
+        Dim hidden As String = ""
+        A.Run(Sub()
+                  Dim p As CustomPanel = A.Main.PanelFormatFormat
+                  For Each it As ToolStripItem In p.Controls.OfType(Of ToolStrip)().First().Items
+                      If it.Placement <> ToolStripItemPlacement.Main OrElse it.Bounds.Right > p.Width Then hidden &= it.Text & " "
+                  Next
+              End Sub)
+        Assert.Equal("", hidden)
+    End Sub
+
     ''' <summary>The ribbon's File tab (MainForm.OnTabDrawingFormsSelecting moves the selection on to Home at once), then the
     ''' Format tab: only the Format page is shown, not the File tab's empty page over it.</summary>
     <Fact> Public Sub RibbonFileTab_ThenFormat_ShowsTheFormatPage()

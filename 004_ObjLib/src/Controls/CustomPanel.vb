@@ -17,6 +17,7 @@ Public Class CustomPanel
 
     Public Sub New()
         Height = 97
+        Tag = "0;;1;0" ' not shown until initialSize sets it up (the Map and Forms panels never are)
         Baslik.Dock = DockStyle.Bottom
         Baslik.Height = 16
         Baslik.TextAlign = ContentAlignment.MiddleCenter
@@ -40,6 +41,12 @@ Public Class CustomPanel
         StripYerlestir(strip)
         PanelDefaultWidth = If(width > 0, width, strip.PreferredSize.Width + 4)
         Me.Width = PanelDefaultWidth
+        ' The strip sizes itself to its tools (their texts change with the language): the panel and its tab follow it.
+        AddHandler strip.SizeChanged, Sub()
+                                          If width <> 0 OrElse strip.Parent IsNot Me Then Exit Sub
+                                          PanelDefaultWidth = strip.Width + 4
+                                          If TypeOf Parent Is TabPage Then Class1.panellerResize(CType(Parent, TabPage))
+                                      End Sub
         PanelTagValidate(caption)
     End Sub
 
@@ -68,7 +75,7 @@ Public Class CustomPanel
 
     Friend Sub StripYerlestir(ByVal s As ToolStrip)
         s.Dock = DockStyle.None
-        s.AutoSize = False
+        s.AutoSize = True
         s.Location = New Point(0, 0)
         s.Height = Math.Max(25, Height - Baslik.Height)
         Controls.Add(s)
@@ -123,10 +130,21 @@ Public Class CustomPanel
                 MenuDoldur(giris.DropDownItems, acilir.DropDownItems.Cast(Of ToolStripItem)())
             Else
                 Dim hedefArac As ToolStripItem = arac
-                AddHandler giris.Click, Sub() hedefArac.PerformClick()
+                AddHandler giris.Click, Sub() AracTikla(hedefArac)
             End If
             hedef.Add(giris)
         Next
+    End Sub
+    ''' <summary>Clicks the tool as its strip does: its Click, then the strip's ItemClicked, which Mono's PerformClick does not raise.</summary>
+    Private Shared Sub AracTikla(ByVal arac As ToolStripItem)
+        Dim raised As Boolean = False
+        Dim seen As ToolStripItemClickedEventHandler = Sub(s, e) raised = raised OrElse e.ClickedItem Is arac
+        Dim strip As ToolStrip = arac.Owner
+        If strip IsNot Nothing Then AddHandler strip.ItemClicked, seen
+        arac.PerformClick()
+        If strip Is Nothing Then Exit Sub
+        RemoveHandler strip.ItemClicked, seen
+        If Not raised Then GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(strip, New Object() {New ToolStripItemClickedEventArgs(arac)})
     End Sub
 End Class
 
