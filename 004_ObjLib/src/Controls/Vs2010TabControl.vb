@@ -13,8 +13,8 @@ Namespace Controls
                 If value Then Invalidate()
             End Set
         End Property
-        ''' <summary>Mono shows the new page after raising Selected: a handler that selects another page there (the File tab)
-        ''' left the first page shown over every page. Only the selected page stays shown.</summary>
+        ''' <summary>Only the selected page is shown, also when a Selected handler moves the selection on (the File tab does)
+        ''' and Mono shows pages after raising Selected.</summary>
         Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
             For Each p As Control In TabPages
                 p.Visible = p Is SelectedTab

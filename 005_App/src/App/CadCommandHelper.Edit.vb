@@ -56,7 +56,7 @@ Partial Module CadCommandHelper
                 BeginSelectionEdit(w, 1512, secili)
             Case StringTable.CachedString442()
                 BeginSelectionEdit(w, 1515, secili)
-                ' The exploded objects' grips would stay on screen and still start a grip edit.
+                ' The exploded objects' grips go with them, as JOIN's do.
                 If secili > 0 Then RibbonSetup.MainForm.SecimGrips.Clear() : RibbonSetup.MainForm.SelectedGrips.Clear() : RibbonSetup.MainForm.glControlPaint() : RibbonSetup.MainForm.savebackgroundimage()
             Case StringTable.CachedString444()
                 ' The first pick is the source (CachedString408), every later one a destination.
