@@ -235,6 +235,7 @@ Public Class DialogTests
 
     <Fact> Public Sub Insert_BlockScaleRotationAndTypedPoint()
         MakeBlock("B2", 0, 0, A.Lines(0, 0, 1, 0))
+        A.Run(Sub() D.OSNAP = False) ' the block preview, which also copies the dialog's scale, runs only with OSNAP on
         A.Word("INSERT")
         Try
             A.Run(Sub()

@@ -124,6 +124,9 @@ Partial Module CadCommandHelper
                 ' BlokCollection.
                 If RibbonSetup.MainForm.BlokCollection.Contains(ObjLib.BlockInsertForm.BlockName) Then
                     RibbonSetup.MainForm.LastCommandEkle(w) : CanvasDrawing.BlockInsertTool = Nothing : CanvasDrawing.BlockInsertTool = New ObjLib.BlockInsert() : CanvasDrawing.BlockInsertTool.Scale = New ObjLib.Vector(1, 1, 1) : CanvasDrawing.BlockInsertTool.BlockName = ObjLib.BlockInsertForm.BlockName
+                    ' The dialog's scale and angle go on the tool at once: the preview frame that also copies
+                    ' them runs only with OSNAP on, so with OSNAP off a click inserted at scale 1, angle 0.
+                    CanvasDrawing.BlockInsertTool.Scale = New ObjLib.Vector(ObjLib.BlockInsertForm.BlkScaleX, ObjLib.BlockInsertForm.BlkScaleY, ObjLib.BlockInsertForm.BlkScaleZ) : CanvasDrawing.BlockInsertTool.Angle.Z = ObjLib.BlockInsertForm.BlkAngle
                     ' The insert goes onto the layer keyed GetString125 with ACI color 256, which
                     ' is ByLayer.
                     CanvasDrawing.BlockInsertTool.blok1 = CType(RibbonSetup.MainForm.BlokCollection(ObjLib.BlockInsertForm.BlockName), ObjLib.Block) : CanvasDrawing.BlockInsertTool._Layer = RibbonSetup.MainForm.activePage.LayerCollection(StringTable.GetString125) : CanvasDrawing.BlockInsertTool._Color = New ObjLib.AciColor(256)
