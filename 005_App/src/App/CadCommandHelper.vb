@@ -124,8 +124,8 @@ Partial Module CadCommandHelper
                 ' BlokCollection.
                 If RibbonSetup.MainForm.BlokCollection.Contains(ObjLib.BlockInsertForm.BlockName) Then
                     RibbonSetup.MainForm.LastCommandEkle(w) : CanvasDrawing.BlockInsertTool = Nothing : CanvasDrawing.BlockInsertTool = New ObjLib.BlockInsert() : CanvasDrawing.BlockInsertTool.Scale = New ObjLib.Vector(1, 1, 1) : CanvasDrawing.BlockInsertTool.BlockName = ObjLib.BlockInsertForm.BlockName
-                    ' The dialog's scale and angle go on the tool at once: the preview frame that also copies
-                    ' them runs only with OSNAP on, so with OSNAP off a click inserted at scale 1, angle 0.
+                    ' The dialog's scale and angle go on the tool at once; the preview frame, which copies
+                    ' them again, runs only with OSNAP on.
                     CanvasDrawing.BlockInsertTool.Scale = New ObjLib.Vector(ObjLib.BlockInsertForm.BlkScaleX, ObjLib.BlockInsertForm.BlkScaleY, ObjLib.BlockInsertForm.BlkScaleZ) : CanvasDrawing.BlockInsertTool.Angle.Z = ObjLib.BlockInsertForm.BlkAngle
                     ' The insert goes onto the layer keyed GetString125 with ACI color 256, which
                     ' is ByLayer.
