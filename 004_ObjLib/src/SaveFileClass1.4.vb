@@ -366,12 +366,12 @@ Partial Public Class SaveFileClass1
             ' Styles are renumbered 1..n in collection order. The new id is stored back on each
             ' style, replacing any earlier id.
             mystyle.id = idsa
-            Dim namebyte() As Byte = System.Text.Encoding.UTF8.GetBytes(mystyle.Name & vbNullChar)
+            Dim namebyte() As Byte = System.Text.Encoding.UTF8.GetBytes(mystyle.Name & ClassActiveDoc1.pp)
             ' The length written is the upper bound: one less than the byte count, which includes
-            ' the trailing NUL. This is what ReadCount and ReDim expect on reading. "Standard"
+            ' the trailing space. This is what ReadCount and ReDim expect on reading. "Standard"
             ' gives 9 bytes and writes 8.
             Dim namebytelen As Integer = namebyte.Count - 1
-            Dim fontnamebyte() As Byte = System.Text.Encoding.UTF8.GetBytes(mystyle.FontName & vbNullChar)
+            Dim fontnamebyte() As Byte = System.Text.Encoding.UTF8.GetBytes(mystyle.FontName & ClassActiveDoc1.pp)
             Dim fontnamebyteLen As Integer = fontnamebyte.Count - 1
 
             FilePut(FileNo, namebytelen)

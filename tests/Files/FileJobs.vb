@@ -119,6 +119,20 @@ Namespace Files
             If err IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
             Return seen
         End Function
+        ''' <summary>An item of the main window's menus (the File menu's Open, Save As, Import > OBJ File, ...).</summary>
+        Friend Function MainItem(ByVal name As String) As ToolStripItem
+            Return CType(GetType(AlnoRen.MainForm).GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Application.OpenForms.OfType(Of AlnoRen.MainForm)().First()), ToolStripItem)
+        End Function
+        ''' <summary>Answers an open or save file dialog as a user does: the file name typed in its name box, then its
+        ''' Open/Save button; any other window (a message box) is closed.</summary>
+        Friend Function Choose(ByVal path As String) As Action(Of Form)
+            Return Sub(f As Form)
+                       Dim box As ComboBox = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
+                       If box Is Nothing OrElse f.AcceptButton Is Nothing Then f.Close() : Exit Sub
+                       box.Text = path
+                       CType(f.AcceptButton, Button).PerformClick()
+                   End Sub
+        End Function
         ''' <summary>Closes a message box (or any window) with its first button or, without one, by closing it.</summary>
         Friend Sub Dismiss(ByVal f As Form)
             f.Close()

@@ -4,7 +4,7 @@ Namespace Files
     ''' <summary>
     ''' The native drawing file (.enh, jobs 1.2/1.3). Saving is blocked in demo mode, which the App is in without a
     ''' licence: MainForm.saveFile stops at its check, and the drawing is written behind it with SaveFileClass1.SaveFile
-    ''' as saveFile calls it. It is opened with DrawingCommands2.openFile (recent files, startup argument).
+    ''' as saveFile calls it. It is opened by File > Open, its dialog answered with the file's name.
     ''' </summary>
     <Collection("App")>
     Public Class NativeFileTests
@@ -28,19 +28,22 @@ Namespace Files
 
         <Fact> Public Sub SavedThenOpened_SameGeometryAndLayers()
             Dim path As String = TempFile("drawing.enh")
-            Dim doc As AlnoRen.Form1 = Nothing, back As AlnoRen.Form1 = Nothing
+            Dim doc As AlnoRen.Form1 = Nothing, back As AlnoRen.Form1 = Nothing, n As Integer = A.Errors.Count
             A.Run(Sub()
                       doc = Drawing(path)
                       Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
-                      Assert.Empty(Answer(Sub() AppFixture.CallApp("App.DrawingCommands2", "openFile", path), AddressOf Dismiss))
+                      Assert.Single(Answer(AddressOf MainItem("OpenToolStripMenuItem").PerformClick, Choose(path)))
                       back = A.Doc
                   End Sub)
+            Assert.Equal(n, A.Errors.Count)
             Assert.NotSame(doc, back)
             Assert.Equal(path, back.ProjeAdi)
             Assert.Equal(5, Sigs(back).Count)
             Assert.Equal(Sigs(doc), Sigs(back))
             Assert.Equal({"0", "Walls"}, back.activePage.LayerCollection.Keys.OrderBy(Function(k) k))
             Assert.Equal(1, back.activePage.LayerCollection("Walls").color.Index)
+            Assert.Equal(doc.TextStyles.Keys, back.TextStyles.Keys)
+            Assert.Equal(doc.TextStyles.Values.Single().FontName, back.TextStyles.Values.Single().FontName)
         End Sub
 
         <Fact> Public Sub DemoMode_SaveShowsTheNoticeAndWritesNothing()

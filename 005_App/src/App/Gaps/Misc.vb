@@ -195,12 +195,12 @@ Namespace App
                 Application.UseWaitCursor = True
                 CreateNewDrawing(projeadi)
                 Dim doc As AlnoRen.Form1 = RibbonSetup.MainForm
+                doc.Show()
                 Dim reader As New SaveFileClass1
                 reader.OpenFile(projeadi, doc, My.Forms.MainForm.MainProgressBar)
                 My.Forms.MainForm.NewDocAfterOpen(doc)
                 doc.ProjeAdi = projeadi
                 doc.Text = projeadi
-                doc.Show()
                 doc.Focus()
                 doc.UpdateGlobalValues()
                 doc.CizimListUpdate(0)
