@@ -46,6 +46,24 @@ Namespace Files
             Assert.Equal(doc.TextStyles.Values.Single().FontName, back.TextStyles.Values.Single().FontName)
         End Sub
 
+        ''' <summary>File > Save As with a .enh name, past the demo check (the flag the check reads is cleared for the step
+        ''' only): the drawing is written under that name and the document takes it.</summary>
+        <Fact> Public Sub SaveAs_EnhName_WritesTheDrawing()
+            Dim path As String = TempFile("saved as.enh")
+            Dim doc As AlnoRen.Form1 = Nothing
+            A.Run(Sub()
+                      doc = Drawing("")
+                      A.Main.demomode = False
+                      Try
+                          Assert.Single(Answer(AddressOf MainItem("SaveAsToolStripMenuItem").PerformClick, Choose(path)))
+                      Finally
+                          A.Main.demomode = True
+                      End Try
+                  End Sub)
+            Assert.True(IO.File.Exists(path))
+            Assert.Equal(path, doc.FileName)
+        End Sub
+
         <Fact> Public Sub DemoMode_SaveShowsTheNoticeAndWritesNothing()
             Dim path As String = TempFile("demo.enh")
             Dim shown As List(Of String) = Nothing

@@ -340,7 +340,7 @@ Partial Public Class MainForm
             ' from the current directory.
             System.IO.Directory.SetCurrentDirectory(System.IO.Path.GetDirectoryName(par.FileName))
             Dim file As String = par.FileName
-            If LCase(Strings.Right(file, 5)) = ".enh" Then
+            If LCase(Strings.Right(file, 4)) = ".enh" Then
                 If System.IO.File.Exists(file) = True Then
                     ' The existing target is kept as target plus ".bak", e.g. "plan.enh.bak". Any
                     ' older .bak is deleted first because File.Copy does not overwrite.
