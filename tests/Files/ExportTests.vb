@@ -52,10 +52,15 @@ Namespace Files
             Assert.Equal(Sigs(doc), Sigs(back))
         End Sub
 
-        ''' <summary>A line cut (Edit > Cut) leaves the drawing; Edit > Paste puts it back moved by the step from the point
-        ''' it was cut at to the point pasted at.</summary>
+        ''' <summary>Edit > Paste with nothing on the clipboard does nothing; a line cut (Edit > Cut) leaves the drawing;
+        ''' Edit > Paste puts it back moved by the step from the point it was cut at to the point pasted at.</summary>
         <Fact> Public Sub CutThenPaste_MovesTheEntity()
             Dim doc = A.NewDrawing()
+            A.Run(Sub()
+                      Clipboard.Clear()
+                      Item("PasteToolStripMenuItem").PerformClick()
+                  End Sub)
+            Assert.Empty(A.Ents())
             A.Word("LINE") : A.Typed("0,0") : A.Typed("2,1") : A.Enter()
             Dim ln = Assert.IsType(Of Line)(Assert.Single(A.Ents()))
             A.SelectEnts(ln)

@@ -12,6 +12,7 @@ Partial Module ClipboardActions
     Public Sub doc_Refresh(ByVal mode As Integer)
         If RibbonSetup.MainForm Is Nothing Then Exit Sub
         Dim dataObj As DataObject = Clipboard.GetDataObject()
+        If dataObj Is Nothing Then Exit Sub
         Dim secilen As Collection = Nothing
         If dataObj.GetDataPresent(Resources.StringTable.GetString812()) Then secilen = Clipboard.GetData(Resources.StringTable.GetString812())
         If dataObj.GetDataPresent(Resources.StringTable.GetString807()) Then secilen = Clipboard.GetData(Resources.StringTable.GetString807())
