@@ -106,7 +106,7 @@ Public Class ViewportTests
     End Sub
 
     ''' <summary>Document tabs: with three drawings open, Close All But This on the selected tab leaves only that one;
-    ''' Close on it closes it.</summary>
+    ''' Close on it closes it; the "+" tab then opens a new drawing.</summary>
     <Fact> Public Sub DocumentTabs_CloseOthers_Close()
         A.NewDrawing() : Dim keep = A.NewDrawing()
         Dim dtabs As TabControl = CType(Member(A.Main, "TabDrawingForms"), TabControl)
@@ -124,7 +124,9 @@ Public Class ViewportTests
                   Invoke(A.Main, "CloseMatchingTabForm")
               End Sub)
         Assert.True(keep.IsDisposed)
-        A.NewDrawing()
+        A.Run(Sub() dtabs.SelectedTab = dtabs.TabPages.Cast(Of TabPage)().Last())
+        Dim made = Assert.Single(A.Main.MdiChildren.OfType(Of AlnoRen.Form1)())
+        Assert.Equal(made.Text, dtabs.SelectedTab.Text)
     End Sub
 
     ''' <summary>Block editor: BLOCKS, the block picked and Edit opens the editor tab; a LINE drawn goes into the block;

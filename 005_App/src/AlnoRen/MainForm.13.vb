@@ -476,6 +476,9 @@ Partial Public Class MainForm
             ' Text equals the selected tab's value.
             If CallByName(sender, StringTable.StringAt2553(), CallType.Get) = 0 Then
                 GetStartingPanel().Visible = True
+            ElseIf TabDrawingForms.SelectedTab.Text = StringTable.CachedString661() Then
+                ' The trailing "+" tab opens a new drawing, as the sheet tabs' "+" adds a sheet.
+                DrawingCommands2.CreateNewDrawing(StringTable.GetDefaultDrawingName())
             Else
                 GetStartingPanel().Visible = False
                 For Each child As Form In MdiChildren
