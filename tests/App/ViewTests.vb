@@ -56,7 +56,8 @@ Public Class ViewTests
     End Function
 
     ''' <summary>ZOOMEXTENTS brings a far line into view; the context menu's Zoom Previous restores the view before it;
-    ''' the wheel forward zooms in about the cursor (the point under it stays); a zoom window fills the view.</summary>
+    ''' the wheel forward zooms in about the cursor (the point under it stays); a zoom window (the navigator's, the context
+    ''' menu's) fills the view.</summary>
     <Fact> Public Sub Zoom_Extents_Previous_Wheel()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("5000,1000") : A.Enter()
         Dim before As Double = Scale()
@@ -78,6 +79,14 @@ Public Class ViewTests
         Dim s1 As Double = Scale()
         A.Drag(0, 0, 40, 20)
         Assert.True(InView(0, 0)) : Assert.True(InView(40, 20)) : Assert.False(InView(-40, 0))
+        ' The context menu's Zoom Window, then a window a fifth as large: the view zooms in to it.
+        Mouse("OnMouseClick", MouseButtons.Right, A.Pixel(0, 0))
+        A.Run(Sub()
+                  Item("zoomWindowToolStripMenuItem").PerformClick()
+                  Item("zoomWindowToolStripMenuItem").Owner.Hide()
+              End Sub)
+        A.Drag(0, 0, 8, 4)
+        Assert.True(InView(8, 4)) : Assert.False(InView(20, 10))
     End Sub
 
     ''' <summary>A middle-button drag moves the view with the mouse; a click afterwards still gives a point to LINE.</summary>

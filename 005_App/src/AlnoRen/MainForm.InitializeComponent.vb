@@ -775,6 +775,7 @@ Partial Public Class MainForm
         AddHandler Me.timer1.Tick, AddressOf Me.HandleOsnapTick
         AddHandler Me.contextMenuSelected.ItemClicked, AddressOf Me.HandleDrawingMenuClick
         AddHandler Me.contextMenuNoSelected.ItemClicked, AddressOf Me.HandleToolsMenuClick
+        AddHandler Me.zoomWindowToolStripMenuItem.Click, Sub() CadCommandHelper.HandleKeyDown(New KeyEventArgs(Keys.Z))
         AddHandler Me.contextMenuPolyline.ItemClicked, AddressOf Me.OnDrawToolClicked
         AddHandler Me.contextMenuPolar.ItemClicked, AddressOf Me.SetPolarIncrementAngle
         AddHandler Me.ContextMenuOsnap.ItemClicked, AddressOf Me.ToggleOsnapMode
