@@ -4,7 +4,7 @@ Imports ObjLib
 
 Namespace App
 ''' <summary>
-''' Undo/redo from the quick access buttons, the layer tools from their words, the list and measure words and the
+''' Undo/redo from the quick access buttons, the layer tools from their words and buttons, the list and measure words and the
 ''' properties colour drop-down, each as a user reaches it; then the drawing, its layers or the command history is checked.
 ''' </summary>
 <Collection("App")>
@@ -109,12 +109,25 @@ Public Class ToolTests
         Assert.False(Layer("B").IsLocked)
     End Sub
 
-    <Fact> Public Sub LayerFreeze_SelectionsLayer_ThawAll()
+    ''' <summary>The Layers panel's Freeze, Thaw All and Delete buttons (Delete answered Yes): the selection's layer frozen,
+    ''' thawed, then emptied.</summary>
+    <Fact> Public Sub LayerFreeze_SelectionsLayer_ThawAll_Delete()
+        Dim press = Sub(name As String)
+                        A.Run(Sub()
+                                  Dim strip As ToolStrip = CType(A.Main.GetType().GetProperty("ToolStripLayer", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), ToolStrip)
+                                  Dim b As ToolStripItem = strip.Items(name)
+                                  Files.Answer(Sub() GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(strip, {New ToolStripItemClickedEventArgs(b)}),
+                                               Sub(f) f.DialogResult = DialogResult.Yes)
+                              End Sub)
+                    End Sub
         A.SelectEnts(LineOn("B", 0, 0, 2, 0))
-        A.Word("LAYFRZ")
+        press("ToolLayerFreeze")
         Assert.True(Layer("B").isFrozen)
-        A.Word("LAYTHW")
+        press("ToolLayerThawAll")
         Assert.False(Layer("B").isFrozen)
+        A.SelectEnts(A.Ents().Single())
+        press("ToolLayerDelete")
+        Assert.Empty(Layer("B").CollectionEntities)
     End Sub
 
     ''' <summary>Isolating the picked line's layer turns the other layers off; un-isolating turns them on again.</summary>

@@ -119,5 +119,17 @@ Public Class WiringTests
               End Sub)
         Assert.Equal({"UnitForm"}, shown)
     End Sub
+
+    ''' <summary>Home > Layers > Layer Properties (ToolLayer) opens the layer manager, as Format > Layer does.</summary>
+    <Fact> Public Sub LayerPropertiesButton_OpensTheLayerManager()
+        Dim shown As Boolean
+        A.Run(Sub()
+                  Item("ToolLayer").PerformClick()
+                  Dim f = Application.OpenForms.OfType(Of LayerForm)().SingleOrDefault(Function(x) x.Visible)
+                  shown = f IsNot Nothing
+                  If shown Then f.Close()
+              End Sub)
+        Assert.True(shown)
+    End Sub
 End Class
 End Namespace

@@ -286,7 +286,7 @@ Partial Public Class MainForm
         Me.ToolModifyExplode = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolModifyExplode", .Text = "Explode", .Tag = "EXPLODE"}
         Me.ToolModifyOffset = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolModifyOffset", .Text = "Offset", .Tag = "OFFSET"}
         Me.ToolStripLayer = New System.Windows.Forms.ToolStrip() With {.Name = "ToolStripLayer"}
-        Me.ToolLayer = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayer", .Text = "Layer Properties", .Tag = "LAYER"}
+        Me.ToolLayer = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayer", .Text = "Layer Properties"}
         Me.ToolLayerHideSelectedLayer = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayerHideSelectedLayer", .Text = "Off", .Tag = StringTable.LayerOffCommand()}
         Me.ToolLayerHideAllExceptSelected = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayerHideAllExceptSelected", .Text = "Isolate", .Tag = StringTable.LayerIsolateCommand()}
         Me.ToolLayerLockSelected = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayerLockSelected", .Text = "Lock", .Tag = StringTable.LayerLockCommand()}
@@ -549,7 +549,8 @@ Partial Public Class MainForm
         '
         'ToolStripLayer
         '
-        Me.ToolStripLayer.Items.AddRange(New ToolStripItem() {Me.ToolLayer, Me.ToolLayerLayerCombo, Me.ToolLayerHideSelectedLayer, Me.ToolLayerHideAllExceptSelected, Me.ToolLayerLockSelected, Me.ToolLayerUnlockSelected, Me.ToolLayerChangetoCurrentLayer, Me.ToolLayerMatch, Me.ToolLayerShowAll, Me.ToolLayerRestoreAfterLayISO})
+        Me.ToolStripLayer.Items.AddRange(New ToolStripItem() {Me.ToolLayer, Me.ToolLayerLayerCombo, Me.ToolLayerHideSelectedLayer, Me.ToolLayerHideAllExceptSelected, Me.ToolLayerLockSelected, Me.ToolLayerUnlockSelected, Me.ToolLayerChangetoCurrentLayer, Me.ToolLayerMatch, Me.ToolLayerShowAll, Me.ToolLayerRestoreAfterLayISO,
+            New ToolStripButton("Freeze") With {.Name = "ToolLayerFreeze", .Tag = StringTable.LayerFreezeCommand()}, New ToolStripButton("Thaw All") With {.Name = "ToolLayerThawAll", .Tag = StringTable.LayerThawAllCommand()}, New ToolStripButton("Delete") With {.Name = "ToolLayerDelete", .Tag = StringTable.LayerDeleteCommand()}})
         '
         'ToolStripProperties
         '
@@ -776,6 +777,7 @@ Partial Public Class MainForm
         AddHandler Me.contextMenuSelected.ItemClicked, AddressOf Me.HandleDrawingMenuClick
         AddHandler Me.contextMenuNoSelected.ItemClicked, AddressOf Me.HandleToolsMenuClick
         AddHandler Me.zoomWindowToolStripMenuItem.Click, Sub() CadCommandHelper.HandleKeyDown(New KeyEventArgs(Keys.Z))
+        AddHandler Me.zoomWindowToolStripMenuItem.Click, Sub() CadCommandHelper.HandleKeyDown(New KeyEventArgs(Keys.Z))
         AddHandler Me.contextMenuPolyline.ItemClicked, AddressOf Me.OnDrawToolClicked
         AddHandler Me.contextMenuPolar.ItemClicked, AddressOf Me.SetPolarIncrementAngle
         AddHandler Me.ContextMenuOsnap.ItemClicked, AddressOf Me.ToggleOsnapMode
@@ -899,6 +901,7 @@ Partial Public Class MainForm
         AddHandler Me.ToolStripDrawing.ItemClicked, AddressOf Me.HandleDrawingToolClick
         AddHandler Me.ToolStripModify.ItemClicked, AddressOf Me.HandleLayerToolClick
         AddHandler Me.ToolStripLayer.ItemClicked, AddressOf Me.HandleSnapToolClick
+        AddHandler Me.ToolLayer.Click, Sub() ObjLib.GeometryHelpers.ShowLayer()
         AddHandler Me.ToolStripAnnotation.ItemClicked, AddressOf Me.HandleSplitMenuClick
         AddHandler Me.ToolStripInsert.ItemClicked, AddressOf Me.HandleOptionToolClick
         AddHandler Me.ToolStripClipboard.ItemClicked, AddressOf Me.HandleViewToolClick

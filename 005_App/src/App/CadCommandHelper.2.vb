@@ -272,6 +272,7 @@ Partial Module CadCommandHelper
                     Next
                     layersToClear = Nothing
                     EntityCommands.HitHandles.Clear()
+                    EntityCommands.EntitiesToDraw.Clear()
                     ' The whole selection is emptied, including entities on locked layers that
                     ' were not cleared.
                     RibbonSetup.MainForm.activePage.SecilenCizgiler.Clear()
