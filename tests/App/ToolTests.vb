@@ -178,8 +178,13 @@ Public Class ToolTests
         Assert.Contains("Distance = 5, Angle = ", h) : Assert.Contains("Delta X = 3, Delta Y = 4, Delta Z = 0", h)
     End Sub
 
-    ''' <summary>The properties panel's colour button opens the picker; a click on the red swatch colours the selection.</summary>
+    ''' <summary>The properties panel's colour button opens the picker; a click on the red swatch colours the selection. The
+    ''' properties and layer buttons keep their size when repainted.</summary>
     <Fact> Public Sub ColourDropDown_RedSwatch_ColoursTheSelection()
+        Dim buttons = {"ToolStripPropColor", "ToolStripPropLWeight", "ToolStripPropLType", "ToolLayerLayerCombo"}
+        Dim widths = Function() buttons.Select(Function(n) CType(A.Main.GetType().GetProperty(n, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(A.Main), ToolStripItem).Width).ToArray()
+        Dim before As Integer() = Nothing
+        A.Run(Sub() before = widths())
         Dim l = LineOn("0", 0, 0, 2, 0)
         A.SelectEnts(l)
         A.Run(Sub()
@@ -189,6 +194,9 @@ Public Class ToolTests
                   picker.GetType().GetMethod("OnMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(picker, {New MouseEventArgs(MouseButtons.Left, 1, 8, 35, 0)})
               End Sub)
         Assert.Equal(1, l._Color.Index)
+        ' The buttons repainted (the colour picked, a new drawing) keep their size.
+        A.NewDrawing()
+        A.Run(Sub() Assert.Equal(before, widths()))
     End Sub
 End Class
 End Namespace
