@@ -121,6 +121,40 @@ Public Class ViewTests
         Assert.InRange(ln.EndPt.X, 5.5, 6.5) : Assert.Equal(1, ln.EndPt.Y, 9)
     End Sub
 
+    ''' <summary>A right click on the coordinates opens their style menu: Relative shows distance and angle, Absolute x, y, z,
+    ''' Off leaves the text as it was while the mouse moves.</summary>
+    <Fact> Public Sub Coordinates_StyleMenu_RelativeAbsoluteOff()
+        Dim label As ToolStripItem = Item("ToolStripKoordinat"), text As String = Nothing
+        Dim menu As ContextMenuStrip = Item("CoordinateOff").Owner
+        Dim choose = Sub(name As String)
+                         A.Run(Sub()
+                                   label.GetType().GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(label, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+                                   Assert.True(menu.Visible)
+                                   Item(name).PerformClick()
+                                   menu.Hide()
+                               End Sub)
+                     End Sub
+        Dim moveTo = Sub(x As Double, y As Double)
+                         Dim p As Point = A.Pixel(x, y)
+                         A.Run(Sub()
+                                   AppFixture.CallApp("App.CanvasEventHandlers", "OnMouseMove", A.Doc.ActiveGlControl, New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 0))
+                                   text = label.Text
+                               End Sub)
+                     End Sub
+        choose("CoordinateRelative") : moveTo(3, 4)
+        Assert.Matches("^[-0-9.]+<[-0-9.]+$", text)
+        choose("CoordinateAbsolute") : moveTo(3, 4)
+        Assert.DoesNotContain("<", text) : Assert.Equal(3, text.Split({", "}, StringSplitOptions.RemoveEmptyEntries).Length)
+        ' (The real pointer's moves also write the text while the display is on.)
+        Dim shown As String = Nothing
+        choose("CoordinateOff")
+        A.Run(Sub() shown = label.Text)
+        moveTo(6, 1)
+        Assert.Equal(shown, text)
+        choose("CoordinateOff") : moveTo(6, 1)
+        Assert.NotEqual(shown, text)
+    End Sub
+
     ''' <summary>OSNAP on with End point: the mouse moved near a line's end and clicked gives that end exactly.</summary>
     <Fact> Public Sub Osnap_ClickNearEnd_GivesEnd()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("10,0") : A.Enter()

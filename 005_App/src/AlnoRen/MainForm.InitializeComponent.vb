@@ -777,7 +777,6 @@ Partial Public Class MainForm
         AddHandler Me.contextMenuSelected.ItemClicked, AddressOf Me.HandleDrawingMenuClick
         AddHandler Me.contextMenuNoSelected.ItemClicked, AddressOf Me.HandleToolsMenuClick
         AddHandler Me.zoomWindowToolStripMenuItem.Click, Sub() CadCommandHelper.HandleKeyDown(New KeyEventArgs(Keys.Z))
-        AddHandler Me.zoomWindowToolStripMenuItem.Click, Sub() CadCommandHelper.HandleKeyDown(New KeyEventArgs(Keys.Z))
         AddHandler Me.contextMenuPolyline.ItemClicked, AddressOf Me.OnDrawToolClicked
         AddHandler Me.contextMenuPolar.ItemClicked, AddressOf Me.SetPolarIncrementAngle
         AddHandler Me.ContextMenuOsnap.ItemClicked, AddressOf Me.ToggleOsnapMode
@@ -788,10 +787,11 @@ Partial Public Class MainForm
         AddHandler Me.SendBackButton2.Click, AddressOf Me.MoveEntitiesBackward
         AddHandler Me.BringFrontButton1.Click, AddressOf Me.BringEntitiesToFront
         AddHandler Me.BringFrontButton2.Click, AddressOf Me.MoveEntitiesForward
-        AddHandler Me.CoordinateRelative.Click, AddressOf Me.SetCoordinateStyleNone
-        AddHandler Me.CoordinateAbsolute.Click, AddressOf Me.SetCoordinateStyleSecond
+        AddHandler Me.CoordinateRelative.Click, AddressOf Me.SetCoordinateStyleSecond
+        AddHandler Me.CoordinateAbsolute.Click, AddressOf Me.SetCoordinateStyleNone
         AddHandler Me.CoordinateGeografic.Click, AddressOf Me.SetCoordinateStyleThird
         AddHandler Me.CoordinateOff.Click, AddressOf Me.ToggleCoordinateStyleOff
+        AddHandler Me.ToolStripKoordinat.MouseDown, Sub(s, e) If e.Button = MouseButtons.Right Then Me.ContextCoordinat.Show(Cursor.Position)
         AddHandler Me.ToolStripMenuItem28.Click, AddressOf Me.EnableOrbit
         AddHandler Me.ToolSnap.Click, AddressOf Me.ToggleSnap
         AddHandler Me.ToolSnap.MouseDown, AddressOf Me.OnRightClickDrawingAids

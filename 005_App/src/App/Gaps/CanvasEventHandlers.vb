@@ -94,7 +94,8 @@ Module CanvasEventHandlers
             CanvasDrawing.DrawSelectionWindow(e)
             Exit Sub
         End If
-        doc.CoordinatStatusGoster(1)
+        ' The coordinates in the viewport's style (CoordinatStatusGoster: 0 distance<angle from the tracking point, 1 x, y, z), none while switched off.
+        If Not doc.activePage.activeViewPort.KoordinatStyleOFF Then doc.CoordinatStatusGoster(If(doc.activePage.activeViewPort.KoordinatStyle = CoordType.Polar, 0, 1))
         ' Extend previews and extends the entity under the cursor (SnapEngine picks it only for the other single-pick modes).
         If RibbonSetup.EmptySetting = StringTable.CachedString433() Then EntityCommands.PickEntitiesAt(e.X, e.Y, RibbonSetup.GlobalSettings.Selection_PickboxSize, RibbonSetup.GlobalSettings.Selection_PickboxSize, 0, 0, False, Nothing, 0)
         CanvasDrawing.DrawOverlay(e.Location, doc.newMousePt)
