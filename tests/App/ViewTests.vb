@@ -171,7 +171,7 @@ Public Class ViewTests
     End Sub
 
     ''' <summary>A right click with no command offers to repeat the last one (LINE runs again); the history window
-    ''' lists the command.</summary>
+    ''' lists the command and opens on the screen.</summary>
     <Fact> Public Sub CommandLine_RepeatLast_History()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("1,1") : A.Enter()
         Assert.Equal(0, A.Doc.DrawingMode)
@@ -179,14 +179,16 @@ Public Class ViewTests
         Assert.Equal(1, A.Doc.DrawingMode)
         A.Typed("2,2") : A.Typed("3,2") : A.Enter()
         Assert.Equal(2, A.Ents().OfType(Of Line)().Count())
-        Dim txt As String = Nothing
+        Dim txt As String = Nothing, onScreen As Boolean
         A.Run(Sub()
                   Item("CommandHistoryToolStripMenuItem").PerformClick()
                   Dim f As Form = Application.OpenForms.Cast(Of Form)().Single(Function(x) x.Text = "Command History")
                   txt = f.Controls.OfType(Of TextBox)().Single().Text
+                  onScreen = Screen.PrimaryScreen.Bounds.Contains(f.Bounds)
                   f.Close()
               End Sub)
         Assert.Contains("LINE", txt, StringComparison.OrdinalIgnoreCase)
+        Assert.True(onScreen)
     End Sub
 
     ''' <summary>Closing a changed drawing asks to save; No closes it without saving.</summary>

@@ -399,7 +399,7 @@ Partial Public Class MainForm
         Me.GruplandırToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "GruplandırToolStripMenuItem1", .Text = "Group"}
         Me.GrubuÇözToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "GrubuÇözToolStripMenuItem1", .Text = "Ungroup"}
         Me.ToolStripGrupSep = New System.Windows.Forms.ToolStripSeparator() With {.Name = "ToolStripGrupSep"}
-        Me.Button1 = New System.Windows.Forms.Button() With {.Name = "Button1", .Text = "...", .Dock = DockStyle.Right, .Width = 24}
+        Me.Button1 = New System.Windows.Forms.Button() With {.Name = "Button1", .Text = "...", .Dock = DockStyle.Left, .Width = 24}
         ' Second names that the code uses for the same controls.
         Me.RightMenuItem = Me.RightToolStripMenuItem
         Me.FrontMenuItem = Me.FrontToolStripMenuItem

@@ -38,9 +38,10 @@ Partial Public Class MainForm
             Return TextBoxKomutGirisi
         End Get
     End Property
-    Friend ReadOnly Property DockingManager1 As WeifenLuo.WinFormsUI.Docking.DockPanel
+    ''' <summary>The docking area at the left of the drawings; the command history window opens just right of it.</summary>
+    Friend ReadOnly Property DockingManager1 As WeifenLuo.WinFormsUI.Docking.DockWindow
         Get
-            Return dockPanel
+            Return dockPanel.DockWindows(WeifenLuo.WinFormsUI.Docking.DockState.DockLeft)
         End Get
     End Property
     Friend ReadOnly Property FrmPropertiesWindow As System.Windows.Forms.Panel
