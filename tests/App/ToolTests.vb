@@ -110,7 +110,7 @@ Public Class ToolTests
     End Sub
 
     ''' <summary>The Layers panel's Freeze, Thaw All and Delete buttons (Delete answered Yes): the selection's layer frozen,
-    ''' thawed, then emptied.</summary>
+    ''' thawed, then emptied (the line picked again, with its grips) and the view repainted.</summary>
     <Fact> Public Sub LayerFreeze_SelectionsLayer_ThawAll_Delete()
         Dim press = Sub(name As String)
                         A.Run(Sub()
@@ -125,7 +125,7 @@ Public Class ToolTests
         Assert.True(Layer("B").isFrozen)
         press("ToolLayerThawAll")
         Assert.False(Layer("B").isFrozen)
-        A.SelectEnts(A.Ents().Single())
+        A.Click(1, 0)
         press("ToolLayerDelete")
         Assert.Empty(Layer("B").CollectionEntities)
     End Sub

@@ -273,6 +273,8 @@ Partial Module CadCommandHelper
                     layersToClear = Nothing
                     EntityCommands.HitHandles.Clear()
                     EntityCommands.EntitiesToDraw.Clear()
+                    RibbonSetup.MainForm.SelectedGrips.Clear()
+                    RibbonSetup.MainForm.SecimGrips.Clear()
                     ' The whole selection is emptied, including entities on locked layers that
                     ' were not cleared.
                     RibbonSetup.MainForm.activePage.SecilenCizgiler.Clear()
