@@ -99,10 +99,10 @@ Partial Public Class MainForm
         Me.MainTabControl = New ObjLib.Controls.Vs2010TabControl() With {.Name = "MainTabControl", .Dock = DockStyle.Top, .Height = 124}
         Me.ToolOutputButton = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolOutputButton", .Text = "Print Preview"}
         Me.dockPanel = New WeifenLuo.WinFormsUI.Docking.DockPanel() With {.Name = "dockPanel", .Dock = DockStyle.Fill}
-        Me.ToolStripPropLType = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropLType", .Text = "Linetype", .AutoSize = False, .Width = 150}
-        Me.ToolLayerLayerCombo = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayerLayerCombo", .Text = "Layer", .AutoSize = False, .Width = 200}
-        Me.ToolStripPropColor = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropColor", .Text = "Color", .AutoSize = False, .Width = 120}
-        Me.ToolStripPropLWeight = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropLWeight", .Text = "Lineweight", .AutoSize = False, .Width = 150}
+        Me.ToolStripPropLType = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropLType", .Text = "Linetype", .AutoSize = False, .Width = 150, .DisplayStyle = ToolStripItemDisplayStyle.Image}
+        Me.ToolLayerLayerCombo = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayerLayerCombo", .Text = "Layer", .AutoSize = False, .Width = 200, .DisplayStyle = ToolStripItemDisplayStyle.Image}
+        Me.ToolStripPropColor = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropColor", .Text = "Color", .AutoSize = False, .Width = 120, .DisplayStyle = ToolStripItemDisplayStyle.Image}
+        Me.ToolStripPropLWeight = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropLWeight", .Text = "Lineweight", .AutoSize = False, .Width = 150, .DisplayStyle = ToolStripItemDisplayStyle.Image}
         Me.TabDrawingForms = New ObjLib.Controls.Vs2010TabControl() With {.Name = "TabDrawingForms", .Dock = DockStyle.Top, .Height = 24}
         Me.toolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "toolStripMenuItem1", .Text = "Menu 1"}
         Me.toolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "toolStripMenuItem2", .Text = "Menu 2"}
