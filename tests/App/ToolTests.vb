@@ -4,7 +4,7 @@ Imports ObjLib
 
 Namespace App
 ''' <summary>
-''' Undo/redo from the quick access buttons, the layer tools from their words, the list and measure words and the
+''' Undo/redo from the quick access buttons, the layer tools from their words and buttons, the list and measure words and the
 ''' properties colour drop-down, each as a user reaches it; then the drawing, its layers or the command history is checked.
 ''' </summary>
 <Collection("App")>
@@ -109,12 +109,25 @@ Public Class ToolTests
         Assert.False(Layer("B").IsLocked)
     End Sub
 
-    <Fact> Public Sub LayerFreeze_SelectionsLayer_ThawAll()
+    ''' <summary>The Layers panel's Freeze, Thaw All and Delete buttons (Delete answered Yes): the selection's layer frozen,
+    ''' thawed, then emptied (the line picked again, with its grips) and the view repainted.</summary>
+    <Fact> Public Sub LayerFreeze_SelectionsLayer_ThawAll_Delete()
+        Dim press = Sub(name As String)
+                        A.Run(Sub()
+                                  Dim strip As ToolStrip = CType(A.Main.GetType().GetProperty("ToolStripLayer", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), ToolStrip)
+                                  Dim b As ToolStripItem = strip.Items(name)
+                                  Files.Answer(Sub() GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(strip, {New ToolStripItemClickedEventArgs(b)}),
+                                               Sub(f) f.DialogResult = DialogResult.Yes)
+                              End Sub)
+                    End Sub
         A.SelectEnts(LineOn("B", 0, 0, 2, 0))
-        A.Word("LAYFRZ")
+        press("ToolLayerFreeze")
         Assert.True(Layer("B").isFrozen)
-        A.Word("LAYTHW")
+        press("ToolLayerThawAll")
         Assert.False(Layer("B").isFrozen)
+        A.Click(1, 0)
+        press("ToolLayerDelete")
+        Assert.Empty(Layer("B").CollectionEntities)
     End Sub
 
     ''' <summary>Isolating the picked line's layer turns the other layers off; un-isolating turns them on again.</summary>
@@ -165,8 +178,13 @@ Public Class ToolTests
         Assert.Contains("Distance = 5, Angle = ", h) : Assert.Contains("Delta X = 3, Delta Y = 4, Delta Z = 0", h)
     End Sub
 
-    ''' <summary>The properties panel's colour button opens the picker; a click on the red swatch colours the selection.</summary>
+    ''' <summary>The properties panel's colour button opens the picker; a click on the red swatch colours the selection. The
+    ''' properties and layer buttons keep their size when repainted.</summary>
     <Fact> Public Sub ColourDropDown_RedSwatch_ColoursTheSelection()
+        Dim buttons = {"ToolStripPropColor", "ToolStripPropLWeight", "ToolStripPropLType", "ToolLayerLayerCombo"}
+        Dim widths = Function() buttons.Select(Function(n) CType(A.Main.GetType().GetProperty(n, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(A.Main), ToolStripItem).Width).ToArray()
+        Dim before As Integer() = Nothing
+        A.Run(Sub() before = widths())
         Dim l = LineOn("0", 0, 0, 2, 0)
         A.SelectEnts(l)
         A.Run(Sub()
@@ -176,6 +194,9 @@ Public Class ToolTests
                   picker.GetType().GetMethod("OnMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(picker, {New MouseEventArgs(MouseButtons.Left, 1, 8, 35, 0)})
               End Sub)
         Assert.Equal(1, l._Color.Index)
+        ' The buttons repainted (the colour picked, a new drawing) keep their size.
+        A.NewDrawing()
+        A.Run(Sub() Assert.Equal(before, widths()))
     End Sub
 End Class
 End Namespace

@@ -56,7 +56,8 @@ Public Class ViewTests
     End Function
 
     ''' <summary>ZOOMEXTENTS brings a far line into view; the context menu's Zoom Previous restores the view before it;
-    ''' the wheel forward zooms in about the cursor (the point under it stays); a zoom window fills the view.</summary>
+    ''' the wheel forward zooms in about the cursor (the point under it stays); a zoom window (the navigator's, the context
+    ''' menu's) fills the view.</summary>
     <Fact> Public Sub Zoom_Extents_Previous_Wheel()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("5000,1000") : A.Enter()
         Dim before As Double = Scale()
@@ -78,6 +79,14 @@ Public Class ViewTests
         Dim s1 As Double = Scale()
         A.Drag(0, 0, 40, 20)
         Assert.True(InView(0, 0)) : Assert.True(InView(40, 20)) : Assert.False(InView(-40, 0))
+        ' The context menu's Zoom Window, then a window a fifth as large: the view zooms in to it.
+        Mouse("OnMouseClick", MouseButtons.Right, A.Pixel(0, 0))
+        A.Run(Sub()
+                  Item("zoomWindowToolStripMenuItem").PerformClick()
+                  Item("zoomWindowToolStripMenuItem").Owner.Hide()
+              End Sub)
+        A.Drag(0, 0, 8, 4)
+        Assert.True(InView(8, 4)) : Assert.False(InView(20, 10))
     End Sub
 
     ''' <summary>A middle-button drag moves the view with the mouse; a click afterwards still gives a point to LINE.</summary>
@@ -112,6 +121,40 @@ Public Class ViewTests
         Assert.InRange(ln.EndPt.X, 5.5, 6.5) : Assert.Equal(1, ln.EndPt.Y, 9)
     End Sub
 
+    ''' <summary>A right click on the coordinates opens their style menu: Relative shows distance and angle, Absolute x, y, z,
+    ''' Off leaves the text as it was while the mouse moves.</summary>
+    <Fact> Public Sub Coordinates_StyleMenu_RelativeAbsoluteOff()
+        Dim label As ToolStripItem = Item("ToolStripKoordinat"), text As String = Nothing
+        Dim menu As ContextMenuStrip = Item("CoordinateOff").Owner
+        Dim choose = Sub(name As String)
+                         A.Run(Sub()
+                                   label.GetType().GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(label, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+                                   Assert.True(menu.Visible)
+                                   Item(name).PerformClick()
+                                   menu.Hide()
+                               End Sub)
+                     End Sub
+        Dim moveTo = Sub(x As Double, y As Double)
+                         Dim p As Point = A.Pixel(x, y)
+                         A.Run(Sub()
+                                   AppFixture.CallApp("App.CanvasEventHandlers", "OnMouseMove", A.Doc.ActiveGlControl, New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 0))
+                                   text = label.Text
+                               End Sub)
+                     End Sub
+        choose("CoordinateRelative") : moveTo(3, 4)
+        Assert.Matches("^[-0-9.]+<[-0-9.]+$", text)
+        choose("CoordinateAbsolute") : moveTo(3, 4)
+        Assert.DoesNotContain("<", text) : Assert.Equal(3, text.Split({", "}, StringSplitOptions.RemoveEmptyEntries).Length)
+        ' (The real pointer's moves also write the text while the display is on.)
+        Dim shown As String = Nothing
+        choose("CoordinateOff")
+        A.Run(Sub() shown = label.Text)
+        moveTo(6, 1)
+        Assert.Equal(shown, text)
+        choose("CoordinateOff") : moveTo(6, 1)
+        Assert.NotEqual(shown, text)
+    End Sub
+
     ''' <summary>OSNAP on with End point: the mouse moved near a line's end and clicked gives that end exactly.</summary>
     <Fact> Public Sub Osnap_ClickNearEnd_GivesEnd()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("10,0") : A.Enter()
@@ -128,7 +171,7 @@ Public Class ViewTests
     End Sub
 
     ''' <summary>A right click with no command offers to repeat the last one (LINE runs again); the history window
-    ''' lists the command.</summary>
+    ''' lists the command and opens on the screen.</summary>
     <Fact> Public Sub CommandLine_RepeatLast_History()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("1,1") : A.Enter()
         Assert.Equal(0, A.Doc.DrawingMode)
@@ -136,14 +179,16 @@ Public Class ViewTests
         Assert.Equal(1, A.Doc.DrawingMode)
         A.Typed("2,2") : A.Typed("3,2") : A.Enter()
         Assert.Equal(2, A.Ents().OfType(Of Line)().Count())
-        Dim txt As String = Nothing
+        Dim txt As String = Nothing, onScreen As Boolean
         A.Run(Sub()
                   Item("CommandHistoryToolStripMenuItem").PerformClick()
                   Dim f As Form = Application.OpenForms.Cast(Of Form)().Single(Function(x) x.Text = "Command History")
                   txt = f.Controls.OfType(Of TextBox)().Single().Text
+                  onScreen = Screen.PrimaryScreen.Bounds.Contains(f.Bounds)
                   f.Close()
               End Sub)
         Assert.Contains("LINE", txt, StringComparison.OrdinalIgnoreCase)
+        Assert.True(onScreen)
     End Sub
 
     ''' <summary>Closing a changed drawing asks to save; No closes it without saving.</summary>

@@ -99,10 +99,10 @@ Partial Public Class MainForm
         Me.MainTabControl = New ObjLib.Controls.Vs2010TabControl() With {.Name = "MainTabControl", .Dock = DockStyle.Top, .Height = 124}
         Me.ToolOutputButton = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolOutputButton", .Text = "Print Preview"}
         Me.dockPanel = New WeifenLuo.WinFormsUI.Docking.DockPanel() With {.Name = "dockPanel", .Dock = DockStyle.Fill}
-        Me.ToolStripPropLType = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropLType", .Text = "Linetype"}
-        Me.ToolLayerLayerCombo = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayerLayerCombo", .Text = "Layer"}
-        Me.ToolStripPropColor = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropColor", .Text = "Color"}
-        Me.ToolStripPropLWeight = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropLWeight", .Text = "Lineweight"}
+        Me.ToolStripPropLType = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropLType", .Text = "Linetype", .AutoSize = False, .Width = 150, .DisplayStyle = ToolStripItemDisplayStyle.Image}
+        Me.ToolLayerLayerCombo = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayerLayerCombo", .Text = "Layer", .AutoSize = False, .Width = 200, .DisplayStyle = ToolStripItemDisplayStyle.Image}
+        Me.ToolStripPropColor = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropColor", .Text = "Color", .AutoSize = False, .Width = 120, .DisplayStyle = ToolStripItemDisplayStyle.Image}
+        Me.ToolStripPropLWeight = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolStripPropLWeight", .Text = "Lineweight", .AutoSize = False, .Width = 150, .DisplayStyle = ToolStripItemDisplayStyle.Image}
         Me.TabDrawingForms = New ObjLib.Controls.Vs2010TabControl() With {.Name = "TabDrawingForms", .Dock = DockStyle.Top, .Height = 24}
         Me.toolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "toolStripMenuItem1", .Text = "Menu 1"}
         Me.toolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "toolStripMenuItem2", .Text = "Menu 2"}
@@ -286,7 +286,7 @@ Partial Public Class MainForm
         Me.ToolModifyExplode = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolModifyExplode", .Text = "Explode", .Tag = "EXPLODE"}
         Me.ToolModifyOffset = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolModifyOffset", .Text = "Offset", .Tag = "OFFSET"}
         Me.ToolStripLayer = New System.Windows.Forms.ToolStrip() With {.Name = "ToolStripLayer"}
-        Me.ToolLayer = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayer", .Text = "Layer Properties", .Tag = "LAYER"}
+        Me.ToolLayer = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayer", .Text = "Layer Properties"}
         Me.ToolLayerHideSelectedLayer = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayerHideSelectedLayer", .Text = "Off", .Tag = StringTable.LayerOffCommand()}
         Me.ToolLayerHideAllExceptSelected = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayerHideAllExceptSelected", .Text = "Isolate", .Tag = StringTable.LayerIsolateCommand()}
         Me.ToolLayerLockSelected = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLayerLockSelected", .Text = "Lock", .Tag = StringTable.LayerLockCommand()}
@@ -399,7 +399,7 @@ Partial Public Class MainForm
         Me.GruplandırToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "GruplandırToolStripMenuItem1", .Text = "Group"}
         Me.GrubuÇözToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "GrubuÇözToolStripMenuItem1", .Text = "Ungroup"}
         Me.ToolStripGrupSep = New System.Windows.Forms.ToolStripSeparator() With {.Name = "ToolStripGrupSep"}
-        Me.Button1 = New System.Windows.Forms.Button() With {.Name = "Button1", .Text = "...", .Dock = DockStyle.Right, .Width = 24}
+        Me.Button1 = New System.Windows.Forms.Button() With {.Name = "Button1", .Text = "...", .Dock = DockStyle.Left, .Width = 24}
         ' Second names that the code uses for the same controls.
         Me.RightMenuItem = Me.RightToolStripMenuItem
         Me.FrontMenuItem = Me.FrontToolStripMenuItem
@@ -549,7 +549,8 @@ Partial Public Class MainForm
         '
         'ToolStripLayer
         '
-        Me.ToolStripLayer.Items.AddRange(New ToolStripItem() {Me.ToolLayer, Me.ToolLayerLayerCombo, Me.ToolLayerHideSelectedLayer, Me.ToolLayerHideAllExceptSelected, Me.ToolLayerLockSelected, Me.ToolLayerUnlockSelected, Me.ToolLayerChangetoCurrentLayer, Me.ToolLayerMatch, Me.ToolLayerShowAll, Me.ToolLayerRestoreAfterLayISO})
+        Me.ToolStripLayer.Items.AddRange(New ToolStripItem() {Me.ToolLayer, Me.ToolLayerLayerCombo, Me.ToolLayerHideSelectedLayer, Me.ToolLayerHideAllExceptSelected, Me.ToolLayerLockSelected, Me.ToolLayerUnlockSelected, Me.ToolLayerChangetoCurrentLayer, Me.ToolLayerMatch, Me.ToolLayerShowAll, Me.ToolLayerRestoreAfterLayISO,
+            New ToolStripButton("Freeze") With {.Name = "ToolLayerFreeze", .Tag = StringTable.LayerFreezeCommand()}, New ToolStripButton("Thaw All") With {.Name = "ToolLayerThawAll", .Tag = StringTable.LayerThawAllCommand()}, New ToolStripButton("Delete") With {.Name = "ToolLayerDelete", .Tag = StringTable.LayerDeleteCommand()}})
         '
         'ToolStripProperties
         '
@@ -775,6 +776,7 @@ Partial Public Class MainForm
         AddHandler Me.timer1.Tick, AddressOf Me.HandleOsnapTick
         AddHandler Me.contextMenuSelected.ItemClicked, AddressOf Me.HandleDrawingMenuClick
         AddHandler Me.contextMenuNoSelected.ItemClicked, AddressOf Me.HandleToolsMenuClick
+        AddHandler Me.zoomWindowToolStripMenuItem.Click, Sub() CadCommandHelper.HandleKeyDown(New KeyEventArgs(Keys.Z))
         AddHandler Me.contextMenuPolyline.ItemClicked, AddressOf Me.OnDrawToolClicked
         AddHandler Me.contextMenuPolar.ItemClicked, AddressOf Me.SetPolarIncrementAngle
         AddHandler Me.ContextMenuOsnap.ItemClicked, AddressOf Me.ToggleOsnapMode
@@ -785,10 +787,11 @@ Partial Public Class MainForm
         AddHandler Me.SendBackButton2.Click, AddressOf Me.MoveEntitiesBackward
         AddHandler Me.BringFrontButton1.Click, AddressOf Me.BringEntitiesToFront
         AddHandler Me.BringFrontButton2.Click, AddressOf Me.MoveEntitiesForward
-        AddHandler Me.CoordinateRelative.Click, AddressOf Me.SetCoordinateStyleNone
-        AddHandler Me.CoordinateAbsolute.Click, AddressOf Me.SetCoordinateStyleSecond
+        AddHandler Me.CoordinateRelative.Click, AddressOf Me.SetCoordinateStyleSecond
+        AddHandler Me.CoordinateAbsolute.Click, AddressOf Me.SetCoordinateStyleNone
         AddHandler Me.CoordinateGeografic.Click, AddressOf Me.SetCoordinateStyleThird
         AddHandler Me.CoordinateOff.Click, AddressOf Me.ToggleCoordinateStyleOff
+        AddHandler Me.ToolStripKoordinat.MouseDown, Sub(s, e) If e.Button = MouseButtons.Right Then Me.ContextCoordinat.Show(Cursor.Position)
         AddHandler Me.ToolStripMenuItem28.Click, AddressOf Me.EnableOrbit
         AddHandler Me.ToolSnap.Click, AddressOf Me.ToggleSnap
         AddHandler Me.ToolSnap.MouseDown, AddressOf Me.OnRightClickDrawingAids
@@ -898,6 +901,7 @@ Partial Public Class MainForm
         AddHandler Me.ToolStripDrawing.ItemClicked, AddressOf Me.HandleDrawingToolClick
         AddHandler Me.ToolStripModify.ItemClicked, AddressOf Me.HandleLayerToolClick
         AddHandler Me.ToolStripLayer.ItemClicked, AddressOf Me.HandleSnapToolClick
+        AddHandler Me.ToolLayer.Click, Sub() ObjLib.GeometryHelpers.ShowLayer()
         AddHandler Me.ToolStripAnnotation.ItemClicked, AddressOf Me.HandleSplitMenuClick
         AddHandler Me.ToolStripInsert.ItemClicked, AddressOf Me.HandleOptionToolClick
         AddHandler Me.ToolStripClipboard.ItemClicked, AddressOf Me.HandleViewToolClick
