@@ -1858,11 +1858,6 @@ ayni1:  Dim kullanildi As Boolean
             Gl.glNewList(ID, Gl.GL_COMPILE)
             drawalt()
             Gl.glEndList()
-        Else
-
-            ' Without a list ID only the pattern lines are drawn, once, with no stencil trimming.
-            drawcizgiler()
-
         End If
 
 

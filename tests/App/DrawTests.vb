@@ -152,6 +152,10 @@ Public Class DrawTests
         A.Word("HATCH") : A.Click(2, 1) : A.Typed("")
         Dim h = Assert.IsType(Of Hatch)(A.Ents()(1))
         Assert.Equal(1, h.Regions.Count)
+        ' Shown in the Model view (in the draw list), where the rectangle is.
+        A.Run(Sub() Assert.Contains(h, CType(AppFixture.CallApp("App.EntityCommands", "Entities"), List(Of Entity))))
+        Assert.Equal(0, h.BOundingBox.X, 6) : Assert.Equal(0, h.BOundingBox.Y, 6)
+        Assert.Equal(4, h.BOundingBox.Width, 6) : Assert.Equal(3, h.BOundingBox.Height, 6)
     End Sub
 End Class
 End Namespace

@@ -134,6 +134,7 @@ Public Class EntityJobTests
         A.Word("ELLIPSE") : A.Typed("0,0") : A.Typed("10,0") : A.Click(5, 3)
         Dim e = Assert.IsType(Of Ellipse)(Assert.Single(A.Ents()))
         Assert.Equal(0.3, e.Ratio, 6) : Box(e, 0, -3, 10, 6)
+        A.Run(Sub() Assert.Contains(e, CType(AppFixture.CallApp("App.EntityCommands", "Entities"), List(Of Entity))))
         A.SelectEnts(e)
         A.Word("ROTATE") : A.Click(5, 0) : A.Click(5, 1)
         Box(e, 2, -5, 6, 10)

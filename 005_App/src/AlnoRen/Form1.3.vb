@@ -167,18 +167,11 @@ Partial Public Class Form1
                             Select Case ciziment.Type
                                 Case EntityType.ToleranceSymbol, EntityType.Hatch, EntityType.XLine,
                                     EntityType.ellipse, EntityType.Helix
-                                    ' On the Enh tab these types are always drawn. Elsewhere,
-                                    ' hatch and ellipse are forced hidden, while tolerance, xline
-                                    ' and helix keep the result of the bounds test.
+                                    ' On the Enh tab these types are always drawn. Elsewhere they
+                                    ' keep the result of the bounds test.
                                     If EnhTabActive = True Then
                                         ciziment.cizilebilir = 1
                                         blockinside = True
-                                    Else
-                                        If ciziment.Type = EntityType.Hatch Or ciziment.Type =
-                                            EntityType.ellipse Then
-                                            ciziment.cizilebilir = 0
-                                            blockinside = False
-                                        End If
                                     End If
                             End Select
                             If blockinside = True Then

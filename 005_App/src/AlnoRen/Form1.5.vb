@@ -218,9 +218,9 @@ Partial Public Class Form1
         Next
         ' A zero scale is replaced by 1 before it is copied into the hatch.
         If RibbonSetup.MainForm.Default_HatchScale = 0.0 Then RibbonSetup.MainForm.Default_HatchScale = 1.0
-        ' For a new preview, the origin is set only when at least one region already exists.
+        ' For a new preview, the origin is set only when at least one region was picked.
         If HatchTabForm.TaslakHatch.ID = 0 Then
-            For Each reg In HatchTabForm.TaslakHatch.Regions
+            For Each reg In HatchSinir_temp
                 HatchTabForm.TaslakHatch.Origin = HatchOrigin
                 Exit For
             Next
