@@ -76,6 +76,32 @@ Public Class DrawTests
         Assert.Equal(0, a1._StartAngle, 6) : Assert.Equal(Math.PI / 2, a1._EndAngle, 6)
     End Sub
 
+    ''' <summary>ARC, then start, second and end point clicked: the 3-point arc through (0,0), (20,20) and (40,0),
+    ''' about (20,0) with radius 20 from 0 to pi (the arc follows the cursor's preview, to the pixel).</summary>
+    <Fact> Public Sub Arc_ThreePointsClicked()
+        A.Word("ARC")
+        A.Click(0, 0) : A.Click(20, 20) : A.Click(40, 0)
+        Dim a1 = Assert.IsType(Of Arc)(Assert.Single(A.Ents()))
+        Assert.Equal(20, a1.Center.X, 0) : Assert.Equal(0, a1.Center.Y, 0) : Assert.Equal(20, a1._Radius, 0)
+        ' Counter-clockwise from the end click to the start click.
+        Assert.Equal(40, a1.Center.X + 20 * Math.Cos(a1._StartAngle), 0) : Assert.Equal(0, 20 * Math.Sin(a1._StartAngle), 0)
+        Assert.Equal(0, a1.Center.X + 20 * Math.Cos(a1._EndAngle), 0) : Assert.Equal(0, 20 * Math.Sin(a1._EndAngle), 0)
+    End Sub
+
+    ''' <summary>The Arc sub-menu's Start, Center, End and Center, Start, End: each item's clicks in its own order give
+    ''' the quarter arc about (0,0) of radius 20 from (20,0) to (0,20).</summary>
+    <Fact> Public Sub Arc_SubMenuItems_TheirOwnPickOrder()
+        For Each it In {"ToolDrawArcSCE", "ToolDrawArcCSE"}
+            A.Run(Sub() CType(A.Main.GetType().GetProperty(it, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(A.Main), ToolStripItem).PerformClick())
+            If it.EndsWith("SCE") Then A.Click(20, 0) : A.Click(0, 0) Else A.Click(0, 0) : A.Click(20, 0)
+            A.Click(0, 20)
+            Dim a1 = Assert.IsType(Of Arc)(A.Ents().Last())
+            Assert.Equal(0, a1.Center.X, 6) : Assert.Equal(0, a1.Center.Y, 6) : Assert.Equal(20, a1._Radius, 6)
+            Assert.Equal(0, a1._StartAngle, 6) : Assert.Equal(Math.PI / 2, a1._EndAngle, 6)
+        Next
+        Assert.Equal(2, A.Ents().Count)
+    End Sub
+
     ''' <summary>LEADER, two clicks: the note asked for in the input box, and a leader through both points with its
     ''' landing drawn on from the second.</summary>
     <Fact> Public Sub Leader_TwoClicks_TextAsked()

@@ -40,60 +40,70 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub ApplyFifthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
+        RibbonSetup.MainForm.DrawingMode_alt = 1
         GetToolDrawArc().Tag = GetToolDrawArc3P().Tag
         GetToolDrawArc().Image = GetToolDrawArc3P().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplySixthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
+        RibbonSetup.MainForm.DrawingMode_alt = 2
         GetToolDrawArc().Tag = GetToolDrawArcSCE().Tag
         GetToolDrawArc().Image = GetToolDrawArcSCE().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplySeventhTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
+        RibbonSetup.MainForm.DrawingMode_alt = 3
         GetToolDrawArc().Tag = GetToolDrawArcSCA().Tag
         GetToolDrawArc().Image = GetToolDrawArcSCA().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyEighthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
+        RibbonSetup.MainForm.DrawingMode_alt = 4
         GetToolDrawArc().Tag = GetToolDrawArcSCL().Tag
         GetToolDrawArc().Image = GetToolDrawArcSCL().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyNinthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
+        RibbonSetup.MainForm.DrawingMode_alt = 5
         GetToolDrawArc().Tag = GetToolDrawArcSEA().Tag
         GetToolDrawArc().Image = GetToolDrawArcSEA().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyTenthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
+        RibbonSetup.MainForm.DrawingMode_alt = 6
         GetToolDrawArc().Tag = GetToolDrawArcSED().Tag
         GetToolDrawArc().Image = GetToolDrawArcSED().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyEleventhTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
+        RibbonSetup.MainForm.DrawingMode_alt = 7
         GetToolDrawArc().Tag = GetToolDrawArcSER().Tag
         GetToolDrawArc().Image = GetToolDrawArcSER().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyTwelfthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
+        RibbonSetup.MainForm.DrawingMode_alt = 8
         GetToolDrawArc().Tag = GetToolDrawArcCSE().Tag
         GetToolDrawArc().Image = GetToolDrawArcCSE().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyThirteenthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
+        RibbonSetup.MainForm.DrawingMode_alt = 9
         GetToolDrawArc().Tag = GetToolDrawArcCSA().Tag
         GetToolDrawArc().Image = GetToolDrawArcCSA().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyFourteenthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
+        RibbonSetup.MainForm.DrawingMode_alt = 10
         GetToolDrawArc().Tag = GetToolDrawArcCSL().Tag
         GetToolDrawArc().Image = GetToolDrawArcCSL().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))

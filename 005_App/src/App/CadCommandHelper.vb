@@ -312,9 +312,9 @@ Partial Module CadCommandHelper
 
             Case StringTable.GetString126, StringTable.GetString128, StringTable.GetString127
                 RibbonSetup.MainForm.LastCommandEkle(w) : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {} : RibbonSetup.MainForm.DrawingMode = 6
-                ' DrawingMode_alt is not reset here, so the prompt and EmptySetting depend on the
-                ' sub-mode left by the previous command: 8, 9 and 10 get one pair, and any other
-                ' value gets the other.
+                ' The sub-mode (DrawingMode_alt 1 to 10) is the one an Arc sub-menu item set; with
+                ' none set the arc is the 3-point one. 8, 9 and 10 ask for the centre first.
+                If RibbonSetup.MainForm.DrawingMode_alt = 0 Then RibbonSetup.MainForm.DrawingMode_alt = 1
                 Select Case RibbonSetup.MainForm.DrawingMode_alt
                     Case 8, 9, 10
                         SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString253) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString254

@@ -12,6 +12,7 @@ Partial Module CanvasDrawing
             Case 1 : RubberBandPreview.DrawRubberBand(w, outpt)
             Case 3, 47, 300, 301 : RubberBandPreview.DrawPolylineRubberBand(w, outpt)
             Case 4 : RubberBandPreview.DrawCircleRadiusPreview(w, outpt)
+            Case 6 : If RibbonSetup.MainForm.DrawingMode_alt = 1 Then RubberBandPreview.DrawArcFromThreePointsPreview(w, outpt)
             Case 40 : RubberBandPreview.DrawCircleThreePointPreview(w, outpt)
             Case 41 : RubberBandPreview.DrawCenterCirclePreview(w, outpt)
             Case 42 : RubberBandPreview.DrawDiameterCirclePreview(w, outpt)
