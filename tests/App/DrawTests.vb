@@ -20,6 +20,20 @@ Public Class DrawTests
         Assert.Equal(4, ln.EndPt.X, 6) : Assert.Equal(6, ln.EndPt.Y, 6)
     End Sub
 
+    ''' <summary>RAY and XLINE: a base and two clicks draw two rays (lines) through the base; Enter ends the command.</summary>
+    <Fact> Public Sub RayAndXline_BaseTwoClicks_Enter()
+        For Each w In {"RAY", "XLINE"}
+            A.NewDrawing() : A.Esc()
+            A.Word(w)
+            A.Click(0, 0) : A.Click(10, 0) : A.Click(0, 10) : A.Enter()
+            Dim m As Integer : A.Run(Sub() m = A.Doc.DrawingMode)
+            Assert.Equal(0, m)
+            Dim ls = A.Ents()
+            Assert.Equal(2, ls.Count)
+            Assert.All(ls, Sub(e) Assert.IsType(If(w = "RAY", GetType(RayLine), GetType(ConstLine)), e))
+        Next
+    End Sub
+
     <Fact> Public Sub Circle_TypedCentre_TypedRadius()
         A.Word("CIRCLE")
         A.Typed("3,4") : A.Typed("2")

@@ -49,10 +49,10 @@ Partial Module CadCommandHelper
             Select Case .DrawingMode
                 Case 1
                     If .Flag_Polyline > 20 Then
+                        ' Enter: a ray or construction line (drawn at each pick) ends as LINE does.
+                        If .DrawingMode_alt > 1 Then .DrawingMode_alt = 1
                         DrawingCommands.DrawPolylineSegments()
                     End If
-                    ' When Flag_Polyline > 20 also holds, DrawPolylineSegments runs twice in one
-                    ' dispatch.
                     If .DrawingMode_alt > 1 And NoktaSayisi > 1 Then
                         DrawingCommands.DrawPolylineSegments()
                     End If
