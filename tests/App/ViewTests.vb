@@ -55,14 +55,16 @@ Public Class ViewTests
         Return s
     End Function
 
-    ''' <summary>ZOOMEXTENTS brings a far line into view; the context menu's Zoom Previous restores the view before it;
+    ''' <summary>ZOOMEXTENTS typed brings far lines into view, the whole drawing (higher than the view's shape) fitting it,
+    ''' and leaves the command line empty; the context menu's Zoom Previous restores the view before it;
     ''' the wheel forward zooms in about the cursor (the point under it stays); a zoom window fills the view.</summary>
     <Fact> Public Sub Zoom_Extents_Previous_Wheel()
-        A.Word("LINE") : A.Typed("0,0") : A.Typed("5000,1000") : A.Enter()
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("5000,1000") : A.Typed("6000,-4000") : A.Enter()
         Dim before As Double = Scale()
         Assert.False(InView(5000, 1000))
-        A.Word("ZOOMEXTENTS")
-        Assert.True(InView(5000, 1000)) : Assert.True(InView(0, 0))
+        A.Typed("ZOOMEXTENTS")
+        Assert.True(InView(5000, 1000)) : Assert.True(InView(0, 0)) : Assert.True(InView(6000, -4000))
+        A.Run(Sub() Assert.Equal("", CType(A.Main.GetType().GetMethod("GetInputTextBox", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(A.Main, Nothing), TextBox).Text))
         ContextMenuClick("zoomPreviousToolStripMenuItem")
         Assert.Equal(before, Scale(), 6)
         Dim p As Point = A.Pixel(10, 10), s0 As Double = Scale()

@@ -93,6 +93,7 @@ Partial Module CadCommandHelper
                 SetCommandLineText(StringTable.AppNameText(), Keys.None, GetStr(StringTable.EnterTextPrompt()) + StringTable.CommandPromptSuffix())
             Case StringTable.CachedString366()
                 ZoomHelper.ZoomToLayer(StringTable.GetAllLayersKey())
+                SetCommandLineText(StringTable.CachedString143(), Keys.None, StringTable.CachedString122())
             Case StringTable.CachedString395()
                 ' The hatch tab, filled from the hatch that the click put in HatchSecimID, edits that hatch.
                 RibbonSetup.MainForm.LastCommandEkle(w)

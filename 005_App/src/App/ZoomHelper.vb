@@ -211,12 +211,12 @@ Module ZoomHelper
 
 
                 ' The pan is the negative centre of the box. For a box of 0..100 by 0..50 with no
-                ' shift, PanPt becomes (-50, -25, 0), and the wider X extent gives ScaleFactor.X =
-                ' vp.width / 50.
+                ' shift, PanPt becomes (-50, -25, 0); the side that fills the view first sets the
+                ' scale: ScaleFactor.X = vp.width / 50 in a view more than twice as wide as high.
                 vp.PanPt = -1 * New ObjLib.Vector(Xmin + CX / 2, YMin + CY / 2, 0) + VirtualShift
 
 
-                If Math.Abs(CX) > Math.Abs(CY) Then
+                If Math.Abs(CX) * vp.Height > Math.Abs(CY) * vp.width Then
                     vp.ScaleFactor.X = vp.width / Math.Abs(CX / 2)
                 Else
                     vp.ScaleFactor.X = vp.Height / Math.Abs(CY / 2)
@@ -225,10 +225,10 @@ Module ZoomHelper
             Else
                 vp.PanPt = New ObjLib.Vector(Xmin + w / 2, YMin + h / 2, 0) * -1 + VirtualShift
 
-                If w > h Then
-                    vp.ScaleFactor.X = vp.Height / Math.Abs(w / 2)
+                If w * vp.Height > h * vp.width Then
+                    vp.ScaleFactor.X = vp.width / Math.Abs(w / 2)
                 Else
-                    vp.ScaleFactor.X = vp.width / Math.Abs(h / 2)
+                    vp.ScaleFactor.X = vp.Height / Math.Abs(h / 2)
                 End If
             End If
             ' Scales below 0.0003 are raised to 0.01.
