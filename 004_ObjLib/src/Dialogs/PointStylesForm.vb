@@ -1,6 +1,6 @@
 ''' <summary>
-''' Point style of the active drawing: PointEnt draws every point with the document's PointDisplayMode (a PointType,
-''' DXF PDMODE) at the size ModelUnitScale. OK writes both and rebuilds the points.
+''' Point style of the active drawing: PointEnt draws every point with the document's PointDisplayMode (a PointType)
+''' at the size ModelUnitScale. OK writes both and rebuilds the points.
 ''' </summary>
 Public Class PointStylesForm
     ' The PointType of each list item, in the order of the items.

@@ -163,12 +163,13 @@ Public Enum FractionFormatType
     Horizontal = 0 : Diagonal = 1 : NotStacked = 2
 End Enum
 
-''' <summary>DXF PDMODE: 0 to 4 the mark, plus 32 for a circle and 64 for a square.</summary>
+''' <summary>The drawing's point style, numbered 0 to 19 in the order of the point style list: the mark (dot, none, plus,
+''' cross, tick) alone, in a circle, in a square, in both (the default 8 is the cross in a circle).</summary>
 Public Enum PointType
     NOKTA = 0 : NOKTA_YOK = 1 : NOKTA_ARTI = 2 : NOKTA_CARPI = 3 : NOKTA_CIZGI = 4
-    NOKTA_DAIRE = 32 : NOKTA_DAIRE_OK = 33 : NOKTA_DAIRE_ARTI = 34 : NOKTA_DAIRE_CARPI = 35 : NOKTA_DAIRE_CIZGI = 36
-    NOKTA_KARE = 64 : NOKTA_KARE_OK = 65 : NOKTA_KARE_ARTI = 66 : NOKTA_KARE_CARPI = 67 : NOKTA_KARE_CIZGI = 68
-    NOKTA_DAIRE_KARE = 96 : NOKTA_DAIRE_KARE_OK = 97 : NOKTA_DAIRE_KARE_ARTI = 98 : NOKTA_DAIRE_KARE_CARPI = 99 : NOKTA_DAIRE_KARE_CIZGI = 100
+    NOKTA_DAIRE = 5 : NOKTA_DAIRE_OK = 6 : NOKTA_DAIRE_ARTI = 7 : NOKTA_DAIRE_CARPI = 8 : NOKTA_DAIRE_CIZGI = 9
+    NOKTA_KARE = 10 : NOKTA_KARE_OK = 11 : NOKTA_KARE_ARTI = 12 : NOKTA_KARE_CARPI = 13 : NOKTA_KARE_CIZGI = 14
+    NOKTA_DAIRE_KARE = 15 : NOKTA_DAIRE_KARE_OK = 16 : NOKTA_DAIRE_KARE_ARTI = 17 : NOKTA_DAIRE_KARE_CARPI = 18 : NOKTA_DAIRE_KARE_CIZGI = 19
 End Enum
 
 Public Enum SurfaceType

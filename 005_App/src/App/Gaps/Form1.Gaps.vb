@@ -311,7 +311,7 @@ Partial Public Class Form1
             PolyLineSonSegment = value
         End Set
     End Property
-    ''' <summary>How points are drawn (a PointType, DXF PDMODE) and their size (PDSIZE).</summary>
+    ''' <summary>How points are drawn (a PointType; kept under the setting PDMODE) and their size (PDSIZE).</summary>
     Public Property PointDisplayMode As Integer
         Get
             Return PointStyle
