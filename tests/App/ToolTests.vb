@@ -165,6 +165,15 @@ Public Class ToolTests
         Assert.Contains("Distance = 5, Angle = ", h) : Assert.Contains("Delta X = 3, Delta Y = 4, Delta Z = 0", h)
     End Sub
 
+    ''' <summary>ID, then a click, then ID and a typed point: each reports the point's X, Y, Z in the history and ends.</summary>
+    <Fact> Public Sub Id_ClickedAndTypedPoint_CoordinatesInTheHistory()
+        Dim n As Integer = D.KomutCollection.Count
+        A.Word("ID") : A.Click(3, 4)
+        Assert.Contains("3.000,4.000,0.000", HistoryFrom(n)) : Assert.Equal(0, D.DrawingMode)
+        A.Word("ID") : A.Typed("5.5,-2")
+        Assert.Contains("5.500,-2.000,0.000", HistoryFrom(n)) : Assert.Equal(0, D.DrawingMode)
+    End Sub
+
     ''' <summary>The properties panel's colour button opens the picker; a click on the red swatch colours the selection.</summary>
     <Fact> Public Sub ColourDropDown_RedSwatch_ColoursTheSelection()
         Dim l = LineOn("0", 0, 0, 2, 0)

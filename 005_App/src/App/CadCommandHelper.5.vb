@@ -13,7 +13,7 @@ Partial Module CadCommandHelper
     ''' </summary>
     Private Function ProcessDrawingInput(ByVal w As Integer, ByVal x As String) As Integer ' Polyline, Spline
         Select Case RibbonSetup.MainForm.DrawingMode
-            Case 5 ' on the fly editing
+            Case 5, 11 ' on the fly editing
                 ' When drawing is active, the point comes from ReadCursorPoint instead of the raw
                 ' mouse point.
                 Dim sPt As Vector = RibbonSetup.MainForm.newMousePt

@@ -118,6 +118,12 @@ Partial Module CadCommandHelper
                     End If
                 Case 11
                     If NoktaSayisi = 1 Then
+                        ' ID reports the point's X, Y and Z as a point pick does.
+                        arg1 = Replace(Format(.CadPolylinePoints(1).Location.X, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), 1, -1, CompareMethod.Text)
+                        arg2 = Replace(Format(.CadPolylinePoints(1).Location.Y, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), 1, -1, CompareMethod.Text)
+                        arg3 = Replace(Format(.CadPolylinePoints(1).Location.Z, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), 1, -1, CompareMethod.Text)
+                        .KomutCollection.Add(GetCommandLineText() + StringTable.CachedString143() + arg1 + StringTable.CachedString658() + arg2 + StringTable.CachedString658() + arg3)
+                        ShowCommandTooltips()
                         .DrawingMode = 0
                         .CadPolylinePoints = New PolylineVertex(0) {}
                     End If

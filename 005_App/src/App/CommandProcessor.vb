@@ -829,8 +829,8 @@ Friend Module CommandProcessor
 
                         End If
                 End Select
-            Case 5
-                ' Mode 5 passes the computed point as the mouse position to HandleCommand.
+            Case 5, 11
+                ' Modes 5 and 11 pass the computed point as the mouse position to HandleCommand.
                 RibbonSetup.MainForm.newMousePt = cadpt
                 CadCommandHelper.HandleCommand(StringTable.CachedString122)
 
