@@ -212,7 +212,7 @@ Module ZoomHelper
 
                 ' The pan is the negative centre of the box. For a box of 0..100 by 0..50 with no
                 ' shift, PanPt becomes (-50, -25, 0); the side that fills the view first sets the
-                ' scale: ScaleFactor.X = vp.width / 50 in a view more than twice as wide as high.
+                ' scale: ScaleFactor.X = vp.width / 50 in a view less than twice as wide as high.
                 vp.PanPt = -1 * New ObjLib.Vector(Xmin + CX / 2, YMin + CY / 2, 0) + VirtualShift
 
 
