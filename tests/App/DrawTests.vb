@@ -90,9 +90,10 @@ Public Class DrawTests
         Assert.Equal(0, a1._StartAngle, 6) : Assert.Equal(Math.PI / 2, a1._EndAngle, 6)
     End Sub
 
-    ''' <summary>ARC, then start, second and end point clicked: the 3-point arc through (0,0), (20,20) and (40,0),
-    ''' about (20,0) with radius 20 from 0 to pi (the arc follows the cursor's preview, to the pixel).</summary>
+    ''' <summary>ARC (after a RAY left its own sub-mode), then start, second and end point clicked: the 3-point arc
+    ''' through (0,0), (20,20) and (40,0), about (20,0) with radius 20 (the arc follows the cursor's preview, to the pixel).</summary>
     <Fact> Public Sub Arc_ThreePointsClicked()
+        A.Word("RAY") : A.Esc()
         A.Word("ARC")
         A.Click(0, 0) : A.Click(20, 20) : A.Click(40, 0)
         Dim a1 = Assert.IsType(Of Arc)(Assert.Single(A.Ents()))

@@ -40,70 +40,70 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub ApplyFifthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
-        RibbonSetup.MainForm.DrawingMode_alt = 1
+        RibbonSetup.MainForm.drawingmode_alt_last = 1 : RibbonSetup.MainForm.drawingmode_alt_yapildi = True
         GetToolDrawArc().Tag = GetToolDrawArc3P().Tag
         GetToolDrawArc().Image = GetToolDrawArc3P().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplySixthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
-        RibbonSetup.MainForm.DrawingMode_alt = 2
+        RibbonSetup.MainForm.drawingmode_alt_last = 2 : RibbonSetup.MainForm.drawingmode_alt_yapildi = True
         GetToolDrawArc().Tag = GetToolDrawArcSCE().Tag
         GetToolDrawArc().Image = GetToolDrawArcSCE().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplySeventhTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
-        RibbonSetup.MainForm.DrawingMode_alt = 3
+        RibbonSetup.MainForm.drawingmode_alt_last = 3 : RibbonSetup.MainForm.drawingmode_alt_yapildi = True
         GetToolDrawArc().Tag = GetToolDrawArcSCA().Tag
         GetToolDrawArc().Image = GetToolDrawArcSCA().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyEighthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
-        RibbonSetup.MainForm.DrawingMode_alt = 4
+        RibbonSetup.MainForm.drawingmode_alt_last = 4 : RibbonSetup.MainForm.drawingmode_alt_yapildi = True
         GetToolDrawArc().Tag = GetToolDrawArcSCL().Tag
         GetToolDrawArc().Image = GetToolDrawArcSCL().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyNinthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
-        RibbonSetup.MainForm.DrawingMode_alt = 5
+        RibbonSetup.MainForm.drawingmode_alt_last = 5 : RibbonSetup.MainForm.drawingmode_alt_yapildi = True
         GetToolDrawArc().Tag = GetToolDrawArcSEA().Tag
         GetToolDrawArc().Image = GetToolDrawArcSEA().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyTenthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
-        RibbonSetup.MainForm.DrawingMode_alt = 6
+        RibbonSetup.MainForm.drawingmode_alt_last = 6 : RibbonSetup.MainForm.drawingmode_alt_yapildi = True
         GetToolDrawArc().Tag = GetToolDrawArcSED().Tag
         GetToolDrawArc().Image = GetToolDrawArcSED().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyEleventhTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
-        RibbonSetup.MainForm.DrawingMode_alt = 7
+        RibbonSetup.MainForm.drawingmode_alt_last = 7 : RibbonSetup.MainForm.drawingmode_alt_yapildi = True
         GetToolDrawArc().Tag = GetToolDrawArcSER().Tag
         GetToolDrawArc().Image = GetToolDrawArcSER().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyTwelfthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
-        RibbonSetup.MainForm.DrawingMode_alt = 8
+        RibbonSetup.MainForm.drawingmode_alt_last = 8 : RibbonSetup.MainForm.drawingmode_alt_yapildi = True
         GetToolDrawArc().Tag = GetToolDrawArcCSE().Tag
         GetToolDrawArc().Image = GetToolDrawArcCSE().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyThirteenthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
-        RibbonSetup.MainForm.DrawingMode_alt = 9
+        RibbonSetup.MainForm.drawingmode_alt_last = 9 : RibbonSetup.MainForm.drawingmode_alt_yapildi = True
         GetToolDrawArc().Tag = GetToolDrawArcCSA().Tag
         GetToolDrawArc().Image = GetToolDrawArcCSA().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))
     End Sub
 
     Private Sub ApplyFourteenthTabCommand(ByVal sender As Object, ByVal e As System.EventArgs)
-        RibbonSetup.MainForm.DrawingMode_alt = 10
+        RibbonSetup.MainForm.drawingmode_alt_last = 10 : RibbonSetup.MainForm.drawingmode_alt_yapildi = True
         GetToolDrawArc().Tag = GetToolDrawArcCSL().Tag
         GetToolDrawArc().Image = GetToolDrawArcCSL().Image
         CadCommandHelper.StartCommand(CStr(GetToolDrawArc().Tag))

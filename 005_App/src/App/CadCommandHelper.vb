@@ -312,9 +312,10 @@ Partial Module CadCommandHelper
 
             Case StringTable.GetString126, StringTable.GetString128, StringTable.GetString127
                 RibbonSetup.MainForm.LastCommandEkle(w) : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {} : RibbonSetup.MainForm.DrawingMode = 6
-                ' The sub-mode (DrawingMode_alt 1 to 10) is the one an Arc sub-menu item set; with
-                ' none set the arc is the 3-point one. 8, 9 and 10 ask for the centre first.
-                If RibbonSetup.MainForm.DrawingMode_alt = 0 Then RibbonSetup.MainForm.DrawingMode_alt = 1
+                ' The sub-mode (DrawingMode_alt 1 to 10) is the one an Arc sub-menu item chose
+                ' (drawingmode_alt_last, as PLINE takes it), else the 3-point arc. 8, 9 and 10 ask
+                ' for the centre first.
+                RibbonSetup.MainForm.DrawingMode_alt = If(RibbonSetup.MainForm.drawingmode_alt_yapildi, RibbonSetup.MainForm.drawingmode_alt_last, 1) : RibbonSetup.MainForm.drawingmode_alt_yapildi = False
                 Select Case RibbonSetup.MainForm.DrawingMode_alt
                     Case 8, 9, 10
                         SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString253) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString254
