@@ -20,6 +20,20 @@ Public Class DrawTests
         Assert.Equal(4, ln.EndPt.X, 6) : Assert.Equal(6, ln.EndPt.Y, 6)
     End Sub
 
+    ''' <summary>RAY and XLINE: a base and two clicks draw two rays (lines) through the base; Enter ends the command.</summary>
+    <Fact> Public Sub RayAndXline_BaseTwoClicks_Enter()
+        For Each w In {"RAY", "XLINE"}
+            A.NewDrawing() : A.Esc()
+            A.Word(w)
+            A.Click(0, 0) : A.Click(10, 0) : A.Click(0, 10) : A.Enter()
+            Dim m As Integer : A.Run(Sub() m = A.Doc.DrawingMode)
+            Assert.Equal(0, m)
+            Dim ls = A.Ents()
+            Assert.Equal(2, ls.Count)
+            Assert.All(ls, Sub(e) Assert.IsType(If(w = "RAY", GetType(RayLine), GetType(ConstLine)), e))
+        Next
+    End Sub
+
     <Fact> Public Sub Circle_TypedCentre_TypedRadius()
         A.Word("CIRCLE")
         A.Typed("3,4") : A.Typed("2")
@@ -74,6 +88,33 @@ Public Class DrawTests
         Dim a1 = Assert.IsType(Of Arc)(Assert.Single(A.Ents()))
         Assert.Equal(1, a1.Center.X, 6) : Assert.Equal(0, a1.Center.Y, 6) : Assert.Equal(2, a1._Radius, 6)
         Assert.Equal(0, a1._StartAngle, 6) : Assert.Equal(Math.PI / 2, a1._EndAngle, 6)
+    End Sub
+
+    ''' <summary>ARC (after a RAY left its own sub-mode), then start, second and end point clicked: the 3-point arc
+    ''' through (0,0), (20,20) and (40,0), about (20,0) with radius 20 (the arc follows the cursor's preview, to the pixel).</summary>
+    <Fact> Public Sub Arc_ThreePointsClicked()
+        A.Word("RAY") : A.Esc()
+        A.Word("ARC")
+        A.Click(0, 0) : A.Click(20, 20) : A.Click(40, 0)
+        Dim a1 = Assert.IsType(Of Arc)(Assert.Single(A.Ents()))
+        Assert.Equal(20, a1.Center.X, 0) : Assert.Equal(0, a1.Center.Y, 0) : Assert.Equal(20, a1._Radius, 0)
+        ' Counter-clockwise from the end click to the start click.
+        Assert.Equal(40, a1.Center.X + 20 * Math.Cos(a1._StartAngle), 0) : Assert.Equal(0, 20 * Math.Sin(a1._StartAngle), 0)
+        Assert.Equal(0, a1.Center.X + 20 * Math.Cos(a1._EndAngle), 0) : Assert.Equal(0, 20 * Math.Sin(a1._EndAngle), 0)
+    End Sub
+
+    ''' <summary>The Arc sub-menu's Start, Center, End and Center, Start, End: each item's clicks in its own order give
+    ''' the quarter arc about (0,0) of radius 20 from (20,0) to (0,20).</summary>
+    <Fact> Public Sub Arc_SubMenuItems_TheirOwnPickOrder()
+        For Each it In {"ToolDrawArcSCE", "ToolDrawArcCSE"}
+            A.Run(Sub() CType(A.Main.GetType().GetProperty(it, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(A.Main), ToolStripItem).PerformClick())
+            If it.EndsWith("SCE") Then A.Click(20, 0) : A.Click(0, 0) Else A.Click(0, 0) : A.Click(20, 0)
+            A.Click(0, 20)
+            Dim a1 = Assert.IsType(Of Arc)(A.Ents().Last())
+            Assert.Equal(0, a1.Center.X, 6) : Assert.Equal(0, a1.Center.Y, 6) : Assert.Equal(20, a1._Radius, 6)
+            Assert.Equal(0, a1._StartAngle, 6) : Assert.Equal(Math.PI / 2, a1._EndAngle, 6)
+        Next
+        Assert.Equal(2, A.Ents().Count)
     End Sub
 
     ''' <summary>LEADER, two clicks: the note asked for in the input box, and a leader through both points with its
@@ -152,6 +193,10 @@ Public Class DrawTests
         A.Word("HATCH") : A.Click(2, 1) : A.Typed("")
         Dim h = Assert.IsType(Of Hatch)(A.Ents()(1))
         Assert.Equal(1, h.Regions.Count)
+        ' Shown in the Model view (in the draw list), where the rectangle is.
+        A.Run(Sub() Assert.Contains(h, CType(AppFixture.CallApp("App.EntityCommands", "Entities"), List(Of Entity))))
+        Assert.Equal(0, h.BOundingBox.X, 6) : Assert.Equal(0, h.BOundingBox.Y, 6)
+        Assert.Equal(4, h.BOundingBox.Width, 6) : Assert.Equal(3, h.BOundingBox.Height, 6)
     End Sub
 End Class
 End Namespace
