@@ -112,7 +112,8 @@ Public Class ViewTests
         Assert.InRange(ln.EndPt.X, 5.5, 6.5) : Assert.Equal(1, ln.EndPt.Y, 9)
     End Sub
 
-    ''' <summary>OSNAP on with End point: the mouse moved near a line's end and clicked gives that end exactly.</summary>
+    ''' <summary>OSNAP on with End point: the mouse moved near a line's end and clicked gives that end exactly; with
+    ''' Intersection, near the crossing of two lines it gives the crossing.</summary>
     <Fact> Public Sub Osnap_ClickNearEnd_GivesEnd()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("10,0") : A.Enter()
         A.Run(Sub()
@@ -125,6 +126,14 @@ Public Class ViewTests
         A.Typed("20,5") : A.Enter()
         Dim ln = A.Ents().OfType(Of Line)().Single(Function(l) l.EndPt.X = 20)
         Assert.Equal(10, ln.StartPt.X, 9) : Assert.Equal(0, ln.StartPt.Y, 9)
+        A.Word("LINE") : A.Typed("3,-2") : A.Typed("3,8") : A.Enter()
+        A.Run(Sub() A.Doc.OSNAP_MODES.Intersection = True)
+        A.Word("LINE")
+        p = A.Pixel(3, 0) : p.Offset(2, -2)
+        MouseClick(p)
+        A.Typed("-20,5") : A.Enter()
+        ln = A.Ents().OfType(Of Line)().Single(Function(l) l.EndPt.X = -20)
+        Assert.Equal(3, ln.StartPt.X, 9) : Assert.Equal(0, ln.StartPt.Y, 9)
     End Sub
 
     ''' <summary>A right click with no command offers to repeat the last one (LINE runs again); the history window

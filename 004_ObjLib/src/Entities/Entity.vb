@@ -96,6 +96,14 @@ Partial Public MustInherit Class Entity
         End Get
     End Property
 
+    ''' <summary>The entity's own name, its handle: the object snap tells an entity from another one by it.</summary>
+    <Browsable(False)>
+    Public ReadOnly Property ObjectName As String
+        Get
+            Return Handle.ToString
+        End Get
+    End Property
+
     <DisplayName("Linetype scale"), Category("General"), DefaultValue("1.0"), [ReadOnly](False)>
     Public Property LinetypeScale As Double
         Get

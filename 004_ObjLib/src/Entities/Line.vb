@@ -15,6 +15,19 @@ Public Class Line
     ''' Owner handle read from DXF group 330.
     ''' </summary>
     Public owner As String
+    ''' <summary>StartPt and EndPt under the names the object snap reads.</summary>
+    <Browsable(False)>
+    Public ReadOnly Property StartPoint As Vector
+        Get
+            Return StartPt
+        End Get
+    End Property
+    <Browsable(False)>
+    Public ReadOnly Property EndPoint As Vector
+        Get
+            Return EndPt
+        End Get
+    End Property
 
 #Region "PropGrid"
     <DisplayName("Start X"), Category("Geometry Start"), DefaultValue("1.0"), [ReadOnly](False)>
