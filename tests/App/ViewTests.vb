@@ -80,16 +80,21 @@ Public Class ViewTests
         Assert.True(InView(0, 0)) : Assert.True(InView(40, 20)) : Assert.False(InView(-40, 0))
     End Sub
 
-    ''' <summary>A middle-button drag moves the view with the mouse; a click afterwards still gives a point to LINE.</summary>
+    ''' <summary>A middle-button drag moves the view with the mouse; a click afterwards picks a line with no command,
+    ''' and still gives a point to LINE.</summary>
     <Fact> Public Sub Pan_MiddleDrag_ThenClicksWork()
+        Dim ln As Line = A.Lines(10, 5, 20, 5)(0)
         Dim p1 As Point = A.Pixel(0, 0), p2 As New Point(p1.X + 40, p1.Y + 30)
         Mouse("OnMouseDown", MouseButtons.Middle, p1)
         Mouse("OnMouseMove", MouseButtons.Middle, p2)
         Mouse("OnMouseUp", MouseButtons.Middle, p2)
         Dim q As Point = A.Pixel(0, 0)
         Assert.InRange(q.X, p2.X - 1, p2.X + 1) : Assert.InRange(q.Y, p2.Y - 1, p2.Y + 1)
+        A.Click(15, 5)
+        Assert.True(ln.Selected)
+        A.Esc()
         A.Word("LINE") : A.Click(1, 1) : A.Click(3, 1) : A.Enter()
-        Assert.IsType(Of Line)(Assert.Single(A.Ents()))
+        Assert.Equal(2, A.Ents().OfType(Of Line)().Count())
     End Sub
 
     ''' <summary>F8 and the status-strip ORTHO button flip ORTHO; with it on a LINE's second click goes horizontal.

@@ -13,6 +13,8 @@ Module CanvasEventHandlers
     ''' <summary>A press that moved more than this many pixels is a window drag, not a click.</summary>
     Private Const DragPixels As Integer = 3
     Private _dragged As Boolean
+    ''' <summary>Pan mode (the context menu's Pan) as it was at the press: a middle-button drag pans only while held.</summary>
+    Private _panMode As Boolean
 
     Private Function DocOf(ByVal sender As Object) As AlnoRen.Form1
         Dim c As Control = TryCast(sender, Control)
@@ -71,6 +73,7 @@ Module CanvasEventHandlers
         doc.CurMouseWinPt = e.Location
         doc.MousePt = CanvasDrawing.PickWorldPoint(e.X, e.Y, doc.activePage.activeViewPort)
         _dragged = False
+        _panMode = doc.pan
     End Sub
 
     Public Sub OnMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
@@ -107,6 +110,7 @@ Module CanvasEventHandlers
         If doc Is Nothing OrElse Not doc.glInitialized Then Exit Sub
         If doc.IsPanning Then
             doc.IsPanning = False
+            If e.Button = MouseButtons.Middle AndAlso Not _panMode Then doc.pan = False : doc.ActiveGlControl.Cursor = RibbonSetup.CurrentCursor
             doc.CizimListUpdate(0)
             doc.glControlPaint()
             doc.savebackgroundimage()
