@@ -177,5 +177,21 @@ Public Class ToolTests
               End Sub)
         Assert.Equal(1, l._Color.Index)
     End Sub
+
+    ''' <summary>The layer button opens the layer list; with a line selected, a click on the name Walls moves the line to
+    ''' Walls and leaves the current layer as it was.</summary>
+    <Fact> Public Sub LayerDropDown_Walls_MovesTheSelection()
+        LineOn("Walls", 5, 5, 6, 5)
+        Dim l = LineOn("0", 0, 0, 2, 0), cur As Layers = D.activePage.ActiveLayerIndex
+        A.SelectEnts(l)
+        A.Run(Sub()
+                  Dim m = A.Main
+                  GetType(ToolStripItem).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(m.ToolLayerLayerCombo, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                  Dim list = m.custoncolorform.Controls.OfType(Of CustomPanelControl)().Single()
+                  list.GetType().GetMethod("OnMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 80, list.resultDic.IndexOf("Walls") * 18 + 9, 0)})
+              End Sub)
+        Assert.Same(Layer("Walls"), l._Layer)
+        Assert.Same(cur, D.activePage.ActiveLayerIndex)
+    End Sub
 End Class
 End Namespace

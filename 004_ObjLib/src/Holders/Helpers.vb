@@ -1041,9 +1041,10 @@ End Class
 
 ''' <summary>
 ''' The list of a popup under the properties panel, 18 pixels a row: the active page's layers (MyStyle 0: visible,
-''' frozen and locked switches, colour and name; a click on the name makes the layer current), the 27 line weights
-''' (MyStyle 1: the OK strip or closing makes the chosen one current) or the document's line types (MyStyle 2: a click
-''' chooses, selecteditem, and closes the popup). The popup scrolls it by moving Top (ScrollControl, CustomPanelScrool).
+''' frozen and locked switches, colour and name; a click on the name moves the selected objects to the layer, or with
+''' none selected makes it current), the 27 line weights (MyStyle 1: the OK strip or closing makes the chosen one
+''' current) or the document's line types (MyStyle 2: a click chooses, selecteditem, and closes the popup). The popup
+''' scrolls it by moving Top (ScrollControl, CustomPanelScrool).
 ''' </summary>
 Public Class CustomPanelControl
     Inherits UserControl
@@ -1189,6 +1190,10 @@ Public Class CustomPanelControl
                     End If
                 ElseIf e.X < 60 Then
                     k.IsLocked = Not k.IsLocked
+                ElseIf ActiveDoc1.activePage.SecilenCizgiler.Count > 0 Then
+                    ActiveDoc1.MoveSelectedToLayer(k)
+                    If Popup IsNot Nothing Then Popup.Close()
+                    Exit Sub
                 Else
                     ActiveDoc1.activePage.ActiveLayerIndex = k
                     Invalidate()

@@ -293,6 +293,10 @@ Partial Public Class Form1
         If TypeOf key Is String Then Return TextStyles(CStr(key))
         Return TextStyles.Values.ElementAt(CInt(key) - 1)
     End Function
+    ''' <summary>The selected entities go to the layer (the properties panel's layer list).</summary>
+    Public Sub MoveSelectedToLayer(ByVal layer As Layers)
+        LayerDrawing.MoveSelectedToLayer(layer)
+    End Sub
     ''' <summary>Text typed on the command line; a trailing Enter (Chr(13)) ends it.</summary>
     Public Sub SendCommandSzkc(ByVal text As String)
         KomutaGonder(text.TrimEnd(ChrW(13)))
