@@ -5,7 +5,8 @@ Imports ObjLib
 Namespace App
 ''' <summary>
 ''' Undo/redo from the quick access buttons, the layer tools from their words, the list and measure words and the
-''' properties colour drop-down, each as a user reaches it; then the drawing, its layers or the command history is checked.
+''' properties colour and layer drop-downs, each as a user reaches it; then the drawing, its layers or the command
+''' history is checked.
 ''' </summary>
 <Collection("App")>
 Public Class ToolTests
