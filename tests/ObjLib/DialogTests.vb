@@ -172,6 +172,7 @@ Public Class DialogTests
                   Assert.False(f.Visible)
                   Assert.True(D.SNAP) : Assert.True(D.GRID) : Assert.True(D.ORTHO)
                   Assert.Equal(2.5, D.GRID_SIZE.X, 6) : Assert.Equal(4, D.GRID_SIZE.Y, 6)
+                  Assert.Equal(2.5, D.GRID_BOLD_SIZE.X, 6) : Assert.Equal(4, D.GRID_BOLD_SIZE.Y, 6)
               End Sub)
     End Sub
 

@@ -45,7 +45,8 @@ Public Class SnapGridSetting
         Next
     End Sub
 
-    ''' <summary>Writes the boxes into the drawing (GRID_SIZE and the snap modes are copied back whole).</summary>
+    ''' <summary>Writes the boxes into the drawing: the spacing is the snap's (GRID_SIZE) and the grid's (GRID_BOLD_SIZE X
+    ''' and Y); GRID_SIZE and the snap modes are copied back whole.</summary>
     Public Sub ApplySettings()
         Dim d As Object = ActiveDoc1
         d.SNAP = CheckSnap.Checked
@@ -53,8 +54,8 @@ Public Class SnapGridSetting
         Dim g As Vector = d.GRID_SIZE
         g.X = DialogDoc.Num(TextGridX.Text, g.X)
         g.Y = DialogDoc.Num(TextGridY.Text, g.Y)
-        If g.X > 0 AndAlso g.Y > 0 Then d.GRID_SIZE = g
         Dim b As Vector = d.GRID_BOLD_SIZE
+        If g.X > 0 AndAlso g.Y > 0 Then d.GRID_SIZE = g : b.X = g.X : b.Y = g.Y
         b.Z = DialogDoc.Num(TextMajor.Text, b.Z)
         d.GRID_BOLD_SIZE = b
         d.GRID_TYPE = ComboGridType.SelectedIndex
