@@ -194,5 +194,17 @@ Public Class ToolTests
         Assert.Same(Layer("Walls"), l._Layer)
         Assert.Same(cur, D.activePage.ActiveLayerIndex)
     End Sub
+
+    ''' <summary>The status bar's Draw Order: Send under Objects puts the selected line before the other in its layer's
+    ''' list (drawn under it), Bring above Objects after it.</summary>
+    <Fact> Public Sub DrawOrder_UnderAndAboveObjects_ReorderTheLayer()
+        Dim w = LineOn("0", 0, 0, 4, 4), r = LineOn("0", 0, 4, 4, 0)
+        A.SelectEnts(r)
+        Dim list = Layer("0").CollectionEntities
+        For Each item In {"SendBackButton3", "BringFrontButton3"}
+            A.Run(Sub() CType(A.Main.GetType().GetProperty(item, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), ToolStripItem).PerformClick())
+            Assert.Equal(item = "SendBackButton3", list.IndexOf(r.Handle) < list.IndexOf(w.Handle))
+        Next
+    End Sub
 End Class
 End Namespace

@@ -785,6 +785,8 @@ Partial Public Class MainForm
         AddHandler Me.SendBackButton2.Click, AddressOf Me.MoveEntitiesBackward
         AddHandler Me.BringFrontButton1.Click, AddressOf Me.BringEntitiesToFront
         AddHandler Me.BringFrontButton2.Click, AddressOf Me.MoveEntitiesForward
+        AddHandler Me.SendBackButton3.Click, AddressOf Me.MoveEntitiesBackward
+        AddHandler Me.BringFrontButton3.Click, AddressOf Me.MoveEntitiesForward
         AddHandler Me.CoordinateRelative.Click, AddressOf Me.SetCoordinateStyleNone
         AddHandler Me.CoordinateAbsolute.Click, AddressOf Me.SetCoordinateStyleSecond
         AddHandler Me.CoordinateGeografic.Click, AddressOf Me.SetCoordinateStyleThird
