@@ -131,14 +131,18 @@ Public Class ViewTests
         A.Typed("20,5") : A.Enter()
         Dim ln = A.Ents().OfType(Of Line)().Single(Function(l) l.EndPt.X = 20)
         Assert.Equal(10, ln.StartPt.X, 9) : Assert.Equal(0, ln.StartPt.Y, 9)
-        A.Word("LINE") : A.Typed("3,-2") : A.Typed("3,8") : A.Enter()
-        A.Run(Sub() A.Doc.OSNAP_MODES.Intersection = True)
+        A.Word("LINE") : A.Typed("-100,20") : A.Typed("100,20") : A.Enter()
+        A.Word("LINE") : A.Typed("30,-100") : A.Typed("30,100") : A.Enter()
+        A.Run(Sub()
+                  A.Doc.OSNAP_MODES.Intersection = True
+                  A.Doc.SNAP = False
+              End Sub)
         A.Word("LINE")
-        p = A.Pixel(3, 0) : p.Offset(2, -2)
+        p = A.Pixel(30, 20) : p.Offset(2, -2)
         MouseClick(p)
         A.Typed("-20,5") : A.Enter()
         ln = A.Ents().OfType(Of Line)().Single(Function(l) l.EndPt.X = -20)
-        Assert.Equal(3, ln.StartPt.X, 9) : Assert.Equal(0, ln.StartPt.Y, 9)
+        Assert.Equal(30, ln.StartPt.X, 9) : Assert.Equal(20, ln.StartPt.Y, 9)
     End Sub
 
     ''' <summary>A right click with no command offers to repeat the last one (LINE runs again); the history window
