@@ -5,7 +5,8 @@ Imports ObjLib
 Namespace App
 ''' <summary>
 ''' Undo/redo from the quick access buttons, the layer tools from their words and buttons, the list and measure words and the
-''' properties colour drop-down, each as a user reaches it; then the drawing, its layers or the command history is checked.
+''' properties colour and layer drop-downs, each as a user reaches it; then the drawing, its layers or the command
+''' history is checked.
 ''' </summary>
 <Collection("App")>
 Public Class ToolTests
@@ -206,6 +207,34 @@ Public Class ToolTests
         ' The buttons repainted (the colour picked, a new drawing) keep their size.
         A.NewDrawing()
         A.Run(Sub() Assert.Equal(before, widths()))
+    End Sub
+
+    ''' <summary>The layer button opens the layer list; with a line selected, a click on the name Walls moves the line to
+    ''' Walls and leaves the current layer as it was.</summary>
+    <Fact> Public Sub LayerDropDown_Walls_MovesTheSelection()
+        LineOn("Walls", 5, 5, 6, 5)
+        Dim l = LineOn("0", 0, 0, 2, 0), cur As Layers = D.activePage.ActiveLayerIndex
+        A.SelectEnts(l)
+        A.Run(Sub()
+                  Dim m = A.Main
+                  GetType(ToolStripItem).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(m.ToolLayerLayerCombo, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                  Dim list = m.custoncolorform.Controls.OfType(Of CustomPanelControl)().Single()
+                  list.GetType().GetMethod("OnMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 80, list.resultDic.IndexOf("Walls") * 18 + 9, 0)})
+              End Sub)
+        Assert.Same(Layer("Walls"), l._Layer)
+        Assert.Same(cur, D.activePage.ActiveLayerIndex)
+    End Sub
+
+    ''' <summary>The status bar's Draw Order: Send under Objects puts the selected line before the other in its layer's
+    ''' list (drawn under it), Bring above Objects after it.</summary>
+    <Fact> Public Sub DrawOrder_UnderAndAboveObjects_ReorderTheLayer()
+        Dim w = LineOn("0", 0, 0, 4, 4), r = LineOn("0", 0, 4, 4, 0)
+        A.SelectEnts(r)
+        Dim list = Layer("0").CollectionEntities
+        For Each item In {"SendBackButton3", "BringFrontButton3"}
+            A.Run(Sub() CType(A.Main.GetType().GetProperty(item, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), ToolStripItem).PerformClick())
+            Assert.Equal(item = "SendBackButton3", list.IndexOf(r.Handle) < list.IndexOf(w.Handle))
+        Next
     End Sub
 End Class
 End Namespace

@@ -91,16 +91,21 @@ Public Class ViewTests
         Assert.True(InView(8, 4)) : Assert.False(InView(20, 10))
     End Sub
 
-    ''' <summary>A middle-button drag moves the view with the mouse; a click afterwards still gives a point to LINE.</summary>
+    ''' <summary>A middle-button drag moves the view with the mouse; a click afterwards picks a line with no command,
+    ''' and still gives a point to LINE.</summary>
     <Fact> Public Sub Pan_MiddleDrag_ThenClicksWork()
+        Dim ln As Line = A.Lines(10, 5, 20, 5)(0)
         Dim p1 As Point = A.Pixel(0, 0), p2 As New Point(p1.X + 40, p1.Y + 30)
         Mouse("OnMouseDown", MouseButtons.Middle, p1)
         Mouse("OnMouseMove", MouseButtons.Middle, p2)
         Mouse("OnMouseUp", MouseButtons.Middle, p2)
         Dim q As Point = A.Pixel(0, 0)
         Assert.InRange(q.X, p2.X - 1, p2.X + 1) : Assert.InRange(q.Y, p2.Y - 1, p2.Y + 1)
+        A.Click(15, 5)
+        Assert.True(ln.Selected)
+        A.Esc()
         A.Word("LINE") : A.Click(1, 1) : A.Click(3, 1) : A.Enter()
-        Assert.IsType(Of Line)(Assert.Single(A.Ents()))
+        Assert.Equal(2, A.Ents().OfType(Of Line)().Count())
     End Sub
 
     ''' <summary>F8 and the status-strip ORTHO button flip ORTHO; with it on a LINE's second click goes horizontal.
@@ -157,7 +162,8 @@ Public Class ViewTests
         Assert.NotEqual(shown, text)
     End Sub
 
-    ''' <summary>OSNAP on with End point: the mouse moved near a line's end and clicked gives that end exactly.</summary>
+    ''' <summary>OSNAP on with End point: the mouse moved near a line's end and clicked gives that end exactly; with
+    ''' Intersection, near the crossing of two lines it gives the crossing.</summary>
     <Fact> Public Sub Osnap_ClickNearEnd_GivesEnd()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("10,0") : A.Enter()
         A.Run(Sub()
@@ -170,6 +176,18 @@ Public Class ViewTests
         A.Typed("20,5") : A.Enter()
         Dim ln = A.Ents().OfType(Of Line)().Single(Function(l) l.EndPt.X = 20)
         Assert.Equal(10, ln.StartPt.X, 9) : Assert.Equal(0, ln.StartPt.Y, 9)
+        A.Word("LINE") : A.Typed("-100,20") : A.Typed("100,20") : A.Enter()
+        A.Word("LINE") : A.Typed("30,-100") : A.Typed("30,100") : A.Enter()
+        A.Run(Sub()
+                  A.Doc.OSNAP_MODES.Intersection = True
+                  A.Doc.SNAP = False
+              End Sub)
+        A.Word("LINE")
+        p = A.Pixel(30, 20) : p.Offset(2, -2)
+        MouseClick(p)
+        A.Typed("-20,5") : A.Enter()
+        ln = A.Ents().OfType(Of Line)().Single(Function(l) l.EndPt.X = -20)
+        Assert.Equal(30, ln.StartPt.X, 9) : Assert.Equal(20, ln.StartPt.Y, 9)
     End Sub
 
     ''' <summary>A right click with no command offers to repeat the last one (LINE runs again); the history window
