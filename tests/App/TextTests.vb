@@ -68,8 +68,9 @@ Public Class TextTests
         Assert.Equal(5, t.BOundingBox.X, 3) : Assert.Equal(5, t.BOundingBox.Y, 3)
     End Sub
     ''' <summary>TEXT, a click for the insertion point, Enter for the height and for the rotation, letters typed on the canvas
-    ''' (CanvasEventHandlers.OnKeyDown), Enter: the text is in the drawing. The Standard style first gets glyphs as a user
-    ''' gives them: a TrueType font installed and set on it in the text style dialog.</summary>
+    ''' (CanvasEventHandlers.OnKeyDown), Enter: the text is in the drawing, and the next line typed holds only its own
+    ''' letters. The Standard style first gets glyphs as a user gives them: a TrueType font installed and set on it in
+    ''' the text style dialog.</summary>
     <Fact> Public Sub Text_TypedOnTheCanvas()
         Dim file As String = "", had As Boolean, std As String = A.Doc.CurrentTextStyle, stage As Integer = 0
         WithModal(Sub(f)
@@ -105,6 +106,15 @@ Public Class TextTests
         Dim t = Assert.IsType(Of TextObj)(Assert.Single(A.Ents()))
         Assert.Equal("Hi 2", t.textStr)
         Assert.Equal(5, t.Origin.X, 3) : Assert.Equal(5, t.Origin.Y, 3)
+        ' Enter began the next line below it: that line holds only its own letters.
+        A.Run(Sub()
+                  For Each k As Keys In {Keys.O, Keys.K, Keys.Enter}
+                      AppFixture.CallApp("App.CanvasEventHandlers", "OnKeyDown", A.Doc.ActiveGlControl, New KeyEventArgs(k))
+                  Next
+              End Sub)
+        Dim t2 = Assert.IsType(Of TextObj)(A.Ents()(1))
+        Assert.Equal("ok", t2.textStr)
+        Assert.True(t2.Origin.Y < 5)
     End Sub
 End Class
 End Namespace

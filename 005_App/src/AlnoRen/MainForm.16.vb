@@ -116,6 +116,7 @@ Partial Public Class MainForm
                                     RibbonSetup.MainForm.newMousePt = RibbonSetup.MainForm.TaslakText.Origin + lineOffset
                                     RibbonSetup.MainForm.DrawingMode_alt = 0
                                     RibbonSetup.MainForm.TaslakText.Origin = RibbonSetup.MainForm.newMousePt
+                                    RibbonSetup.MainForm.TaslakText.textStr = StringTable.CachedString122()
                                     ' The mode is set back to 2020 after the commit, so the next
                                     ' Enter continues the same text command at the new origin.
                                     RibbonSetup.MainForm.DrawingMode = 2020
