@@ -201,20 +201,19 @@ Public Class DialogTests
               End Sub)
     End Sub
 
-    ''' <summary>Sides, radius and angle typed in the dialog: the polygon needs only its centre picked. (A pick in mode 2
-    ''' does not dispatch; Form1.CizimBitirGonder dispatches the points as the App's finish does.)</summary>
+    ''' <summary>Sides, radius and angle typed in the dialog: the polygon needs only its centre picked.</summary>
     <Fact> Public Sub PolygonSettings_TypedSidesAndRadius_UsedByThePolygonCommand()
         Dim old = {GeometryHelpers.PolygonSide, GeometryHelpers.PolygonRadius, GeometryHelpers.PolygonAngle}
         Try
             Modal(Of PolygonForm)(Sub() CadStart("POLYGONSET"), Sub(f)
-                                                                      C(Of NumericUpDown)(f, "NumericSides").Value = 7
+                                                                      C(Of NumericUpDown)(f, "NumericSides").Text = "7"
                                                                       C(Of CheckBox)(f, "CheckRadiusScreen").Checked = False
                                                                       C(Of CheckBox)(f, "CheckAngleScreen").Checked = False
                                                                       C(Of TextBox)(f, "TextRadius").Text = "2"
                                                                       C(Of TextBox)(f, "TextAngle").Text = "90"
                                                                       C(Of Button)(f, "ButtonOK").PerformClick()
                                                                   End Sub)
-            A.Word("POLYGON") : A.Click(1, 1) : A.Run(Sub() D.CizimBitirGonder())
+            A.Word("POLYGON") : A.Click(1, 1)
             Dim p As PolyLineObj = Assert.Single(A.Ents().OfType(Of PolyLineObj)())
             Assert.Equal(7, p.Points.Length)
             Assert.Equal(1, p.Points(0).Location.X, 6) : Assert.Equal(3, p.Points(0).Location.Y, 6)

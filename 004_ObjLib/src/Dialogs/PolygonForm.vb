@@ -28,9 +28,9 @@ Public Class PolygonForm
         TextAngle.Enabled = Not CheckAngleScreen.Checked
     End Sub
 
-    ''' <summary>Writes the boxes into Class1's polygon settings.</summary>
+    ''' <summary>Writes the boxes into Class1's polygon settings (the sides as typed in their box).</summary>
     Public Sub ApplySettings()
-        PolygonSide = CInt(NumericSides.Value)
+        PolygonSide = CInt(Math.Max(3, Math.Min(1024, DialogDoc.Num(NumericSides.Text, NumericSides.Value))))
         PolygonCenterScreenON = CheckCenterScreen.Checked
         PolygonCenter = New Vector(DialogDoc.Num(TextCenterX.Text, PolygonCenter.X), DialogDoc.Num(TextCenterY.Text, PolygonCenter.Y), PolygonCenter.Z)
         PolygonRadiusScreenON = CheckRadiusScreen.Checked

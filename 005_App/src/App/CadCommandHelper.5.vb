@@ -32,7 +32,9 @@ Partial Module CadCommandHelper
                 PolylineCommandModule.RunEntityCommand(EntityType.COLORSHADEDPOLYLINE, x, w)
                 Return 1
             Case 2
-                PolylineCommandModule.RunEntityCommand(EntityType.Circle, x, w)
+                ' The first point finishes a polygon whose radius and angle are typed in its settings.
+                If w = 1 Then DispatchDrawingCommand()
+                If RibbonSetup.MainForm.DrawingMode = 2 Then PolylineCommandModule.RunEntityCommand(EntityType.Circle, x, w)
                 Return 1
             Case 3
 
