@@ -153,5 +153,14 @@ Public Class DrawTests
         Dim h = Assert.IsType(Of Hatch)(A.Ents()(1))
         Assert.Equal(1, h.Regions.Count)
     End Sub
+    ''' <summary>HATCHEDIT typed with no hatch picked opens the hatch tab, empty, and leaves the command box clear.</summary>
+    <Fact> Public Sub HatchEdit_NoHatchPicked_OpensTheHatchTab()
+        A.Typed("HATCHEDIT")
+        A.Run(Sub()
+                  Dim tabs = DirectCast(A.Main.GetType().GetProperty("Vs2010TabControl1", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(A.Main), TabControl)
+                  Assert.Equal("TabHatch", tabs.SelectedTab.Name)
+                  Assert.Equal("", CType(A.Main.GetType().GetMethod("GetInputTextBox", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(A.Main, Nothing), TextBox).Text)
+              End Sub)
+    End Sub
 End Class
 End Namespace

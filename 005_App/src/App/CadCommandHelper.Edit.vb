@@ -94,12 +94,14 @@ Partial Module CadCommandHelper
             Case StringTable.CachedString366()
                 ZoomHelper.ZoomToLayer(StringTable.GetAllLayersKey())
             Case StringTable.CachedString395()
-                ' The hatch tab, filled from the hatch that the click put in HatchSecimID, edits that hatch.
+                ' The hatch tab, filled from the hatch that the click put in HatchSecimID, edits that hatch;
+                ' with none picked it opens unfilled.
                 RibbonSetup.MainForm.LastCommandEkle(w)
                 Dim tabs As TabControl = My.Forms.MainWindow.Vs2010TabControl1
                 If Not tabs.TabPages.ContainsKey(StringTable.GetString209()) Then ObjLib.GeometryHelpers.HatchTabPageAdd(tabs)
                 tabs.SelectedTab = tabs.TabPages(StringTable.GetString209())
-                ObjLib.GeometryHelpers.HatchSecimisle()
+                If ObjLib.GeometryHelpers.HatchSecimID <> IntPtr.Zero Then ObjLib.GeometryHelpers.HatchSecimisle()
+                SetCommandLineText(StringTable.CachedString143(), Keys.None, StringTable.CachedString122())
             Case StringTable.CachedString401()
                 My.Forms.MainWindow.ltypedialog()
             Case StringTable.DirectCommandTag()
