@@ -270,7 +270,9 @@ Public Class DialogTests
         A.Run(Sub() Assert.False(D.BlokCollection.Contains("B3")))
     End Sub
 
-    <Fact> Public Sub AttributeDefinition_TypedPoint_PlacesTheTag()
+    ''' <summary>ATTDEF places the tag; the tag made into a block with BLOCK, INSERT gives the insert the attribute
+    ''' with its default value.</summary>
+    <Fact> Public Sub AttributeDefinition_TypedPoint_PlacesTheTag_InsertCarriesItsDefault()
         A.Word("ATTDEF")
         A.Run(Sub()
                   Dim f As AttributeForm = Open(Of AttributeForm)()
@@ -283,6 +285,16 @@ Public Class DialogTests
         Dim t As TextObj = Assert.Single(A.Ents().OfType(Of TextObj)())
         Assert.Equal("NO", t.AttributeName)
         Assert.Equal(1, t.Origin.X, 6) : Assert.Equal(2, t.Origin.Y, 6)
+        MakeBlock("BA", 0, 0, t)
+        A.Word("INSERT")
+        A.Run(Sub()
+                  Dim f As BlockInsertForm = Open(Of BlockInsertForm)()
+                  C(Of ComboBox)(f, "ComboBlocks").SelectedItem = "BA"
+                  C(Of Button)(f, "ButtonOK").PerformClick()
+              End Sub)
+        A.Click(10, 10)
+        Dim ins As BlockInsert = Assert.Single(A.Ents().OfType(Of BlockInsert)())
+        Assert.Equal("1", ins.Attributes("NO").DefaultValue)
     End Sub
 
     <Fact> Public Sub AttributeEdit_PickedInsert_ValueWrittenBack()

@@ -109,7 +109,8 @@ Public Module EntityBookkeeping
         ins.RealBoundingPts(2) = New Vector(b.Right, b.Bottom, 0) - ins.Origin
         ins.RealBoundingPts(3) = New Vector(b.Left, b.Bottom, 0) - ins.Origin
     End Sub
-    ''' <summary>Gives the insert one attribute per attribute text of its block, holding the text as its value.</summary>
+    ''' <summary>Gives the insert one attribute per attribute text of its block, holding the definition's default
+    ''' as its value (the text where the drawing holds no definition of that name).</summary>
     Public Sub UpdateAttributs(ByVal ins As BlockInsert)
         If ins.blok1 Is Nothing Then Exit Sub
         ins.Attributes = Nothing
@@ -118,7 +119,7 @@ Public Module EntityBookkeeping
             If t Is Nothing OrElse String.IsNullOrEmpty(t.AttributeName) Then Continue For
             Dim att As New AttributeStructureShort
             att.Name = t.AttributeName
-            att.DefaultValue = t.textStr
+            att.DefaultValue = If(ActiveDoc1.GetAttribute().Contains(t.AttributeName), ActiveDoc1.GetAttribute()(t.AttributeName).DefaultValue, t.textStr)
             att.InsertPt = t.Origin
             ins.AddAttribute(att)
         Next

@@ -97,7 +97,7 @@ Namespace App
         End Property
 
         ''' <summary>Adds the block insert being placed (CanvasDrawing.BlockInsertTool, with its point, scale and angle)
-        ''' to the drawing, then ends the command.</summary>
+        ''' with its block's attributes to the drawing, then ends the command.</summary>
         Public Sub CommitBlockInsert()
             Dim t As BlockInsert = CanvasDrawing.BlockInsertTool
             If t Is Nothing OrElse t.blok1 Is Nothing Then Exit Sub
@@ -108,6 +108,7 @@ Namespace App
             Dim id As Integer = If(RibbonSetup.MainForm.BlockEditBaslandi, 0, GeometryHelpers.GetGlID)
             Dim ins As New BlockInsert(t.Origin, t.Scale, t.Angle, t.BlockName, id, lyr, clr, lt, lw)
             ins.TypeAlt = t.TypeAlt
+            UpdateAttributs(ins)
             AddEntity(ins)
             RibbonSetup.MainForm.DrawingMode = 0
             RibbonSetup.MainForm.CadPolylinePoints = New PolylineVertex(0) {}
