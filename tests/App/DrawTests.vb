@@ -115,7 +115,8 @@ Public Class DrawTests
     End Sub
 
     ''' <summary>The other dimensions through their words: aligned from (0,0) to (3,4) measures 5; the radius and
-    ''' diameter of a picked circle of radius 2 measure 2 and 4; the angle between two picked lines measures 90.</summary>
+    ''' diameter of a picked circle of radius 2 measure 2 and 4; the angle between two picked lines measures 90. The
+    ''' diameter and angle texts show their signs in the Standard stroke font.</summary>
     <Fact> Public Sub DimAligned_ThreeClicks()
         A.Word("DIMALIGNED")
         A.Click(0, 0) : A.Click(3, 4) : A.Click(0, 5)
@@ -137,6 +138,9 @@ Public Class DrawTests
         A.Click(2, 0) : A.Click(3, 1)
         Dim d = Assert.IsType(Of DimentionDiameter)(A.Ents()(1))
         Assert.Equal("4", d.DimText)
+        ' Shown with the diameter sign, each character a glyph of the text's font.
+        Assert.Equal(ChrW(216) & "4", d.TextObj.textStr)
+        A.Run(Sub() Assert.All(d.TextObj.textStr, Sub(ch) Assert.True(d.TextObj.TextStyle.AlnoRenFont.Fontlar.Contains("_" & Asc(ch)), ch)))
     End Sub
 
     <Fact> Public Sub DimAngular_TwoLinesPicked()
@@ -146,6 +150,8 @@ Public Class DrawTests
         A.Click(2, 0) : A.Click(0, 2) : A.Click(1, 1)
         Dim d = Assert.IsType(Of DimentionAngular)(A.Ents()(2))
         Assert.Equal("90", d.DimText)
+        Assert.Contains("90" & ChrW(176), d.TextObj.textStr)
+        A.Run(Sub() Assert.All(d.TextObj.textStr, Sub(ch) Assert.True(d.TextObj.TextStyle.AlnoRenFont.Fontlar.Contains("_" & Asc(ch)), ch)))
     End Sub
     <Fact> Public Sub Hatch_PickInsideClosedPolyline_EnterTyped()
         A.Word("RECTANGLE") : A.Click(0, 0) : A.Click(4, 3)

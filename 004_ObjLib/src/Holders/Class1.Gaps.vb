@@ -73,7 +73,7 @@ Partial Public Class Class1
     Public Const Farkli As String = "*"
     ''' <summary>A dimension user text equal to this (none: Nothing or empty) shows the measured value.</summary>
     Public Const Sabit_Yazi As String = "", Bosluk As String = " "
-    Public Const PrefixDiameter As String = "%%c", SuffixDiameter As String = ""
+    Public Const PrefixDiameter As String = ChrW(216), SuffixDiameter As String = ""
     Public Const BilesenAdı As String = "BilesenAdi", BilesenNiteligi As String = "BilesenNiteligi", BilesenNo As String = "BilesenNo"
     Public Const BaglantiBilesenNo As String = "BaglantiBilesenNo", Gerilim As String = "Gerilim", cnf As String = "Cnf"
     Public Const Uzunluk As String = "Uzunluk", UzatmaAdı As String = "UzatmaAdi", UzatmaBaglantiNo As String = "UzatmaBaglantiNo"
