@@ -156,7 +156,8 @@ Public Class DrawTests
     End Sub
 
     ''' <summary>The other dimensions through their words: aligned from (0,0) to (3,4) measures 5; the radius and
-    ''' diameter of a picked circle of radius 2 measure 2 and 4; the angle between two picked lines measures 90.</summary>
+    ''' diameter of a picked circle of radius 2 measure 2 and 4; the angle between two picked lines measures 90. The
+    ''' diameter and angle texts show their signs in the Standard stroke font.</summary>
     <Fact> Public Sub DimAligned_ThreeClicks()
         A.Word("DIMALIGNED")
         A.Click(0, 0) : A.Click(3, 4) : A.Click(0, 5)
@@ -178,6 +179,9 @@ Public Class DrawTests
         A.Click(2, 0) : A.Click(3, 1)
         Dim d = Assert.IsType(Of DimentionDiameter)(A.Ents()(1))
         Assert.Equal("4", d.DimText)
+        ' Shown with the diameter sign, each character a glyph of the text's font.
+        Assert.Equal(ChrW(216) & "4", d.TextObj.textStr)
+        A.Run(Sub() Assert.All(d.TextObj.textStr, Sub(ch) Assert.True(d.TextObj.TextStyle.AlnoRenFont.Fontlar.Contains("_" & Asc(ch)), ch)))
     End Sub
 
     <Fact> Public Sub DimAngular_TwoLinesPicked()
@@ -187,6 +191,8 @@ Public Class DrawTests
         A.Click(2, 0) : A.Click(0, 2) : A.Click(1, 1)
         Dim d = Assert.IsType(Of DimentionAngular)(A.Ents()(2))
         Assert.Equal("90", d.DimText)
+        Assert.Contains("90" & ChrW(176), d.TextObj.textStr)
+        A.Run(Sub() Assert.All(d.TextObj.textStr, Sub(ch) Assert.True(d.TextObj.TextStyle.AlnoRenFont.Fontlar.Contains("_" & Asc(ch)), ch)))
     End Sub
     <Fact> Public Sub Hatch_PickInsideClosedPolyline_EnterTyped()
         A.Word("RECTANGLE") : A.Click(0, 0) : A.Click(4, 3)
@@ -197,6 +203,15 @@ Public Class DrawTests
         A.Run(Sub() Assert.Contains(h, CType(AppFixture.CallApp("App.EntityCommands", "Entities"), List(Of Entity))))
         Assert.Equal(0, h.BOundingBox.X, 6) : Assert.Equal(0, h.BOundingBox.Y, 6)
         Assert.Equal(4, h.BOundingBox.Width, 6) : Assert.Equal(3, h.BOundingBox.Height, 6)
+    End Sub
+    ''' <summary>HATCHEDIT typed with no hatch picked opens the hatch tab, empty, and leaves the command box clear.</summary>
+    <Fact> Public Sub HatchEdit_NoHatchPicked_OpensTheHatchTab()
+        A.Typed("HATCHEDIT")
+        A.Run(Sub()
+                  Dim tabs = DirectCast(A.Main.GetType().GetProperty("Vs2010TabControl1", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(A.Main), TabControl)
+                  Assert.Equal("TabHatch", tabs.SelectedTab.Name)
+                  Assert.Equal("", CType(A.Main.GetType().GetMethod("GetInputTextBox", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(A.Main, Nothing), TextBox).Text)
+              End Sub)
     End Sub
 End Class
 End Namespace
