@@ -2646,7 +2646,7 @@ Public Class Class1
             End Select
         Loop
         i = i + 1
-        ' This is the same flush as at a material switch, applied to the part still open at the
+        ' This is the same flush as at an o line, applied to the part still open at the
         ' end of the file.
         If Not solidobj Is Nothing And FaceCount > 0 Then
             GetGlID()
@@ -2728,8 +2728,8 @@ Public Class Class1
     ''' <summary>
     ''' Registers an imported solid. It gives the solid OpenGL display lists and a GCHandle, moves
     ''' its points so the bounding-box centre sits at the origin, and writes an identity matrix
-    ''' translated by Center. With addDocument False, the solid gets a handle but no lists, layer or
-    ''' colour.
+    ''' translated by Center. With addDocument, a Solid3d made from it goes into the layer; with
+    ''' addDocument False, the solid gets a handle but no lists, layer or colour.
     ''' </summary>
     Public Shared Sub YeniObjeYap(ByVal solidobj As ObjeYeni, ByVal addDocument As Boolean)
 
@@ -2753,7 +2753,6 @@ Public Class Class1
             ' on it. Other code turns its IntPtr form, stored in Handle, back into the object with
             ' FromIntPtr. Setting handl to Nothing below frees nothing.
             handl = System.Runtime.InteropServices.GCHandle.Alloc(solidobj)
-            layeractive.CollectionEntities.Add(solidobj.Handle)
             solidobj.Handle = System.Runtime.InteropServices.GCHandle.ToIntPtr(handl)
             handl = Nothing
         Else
@@ -2804,6 +2803,7 @@ Public Class Class1
         ' The name is the Solid resource followed by the list ID, so solids whose ID is 0 all get
         ' the same name.
         solidobj.Name = My.Resources.Strings.Solid & solidobj.ID
+        If addDocument Then solidobj = New Solid3d(solidobj)
         solidobj = Nothing
 
     End Sub

@@ -164,7 +164,8 @@ Public Class AppFixture
             End Sub)
     End Sub
 
-    Private Sub Mouse(ByVal handler As String, ByVal b As MouseButtons, ByVal p As Point)
+    ''' <summary>A canvas mouse handler (OnMouseMove, OnMouseDown, ...) called with a window pixel of the active drawing.</summary>
+    Public Sub Mouse(ByVal handler As String, ByVal b As MouseButtons, ByVal p As Point)
         CallApp("App.CanvasEventHandlers", handler, Doc.ActiveGlControl, New MouseEventArgs(b, If(b = MouseButtons.None, 0, 1), p.X, p.Y, 0))
     End Sub
 

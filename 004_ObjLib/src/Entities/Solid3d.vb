@@ -42,6 +42,27 @@ Public Class Solid3d
         A.H.AddObjToCollection(Me)
     End Sub
 
+    ''' <summary>
+    ''' The solid of a mesh read by ReadObjFile (YeniObjeYap hands it on): the mesh's points from index 1 are the corners,
+    ''' each face a face, fanned into triangles that take the normal of the face's first triangle.
+    ''' </summary>
+    Public Sub New(ByVal mesh As ObjeYeni)
+        Me.New(mesh.pt.Skip(1).SelectMany(Function(p) p.Take(3)).ToArray, mesh.f.Select(Function(y, i) {y.Count, i, i, 0, 0, 0, 0, 0, 0}.Concat(y.SelectMany(Function(c) {c(0) - 1, c(1)})).ToArray).ToArray, mesh.Center, mesh.ID, mesh._Layer, mesh._Color, mesh._LineWeight)
+        Dim t As New List(Of Integer), nn As New List(Of Double)
+        For i As Integer = 0 To Faces.Count - 1
+            Dim yuz As Integer() = Faces(i)
+            Dim nv As New Vector
+            For j As Integer = 1 To yuz(0) - 2
+                If j = 1 Then nv = Vector.CalcNormal(Kose(yuz(9)), Kose(yuz(11)), Kose(yuz(13)))
+                t.AddRange({yuz(9), i, 0, yuz(9 + 2 * j), i, 0, yuz(11 + 2 * j), i, 0})
+            Next
+            nn.AddRange({nv.X, nv.Y, nv.Z})
+        Next
+        tri = t.ToArray : n = nn.ToArray
+        BBoxupdate()
+        regen()
+    End Sub
+
     Private Sub KonumYaz()
         matrix(12) = CSng(Center.X) : matrix(13) = CSng(Center.Y) : matrix(14) = CSng(Center.Z)
     End Sub

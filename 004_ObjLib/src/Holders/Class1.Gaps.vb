@@ -87,8 +87,8 @@ Partial Public Class Class1
     Private Const newmtl As String = "newmtl", Ka As String = "Ka", Kd As String = "Kd", Ks As String = "Ks", d As String = "d"
     Private Const Tr As String = "Tr", Ns As String = "Ns", Illum As String = "illum", map_kd As String = "map_Kd"
     Private Const map_Bump As String = "map_Bump", bump As String = "bump", V As String = "v", vt As String = "vt", vn As String = "vn"
-    Private Const f As String = "f", s As String = "s", off As String = "off", Group As String = "g", useingmtl As String = "usemtl"
-    Private Const useingmat As String = "usemat", ch1 As String = vbCr
+    Private Const f As String = "f", s As String = "s", off As String = "off", Group As String = "g", useingmtl As String = "o"
+    Private Const useingmat As String = "usemtl", ch1 As String = vbCr
     Private Const DefaultBlack As String = "DefaultBlack", Emr As String = "Emerald", Vase As String = "Vase", Wall As String = "Wall"
     Private Const Steel As String = "Steel", SteelBlue As String = "SteelBlue", SteelGreen As String = "SteelGreen", Strawberry As String = "Strawberry"
     Private Const YellowCol As String = "Yellow", YellowGold As String = "YellowGold", Redcol As String = "Red", Greencol As String = "Green"

@@ -78,6 +78,8 @@ Partial Public Class MainForm
             For Each file_full_path In openFileDialog1.FileNames
 
                 Dim file_path = Path.GetDirectoryName(file_full_path)
+                GeometryHelpers.ReadObjFile(file_full_path, 1, True)
+                GeometryHelpers.ActiveDoc1.Nesne3DVar = True
             Next
             ' Push to screen, reload, then zoom, so the extents are taken from the reloaded
             ' drawing.
