@@ -2602,14 +2602,13 @@ Public Class Class1
                             JVN = 0
                             FaceCount = 0
                             j = 0
-                            ' The next object starts with an empty Materials slot 0, not with the
-                            ' DefaultBlack set at the top.
+                            ' The next object starts, as the first, with DefaultBlack in slot 0.
                             solidobj = New ObjeYeni
                             solidobj.pt = New Double(0)() {}
                             solidobj.vt = New Double(0)() {}
                             solidobj.vn = New Double(0)() {}
                             solidobj.f = New Integer(1000000)()() {}
-                            solidobj.Materials = New Surface(0) {}
+                            solidobj.Materials = New Surface() {DirectCast(Class1.SurfacesMats(My.Resources.Strings.DefaultBlack), Surface)}
                             solidobj.Groups = New ObjGroupStr(0) {}
                             i = 0
                         End If
