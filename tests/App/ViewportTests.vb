@@ -35,9 +35,28 @@ Public Class ViewportTests
         Return t
     End Function
 
-    ''' <summary>View > Orbit turns orbit on; Esc turns it off.</summary>
+    ''' <summary>An entry of the View tab's Forms panel, as a user reaches it (run it on the program's thread): the View
+    ''' tab, then a click on the panel, which on this screen is too narrow for its tools and lists them; the path leads
+    ''' through sub-lists.</summary>
+    Private Function ViewTool(ParamArray path() As String) As ToolStripMenuItem
+        Dim tabs As TabControl = A.Main.MainTabControl
+        tabs.SelectedTab = tabs.TabPages("TabView")
+        Dim p As CustomPanel = A.Main.PanelForms
+        Assert.True(p.Visible, "the View tab does not show the Forms panel")
+        Invoke(p, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Dim strips = CType(GetType(ToolStripManager).GetField("toolstrips", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), IEnumerable)
+        Dim items As ToolStripItemCollection = strips.Cast(Of WeakReference)().Select(Function(w) TryCast(w.Target, ContextMenuStrip)).Last(Function(m) m IsNot Nothing AndAlso m.Visible).Items
+        Dim entry As ToolStripMenuItem = Nothing
+        For Each t As String In path
+            entry = items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = t)
+            items = entry.DropDownItems
+        Next
+        Return entry
+    End Function
+
+    ''' <summary>View > Forms > View > Orbit turns orbit on; Esc turns it off.</summary>
     <Fact> Public Sub Orbit_MenuOn_EscOff()
-        A.Run(Sub() CType(Member(A.Main, "ToolStripMenuItem28"), ToolStripItem).PerformClick())
+        A.Run(Sub() ViewTool("View", "Orbit").PerformClick())
         Assert.True(A.Doc.ORBIT)
         A.Esc()
         Assert.False(A.Doc.ORBIT)
@@ -50,13 +69,21 @@ Public Class ViewportTests
         Assert.Equal(ViewPortName.Top, vp.View) : Assert.True(vp.Wireframe)
         A.Word("LINE") : A.Typed("0,0") : A.Typed("10,10") : A.Enter()
         A.Run(Sub()
-                  CType(Member(A.Main, "ToolStripViewportPers"), ToolStripItem).PerformClick()
+                  ViewTool("Perspective").PerformClick()
                   Assert.Equal(ViewPortName.Perspective, A.Doc.activePage.activeViewPort.View)
                   A.Doc.glControlPaint()
-                  CType(Member(A.Main, "ToolStripViewportTop"), ToolStripItem).PerformClick()
+                  ViewTool("Top").PerformClick()
               End Sub)
         Assert.Equal(ViewPortName.Top, A.Doc.activePage.activeViewPort.View)
         Assert.Equal(n, A.Errors.Count)
+    End Sub
+
+    ''' <summary>The 3D gizmo's Move, Rotate and Scale buttons set the transform mode the gizmo draws.</summary>
+    <Fact> Public Sub Gizmo_RotateScaleMove_SetTheTransformMode()
+        For Each t In {Tuple.Create("Rotate", 1), Tuple.Create("Scale", 2), Tuple.Create("Move", 0)}
+            A.Run(Sub() ViewTool(t.Item1).PerformClick())
+            Assert.Equal(t.Item2, A.Doc.CoordinatTransMode)
+        Next
     End Sub
 
     ''' <summary>The shading list: a shading entry turns GL lighting on in the drawing's context.</summary>
@@ -65,8 +92,7 @@ Public Class ViewportTests
         A.Run(Sub()
                   A.Doc.ActiveGlControl.MakeCurrent()
                   OpenTK.Graphics.OpenGL.GL.Disable(OpenTK.Graphics.OpenGL.EnableCap.Lighting)
-                  Dim cb = CType(Member(A.Main, "ToolStripComboBox2"), ToolStripComboBox)
-                  cb.SelectedIndex = 2 : cb.SelectedIndex = 0
+                  ViewTool("Wireframe").PerformClick() : ViewTool("Smooth").PerformClick()
                   lit = OpenTK.Graphics.OpenGL.GL.IsEnabled(OpenTK.Graphics.OpenGL.EnableCap.Lighting)
               End Sub)
         Assert.True(lit)

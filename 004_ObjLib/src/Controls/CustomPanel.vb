@@ -123,10 +123,19 @@ Public Class CustomPanel
     Private Shared Sub MenuDoldur(ByVal hedef As ToolStripItemCollection, ByVal araclar As IEnumerable(Of ToolStripItem))
         For Each arac As ToolStripItem In araclar.ToList()
             If TypeOf arac Is ToolStripSeparator OrElse Not arac.Enabled Then Continue For
+            Dim liste As ToolStripComboBox = TryCast(arac, ToolStripComboBox)
+            If liste IsNot Nothing Then
+                ' A list's choices are entries of their own: choosing one selects it, as the list does.
+                For i As Integer = 0 To liste.Items.Count - 1
+                    Dim sira As Integer = i
+                    hedef.Add(New ToolStripMenuItem(liste.ComboBox.GetItemText(liste.Items(i)), Nothing, Sub() liste.SelectedIndex = sira))
+                Next
+                Continue For
+            End If
             Dim yazi As String = If(String.IsNullOrEmpty(arac.Text), arac.ToolTipText, arac.Text)
             Dim giris As New ToolStripMenuItem(yazi, arac.Image)
             Dim acilir As ToolStripDropDownItem = TryCast(arac, ToolStripDropDownItem)
-            If acilir IsNot Nothing AndAlso acilir.DropDownItems.Count > 0 AndAlso Not TypeOf arac Is ToolStripSplitButton Then
+            If acilir IsNot Nothing AndAlso acilir.DropDownItems.Count > 0 Then
                 MenuDoldur(giris.DropDownItems, acilir.DropDownItems.Cast(Of ToolStripItem)())
             Else
                 Dim hedefArac As ToolStripItem = arac

@@ -387,6 +387,7 @@ Module RibbonSetup
     End Sub
     Public Sub LayoutViewPanels()
         MainWindow.Ribbon.PanelViewPalettes.initialSize(MainWindow.Ribbon.ToolStripViewPalettes, 0, 97, StringTable.CachedString1587(), StringTable.CachedString1587(), ImageResources.GetBitmap55())
+        MainWindow.Ribbon.PanelForms.initialSize(MainWindow.Ribbon.toolStrip2, 0, 97, StringTable.CachedString1589(), StringTable.CachedString1589(), ImageResources.GetBitmap55())
         ' Only a saved value with exactly one entry is restored. Otherwise the two default panels
         ' are placed.
         Dim defPageIndex = 1
