@@ -176,5 +176,49 @@ Public Class FormTests
                   End Sub)
         End Try
     End Sub
+
+    ''' <summary>View > Palettes > Properties docks the palette; a line then picked by a window shows in it, and a value
+    ''' typed there (End X, as the grid's edit box commits it) moves the line's end.</summary>
+    <Fact> Public Sub PropertiesPalette_ViewButton_ShowsAndEditsTheWindowPickedLine()
+        Dim ln As Line = A.Lines(0, 0, 4, 3)(0)
+        A.Run(Sub() CType(A.Main.GetType().GetProperty("ToolStripViewProperty", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), ToolStripItem).PerformClick())
+        Try
+            A.Run(Sub() Application.DoEvents()) ' the view takes its new size beside the palette
+            A.Drag(-1, -1, 5, 4)
+            A.Run(Sub()
+                      Assert.True(GeometryHelpers.PropertyForm.Visible)
+                      Dim grid As PropertyGrid = CType(GetType(PropForm).GetField("_formPropGrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(GeometryHelpers.PropertyForm), PropertyGrid)
+                      Assert.Same(ln, Assert.Single(grid.SelectedObjects))
+                      Dim root As GridItem = grid.SelectedGridItem
+                      While root.Parent IsNot Nothing : root = root.Parent : End While
+                      Dim endX As GridItem = root.GridItems.Cast(Of GridItem)().SelectMany(Function(c) c.GridItems.Cast(Of GridItem)()).Single(Function(g) g.Label = "End X")
+                      Dim args As Object() = {"7", Nothing}
+                      endX.GetType().GetMethod("SetValue", {GetType(Object), GetType(String).MakeByRefType()}).Invoke(endX, args)
+                  End Sub)
+            Assert.Equal(7, ln.EndPt.X, 9)
+        Finally
+            A.Run(Sub()
+                      GeometryHelpers.PropertyForm.Hide()
+                      GeometryHelpers.PropertyForm = Nothing
+                  End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>View > Palettes > Blocks docks the blocks palette at the left: the drawings' area lies beside it, not over it.</summary>
+    <Fact> Public Sub BlocksPalette_Docked_DrawingsBesideIt()
+        Dim palette, drawings As Rectangle
+        A.Run(Sub()
+                  CType(A.Main.GetType().GetProperty("ToolStripViewBlocks", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), ToolStripItem).PerformClick()
+                  Application.DoEvents()
+                  Dim p As Form = GeometryHelpers.SembollerForm
+                  palette = p.RectangleToScreen(p.ClientRectangle)
+                  Dim m As MdiClient = A.Main.Controls.OfType(Of MdiClient)().Single()
+                  drawings = m.RectangleToScreen(m.ClientRectangle)
+                  p.Close()
+                  GeometryHelpers.SembollerForm = Nothing
+              End Sub)
+        Assert.True(palette.Width > 0)
+        Assert.False(palette.IntersectsWith(drawings), "the drawings " & drawings.ToString() & " cover the palette " & palette.ToString())
+    End Sub
 End Class
 End Namespace

@@ -360,6 +360,8 @@ Partial Class MainForm
             Dim negafform As Form1 = MdiChild
             MdiChild.Width = Me.dockPanel.DocumentWindowBounds.Width - 5
             MdiChild.Height = Me.dockPanel.DocumentWindowBounds.Height - 5
+            MdiChild.Parent.Dock = DockStyle.None
+            MdiChild.Parent.Bounds = RectangleToClient(dockPanel.RectangleToScreen(dockPanel.DocumentWindowBounds))
             MdiChild.Parent.BringToFront()
         Next
         If Not RibbonSetup.MainForm Is Nothing Then

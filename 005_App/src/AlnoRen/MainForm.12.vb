@@ -588,7 +588,7 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnMapObjVisibilityClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dockPanel.RegionChanged
+    Private Sub OnMapObjVisibilityClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dockPanel.RegionChanged, dockPanel.Layout
         Try
             ' The map flag and virtual pan are saved before the resize calls and written back
             ' after them. This keeps the view's pan and map state across the layout change.

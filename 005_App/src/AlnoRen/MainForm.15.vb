@@ -343,6 +343,25 @@ Partial Public Class MainForm
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Docks the properties palette at the right, showing the selected entities, or the view's
+    ''' data when nothing is selected.
+    ''' </summary>
+    Private Sub ShowPropertyDockContent(sender As Object, e As EventArgs)
+        Try
+            GeometryHelpers.ShowPropertyForm()
+            GeometryHelpers.PropertyForm.Show(dockPanel, DockState.DockRight)
+            Dim secilen As List(Of IntPtr) = RibbonSetup.MainForm.activePage.SecilenCizgiler
+            If secilen.Count = 0 Then
+                RibbonSetup.MainForm.NoSelectionClassUpdate()
+            Else
+                GeometryHelpers.PropertyForm.PropertyGridObjeArray = secilen.Select(Function(h) GCHandle.FromIntPtr(h).Target).ToArray()
+                GeometryHelpers.PropertyForm.selectedObjects = GeometryHelpers.PropertyForm.PropertyGridObjeArray
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
     Private Sub ApplyLanguageSelection(sender As Object, e As EventArgs)
         ' While DegisiklikYapma is True, the combo box selection can change without saving
         ' settings or reloading the interface.

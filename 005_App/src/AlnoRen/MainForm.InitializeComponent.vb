@@ -958,6 +958,9 @@ Partial Public Class MainForm
         AddHandler Me.StartButtonOpen.Click, AddressOf Me.RunGuardedCommandA
         AddHandler Me.RichNewsTextBox.LinkClicked, AddressOf Me.OpenClickedLink
         AddHandler Me.ToolStripViewBlocks.Click, AddressOf Me.ShowSymbolDockContent
+        AddHandler Me.ToolStripViewProperty.Click, AddressOf Me.ShowPropertyDockContent
+        AddHandler Me.propertiesToolStripMenuItem.Click, AddressOf Me.ShowPropertyDockContent
+        AddHandler Me.propertiesToolStripMenuItem1.Click, AddressOf Me.ShowPropertyDockContent
         AddHandler Me.ComboBoxLanguage.SelectedIndexChanged, AddressOf Me.ApplyLanguageSelection
         AddHandler Me.ToolStripHelpActivate.Click, AddressOf Me.ShowRegisterDialog
         AddHandler Me.ToolStripHelpAbout.Click, AddressOf Me.ShowAboutBox

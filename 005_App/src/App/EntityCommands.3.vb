@@ -614,7 +614,7 @@ ENDSECIM:
 
                         If GeometryHelpers.PropertyForm IsNot Nothing Then
                             If GeometryHelpers.PropertyForm.Visible = True Then
-                                If tt < GeometryHelpers.PropertyForm.PropertyGridObjeArray.Count - 2 Then
+                                If tt < GeometryHelpers.PropertyForm.PropertyGridObjeArray.Count Then
                                     GeometryHelpers.PropertyForm.PropertyGridObjeArray(tt) = selectedEnt
                                     tt += 1
                                 End If
