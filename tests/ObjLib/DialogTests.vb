@@ -355,6 +355,22 @@ Public Class DialogTests
               End Sub)
     End Sub
 
+    ''' <summary>Insert > Design Center docks the design center; a block double-clicked in its tree opens the insert dialog with it.</summary>
+    <Fact> Public Sub DesignCenter_InsertButton_DoubleClickedBlockOpensTheInsertDialogWithIt()
+        MakeBlock("B6", 0, 0, A.Lines(0, 0, 1, 0))
+        A.Run(Sub() Tool("ToolStripButtonDesignCenter").PerformClick())
+        A.Run(Sub()
+                  Dim dc As FormDesignCenter = GeometryHelpers.FormDesignCenter
+                  Assert.True(dc.Visible)
+                  Dim node As TreeNode = C(Of TreeView)(dc, "TreeContent").Nodes("Blocks").Nodes("B6")
+                  GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(node.TreeView, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 2, 0, 0)})
+                  Dim f As BlockInsertForm = Open(Of BlockInsertForm)()
+                  Assert.Equal("B6", C(Of ComboBox)(f, "ComboBlocks").SelectedItem)
+                  f.Close()
+                  dc.Close()
+              End Sub)
+    End Sub
+
     <Fact> Public Sub FilletTab_RadiusTyped_UsedByTheFillet()
         Dim old = GeometryHelpers.FilletRadius
         Try

@@ -114,6 +114,10 @@ Partial Module CadCommandHelper
                 RibbonSetup.MainForm.DrawingMode = 2035 : RibbonSetup.MainForm.DrawingMode_alt = 0 : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString186) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString139 : CommandCounter = 0 : RibbonSetup.MainForm.Flag_Polyline = 0 : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {}
             Case StringTable.GetString187
                 ObjLib.GeometryHelpers.ShowAttributeForm() : Return 1
+            Case StringTable.DesignCenterWord
+                ' The design center is docked at the left, built anew as the blocks palette is (MainForm.ShowSymbolDockContent).
+                If ObjLib.GeometryHelpers.FormDesignCenter IsNot Nothing Then ObjLib.GeometryHelpers.FormDesignCenter.Close() : ObjLib.GeometryHelpers.FormDesignCenter = Nothing
+                ObjLib.GeometryHelpers.ShowDesignCenter() : ObjLib.GeometryHelpers.FormDesignCenter.Show(My.Forms.MainWindow.dockPanel, WeifenLuo.WinFormsUI.Docking.DockState.DockLeft) : Return 1
             Case StringTable.GetString188, StringTable.GetString189, StringTable.GetString190
                 ' After the modal insert form closes, the active control's GL context is made
                 ' current again and the control takes focus, so later GL calls and key input go to

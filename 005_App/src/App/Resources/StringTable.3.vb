@@ -75,6 +75,7 @@ Namespace App.Resources
         Public Shared ReadOnly Property DefaultTextFunction As String = ""
         Public Shared ReadOnly Property DefaultTextStyleName As String = "Standard"
         Public Shared ReadOnly Property DefaultValue As String = ""
+        Public Shared ReadOnly Property DesignCenterWord As String = "ADCENTER"
         Public Shared ReadOnly Property DimensionCommandKey As String = "DIMLINEAR"
         Public Shared ReadOnly Property DimensionLayerName As String = "0"
         Public Shared ReadOnly Property DirectCommandTag As String = "UNITS"
