@@ -70,9 +70,11 @@ Public Class ViewTests
         Assert.True(Scale() > s0)
         Dim q As Point = A.Pixel(10, 10)
         Assert.InRange(q.X, p.X - 1, p.X + 1) : Assert.InRange(q.Y, p.Y - 1, p.Y + 1)
-        ' The navigator's Zoom Window, then a window dragged from (0,0) to (40,20): it fills the view.
+        ' The navigator's Zoom Window (its buttons, created disabled, are enabled with the drawing), then a window dragged
+        ' from (0,0) to (40,20): it fills the view.
         A.Run(Sub()
                   Dim nav As Form = Application.OpenForms.OfType(Of AlnoRen.NavigateForm)().First()
+                  Assert.Equal({True, True, True, True}, nav.Controls.OfType(Of ToolStrip)().Single().Items.OfType(Of ToolStripButton)().Select(Function(b) b.Enabled))
                   CType(nav.GetType().GetProperty("ToolStripZoomWin", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(nav), ToolStripButton).PerformClick()
               End Sub)
         Dim s1 As Double = Scale()

@@ -296,15 +296,15 @@ End Namespace
 
 Namespace AlnoRen
     Partial Public Class NavigateForm
-        ''' <summary>The navigator's tool strip and the navigator window itself, as the document code enables them.</summary>
-        Friend ReadOnly Property NavigateToolStrip As ToolStrip
+        ''' <summary>The navigator's buttons (with ViewToolStrip and ViewPanel), created disabled, as the document code enables them.</summary>
+        Friend ReadOnly Property NavigateToolStrip As ToolStripItem
             Get
-                Return ToolStripNavigate
+                Return ToolStripPan
             End Get
         End Property
-        Friend ReadOnly Property NavigatePanel As Control
+        Friend ReadOnly Property NavigatePanel As ToolStripItem
             Get
-                Return Me
+                Return ToolStripZoomWin
             End Get
         End Property
     End Class

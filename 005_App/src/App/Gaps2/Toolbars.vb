@@ -126,14 +126,14 @@ Namespace AlnoRen
                 Return ToolStripZoomWin
             End Get
         End Property
-        Friend ReadOnly Property ViewToolStrip As ToolStrip
+        Friend ReadOnly Property ViewToolStrip As ToolStripItem
             Get
-                Return ToolStripNavigate
+                Return ToolStripZoomUndo
             End Get
         End Property
-        Friend ReadOnly Property ViewPanel As Control
+        Friend ReadOnly Property ViewPanel As ToolStripItem
             Get
-                Return Me
+                Return ToolStripZoomExt
             End Get
         End Property
         Friend ReadOnly Property ToolStrip1 As ToolStrip
