@@ -220,5 +220,21 @@ Public Class FormTests
         Assert.True(palette.Width > 0)
         Assert.False(palette.IntersectsWith(drawings), "the drawings " & drawings.ToString() & " cover the palette " & palette.ToString())
     End Sub
+
+    ''' <summary>The Start tab of the drawing tabs shows the start page over the drawings' area; its Start Drawing button
+    ''' opens a new drawing, which hides the page again.</summary>
+    <Fact> Public Sub StartTab_ShowsTheStartPage_StartDrawingOpensADrawing()
+        Dim n As Integer
+        A.Run(Sub()
+                  n = A.Main.MdiChildren.Length
+                  Dim tabs As TabControl = A.Main.TabDrawingForms
+                  tabs.SelectedIndex = 0
+                  Dim page As Panel = CType(A.Main.GetType().GetProperty("PanelStarting", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), Panel)
+                  Assert.Same(page, A.Main.GetChildAtPoint(New Point(page.Left + page.Width \ 2, page.Top + page.Height \ 2)))
+                  page.Controls("StartButtonStarDrawing").GetType().GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(page.Controls("StartButtonStarDrawing"), {EventArgs.Empty})
+                  Assert.Equal(n + 1, A.Main.MdiChildren.Length)
+                  Assert.False(page.Visible)
+              End Sub)
+    End Sub
 End Class
 End Namespace

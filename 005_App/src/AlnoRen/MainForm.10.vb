@@ -364,6 +364,8 @@ Partial Class MainForm
             MdiChild.Parent.Bounds = RectangleToClient(dockPanel.RectangleToScreen(dockPanel.DocumentWindowBounds))
             MdiChild.Parent.BringToFront()
         Next
+        ' The start page lies over the documents' area, in front of it while shown.
+        GetStartingPanel().BringToFront()
         If Not RibbonSetup.MainForm Is Nothing Then
             Dim EPGS As Integer = RibbonSetup.MainForm.epsg_code
         End If
