@@ -136,24 +136,25 @@ Namespace AlnoRen
                 Return ToolStripZoomExt
             End Get
         End Property
-        Friend ReadOnly Property ToolStrip1 As ToolStrip
+        ''' <summary>The buttons again, as the main window disables them while no drawing is open (MainForm.checkStatusButtons).</summary>
+        Friend ReadOnly Property ToolStrip1 As ToolStripItem
             Get
-                Return ToolStripNavigate
+                Return ToolStripPan
             End Get
         End Property
-        Friend ReadOnly Property ToolStrip2 As ToolStrip
+        Friend ReadOnly Property ToolStrip2 As ToolStripItem
             Get
-                Return ToolStripNavigate
+                Return ToolStripZoomUndo
             End Get
         End Property
-        Friend ReadOnly Property ToolStrip6 As Control
+        Friend ReadOnly Property ToolStrip6 As ToolStripItem
             Get
-                Return Me
+                Return ToolStripZoomWin
             End Get
         End Property
-        Friend ReadOnly Property ToolStrip9 As Control
+        Friend ReadOnly Property ToolStrip9 As ToolStripItem
             Get
-                Return Me
+                Return ToolStripZoomExt
             End Get
         End Property
     End Class
