@@ -17,7 +17,7 @@ Public Class CustomPanel
 
     Public Sub New()
         Height = 97
-        Tag = "0;;1;0" ' not shown until initialSize sets it up (the Map and Forms panels never are)
+        Tag = "0;;1;0" ' not shown until initialSize sets it up (the Map panel never is)
         Baslik.Dock = DockStyle.Bottom
         Baslik.Height = 16
         Baslik.TextAlign = ContentAlignment.MiddleCenter
