@@ -132,7 +132,7 @@ Public Class ViewportTests
     End Sub
 
     ''' <summary>Document tabs: with three drawings open, Close All But This on the selected tab leaves only that one;
-    ''' Close on it closes it.</summary>
+    ''' Close on it closes it. A drawing opened then enables the navigator's buttons again.</summary>
     <Fact> Public Sub DocumentTabs_CloseOthers_Close()
         A.NewDrawing() : Dim keep = A.NewDrawing()
         Dim dtabs As TabControl = CType(Member(A.Main, "TabDrawingForms"), TabControl)
@@ -151,6 +151,7 @@ Public Class ViewportTests
               End Sub)
         Assert.True(keep.IsDisposed)
         A.NewDrawing()
+        A.Run(Sub() Assert.True(Application.OpenForms.OfType(Of AlnoRen.NavigateForm)().Single().Controls.OfType(Of ToolStrip)().Single().Items.OfType(Of ToolStripButton)().All(Function(b) b.Enabled)))
     End Sub
 
     ''' <summary>Block editor: BLOCKS, the block picked and Edit opens the editor tab; a LINE drawn goes into the block;
