@@ -360,8 +360,12 @@ Partial Class MainForm
             Dim negafform As Form1 = MdiChild
             MdiChild.Width = Me.dockPanel.DocumentWindowBounds.Width - 5
             MdiChild.Height = Me.dockPanel.DocumentWindowBounds.Height - 5
+            MdiChild.Parent.Dock = DockStyle.None
+            MdiChild.Parent.Bounds = RectangleToClient(dockPanel.RectangleToScreen(dockPanel.DocumentWindowBounds))
             MdiChild.Parent.BringToFront()
         Next
+        ' The start page lies over the documents' area, in front of it while shown.
+        GetStartingPanel().BringToFront()
         If Not RibbonSetup.MainForm Is Nothing Then
             Dim EPGS As Integer = RibbonSetup.MainForm.epsg_code
         End If
