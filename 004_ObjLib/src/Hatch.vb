@@ -120,7 +120,8 @@ Public Class Hatch
 
     ''' <summary>
     ''' Region points are relative to Origin, hence the translate. The compiled list is used unless
-    ''' there is no ID or OzelRenk is set, in which case the fill is redrawn directly.
+    ''' there is no ID, OzelRenk is set or ColorDrawing is on (a pick or a highlight chooses the
+    ''' colour), in which case the fill is redrawn directly.
     ''' </summary>
     Public Overrides Sub Draw()
         Gl.glDisable(Gl.GL_CULL_FACE)
@@ -129,7 +130,7 @@ Public Class Hatch
 
 
         Gl.glTranslated(Origin.X, Origin.Y, Origin.Z)
-        If ID <> 0 And OzelRenk = 0 Then
+        If ID <> 0 And OzelRenk = 0 And ColorDrawing = False Then
             Gl.glCallList(ID)
         Else
             drawalt()

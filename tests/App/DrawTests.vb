@@ -194,6 +194,8 @@ Public Class DrawTests
         Assert.Contains("90" & ChrW(176), d.TextObj.textStr)
         A.Run(Sub() Assert.All(d.TextObj.textStr, Sub(ch) Assert.True(d.TextObj.TextStyle.AlnoRenFont.Fontlar.Contains("_" & Asc(ch)), ch)))
     End Sub
+    ''' <summary>HATCH inside a rectangle, then a click on the hatch (on a pattern line through the pick point): its
+    ''' edit opens filled with its pattern, angle and scale, and a scale typed there with Enter changes the hatch.</summary>
     <Fact> Public Sub Hatch_PickInsideClosedPolyline_EnterTyped()
         A.Word("RECTANGLE") : A.Click(0, 0) : A.Click(4, 3)
         A.Word("HATCH") : A.Click(2, 1) : A.Typed("")
@@ -203,6 +205,16 @@ Public Class DrawTests
         A.Run(Sub() Assert.Contains(h, CType(AppFixture.CallApp("App.EntityCommands", "Entities"), List(Of Entity))))
         Assert.Equal(0, h.BOundingBox.X, 6) : Assert.Equal(0, h.BOundingBox.Y, 6)
         Assert.Equal(4, h.BOundingBox.Width, 6) : Assert.Equal(3, h.BOundingBox.Height, 6)
+        A.Esc() : A.Click(2, 1)
+        A.Run(Sub()
+                  Dim tabs = DirectCast(A.Main.GetType().GetProperty("Vs2010TabControl1", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(A.Main), TabControl)
+                  Assert.Equal("TabHatch", tabs.SelectedTab.Name)
+                  Dim f = GeometryHelpers.hatcform
+                  Assert.Equal({h._PatternName, h.HatchAngle.ToString(), h.HatchScale.ToString()}, {f.ControlHatchPattern().Text, f.ControlFHattchAngle().Text, f.ControlHatcScale().Text})
+                  f.ControlHatcScale().Text = "2"
+                  GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.ControlHatcScale().ComboBox, {New KeyEventArgs(Keys.Enter)})
+              End Sub)
+        Assert.Equal(2, h.HatchScale, 6)
     End Sub
     ''' <summary>HATCHEDIT typed with no hatch picked opens the hatch tab, empty, and leaves the command box clear.</summary>
     <Fact> Public Sub HatchEdit_NoHatchPicked_OpensTheHatchTab()
