@@ -31,6 +31,8 @@ Public Class StartTests
     ''' GL view (CanvasDrawing.DrawOverlay: the saved background, then the command's preview and the crosshair).</summary>
     <Fact> Public Sub Line_MouseMove_DrawsTheRubberBand()
         Dim d As AlnoRen.Form1 = A.NewDrawing()
+        ' Drawings that other tests opened cascade the new one partly past the documents' area: it is put at its top left.
+        A.Run(Sub() d.Location = Point.Empty)
         A.Word("LINE") : A.Click(0, 0)
         Dim p As Point = A.Pixel(0, 0), m As New Point(p.X + 60, p.Y - 20)
         Dim before As Byte() = ViewPixels(d, m)
