@@ -193,7 +193,8 @@ Public Class ViewTests
     End Sub
 
     ''' <summary>A right click with no command offers to repeat the last one (LINE runs again); the history window
-    ''' lists the command and opens on the screen.</summary>
+    ''' lists the command and opens on the screen, from Command line > Command History and from the "..." button at the
+    ''' command line's left (the control on top under the button's middle gets the click).</summary>
     <Fact> Public Sub CommandLine_RepeatLast_History()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("1,1") : A.Enter()
         Assert.Equal(0, A.Doc.DrawingMode)
@@ -201,16 +202,25 @@ Public Class ViewTests
         Assert.Equal(1, A.Doc.DrawingMode)
         A.Typed("2,2") : A.Typed("3,2") : A.Enter()
         Assert.Equal(2, A.Ents().OfType(Of Line)().Count())
-        Dim txt As String = Nothing, onScreen As Boolean
-        A.Run(Sub()
-                  Item("CommandHistoryToolStripMenuItem").PerformClick()
-                  Dim f As Form = Application.OpenForms.Cast(Of Form)().Single(Function(x) x.Text = "Command History")
-                  txt = f.Controls.OfType(Of TextBox)().Single().Text
-                  onScreen = Screen.PrimaryScreen.Bounds.Contains(f.Bounds)
-                  f.Close()
-              End Sub)
-        Assert.Contains("LINE", txt, StringComparison.OrdinalIgnoreCase)
-        Assert.True(onScreen)
+        For Each fromButton As Boolean In {False, True}
+            Dim txt As String = Nothing, onScreen As Boolean
+            A.Run(Sub()
+                      If fromButton Then
+                          Dim b = CType(A.Main.GetType().GetProperty("Button1", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(A.Main), Button)
+                          Dim pt As Point = b.PointToScreen(New Point(b.Width \ 2, b.Height \ 2)), hit As Control = A.Main
+                          Do While hit.GetChildAtPoint(hit.PointToClient(pt)) IsNot Nothing : hit = hit.GetChildAtPoint(hit.PointToClient(pt)) : Loop
+                          Assert.Same(b, hit) : b.PerformClick()
+                      Else
+                          Item("CommandHistoryToolStripMenuItem").PerformClick()
+                      End If
+                      Dim f As Form = Application.OpenForms.Cast(Of Form)().Single(Function(x) x.Text = "Command History")
+                      txt = f.Controls.OfType(Of TextBox)().Single().Text
+                      onScreen = Screen.PrimaryScreen.Bounds.Contains(f.Bounds)
+                      f.Close()
+                  End Sub)
+            Assert.Contains("LINE", txt, StringComparison.OrdinalIgnoreCase)
+            Assert.True(onScreen)
+        Next
     End Sub
 
     ''' <summary>Closing a changed drawing asks to save; No closes it without saving.</summary>

@@ -732,8 +732,11 @@ Partial Public Class MainForm
         '
         'PanelCommand
         '
-        Me.PanelCommand.Controls.Add(Me.TextBoxKomutGirisi)
-        Me.PanelCommand.Controls.Add(Me.CommandLine)
+        ' The prompt and the input sit in a box beside the "..." button (docked left), so that the button is not under them.
+        Dim commandInputBox As New System.Windows.Forms.Panel() With {.Name = "PanelCommandInput", .Dock = DockStyle.Fill}
+        commandInputBox.Controls.Add(Me.TextBoxKomutGirisi)
+        commandInputBox.Controls.Add(Me.CommandLine)
+        Me.PanelCommand.Controls.Add(commandInputBox)
         Me.PanelCommand.Controls.Add(Me.Button1)
         '
         'TabHelp
@@ -859,6 +862,7 @@ Partial Public Class MainForm
         AddHandler Me.PanToolStripMenuItem.Click, AddressOf Me.OnPanControlClick
         AddHandler Me.ToolCommandButton.Click, AddressOf Me.OnToolCommandClick
         AddHandler Me.CommandHistoryToolStripMenuItem.Click, AddressOf Me.ResetCommandState
+        AddHandler Me.Button1.Click, AddressOf Me.ResetCommandState
         AddHandler Me.ToolDrawCircleCR.Click, AddressOf Me.ApplyFirstTabCommand
         AddHandler Me.ToolDrawCircleCD.Click, AddressOf Me.ApplySecondTabCommand
         AddHandler Me.ToolDrawCircle2P.Click, AddressOf Me.ApplyThirdTabCommand
