@@ -98,15 +98,21 @@ Public Class TextTests
         A.Word("TEXT")
         A.Click(5, 5)
         A.Typed("") : A.Typed("")
+        Dim inView As Boolean
         A.Run(Sub()
+                  ' The mouse comes over the view (its MouseEnter gives it the focus), where the letters are typed.
+                  GetType(Control).GetMethod("OnMouseEnter", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(A.Doc.ActiveGlControl, {EventArgs.Empty})
                   For Each k As Keys In {Keys.H Or Keys.Shift, Keys.I, Keys.Space, Keys.D2, Keys.X, Keys.Back, Keys.Enter}
                       AppFixture.CallApp("App.CanvasEventHandlers", "OnKeyDown", A.Doc.ActiveGlControl, New KeyEventArgs(k))
                   Next
+                  inView = A.Doc.ActiveGlControl.Focused
               End Sub)
         Dim t = Assert.IsType(Of TextObj)(Assert.Single(A.Ents()))
         Assert.Equal("Hi 2", t.textStr)
         Assert.Equal(5, t.Origin.X, 3) : Assert.Equal(5, t.Origin.Y, 3)
-        ' Enter began the next line below it: that line holds only its own letters.
+        ' Enter began the next line below it and left the focus in the view, where that line's letters go too (not into
+        ' the command box); that line holds only its own letters.
+        Assert.True(inView)
         A.Run(Sub()
                   For Each k As Keys In {Keys.O, Keys.K, Keys.Enter}
                       AppFixture.CallApp("App.CanvasEventHandlers", "OnKeyDown", A.Doc.ActiveGlControl, New KeyEventArgs(k))

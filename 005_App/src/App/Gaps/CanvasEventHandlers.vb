@@ -184,7 +184,9 @@ Module CanvasEventHandlers
         If RibbonSetup.MainForm Is Nothing Then Exit Sub
         Dim m As Integer = RibbonSetup.MainForm.DrawingMode, k As Keys = e.KeyCode
         If (m = 2020 Or m = 2022 Or m = 2023 Or m = 2024) AndAlso RibbonSetup.EmptySetting = StringTable.CachedString633() Then
-            If k = Keys.Enter Then My.Forms.MainWindow.TextBoxKomutGirisi_KeyDown(sender, e) : Exit Sub
+            ' The command box's Enter shows the next line's prompt and focuses the box (SetCommandLineText): the view
+            ' keeps the focus, so that the next line's letters come here too.
+            If k = Keys.Enter Then My.Forms.MainWindow.TextBoxKomutGirisi_KeyDown(sender, e) : RibbonSetup.MainForm.ActiveGlControl.Focus() : Exit Sub
             If k = Keys.Back Or k = Keys.Delete Or k = Keys.Space Or (k >= Keys.D0 And k <= Keys.Z) Then
                 CadCommandHelper.SetCommandLineText(StringTable.CachedString661(), k, If(k = Keys.Back Or k = Keys.Delete, "", If(e.Shift, ChrW(k), LCase(ChrW(k)))))
                 e.SuppressKeyPress = True : Exit Sub
