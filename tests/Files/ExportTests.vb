@@ -78,13 +78,20 @@ Namespace Files
             Assert.Equal({10.0, 5, 12, 6}, {pasted.StartPt.X, pasted.StartPt.Y, pasted.EndPt.X, pasted.EndPt.Y})
         End Sub
 
-        ''' <summary>Edit > Paste as Block makes a block of the copied line (origin at the point copied at) and starts its
-        ''' insert: a click places a block insert there, and the line stays.</summary>
+        ''' <summary>Edit > Paste as Block after Copy, Esc (Esc empties the clipboard) and a new pick does nothing; Copy, then
+        ''' Paste as Block makes a block of the copied line (origin at the point copied at) and starts its insert: a click places
+        ''' a block insert there, and the line stays.</summary>
         <Fact> Public Sub PasteAsBlock_ClickInsertsTheNewBlock()
             Dim doc = A.NewDrawing()
             A.Word("LINE") : A.Typed("0,0") : A.Typed("2,1") : A.Enter()
             Dim ln = Assert.IsType(Of Line)(Assert.Single(A.Ents()))
+            Dim blocks As Integer = doc.BlokCollection.Count
             A.SelectEnts(ln)
+            A.Run(Sub() Item("CopyToolStripMenuItem").PerformClick())
+            A.Esc()
+            A.SelectEnts(ln)
+            A.Run(Sub() Item("PasteAsBlockToolStripMenuItem").PerformClick())
+            Assert.Equal(blocks, doc.BlokCollection.Count)
             A.Run(Sub()
                       doc.newMousePt = New Vector(0, 0, 0)
                       Item("CopyToolStripMenuItem").PerformClick()

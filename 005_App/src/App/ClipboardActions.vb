@@ -186,6 +186,7 @@ Module ClipboardActions
     Public Sub PasteSelection()
         If RibbonSetup.MainForm IsNot Nothing Then
             Dim dataObj As System.Windows.Forms.DataObject = Clipboard.GetDataObject()
+            If dataObj Is Nothing Then Exit Sub
 
             If dataObj.GetDataPresent(Resources.StringTable.GetString812()) = True Or dataObj.GetDataPresent(Resources.StringTable.GetString807()) = True Then
 
