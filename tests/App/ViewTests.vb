@@ -68,6 +68,15 @@ Public Class ViewTests
         A.Run(Sub() Assert.Equal("", CType(A.Main.GetType().GetMethod("GetInputTextBox", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(A.Main, Nothing), TextBox).Text))
         ContextMenuClick("zoomPreviousToolStripMenuItem")
         Assert.Equal(before, Scale(), 6)
+        ' The navigator's Zoom Extents fits the drawing; its Undo Zoom (tooltip Zoom Previous) restores the view before it.
+        Dim navButton = Function(name As String) As ToolStripButton
+                            Dim nav As Form = Application.OpenForms.OfType(Of AlnoRen.NavigateForm)().First()
+                            Return CType(nav.GetType().GetProperty(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(nav), ToolStripButton)
+                        End Function
+        A.Run(Sub() navButton("ToolStripZoomExt").PerformClick())
+        Assert.True(InView(5000, 1000)) : Assert.True(InView(0, 0)) : Assert.True(InView(6000, -4000))
+        A.Run(Sub() navButton("ToolStripZoomUndo").PerformClick())
+        Assert.Equal(before, Scale(), 6)
         Dim p As Point = A.Pixel(10, 10), s0 As Double = Scale()
         A.Run(Sub() AppFixture.CallApp("App.CanvasEventHandlers", "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 120)))
         Assert.True(Scale() > s0)

@@ -40,9 +40,7 @@ Public Class NavigateForm
     Private Sub ToolStripZoomUndo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripZoomUndo.Click
         'Activate Undo Zoom
         Try
-            ' If the zoom call throws, GlControlActive keeps its old value, because the exception
-            ' skips the next line.
-            App.ZoomHelper.ZoomToLayer(My.Resources.adresname.m_R)
+            App.ZoomHelper.RestoreZoom()
             App.RibbonSetup.MainForm.GlControlActive = False
             Exit Sub
         Catch ex As Exception
@@ -53,7 +51,9 @@ Public Class NavigateForm
     Private Sub ToolStripZoomExt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripZoomExt.Click
         'Activate Zoom Extends
         Try
-            App.ZoomHelper.RestoreZoom()
+            ' If the zoom call throws, GlControlActive keeps its old value, because the exception
+            ' skips the next line.
+            App.ZoomHelper.ZoomToLayer(My.Resources.adresname.m_R)
             App.RibbonSetup.MainForm.GlControlActive = False
             Exit Sub
         Catch ex As Exception
