@@ -233,6 +233,33 @@ Public Class DialogTests
               End Sub)
     End Sub
 
+    ''' <summary>Pick point: a click in the drawing brings the dialog back with the clicked point and the name typed before.</summary>
+    <Fact> Public Sub BlockDefinition_PickPoint_ClickBringsTheDialogBackWithThePoint()
+        A.SelectEnts(A.Lines(1, 0, 3, 0))
+        Modal(Of BlockDefinition)(Sub() CadStart("BLOCK"), Sub(f)
+                                                                C(Of TextBox)(f, "TextBox1").Text = "BP"
+                                                                C(Of Button)(f, "ButtonPick").PerformClick()
+                                                            End Sub)
+        Dim p As Point = A.Pixel(4, 5)
+        Modal(Of BlockDefinition)(Sub()
+                                      A.Mouse("OnMouseMove", MouseButtons.None, p)
+                                      D.newMousePt = New Vector(4, 5, 0)
+                                      For Each h In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+                                          A.Mouse(h, MouseButtons.Left, p)
+                                      Next
+                                  End Sub,
+                                  Sub(f)
+                                      Assert.Equal("BP", C(Of TextBox)(f, "TextBox1").Text)
+                                      Assert.Equal(4, Double.Parse(C(Of TextBox)(f, "TextX").Text), 6)
+                                      Assert.Equal(5, Double.Parse(C(Of TextBox)(f, "TextY").Text), 6)
+                                      C(Of Button)(f, "ButtonOK").PerformClick()
+                                  End Sub)
+        A.Run(Sub()
+                  Assert.Equal(4, CType(D.BlokCollection("BP"), Block).Origin.X, 6)
+                  Assert.Equal(0, D.DrawingMode)
+              End Sub)
+    End Sub
+
     <Fact> Public Sub Insert_BlockScaleRotationAndTypedPoint()
         MakeBlock("B2", 0, 0, A.Lines(0, 0, 1, 0))
         A.Run(Sub() D.OSNAP = False) ' the block preview, which also copies the dialog's scale, runs only with OSNAP on

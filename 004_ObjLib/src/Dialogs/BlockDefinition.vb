@@ -20,6 +20,8 @@ Public Class BlockDefinition
         TextY.Text = BasePt.Y.ToString
         TextZ.Text = BasePt.Z.ToString
         LabelSelected.Text = DialogDoc.Selected().Count & " object(s) selected"
+        ' Back from Pick point: the base-point mode ends, so the App's mode 200 step gives the Command prompt back.
+        If ActiveDoc1.DrawingMode = 200 Then ActiveDoc1.DrawingMode = 0
     End Sub
 
     ''' <summary>

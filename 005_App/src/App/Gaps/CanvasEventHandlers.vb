@@ -150,7 +150,8 @@ Module CanvasEventHandlers
                 If doc.DrawingMode = 1508 AndAlso RibbonSetup.EmptySetting = StringTable.CachedString430() Then SelectionOps.TrimSelectedEntities()
             Else
                 doc.CadPolyPtEkle(doc.newMousePt)
-                CadCommandHelper.HandleCommand(StringTable.BJ())
+                ' The block's base point (mode 200, BlockDefinition's Pick point) has no step in HandleCommand's chain.
+                If doc.DrawingMode = 200 Then CadCommandHelper.DispatchDrawingCommand() Else CadCommandHelper.HandleCommand(StringTable.BJ())
             End If
         ElseIf e.Button = MouseButtons.Right Then
             If doc.DrawingMode <> 0 Then
