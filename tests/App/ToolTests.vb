@@ -209,7 +209,8 @@ Public Class ToolTests
         A.Run(Sub() Assert.Equal(before, widths()))
     End Sub
 
-    ''' <summary>The layer button opens the layer list; with a line selected, a click on the name Walls moves the line to
+    ''' <summary>The layer button, reached as the entry Layer of the Layers panel's list (on this screen the panel is too narrow
+    ''' for its tools and lists them), opens the layer list; with a line selected, a click on the name Walls moves the line to
     ''' Walls and leaves the current layer as it was.</summary>
     <Fact> Public Sub LayerDropDown_Walls_MovesTheSelection()
         LineOn("Walls", 5, 5, 6, 5)
@@ -217,12 +218,31 @@ Public Class ToolTests
         A.SelectEnts(l)
         A.Run(Sub()
                   Dim m = A.Main
-                  GetType(ToolStripItem).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(m.ToolLayerLayerCombo, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                  Dim p As CustomPanel = m.PanelLayer
+                  p.GetType().GetMethod("OnMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                  Dim strips = CType(GetType(ToolStripManager).GetField("toolstrips", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), IEnumerable)
+                  Dim menu = strips.Cast(Of WeakReference)().Select(Function(w) TryCast(w.Target, ContextMenuStrip)).Last(Function(c) c IsNot Nothing AndAlso c.Visible)
+                  menu.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Layer").PerformClick()
                   Dim list = m.custoncolorform.Controls.OfType(Of CustomPanelControl)().Single()
                   list.GetType().GetMethod("OnMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 80, list.resultDic.IndexOf("Walls") * 18 + 9, 0)})
               End Sub)
         Assert.Same(Layer("Walls"), l._Layer)
         Assert.Same(cur, D.activePage.ActiveLayerIndex)
+    End Sub
+
+    ''' <summary>The line type button opens the line type list; with a line selected, a click on Continuous makes it current
+    ''' and gives it to the line.</summary>
+    <Fact> Public Sub LineTypeDropDown_Continuous_TypesTheSelection()
+        Dim l = LineOn("0", 0, 0, 2, 0)
+        A.SelectEnts(l)
+        A.Run(Sub()
+                  Dim m = A.Main
+                  GetType(ToolStripItem).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(m.ToolStripPropLType, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                  Dim list = m.custoncolorform.Controls.OfType(Of CustomPanelControl)().Single()
+                  list.GetType().GetMethod("OnMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 80, 2 * 18 + 9, 0)})
+              End Sub)
+        Assert.Equal("Continuous", D.activePage.ActiveLineType.Name)
+        Assert.Same(D.activePage.ActiveLineType, l.MyLineType)
     End Sub
 
     ''' <summary>The status bar's Draw Order: Send under Objects puts the selected line before the other in its layer's

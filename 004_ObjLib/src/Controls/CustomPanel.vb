@@ -144,12 +144,14 @@ Public Class CustomPanel
             hedef.Add(giris)
         Next
     End Sub
-    ''' <summary>Clicks the tool as its strip does: its Click, then the strip's ItemClicked, which Mono's PerformClick does not raise.</summary>
+    ''' <summary>Clicks the tool as its strip does: its MouseUp (the layer, colour, line weight and line type tools open their
+    ''' drop-downs on it), its Click, then the strip's ItemClicked, which Mono's PerformClick does not raise.</summary>
     Private Shared Sub AracTikla(ByVal arac As ToolStripItem)
         Dim raised As Boolean = False
         Dim seen As ToolStripItemClickedEventHandler = Sub(s, e) raised = raised OrElse e.ClickedItem Is arac
         Dim strip As ToolStrip = arac.Owner
         If strip IsNot Nothing Then AddHandler strip.ItemClicked, seen
+        GetType(ToolStripItem).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(arac, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
         arac.PerformClick()
         If strip Is Nothing Then Exit Sub
         RemoveHandler strip.ItemClicked, seen
