@@ -137,6 +137,9 @@ Partial Public Class MainForm
         AddHandler handlers.HeaderPanel.MouseEnter, AddressOf handlers.OnResetClicked
         AddHandler handlers.HeaderPanel.MouseLeave, AddressOf handlers.OnDefaultClicked
         AddHandler custoncolorform.Deactivate, AddressOf handlers.OnLineTypeClicked
+        ' Mono raises no Deactivate when the popup, never activated, closes on a chosen row: its closing takes the
+        ' choice, as the colour and line weight popups' closing does.
+        AddHandler custoncolorform.FormClosing, AddressOf handlers.OnLineTypeClicked
 
 
         ' Passing Me as owner keeps the borderless dropdown above the main window. It also shows
