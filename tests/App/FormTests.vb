@@ -204,6 +204,69 @@ Public Class FormTests
         End Try
     End Sub
 
+    ''' <summary>The properties palette built but not shown (as the program builds it at start from a saved layout), Esc
+    ''' (which clears the palette's selection), a line picked, then the selection's context menu > Properties: the palette
+    ''' docks and its grid shows the line.</summary>
+    <Fact> Public Sub PropertiesPalette_SelectionMenu_ShowsThePickedLine()
+        A.Run(Sub() GeometryHelpers.ShowPropertyForm())
+        A.Esc()
+        A.Lines(0, 0, 4, 3)
+        A.Click(2, 1.5)
+        A.Run(Sub() AppFixture.CallApp("App.CanvasEventHandlers", "OnMouseClick", D.ActiveGlControl, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)))
+        Try
+            A.Run(Sub()
+                      Dim it = CType(A.Main.GetType().GetProperty("propertiesToolStripMenuItem", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), ToolStripItem)
+                      Assert.True(it.Owner.Visible)
+                      it.PerformClick()
+                      it.Owner.Hide()
+                      Assert.True(GeometryHelpers.PropertyForm.Visible)
+                      Dim grid As PropertyGrid = CType(GetType(PropForm).GetField("_formPropGrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(GeometryHelpers.PropertyForm), PropertyGrid)
+                      Assert.NotNull(grid.SelectedGridItem)
+                      Dim root As GridItem = grid.SelectedGridItem
+                      While root.Parent IsNot Nothing : root = root.Parent : End While
+                      Dim endX As GridItem = root.GridItems.Cast(Of GridItem)().SelectMany(Function(c) c.GridItems.Cast(Of GridItem)()).Single(Function(g) g.Label = "End X")
+                      Assert.Equal(4.0, CDbl(endX.Value), 9)
+                  End Sub)
+        Finally
+            A.Run(Sub()
+                      GeometryHelpers.PropertyForm.Hide()
+                      GeometryHelpers.PropertyForm = Nothing
+                  End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>The docked properties palette has a caption with a close button: clicked, it closes the palette and the
+    ''' drawings' area widens back; View > Palettes > Properties docks it again.</summary>
+    <Fact> Public Sub PropertiesPalette_CaptionCloseButton_ClosesIt_ViewButtonOpensItAgain()
+        Dim viewButton As ToolStripItem = CType(A.Main.GetType().GetProperty("ToolStripViewProperty", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main), ToolStripItem)
+        Dim drawingsWidth = Function() A.Main.Controls.OfType(Of MdiClient)().Single().ClientSize.Width
+        Dim before, docked, closed As Integer
+        Try
+            A.Run(Sub()
+                      before = drawingsWidth()
+                      viewButton.PerformClick()
+                      Application.DoEvents()
+                      docked = drawingsWidth()
+                      Dim caption As Control = GeometryHelpers.PropertyForm.Pane.Controls.OfType(Of WeifenLuo.WinFormsUI.Docking.DockPaneCaptionBase)().Single()
+                      Assert.True(caption.Height > 0)
+                      CType(caption.Controls("CloseButton"), Button).PerformClick()
+                      Application.DoEvents()
+                      closed = drawingsWidth()
+                      Assert.False(GeometryHelpers.PropertyForm.Visible)
+                      viewButton.PerformClick()
+                      Application.DoEvents()
+                      Assert.True(GeometryHelpers.PropertyForm.Visible)
+                  End Sub)
+            Assert.True(docked < before, "docked " & docked & ", before " & before)
+            Assert.Equal(before, closed)
+        Finally
+            A.Run(Sub()
+                      GeometryHelpers.PropertyForm.Hide()
+                      GeometryHelpers.PropertyForm = Nothing
+                  End Sub)
+        End Try
+    End Sub
+
     ''' <summary>View > Palettes > Blocks docks the blocks palette at the left: the drawings' area lies beside it, not over it.</summary>
     <Fact> Public Sub BlocksPalette_Docked_DrawingsBesideIt()
         Dim palette, drawings As Rectangle

@@ -349,12 +349,17 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ShowPropertyDockContent(sender As Object, e As EventArgs)
         Try
+            ' A palette closed by its caption's close button is disposed: it is built anew.
+            If GeometryHelpers.PropertyForm IsNot Nothing AndAlso GeometryHelpers.PropertyForm.IsDisposed Then GeometryHelpers.PropertyForm = Nothing
             GeometryHelpers.ShowPropertyForm()
             GeometryHelpers.PropertyForm.Show(dockPanel, DockState.DockRight)
             Dim secilen As List(Of IntPtr) = RibbonSetup.MainForm.activePage.SecilenCizgiler
             If secilen.Count = 0 Then
                 RibbonSetup.MainForm.NoSelectionClassUpdate()
             Else
+                ' Esc while the palette was not shown left its saved whole selection (which its type list's first entry
+                ' gives back to the grid) as clearSelection leaves it, one empty slot: cleared as Esc clears it for a shown palette.
+                GeometryHelpers.PropertyForm.selectedObject = Nothing
                 GeometryHelpers.PropertyForm.PropertyGridObjeArray = secilen.Select(Function(h) GCHandle.FromIntPtr(h).Target).ToArray()
                 GeometryHelpers.PropertyForm.selectedObjects = GeometryHelpers.PropertyForm.PropertyGridObjeArray
             End If
