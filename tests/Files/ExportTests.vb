@@ -80,10 +80,10 @@ Namespace Files
 
         ''' <summary>Edit > Paste as Block after Copy, Esc (Esc empties the clipboard) and a new pick does nothing; Copy, then
         ''' Paste as Block makes a block of the copied line (origin at the point copied at) and starts its insert: a click places
-        ''' a block insert there, and the line stays.</summary>
+        ''' a block insert there, and the line stays; after Esc the block no longer follows the mouse.</summary>
         <Fact> Public Sub PasteAsBlock_ClickInsertsTheNewBlock()
             Dim doc = A.NewDrawing()
-            A.Word("LINE") : A.Typed("0,0") : A.Typed("2,1") : A.Enter()
+            A.Word("LINE") : A.Typed("0,0") : A.Typed("8,4") : A.Enter()
             Dim ln = Assert.IsType(Of Line)(Assert.Single(A.Ents()))
             Dim blocks As Integer = doc.BlokCollection.Count
             A.SelectEnts(ln)
@@ -104,8 +104,27 @@ Namespace Files
             Assert.Equal(20.0, ins.Origin.X, 6) : Assert.Equal(10.0, ins.Origin.Y, 6)
             Dim blk As Block = doc.BlokCollection(ins.BlockName)
             Dim inBlock = Assert.IsType(Of Line)(Assert.Single(blk.Objects.Cast(Of IntPtr)().Select(Function(h) Runtime.InteropServices.GCHandle.FromIntPtr(h).Target)))
-            Assert.Equal({0.0, 0, 2, 1}, {inBlock.StartPt.X, inBlock.StartPt.Y, inBlock.EndPt.X, inBlock.EndPt.Y})
+            Assert.Equal({0.0, 0, 8, 4}, {inBlock.StartPt.X, inBlock.StartPt.Y, inBlock.EndPt.X, inBlock.EndPt.Y})
+            ' After Esc the block no longer follows the mouse: where its line would lie beside the cursor, the view
+            ' shows the same as with the cursor far away.
+            A.Run(Sub() doc.Location = Point.Empty)
+            Dim m As Point = A.Pixel(-36, -18), onIt As Point = A.Pixel(-40, -20), away As Point = A.Pixel(-40, 20)
+            A.Run(Sub() A.Mouse("OnMouseMove", MouseButtons.None, onIt))
+            Dim near As Byte() = ViewPixels(doc, m)
+            A.Run(Sub() A.Mouse("OnMouseMove", MouseButtons.None, away))
+            Assert.Equal(near, ViewPixels(doc, m))
         End Sub
+
+        ''' <summary>The 3 x 3 pixels of the GL view on screen around a window point.</summary>
+        Private Function ViewPixels(ByVal d As AlnoRen.Form1, ByVal m As Point) As Byte()
+            Dim px(35) As Byte
+            A.Run(Sub()
+                      d.ActiveGlControl.MakeCurrent()
+                      Tao.OpenGl.Gl.glReadBuffer(Tao.OpenGl.Gl.GL_FRONT)
+                      Tao.OpenGl.Gl.glReadPixels(m.X - 1, d.ActiveGlControl.Height - m.Y - 2, 3, 3, Tao.OpenGl.Gl.GL_RGB, Tao.OpenGl.Gl.GL_UNSIGNED_BYTE, px)
+                  End Sub)
+            Return px
+        End Function
 
         ''' <summary>The quick access toolbar's New button opens a second, empty drawing window that becomes the active one.</summary>
         <Fact> Public Sub NewButton_OpensAnotherDrawingAndMakesItActive()

@@ -5,7 +5,8 @@ Imports ObjLib
 Namespace App
 Partial Module CanvasDrawing
     ''' <summary>The cursor of the overlay frame: the running command's preview from its picks to the cursor
-    ''' (w = the index of the last pick), the block being inserted, then the crosshair.</summary>
+    ''' (w = the index of the last pick), the block being inserted (mode 9 only: the last block stays in
+    ''' BlockInsertTool after the insert ends), then the crosshair.</summary>
     Public Sub DrawCursor(xhair As Point, outpt As Vector)
         Dim w As Integer = RibbonSetup.MainForm.CadPolylinePoints.Count - 1
         Select Case RibbonSetup.MainForm.DrawingMode
@@ -20,7 +21,7 @@ Partial Module CanvasDrawing
             Case 133 : RubberBandPreview.DrawEllipsePreview(w, outpt)
             Case 140 : RubberBandPreview.DrawImagePreview(w, outpt)
         End Select
-        DrawSnapPreview(xhair, outpt)
+        If RibbonSetup.MainForm.DrawingMode = 9 Then DrawSnapPreview(xhair, outpt)
         DrawPointPrompt(xhair, outpt)
     End Sub
 End Module
