@@ -207,6 +207,18 @@ Public Class AppFixture
         Return r
     End Function
 
+    ''' <summary>The (2 half + 1) square of the active drawing's GL view on screen around a window point (rows padded to 4 bytes).</summary>
+    Public Function ViewPixels(ByVal m As Point, Optional ByVal half As Integer = 1) As Byte()
+        Dim n As Integer = 2 * half + 1
+        Dim px(((n * 3 + 3) \ 4) * 4 * n - 1) As Byte
+        Run(Sub()
+                Doc.ActiveGlControl.MakeCurrent()
+                Tao.OpenGl.Gl.glReadBuffer(Tao.OpenGl.Gl.GL_FRONT)
+                Tao.OpenGl.Gl.glReadPixels(m.X - half, Doc.ActiveGlControl.Height - m.Y - half - 1, n, n, Tao.OpenGl.Gl.GL_RGB, Tao.OpenGl.Gl.GL_UNSIGNED_BYTE, px)
+            End Sub)
+        Return px
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
     End Sub
 End Class

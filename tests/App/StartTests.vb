@@ -35,20 +35,11 @@ Public Class StartTests
         A.Run(Sub() d.Location = Point.Empty)
         A.Word("LINE") : A.Click(0, 0)
         Dim p As Point = A.Pixel(0, 0), m As New Point(p.X + 60, p.Y - 20)
-        Dim before As Byte() = ViewPixels(d, m)
+        Dim before As Byte() = A.ViewPixels(m)
         A.Run(Sub() AppFixture.CallApp("App.CanvasEventHandlers", "OnMouseMove", d.ActiveGlControl, New MouseEventArgs(MouseButtons.None, 0, p.X + 120, p.Y - 40, 0)))
-        Dim after As Byte() = ViewPixels(d, m)
+        Dim after As Byte() = A.ViewPixels(m)
         A.Esc()
         Assert.NotEqual(before, after)
     End Sub
 
-    ''' <summary>The 3 x 3 pixels of the GL view on screen around a window point.</summary>
-    Private Function ViewPixels(ByVal d As AlnoRen.Form1, ByVal m As Point) As Byte()
-        Dim px(35) As Byte
-        A.Run(Sub()
-                  Tao.OpenGl.Gl.glReadBuffer(Tao.OpenGl.Gl.GL_FRONT)
-                  Tao.OpenGl.Gl.glReadPixels(m.X - 1, d.ActiveGlControl.Height - m.Y - 2, 3, 3, Tao.OpenGl.Gl.GL_RGB, Tao.OpenGl.Gl.GL_UNSIGNED_BYTE, px)
-              End Sub)
-        Return px
-    End Function
 End Class

@@ -110,21 +110,10 @@ Namespace Files
             A.Run(Sub() doc.Location = Point.Empty)
             Dim m As Point = A.Pixel(-36, -18), onIt As Point = A.Pixel(-40, -20), away As Point = A.Pixel(-40, 20)
             A.Run(Sub() A.Mouse("OnMouseMove", MouseButtons.None, onIt))
-            Dim near As Byte() = ViewPixels(doc, m)
+            Dim near As Byte() = A.ViewPixels(m)
             A.Run(Sub() A.Mouse("OnMouseMove", MouseButtons.None, away))
-            Assert.Equal(near, ViewPixels(doc, m))
+            Assert.Equal(near, A.ViewPixels(m))
         End Sub
-
-        ''' <summary>The 3 x 3 pixels of the GL view on screen around a window point.</summary>
-        Private Function ViewPixels(ByVal d As AlnoRen.Form1, ByVal m As Point) As Byte()
-            Dim px(35) As Byte
-            A.Run(Sub()
-                      d.ActiveGlControl.MakeCurrent()
-                      Tao.OpenGl.Gl.glReadBuffer(Tao.OpenGl.Gl.GL_FRONT)
-                      Tao.OpenGl.Gl.glReadPixels(m.X - 1, d.ActiveGlControl.Height - m.Y - 2, 3, 3, Tao.OpenGl.Gl.GL_RGB, Tao.OpenGl.Gl.GL_UNSIGNED_BYTE, px)
-                  End Sub)
-            Return px
-        End Function
 
         ''' <summary>The quick access toolbar's New button opens a second, empty drawing window that becomes the active one.</summary>
         <Fact> Public Sub NewButton_OpensAnotherDrawingAndMakesItActive()

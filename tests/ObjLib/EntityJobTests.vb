@@ -142,22 +142,12 @@ Public Class EntityJobTests
 
     ''' <summary>POINT at a typed position; with the drawing's default point style its mark shows in the view.</summary>
     <Fact> Public Sub Point_TypedPosition()
-        Dim before As Byte() = ViewPixels(A.Pixel(3, 4))
+        Dim before As Byte() = A.ViewPixels(A.Pixel(3, 4), 7)
         A.Word("POINT") : A.Typed("3,4") : A.Esc()
         Dim p = Assert.IsType(Of PointEnt)(Assert.Single(A.Ents()))
         Assert.Equal(3, p._x, 6) : Assert.Equal(4, p._y, 6)
-        Assert.NotEqual(before, ViewPixels(A.Pixel(3, 4)))
+        Assert.NotEqual(before, A.ViewPixels(A.Pixel(3, 4), 7))
     End Sub
-    ''' <summary>The 15 x 15 pixels of the GL view on screen around a window point.</summary>
-    Private Function ViewPixels(ByVal m As Point) As Byte()
-        Dim px(15 * 48 - 1) As Byte ' rows padded to 4 bytes
-        A.Run(Sub()
-                  D.ActiveGlControl.MakeCurrent()
-                  Tao.OpenGl.Gl.glReadBuffer(Tao.OpenGl.Gl.GL_FRONT)
-                  Tao.OpenGl.Gl.glReadPixels(m.X - 7, D.ActiveGlControl.Height - m.Y - 8, 15, 15, Tao.OpenGl.Gl.GL_RGB, Tao.OpenGl.Gl.GL_UNSIGNED_BYTE, px)
-              End Sub)
-        Return px
-    End Function
 
     ''' <summary>TEXT: position, height and rotation typed; the characters (typed into the draft text) are committed by
     ''' Enter on an empty command line. ROTATE by 90 degrees about the insertion point turns the text's box.</summary>

@@ -360,8 +360,8 @@ Partial Public Class MainForm
             If secilen.Count = 0 Then
                 RibbonSetup.MainForm.NoSelectionClassUpdate()
             Else
-                ' Esc while the palette was not shown left its saved whole selection (which its type list's first entry
-                ' gives back to the grid) as clearSelection leaves it, one empty slot: cleared as Esc clears it for a shown palette.
+                ' The palette's saved whole selection (which its type list's first entry gives back to the grid) is
+                ' cleared, as Esc clears it for a shown palette, so that the grid keeps the objects given here.
                 GeometryHelpers.PropertyForm.selectedObject = Nothing
                 GeometryHelpers.PropertyForm.PropertyGridObjeArray = secilen.Select(Function(h) GCHandle.FromIntPtr(h).Target).ToArray()
                 GeometryHelpers.PropertyForm.selectedObjects = GeometryHelpers.PropertyForm.PropertyGridObjeArray
