@@ -2776,6 +2776,7 @@ Public Class Class1
             solidobj.pt(i1)(1) -= centerx.Y
             solidobj.pt(i1)(2) -= centerx.Z
         Next i1
+        solidobj.Center = centerx
         ' The matrix is identity with Center in slots 12 to 14, the translation slots of OpenGL's
         ' column-major 4 × 4 layout.
         With solidobj

@@ -123,9 +123,9 @@ Public Enum ViewPortName
     UNDEFINED = 0
     Top = 1 : ust = 1 : Topview = 1 : PlanView = 1 : PLAN = 1 : PLAN_VIEW = 1 : ACTIVE_WCS_TOP_VIEW = 1
     Front = 2 : ACTIVE_WCS_FRONT_VIEW = 2 : Back = 3 : ACTIVE_WCS_BACK_VIEW = 3
-    Left = 4 : Right = 5 : Isometric = 6 : Perspective = 7 : ObjectUCS = 8 : Base = 9 : ObjectFront = 10
+    Left = 4 : Right = 5 : Isometric = 6 : Perspective = 7 : ObjectUCS = 7 : Base = 9 : ObjectFront = 10
     PlanLeft = 11 : PlanRight = 12 : PlanTop = 13 : PlanBottom = 14 : ACTIVE_WCS_BOTTOM_VIEW = 14
-    SE = 15 : NW = 16 : NE = 17 : SW = 18 : SEiso = 19 : Aksonometrik = 20
+    SE = 15 : NW = 16 : NE = 17 : SW = 18 : SEiso = 19 : Aksonometrik = 7
     OTHER_3D = 21 : OTHER_POINT_OF_VIEW = 22 : UserView = 23
 End Enum
 

@@ -167,16 +167,15 @@ Module CanvasEventHandlers
         End If
     End Sub
 
-    ''' <summary>Zooms in (wheel forward) or out by a quarter about the point under the cursor.</summary>
+    ''' <summary>The wheel zooms about the point under the cursor (CanvasDrawing.HandleMouseWheelZoom); the view is then drawn anew.</summary>
     Public Sub OnMouseWheel(ByVal e As MouseEventArgs)
         Dim doc As AlnoRen.Form1 = RibbonSetup.MainForm
         If doc Is Nothing OrElse Not doc.glInitialized OrElse e.Delta = 0 Then Exit Sub
-        Dim vp As ViewPortStructure = doc.activePage.activeViewPort
-        Dim c As Vector = CanvasDrawing.PickWorldPoint(e.X, e.Y, vp)
-        Dim a As Vector = CanvasDrawing.PickWorldPoint(0, 0, vp)
-        Dim b As Vector = CanvasDrawing.PickWorldPoint(doc.ActiveGlControl.Width, doc.ActiveGlControl.Height, vp)
-        Dim f As Double = If(e.Delta > 0, 0.8, 1.25)
-        ZoomHelper.ZoomToExtents(c + (a - c) * f, c + (b - c) * f)
+        CanvasDrawing.HandleMouseWheelZoom(e)
+        SceneRenderer.ApplyViewport(doc.activePage.activeViewPort)
+        doc.CizimListUpdate(0)
+        doc.glControlPaint()
+        doc.savebackgroundimage()
     End Sub
 
     ''' <summary>While a text waits for its letters (modes 2020 to 2024), letter, digit, space, Backspace and Delete keys
