@@ -57,7 +57,7 @@ Public Class ViewTests
 
     ''' <summary>ZOOMEXTENTS typed brings far lines into view, the whole drawing (higher than the view's shape) fitting it,
     ''' and leaves the command line empty; the context menu's Zoom Previous restores the view before it;
-    ''' the wheel forward zooms in about the cursor (the point under it stays); a zoom window (the navigator's, the context
+    ''' the wheel back zooms in and forward out, about the cursor (the point under it stays); a zoom window (the navigator's, the context
     ''' menu's) fills the view.</summary>
     <Fact> Public Sub Zoom_Extents_Previous_Wheel()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("5000,1000") : A.Typed("6000,-4000") : A.Enter()
@@ -77,11 +77,13 @@ Public Class ViewTests
         Assert.True(InView(5000, 1000)) : Assert.True(InView(0, 0)) : Assert.True(InView(6000, -4000))
         A.Run(Sub() navButton("ToolStripZoomUndo").PerformClick())
         Assert.Equal(before, Scale(), 6)
-        Dim p As Point = A.Pixel(10, 10), s0 As Double = Scale()
-        A.Run(Sub() AppFixture.CallApp("App.CanvasEventHandlers", "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 120)))
-        Assert.True(Scale() > s0)
-        Dim q As Point = A.Pixel(10, 10)
-        Assert.InRange(q.X, p.X - 1, p.X + 1) : Assert.InRange(q.Y, p.Y - 1, p.Y + 1)
+        For Each delta As Integer In {120, -120}
+            Dim p As Point = A.Pixel(10, 10), s0 As Double = Scale()
+            A.Run(Sub() AppFixture.CallApp("App.CanvasEventHandlers", "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, delta)))
+            Assert.True(If(delta < 0, Scale() > s0, Scale() < s0))
+            Dim q As Point = A.Pixel(10, 10)
+            Assert.InRange(q.X, p.X - 1, p.X + 1) : Assert.InRange(q.Y, p.Y - 1, p.Y + 1)
+        Next
         ' The navigator's Zoom Window (its buttons, created disabled, are enabled with the drawing), then a window dragged
         ' from (0,0) to (40,20): it fills the view.
         A.Run(Sub()

@@ -313,8 +313,8 @@ Namespace App
             ''ayni cursor pozisyonu konumlandir
             Dim Comp1 As Vector = PickWorldPoint(e.X, e.Y, ActiveDrawing.activePage.activeViewPort)
             ' aynı ekran pozisyonuna kadar paning yapma
-            ActiveDrawing.activePage.activeViewPort.PanPt.X = ActiveDrawing.activePage.activeViewPort.PanPt.X + (MinDeltaCoord.X - Comp1.X)
-            ActiveDrawing.activePage.activeViewPort.PanPt.Y = ActiveDrawing.activePage.activeViewPort.PanPt.Y + (MinDeltaCoord.Y - Comp1.Y)
+            ActiveDrawing.activePage.activeViewPort.PanPt.X = ActiveDrawing.activePage.activeViewPort.PanPt.X - (MinDeltaCoord.X - Comp1.X)
+            ActiveDrawing.activePage.activeViewPort.PanPt.Y = ActiveDrawing.activePage.activeViewPort.PanPt.Y - (MinDeltaCoord.Y - Comp1.Y)
         End Sub
 
 
