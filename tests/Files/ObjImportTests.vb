@@ -22,7 +22,10 @@ Namespace Files
             ' Each object stays where the file put it: the roof (its top at 30: the file's Y is up, the drawing's Z) on the box (0 to 20).
             Assert.Equal({10, -10, 30, 0, 0, 0}, {solids(0).DunyaNoktasi(4), solids(1).DunyaNoktasi(0)}.SelectMany(Function(v) {v.X, v.Y, v.Z}).Select(Function(v) Math.Round(v, 3)))
             ' The import shows the perspective view: the coordinates follow the mouse, and the wheel zooms back in and
-            ' forward out, about the point under the cursor.
+            ' forward out, about the point under the cursor (snaps off: they would give the solid's corners or the grid's points).
+            A.Run(Sub()
+                      doc.OSNAP = False : doc.SNAP = False
+                  End Sub)
             Dim at = Function(x As Integer, y As Integer) As Vector
                          A.Run(Sub() A.Mouse("OnMouseMove", MouseButtons.None, New Point(x, y)))
                          Return doc.RawCoord

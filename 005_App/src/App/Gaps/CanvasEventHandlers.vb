@@ -171,6 +171,9 @@ Module CanvasEventHandlers
     Public Sub OnMouseWheel(ByVal e As MouseEventArgs)
         Dim doc As AlnoRen.Form1 = RibbonSetup.MainForm
         If doc Is Nothing OrElse Not doc.glInitialized OrElse e.Delta = 0 Then Exit Sub
+        ' The routine's first picks read the GL matrices: the view's own, not what the last drawing left.
+        doc.ActiveGlControl.MakeCurrent()
+        SceneRenderer.ApplyViewport(doc.activePage.activeViewPort)
         CanvasDrawing.HandleMouseWheelZoom(e)
         SceneRenderer.ApplyViewport(doc.activePage.activeViewPort)
         doc.CizimListUpdate(0)
