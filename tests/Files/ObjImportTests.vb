@@ -29,5 +29,77 @@ Namespace Files
             Assert.Contains(solids, Function(s) s.Selected)
             Assert.Equal(n, A.Errors.Count)
         End Sub
+
+        ''' <summary>
+        ''' Issue 26: with the imported box picked, a drag on the X axis of the gizmo that View > Forms > Move, Rotate and
+        ''' Scale show (cones, rings, dots) moves the box along X, turns it about X and stretches it along X; the release keeps it.
+        ''' </summary>
+        <Fact> Public Sub ObjFile_GizmoDrag_MovesTurnsScalesThePickedSolid()
+            Dim doc As AlnoRen.Form1 = A.NewDrawing()
+            A.Run(Sub() Answer(AddressOf MainItem("ObjFileFormatToolStripMenuItem").PerformClick, Choose(IO.Path.Combine(DataFolder, "house.obj"))))
+            Dim middle As Point
+            A.Run(Sub()
+                      middle = New Point(doc.ActiveGlControl.Width \ 2, doc.ActiveGlControl.Height \ 2)
+                      A.Mouse("OnMouseMove", MouseButtons.None, middle)
+                      A.Mouse("OnMouseDown", MouseButtons.Left, middle)
+                      A.Mouse("OnMouseUp", MouseButtons.Left, middle)
+                      A.Mouse("OnMouseClick", MouseButtons.Left, middle)
+                  End Sub)
+            Dim box As Solid3d = Ents(doc).OfType(Of Solid3d)().Single(Function(s) s.Selected)
+            Dim m0 As Single() = CType(box.matrix.Clone(), Single())
+            ' The X axis of the gizmo shown, pressed three quarters of the way to its tip and dragged 40 pixels to the right.
+            Dim dragX = Function(item As String) As Single()
+                            A.Run(Sub()
+                                      MainItem(item).PerformClick()
+                                      doc.ActiveGlControl.MakeCurrent()
+                                      AppFixture.CallApp("App.SceneRenderer", "ApplyViewport", doc.activePage.activeViewPort)
+                                      Dim t As Vector = doc.PosOk + doc.X_UCS * (150 / CDbl(AppFixture.CallApp("App.ViewRenderer", "ComputeZoomScale")))
+                                      Dim w As Vector = CType(AppFixture.CallApp("App.CanvasDrawing", "ProjectToWindow", t.X, t.Y, t.Z), Vector)
+                                      Dim p As New Point(CInt(w.X), CInt(w.Y)), q As New Point(CInt(w.X) + 40, CInt(w.Y))
+                                      A.Mouse("OnMouseMove", MouseButtons.None, p)
+                                      A.Mouse("OnMouseDown", MouseButtons.Left, p)
+                                      A.Mouse("OnMouseMove", MouseButtons.Left, q)
+                                      A.Mouse("OnMouseUp", MouseButtons.Left, q)
+                                      A.Mouse("OnMouseClick", MouseButtons.Left, q)
+                                  End Sub)
+                            Return CType(box.matrix.Clone(), Single())
+                        End Function
+            Dim moved As Single() = dragX("ToolStripMove3D")
+            Assert.True(moved(12) > m0(12) + 1 AndAlso moved(13) = m0(13) AndAlso moved(14) = m0(14), String.Join(" ", moved))
+            ' The angle and the factors come from the preview drawn during the drag (UcsGizmoRenderer.DrawSelectedSolids).
+            Dim turned As Single() = dragX("ToolStripRotate3D")
+            Assert.True(turned(0) = 1 AndAlso turned(5) < 0.999 AndAlso Math.Abs(turned(6)) > 0.01 AndAlso turned(12) = moved(12), String.Join(" ", turned))
+            Dim scaled As Single() = dragX("ToolStripScale3D")
+            Assert.True(scaled(0) > 1.01 AndAlso scaled(0) < 1.5 AndAlso scaled(5) = turned(5) AndAlso scaled(12) = moved(12), String.Join(" ", scaled))
+            Assert.True(box.Selected)
+        End Sub
+
+        ''' <summary>
+        ''' Issue 26: in the perspective view of an OBJ import, View > Forms > View > Orbit makes a left drag turn the view
+        ''' (redrawn, no selection window, nothing picked); after Esc a drag no longer turns it.
+        ''' </summary>
+        <Fact> Public Sub ObjFile_Orbit_LeftDragTurnsTheView()
+            Dim doc As AlnoRen.Form1 = A.NewDrawing()
+            A.Run(Sub() Answer(AddressOf MainItem("ObjFileFormatToolStripMenuItem").PerformClick, Choose(IO.Path.Combine(DataFolder, "house.obj"))))
+            Dim middle As Point
+            A.Run(Sub() middle = New Point(doc.ActiveGlControl.Width \ 2, doc.ActiveGlControl.Height \ 2))
+            Dim drag = Sub() A.Run(Sub()
+                                       A.Mouse("OnMouseMove", MouseButtons.None, middle)
+                                       A.Mouse("OnMouseDown", MouseButtons.Left, middle)
+                                       A.Mouse("OnMouseMove", MouseButtons.Left, middle + New Size(60, 30))
+                                       A.Mouse("OnMouseUp", MouseButtons.Left, middle + New Size(60, 30))
+                                       A.Mouse("OnMouseClick", MouseButtons.Left, middle + New Size(60, 30))
+                                   End Sub)
+            Dim seen As Byte() = A.ViewPixels(middle, 60)
+            A.Run(Sub() MainItem("ToolStripMenuItem28").PerformClick())
+            drag()
+            Dim turned As Vector = doc.activePage.activeViewPort.RotationAngle
+            Assert.Equal({7.5, 0, 15}, {turned.X, turned.Y, turned.Z})
+            Assert.NotEqual(seen, A.ViewPixels(middle, 60))
+            Assert.DoesNotContain(Ents(doc), Function(s) s.Selected)
+            A.Esc()
+            drag()
+            Assert.Equal(turned, doc.activePage.activeViewPort.RotationAngle)
+        End Sub
     End Class
 End Namespace

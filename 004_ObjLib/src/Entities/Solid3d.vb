@@ -88,6 +88,11 @@ Public Class Solid3d
         BOundingBox.Y = minY
         BOundingBox.Width = Math.Max(maxX - minX, 0.01)
         BOundingBox.Height = Math.Max(maxY - minY, 0.01)
+        ' BBox1 and BBoxGen: the least corner and the size in the solid's own axes, as ObjeYeni keeps them (the gizmo's
+        ' scale divides by the size).
+        Dim eksen = Function(a As Integer) pt.Where(Function(v, i) i Mod 3 = a)
+        BBox1 = New Vector(eksen(0).Min, eksen(1).Min, eksen(2).Min)
+        BBoxGen = New Vector(eksen(0).Max, eksen(1).Max, eksen(2).Max) - BBox1
     End Sub
     Public Overrides Sub regen()
         KonumYaz()

@@ -185,8 +185,8 @@ Public Enum MaterialTypes
 End Enum
 
 Public Enum secimTip
-    Standard = 0 : STANDART = 0 : Obje = 1 : ObjeSec = 1 : Face = 2 : YuzeyNormal = 2 : hepsi = 3
-    Cizgi_Arc_Poly = 4 : ENDLINEMOVEOBJ = 5 : HORIZONTAL_SECIM_MODE = 6 : VERTICAL_SECIM_MODE = 7 : SOLIDPART_EDITION_MODE = 8 : USER = 9
+    Standard = 0 : STANDART = 0 : Obje = 0 : ObjeSec = 0 : Face = 2 : YuzeyNormal = 2 : hepsi = 0
+    Cizgi_Arc_Poly = 0 : ENDLINEMOVEOBJ = 0 : HORIZONTAL_SECIM_MODE = 6 : VERTICAL_SECIM_MODE = 7 : SOLIDPART_EDITION_MODE = 8 : USER = 0
 End Enum
 
 Public Enum ObjShapeCollisionType

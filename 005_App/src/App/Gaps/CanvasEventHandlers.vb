@@ -74,6 +74,20 @@ Module CanvasEventHandlers
         doc.MousePt = CanvasDrawing.PickWorldPoint(e.X, e.Y, doc.activePage.activeViewPort)
         _dragged = False
         _panMode = doc.pan
+        ' A press on the Move, Rotate or Scale gizmo of picked solids (PickAtPoint: HitIndex 9080 to 9091, four a gizmo:
+        ' X, Y, Z, centre) starts that edit (modes 1500, 1501, 1505) from the press point along the axis (DrawingMode_alt
+        ' 1 to 3, the centre 4); the drag shows it (DrawOverlay) and the release gives its second point.
+        If e.Button = MouseButtons.Left AndAlso doc.DrawingMode = 0 AndAlso doc.secilen3dObjeler.Count > 0 AndAlso Not doc.ORBIT Then
+            EntityCommands.PickAtPoint(e.X, e.Y)
+            If EntityCommands.HitIndex < 9080 Then Exit Sub
+            doc.DrawingMode = {1500, 1501, 1505}(doc.CoordinatTransMode)
+            doc.DrawingMode_alt = (EntityCommands.HitIndex - 9080) Mod 4 + 1
+            EntityCommands.HitIndex = 0
+            doc.CadPolylinePoints = New PolylineVertex(1) {}
+            doc.CadPolylinePoints(1).Location = doc.MousePt
+            RibbonSetup.EmptySetting = StringTable.CachedString556()
+            _dragged = True
+        End If
     End Sub
 
     Public Sub OnMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
@@ -84,6 +98,15 @@ Module CanvasEventHandlers
         Dim p As Vector = CanvasDrawing.PickWorldPoint(e.X, e.Y, doc.activePage.activeViewPort)
         doc.RawCoord = p
         doc.newMousePt = p
+        If doc.ORBIT AndAlso e.Button = MouseButtons.Left Then
+            ' Orbit (View > Forms > View > Orbit; Esc ends it): a left drag turns the view (SceneRenderer's perspective
+            ' turns by RotationAngle), a quarter of a degree a pixel: across about Z, up and down about X.
+            doc.activePage.activeViewPort.RotationAngle += New Vector(e.Y - doc.MouseWinPt.Y, 0, e.X - doc.MouseWinPt.X) / 4
+            doc.MouseWinPt = New Vector(e.X, e.Y, 0)
+            doc.glControlPaint()
+            doc.savebackgroundimage()
+            Exit Sub
+        End If
         If e.Button = MouseButtons.Middle OrElse (doc.pan AndAlso e.Button = MouseButtons.Left) Then
             doc.panMiddle(e)
             Exit Sub
@@ -101,7 +124,8 @@ Module CanvasEventHandlers
         If Not doc.activePage.activeViewPort.KoordinatStyleOFF Then doc.CoordinatStatusGoster(If(doc.activePage.activeViewPort.KoordinatStyle = CoordType.Polar, 0, 1))
         ' Extend previews and extends the entity under the cursor (SnapEngine picks it only for the other single-pick modes).
         If RibbonSetup.EmptySetting = StringTable.CachedString433() Then EntityCommands.PickEntitiesAt(e.X, e.Y, RibbonSetup.GlobalSettings.Selection_PickboxSize, RibbonSetup.GlobalSettings.Selection_PickboxSize, 0, 0, False, Nothing, 0)
-        CanvasDrawing.DrawOverlay(e.Location, doc.newMousePt)
+        ' A gizmo drag's preview (UcsGizmoRenderer.DrawSelectedSolids) turns by the mouse's way from the press point.
+        CanvasDrawing.DrawOverlay(If(_dragged AndAlso e.Button = MouseButtons.Left, New Point(doc.MouseWinPt.X, doc.MouseWinPt.Y), e.Location), doc.newMousePt)
     End Sub
 
     ''' <summary>The end of a press: a window drag selects what the window holds (extend: extends each entity it crosses;
@@ -115,6 +139,11 @@ Module CanvasEventHandlers
             doc.CizimListUpdate(0)
             doc.glControlPaint()
             doc.savebackgroundimage()
+        ElseIf _dragged AndAlso doc.DrawingMode_alt > 0 AndAlso RibbonSetup.EmptySetting = StringTable.CachedString556() Then
+            ' The end of a gizmo drag: the release point finishes the edit, which leaves the axis.
+            doc.CadPolyPtEkle(doc.newMousePt)
+            CadCommandHelper.HandleCommand(StringTable.BJ())
+            doc.DrawingMode_alt = 0
         ElseIf _dragged AndAlso e.Button = MouseButtons.Left Then
             doc.CurMouseWinPt = e.Location
             If doc.ZOOM_OUT Then
@@ -139,7 +168,7 @@ Module CanvasEventHandlers
         Dim doc As AlnoRen.Form1 = DocOf(sender)
         If doc Is Nothing OrElse Not doc.glInitialized Then Exit Sub
         If e.Button = MouseButtons.Left Then
-            If _dragged OrElse doc.pan Then Exit Sub
+            If _dragged OrElse doc.pan OrElse doc.ORBIT Then Exit Sub
             If RibbonSetup.EmptySetting = StringTable.CachedString433() Then
                 If EntityCommands.HitHandles.Count > 0 Then SelectionPicker.PreviewEntityDirection(doc.newMousePt, doc.newMousePt, HitEntity(0), False)
             ElseIf doc.DrawingMode = 0 AndAlso EntityCommands.SelectGripsNear(e.X, e.Y, e.X, e.Y, Control.ModifierKeys = Keys.Control, doc.newMousePt, 0) Then
