@@ -98,6 +98,18 @@ Public Class ViewportTests
         Assert.True(lit)
     End Sub
 
+    ''' <summary>After an OBJ import (File > Import > OBJ File) and a click that picks a solid, Shaded and the mouse over
+    ''' the view: the move's pick pass (select mode, lighting on) returns.</summary>
+    <Fact> Public Sub RenderMode_ShadedAfterObjImport_MouseMoveAnswers()
+        A.NewDrawing()
+        A.Run(Sub() Files.Answer(AddressOf Files.MainItem("ObjFileFormatToolStripMenuItem").PerformClick, Files.Choose(IO.Path.Combine(Files.DataFolder, "house.obj"))))
+        Dim middle As New Point(A.Doc.ActiveGlControl.Width \ 2, A.Doc.ActiveGlControl.Height \ 2)
+        A.Run(Sub() A.Mouse("OnMouseClick", MouseButtons.Left, middle))
+        Assert.NotEmpty(A.Doc.secilen3dObjeler)
+        A.Run(Sub() ViewTool("Shaded").PerformClick())
+        A.Run(Sub() A.Mouse("OnMouseMove", MouseButtons.None, middle + New Size(20, 20)))
+    End Sub
+
     ''' <summary>Sheet tabs: the "+" tab adds a layout page; a double-click and a typed name renames it; the tab's
     ''' Delete entry (answered Yes) removes it.</summary>
     <Fact> Public Sub Sheets_Add_Rename_Delete()
