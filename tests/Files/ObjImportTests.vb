@@ -51,16 +51,23 @@ Namespace Files
             Assert.Equal(n, A.Errors.Count)
         End Sub
 
-        ''' <summary>
-        ''' Issue 26: with the imported box picked, a drag on the X axis of the gizmo that View > Forms > Move, Rotate and
-        ''' Scale show (cones, rings, dots) moves the box along X, turns it about X and stretches it along X; the release keeps it.
-        ''' </summary>
-        <Fact> Public Sub ObjFile_GizmoDrag_MovesTurnsScalesThePickedSolid()
+        ''' <summary>A new drawing with house.obj imported through the File menu's OBJ entry, the snaps off (the saved settings
+        ''' may have them on: they would move the mouse's points to the grid or the solid's corners).</summary>
+        Private Function ImportHouse() As AlnoRen.Form1
             Dim doc As AlnoRen.Form1 = A.NewDrawing()
             A.Run(Sub()
                       Answer(AddressOf MainItem("ObjFileFormatToolStripMenuItem").PerformClick, Choose(IO.Path.Combine(DataFolder, "house.obj")))
                       doc.OSNAP = False : doc.SNAP = False
                   End Sub)
+            Return doc
+        End Function
+
+        ''' <summary>
+        ''' Issue 26: with the imported box picked, a drag on the X axis of the gizmo that View > Forms > Move, Rotate and
+        ''' Scale show (cones, rings, dots) moves the box along X, turns it about X and stretches it along X; the release keeps it.
+        ''' </summary>
+        <Fact> Public Sub ObjFile_GizmoDrag_MovesTurnsScalesThePickedSolid()
+            Dim doc As AlnoRen.Form1 = ImportHouse()
             Dim middle As Point
             A.Run(Sub()
                       middle = New Point(doc.ActiveGlControl.Width \ 2, doc.ActiveGlControl.Height \ 2)
@@ -103,11 +110,7 @@ Namespace Files
         ''' (no selection window, nothing picked); after Esc a drag no longer turns it.
         ''' </summary>
         <Fact> Public Sub ObjFile_Orbit_LeftDragTurnsTheView()
-            Dim doc As AlnoRen.Form1 = A.NewDrawing()
-            A.Run(Sub()
-                      Answer(AddressOf MainItem("ObjFileFormatToolStripMenuItem").PerformClick, Choose(IO.Path.Combine(DataFolder, "house.obj")))
-                      doc.OSNAP = False : doc.SNAP = False
-                  End Sub)
+            Dim doc As AlnoRen.Form1 = ImportHouse()
             Dim middle As Point
             A.Run(Sub() middle = New Point(doc.ActiveGlControl.Width \ 2, doc.ActiveGlControl.Height \ 2))
             Dim drag = Sub() A.Run(Sub()
