@@ -156,6 +156,26 @@ Public Class FormTests
               End Sub)
     End Sub
 
+    ''' <summary>The properties palette's grid.</summary>
+    Private Function PaletteGrid() As PropertyGrid
+        Return CType(GetType(PropForm).GetField("_formPropGrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(GeometryHelpers.PropertyForm), PropertyGrid)
+    End Function
+
+    ''' <summary>The End X row (a line's end point) of the object the grid shows.</summary>
+    Private Function EndXItem(ByVal grid As PropertyGrid) As GridItem
+        Dim root As GridItem = grid.SelectedGridItem
+        While root.Parent IsNot Nothing : root = root.Parent : End While
+        Return root.GridItems.Cast(Of GridItem)().SelectMany(Function(c) c.GridItems.Cast(Of GridItem)()).Single(Function(g) g.Label = "End X")
+    End Function
+
+    ''' <summary>The properties palette hidden and let go, so that the next test builds it anew.</summary>
+    Private Sub ClosePropertiesPalette()
+        A.Run(Sub()
+                  GeometryHelpers.PropertyForm.Hide()
+                  GeometryHelpers.PropertyForm = Nothing
+              End Sub)
+    End Sub
+
     ''' <summary>The properties palette, built and docked as the program does from a saved layout that holds it (its grid
     ''' sets colours Mono's PropertyGrid lacks), shows the view of a drawing activated with nothing selected.</summary>
     <Fact> Public Sub PropertiesPalette_Docked_ShowsTheViewOfTheActivatedDrawing()
@@ -170,10 +190,7 @@ Public Class FormTests
                       Assert.Equal(d2.activePage.activeViewPort.ScaleFactor.X, v.Scale, 9)
                   End Sub)
         Finally
-            A.Run(Sub()
-                      GeometryHelpers.PropertyForm.Hide()
-                      GeometryHelpers.PropertyForm = Nothing
-                  End Sub)
+            ClosePropertiesPalette()
         End Try
     End Sub
 
@@ -187,20 +204,15 @@ Public Class FormTests
             A.Drag(-1, -1, 5, 4)
             A.Run(Sub()
                       Assert.True(GeometryHelpers.PropertyForm.Visible)
-                      Dim grid As PropertyGrid = CType(GetType(PropForm).GetField("_formPropGrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(GeometryHelpers.PropertyForm), PropertyGrid)
+                      Dim grid As PropertyGrid = PaletteGrid()
                       Assert.Same(ln, Assert.Single(grid.SelectedObjects))
-                      Dim root As GridItem = grid.SelectedGridItem
-                      While root.Parent IsNot Nothing : root = root.Parent : End While
-                      Dim endX As GridItem = root.GridItems.Cast(Of GridItem)().SelectMany(Function(c) c.GridItems.Cast(Of GridItem)()).Single(Function(g) g.Label = "End X")
+                      Dim endX As GridItem = EndXItem(grid)
                       Dim args As Object() = {"7", Nothing}
                       endX.GetType().GetMethod("SetValue", {GetType(Object), GetType(String).MakeByRefType()}).Invoke(endX, args)
                   End Sub)
             Assert.Equal(7, ln.EndPt.X, 9)
         Finally
-            A.Run(Sub()
-                      GeometryHelpers.PropertyForm.Hide()
-                      GeometryHelpers.PropertyForm = Nothing
-                  End Sub)
+            ClosePropertiesPalette()
         End Try
     End Sub
 
@@ -220,18 +232,13 @@ Public Class FormTests
                       it.PerformClick()
                       it.Owner.Hide()
                       Assert.True(GeometryHelpers.PropertyForm.Visible)
-                      Dim grid As PropertyGrid = CType(GetType(PropForm).GetField("_formPropGrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(GeometryHelpers.PropertyForm), PropertyGrid)
+                      Dim grid As PropertyGrid = PaletteGrid()
                       Assert.NotNull(grid.SelectedGridItem)
-                      Dim root As GridItem = grid.SelectedGridItem
-                      While root.Parent IsNot Nothing : root = root.Parent : End While
-                      Dim endX As GridItem = root.GridItems.Cast(Of GridItem)().SelectMany(Function(c) c.GridItems.Cast(Of GridItem)()).Single(Function(g) g.Label = "End X")
+                      Dim endX As GridItem = EndXItem(grid)
                       Assert.Equal(4.0, CDbl(endX.Value), 9)
                   End Sub)
         Finally
-            A.Run(Sub()
-                      GeometryHelpers.PropertyForm.Hide()
-                      GeometryHelpers.PropertyForm = Nothing
-                  End Sub)
+            ClosePropertiesPalette()
         End Try
     End Sub
 
@@ -260,10 +267,7 @@ Public Class FormTests
             Assert.True(docked < before, "docked " & docked & ", before " & before)
             Assert.Equal(before, closed)
         Finally
-            A.Run(Sub()
-                      GeometryHelpers.PropertyForm.Hide()
-                      GeometryHelpers.PropertyForm = Nothing
-                  End Sub)
+            ClosePropertiesPalette()
         End Try
     End Sub
 
