@@ -21,9 +21,10 @@ Public Class DialogClass
 
 
     Public Sub Show()
-        Dim s As New FormOptions()
-        s.StartPosition = FormStartPosition.CenterScreen
-        s.ShowDialog()
+        Using s As New FormOptions()
+            s.StartPosition = FormStartPosition.CenterScreen
+            s.ShowDialog()
+        End Using
     End Sub
 
 End Class
