@@ -57,12 +57,14 @@ Partial Public Class DxfMain
             If obj.LineTypeScale = Nothing Then obj.LineTypeScale = 1.0
             Dim ctp As CizgiTipiSegType
             'Çizgi tipi uzunuğunu al (lenght)
-            For Each ctp In obj.segments
-                ' Length is the sum of absolute dash sizes, so 0.5 and -0.25 give 0.75.
-                obj.Lenght += Math.Abs(ctp.Deger)
-            Next
+            If obj.segments IsNot Nothing Then
+                For Each ctp In obj.segments
+                    ' Length is the sum of absolute dash sizes, so 0.5 and -0.25 give 0.75.
+                    obj.Lenght += Math.Abs(ctp.Deger)
+                Next
+            End If
             'Harici çiziglerde Scale değeri 100 ile çarpılarak büyütülmelidir.
-            If obj.Lenght < 0.01 And obj.segments.Count > 0 Then obj.LineTypeScale *= 100
+            If obj.segments IsNot Nothing AndAlso obj.Lenght < 0.01 And obj.segments.Count > 0 Then obj.LineTypeScale *= 100
             ' A scale of 0.01 becomes 1.0; this can follow the enlargement above.
             If obj.LineTypeScale < 0.05 Then obj.LineTypeScale *= 100
             ' The id is raised before use, so each added entry gets a new number.
@@ -134,7 +136,7 @@ Partial Public Class DxfMain
 #Region "Objects"
     Public Sub ReadObjects()
         ' Every branch must read at least one record, or this loop never reaches the section end.
-        Do Until _currentValue = CadEnums.Dxf.EndSec
+        Do Until _currentValue Is Nothing OrElse _currentValue = CadEnums.Dxf.EndSec
             Select Case _currentValue
                 Case CadEnums.Dxf.TypeDictionary
                     readRecord()
