@@ -136,6 +136,9 @@ Partial Public Class DxfMain
 exit_label:
         Catch ex As Exception
             MsgBox(ex.Message)
+            Do While Not _groupCode = 0
+                readRecord()
+            Loop
 
 
         End Try
@@ -277,16 +280,20 @@ exit_label:
             If ImageObj._ImageName = ImageName Then
                 ImageObj._ImageName = ImagePath
             End If
-            If Not ObjLib.DocumentContext.InstalledImages.Contains(ImagePath) Then
+            If Not String.IsNullOrEmpty(ImagePath) AndAlso Not ObjLib.DocumentContext.InstalledImages.Contains(ImagePath) Then
 
 
                 Dim bmp As Bitmap = Nothing
-                If ImagePath.Contains(DxfConst.http) Then
-                    Dim webReq As New System.Net.WebClient
-                    bmp = Bitmap.FromStream(New System.IO.MemoryStream(webReq.DownloadData(ImagePath)))
-                Else
-                    bmp = New Bitmap(ImagePath)
-                End If
+                Try
+                    If ImagePath.Contains(DxfConst.http) Then
+                        Dim webReq As New System.Net.WebClient
+                        bmp = Bitmap.FromStream(New System.IO.MemoryStream(webReq.DownloadData(ImagePath)))
+                    Else
+                        bmp = New Bitmap(ImagePath)
+                    End If
+                Catch ex As Exception
+                    bmp = Nothing
+                End Try
                 Dim im As New InstalledImageStructure
                 im.imageName = ImagePath
 
