@@ -235,8 +235,8 @@ Partial Public Class DxfMain
             Hatc2.Origin = CurrentHatch.Origin
             Hatc2.Segments = CurrentHatch.Segments
 
-            If CurrentHatch.HatchScale = 0 Then
-                CurrentHatch.HatchScale = 5
+            If Hatc2.HatchScale = 0 Then
+                Hatc2.HatchScale = 5
             End If
             Hatc2.HatchRegionBul(False)
             Hatc2.HatchRegionSirala()
@@ -264,6 +264,7 @@ Partial Public Class DxfMain
                 Case 52
                     'pattern angle
                     hatch1.HatchAngle = ParseDouble(_currentValue)
+                    patternAngle = hatch1.HatchAngle
 
                     readRecord()
                 Case 41
@@ -543,8 +544,14 @@ Partial Public Class DxfMain
                 Dim arc1 As New Arc
                 arc1.Type = ObjectType.Nesne_Arc
                 arc1.Center = New Vector(cx, cy, 0)
-                arc1._StartAngle = sa * Math.PI / 180
-                arc1._EndAngle = ea * Math.PI / 180
+                If isccw <> 0 Then
+                    arc1._StartAngle = sa * Math.PI / 180
+                    arc1._EndAngle = ea * Math.PI / 180
+                Else
+                    ' A clockwise edge is mirrored, as for the ellipse edge.
+                    arc1._StartAngle = 2 * Math.PI - (ea * Math.PI / 180)
+                    arc1._EndAngle = 2 * Math.PI - (sa * Math.PI / 180)
+                End If
                 arc1._Radius = r1
                 ' A start angle larger than the end angle gets a full turn added to the end, so
                 ' the sweep is positive. For example, 350° to 10° becomes 350° to 370°, a 20°
