@@ -260,6 +260,7 @@ Partial Public Class DxfMain
                 Case 70
                     Dim flagval As Double
                     flagval = CInt(_currentValue)
+                    If (CLng(flagval) And 1) = 1 Then blClose = True
 
 
                     readRecord()
@@ -428,6 +429,7 @@ Partial Public Class DxfMain
 
                     Dim flagval As Double
                     flagval = Val(_currentValue)
+                    If (CLng(flagval) And 1) = 1 Then blClose = True
                     ' Only exact flag values matter: 1064 selects fit points, while 8 and every
                     ' other value select control points.
                     Select Case flagval
@@ -829,6 +831,7 @@ Partial Public Class DxfMain
                                 FlagsInt = FlagsInt - 32
                                 dimType = CInt(FlagsInt)
                             End If
+                            dimType = CInt(FlagsInt)
 
                         Case Is >= 64
                             FlagsInt = FlagsInt - 64
@@ -836,6 +839,7 @@ Partial Public Class DxfMain
                                 FlagsInt = FlagsInt - 32
                                 dimType = CInt(FlagsInt)
                             End If
+                            dimType = CInt(FlagsInt)
 
                         Case Is >= 32
                             FlagsInt = FlagsInt - 32
