@@ -334,10 +334,10 @@ Partial Public Class DxfMain
         ' The direction is used only after group 31 is read. Groups 11 and 21 on their own leave
         ' the rotation from group 50.
         If DiractionOk = True Then
-            ' Acos only returns 0 to 180 degrees, so this rotation is in degrees and ignores the
-            ' sign of the Y component. For a unit direction (0,1,0), the dot product is 0, Acos
-            ' gives π/2, and the result is 90. It replaces the radian value taken from group 50.
-            Dim kk As Double = Math.Acos(TextRotation.dot_product(New Vector(1, 0, 0), Diraction)) * 180 / Math.PI
+            ' Atan2 gives the full angle and keeps the sign of the Y component; the rotation is in
+            ' degrees, as the text's Angle.Z is drawn. For a unit direction (0,-1,0), the result is
+            ' -90. It replaces the radian value taken from group 50.
+            Dim kk As Double = Math.Atan2(Diraction.Y, Diraction.X) * 180 / Math.PI
             TextRotation.Z = kk
         End If
         If TextStyle = DocumentContext.EmptyString Then
@@ -387,6 +387,19 @@ Partial Public Class DxfMain
                 End If
                 If ch = "\"c Or ch = "{"c Or ch = "}"c Then
                     sb.Append(ch)
+                ElseIf ch = "~"c Then
+                    sb.Append(ChrW(&HA0))
+                ElseIf ch = "U"c Then
+                    Dim hexSb As New StringBuilder()
+                    While hexSb.Length < 5 AndAlso chars.MoveNext()
+                        hexSb.Append(chars.Current)
+                    End While
+                    Dim code As Integer
+                    If hexSb.Length = 5 AndAlso hexSb(0) = "+"c AndAlso Integer.TryParse(hexSb.ToString(1, 4), System.Globalization.NumberStyles.HexNumber, Nothing, code) Then
+                        sb.Append(ChrW(code))
+                    Else
+                        sb.Append(hexSb.ToString())
+                    End If
                 ElseIf ch = "L"c Or ch = "l"c Or ch = "O"c Or ch = "o"c Or ch = "K"c Or ch = "k"c Or ch = "P"c Or ch = "X"c Then
                     If ch = "P"c Then
                         sb.Append(Environment.NewLine)
@@ -421,6 +434,7 @@ Partial Public Class DxfMain
         TempAttStruct.TextJustification = 0
         Dim FieldLength As Integer
         Dim VerticalJustification As Integer
+        Dim HorizontalJustification As Integer
         readRecord()
         While _groupCode <> 0
             Select Case _groupCode
@@ -465,6 +479,9 @@ Partial Public Class DxfMain
                     If af.HasFlag(AttributeFlag.Constant) Then TempAttStruct.Constant = True
                     If af.HasFlag(AttributeFlag.Verify) Then TempAttStruct.Verify = True
                     readRecord() : Continue While
+                Case 72
+                    HorizontalJustification = CInt(_currentValue)
+                    readRecord() : Continue While
                 Case 73
                     FieldLength = CInt(_currentValue)
                     readRecord() : Continue While
@@ -476,8 +493,8 @@ Partial Public Class DxfMain
 
             End Select
         End While
-        ' The group 74 value is passed as the first argument and the group 73 value as the second.
-        TempAttStruct.TextJustification = CStr(Me.GetAttachmentPoint(VerticalJustification, FieldLength))
+        ' The group 72 value is passed as the first argument and the group 74 value as the second.
+        TempAttStruct.TextJustification = CStr(Me.GetAttachmentPoint(HorizontalJustification, VerticalJustification))
         Dim GlID As Integer = DocumentContext.GetGlID
         Dim MyColor = Ent1._Color
         ' Only the first attribute with a given name is registered. Later duplicates are still
