@@ -328,7 +328,7 @@ Partial Public Class DxfMain
         ds.ExtLineColor = dim05.ExtLineColor
         ds.MarkerType = dim05.MarkerType
         ds.ExtLineOffset = dim05.ExtLineOffset
-        ds.ExtLineExtend = dim05.ExtLineOffset
+        ds.ExtLineExtend = dim05.ExtLineExtend
         ds.CenterMarkSize = dim05.CenterMarkSize
         ds.ArrowSize = dim05.ArrowSize
         ds.DimArrow1.Name = dim05.DimArrow1.Name
