@@ -142,7 +142,7 @@ Partial Public Class DxfMain
                             ' Unknown sections are skipped record by record up to their endAction.
                             Case Else
                                 ' read until ENDSEC is found
-                                Do Until _currentValue = ObjLib.DocumentContext.endAction
+                                Do Until _currentValue Is Nothing OrElse _currentValue = ObjLib.DocumentContext.endAction
                                     readRecord()
                                 Loop
                         End Select
@@ -180,6 +180,9 @@ Partial Public Class DxfMain
             _reader.Close()
             f = Nothing
             _reader = Nothing
+        ElseIf f IsNot Nothing Then
+            f.Close()
+            f = Nothing
         End If
 
 
@@ -214,7 +217,7 @@ Partial Public Class DxfMain
         Dim DrawingProp As ObjLib.DrawingProperties
         ' second code is always the header variable name
         ' need to align this with the class to get filedvariables
-        Do Until _currentValue = ObjLib.DocumentContext.endAction
+        Do Until _currentValue Is Nothing OrElse _currentValue = ObjLib.DocumentContext.endAction
 
             Select Case _currentValue
 
@@ -501,7 +504,7 @@ Partial Public Class DxfMain
     ''' </summary>
     Public Sub readClasses()
 
-        Do Until _currentValue = ObjLib.DocumentContext.endAction
+        Do Until _currentValue Is Nothing OrElse _currentValue = ObjLib.DocumentContext.endAction
 
 
             readRecord()
@@ -516,10 +519,10 @@ Partial Public Class DxfMain
     ''' </summary>
     Public Sub readTables()
 
-        Do Until _currentValue = ObjLib.DocumentContext.endAction
+        Do Until _currentValue Is Nothing OrElse _currentValue = ObjLib.DocumentContext.endAction
 
             If _currentValue = ObjLib.DocumentContext.tableAction Then
-                Do Until _currentValue = ObjLib.DocumentContext.endtabAction
+                Do Until _currentValue Is Nothing OrElse _currentValue = ObjLib.DocumentContext.endtabAction
 
                     Select Case _currentValue
 
