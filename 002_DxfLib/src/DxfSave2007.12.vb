@@ -30,6 +30,7 @@ Partial Public Class DxfSave2007
         Dim DosyaYolu As String = FileName
         ' FileMode.Create overwrites any existing file at this path.
         Dim Stream As New StreamWriter(File.Open(DosyaYolu, FileMode.Create))
+        Try
 
 
 
@@ -48,8 +49,10 @@ Partial Public Class DxfSave2007
         dxfsaveobjects(Stream)
 
         WriteEof(Stream)
-        Stream.Close()
-        Stream = Nothing
+        Finally
+            Stream.Close()
+            Stream = Nothing
+        End Try
     End Sub
 
     '    Rotates a point about an axis.
