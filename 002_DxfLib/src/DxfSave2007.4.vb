@@ -150,22 +150,24 @@ Partial Public Class DxfSave2007
             file.WriteLine(StringTable.StrAlignmentCode)
             file.WriteLine(StringTable.StrAlignmentValue)
             file.WriteLine(StringTable.StrSegmentCountCode)
-            ' segments must not be Nothing at this point, because Count is read directly. Three
+            ' A segments value of Nothing gives a count of 0. Three
             ' segments give StrNumberPrefix followed by "3". The loop below walks the same
             ' collection, so the number of length and type pairs always equals this count.
-            file.WriteLine(StringTable.StrNumberPrefix & cizgimodel.segments.Count)
+            file.WriteLine(StringTable.StrNumberPrefix & If(cizgimodel.segments Is Nothing, 0, cizgimodel.segments.Count))
             file.WriteLine(StringTable.StrPatternLengthCode)
             ' ToString follows the current culture. Every real value in these tables goes through
             ' the same Replace of StrDegisti with StrDegisecek, so any new real field needs it as
             ' well.
             file.WriteLine(Replace(cizgimodel.Lenght.ToString, StringTable.StrDegisti, StringTable.StrDegisecek))
             ' One length and type pair is written per segment, in collection order.
-            For Each cizgi As CizgiTipiSegType In cizgimodel.segments
-                file.WriteLine(StringTable.StrDashLengthCode)
-                file.WriteLine(Replace(cizgi.Deger.ToString, StringTable.StrDegisti, StringTable.StrDegisecek))
-                file.WriteLine(StringTable.StrElementTypeCode)
-                file.WriteLine(StringTable.StrZeroFlag)
-            Next
+            If Not cizgimodel.segments Is Nothing Then
+                For Each cizgi As CizgiTipiSegType In cizgimodel.segments
+                    file.WriteLine(StringTable.StrDashLengthCode)
+                    file.WriteLine(Replace(cizgi.Deger.ToString, StringTable.StrDegisti, StringTable.StrDegisecek))
+                    file.WriteLine(StringTable.StrElementTypeCode)
+                    file.WriteLine(StringTable.StrZeroFlag)
+                Next
+            End If
 
         Next
         file.WriteLine(StringTable.StrTableStart)
@@ -295,7 +297,7 @@ Partial Public Class DxfSave2007
         ' The standard style uses the fixed StrStandardDimStyleHandle, not a new handle.
         file.WriteLine(StringTable.StrStandardDimStyleHandle)
         file.WriteLine(StringTable.StrOwnerCode)
-        file.WriteLine(StringTable.StrDimStyleTableHandle)
+        file.WriteLine(mgdHandleHexaValue)
         file.WriteLine(StringTable.StrSubclassCode)
         file.WriteLine(StringTable.StrSymbolTableRecordClass)
         file.WriteLine(StringTable.StrSubclassCode)
