@@ -274,6 +274,7 @@ Partial Public Class DxfSave2007
             If (Blk.Name <> StringTable.Gr() And Blk.Name <> StringTable.GS() And Blk.Name <> StringTable.Gs() And Blk.Name <> StringTable.GT() And Blk.Name <> StringTable.Gt()) Then
 
                 Dim Handledxf2 As String
+                Dim HandledxfRecord As String = Blk.Handledxf
 
                 Handledxf2 = NextHandle()
 
@@ -424,11 +425,10 @@ Partial Public Class DxfSave2007
                 file.WriteLine(StringTable.Bk_2())
                 file.WriteLine(StringTable.De())
                 ' The closing record gets a fresh handle that is not stored anywhere. The value
-                ' written after it is the BLOCK handle now held in Handledxf, not the record
-                ' handle.
+                ' written after it is the record handle kept before Handledxf was overwritten.
                 file.WriteLine(NextHandle())
                 file.WriteLine(StringTable.eu())
-                file.WriteLine(Blk.Handledxf)
+                file.WriteLine(HandledxfRecord)
                 file.WriteLine(StringTable.eV())
                 file.WriteLine(StringTable.Gu_2())
                 file.WriteLine(StringTable.FH())
