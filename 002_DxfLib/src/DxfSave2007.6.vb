@@ -326,11 +326,11 @@ Partial Public Class DxfSave2007
 
         Dim BW As Double = temp1.Points(0).StartWidth
         Dim vary As Boolean = False
-        ' Compares only StartWidth, never EndWidth. If every start width matches the first, one
-        ' global width is written and the per-vertex widths are left out. For example, start
-        ' widths 0.5, 0.5, 0.5 give a single global 0.5.
-        For i As Integer = 1 To temp1.Points.Count - 1
-            If temp1.Points(i).StartWidth <> BW Then vary = True : Exit For
+        ' Compares both StartWidth and EndWidth. If every start and end width matches the first
+        ' start width, one global width is written and the per-vertex widths are left out. For
+        ' example, widths 0.5, 0.5, 0.5 give a single global 0.5.
+        For i As Integer = 0 To temp1.Points.Count - 1
+            If temp1.Points(i).StartWidth <> BW OrElse temp1.Points(i).EndWidth <> BW Then vary = True : Exit For
         Next
         If vary = False Then
             file.WriteLine(code_LwPoly_GLBWidth)  '  Global width
