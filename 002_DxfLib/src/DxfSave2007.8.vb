@@ -67,9 +67,9 @@ Partial Public Class DxfSave2007
         file.WriteLine(CadTools.StringTable.dm)
         file.WriteLine(CadTools.StringTable.eE)
         file.WriteLine(CadTools.StringTable.hI_3)
-        ' The text is written as is. A line break inside textStr adds a line and shifts every
-        ' following pair. A Nothing string writes an empty line.
-        file.WriteLine(Ent.TextObj.textStr)
+        ' Line breaks inside textStr are written as \P, so the text stays on one line and every
+        ' following pair keeps its place. A Nothing string writes an empty line.
+        file.WriteLine(Replace(Replace(Replace(Ent.TextObj.textStr, vbCrLf, "\P"), vbCr, "\P"), vbLf, "\P"))
         file.WriteLine(CadTools.StringTable.HB)
         file.WriteLine(CadTools.StringTable.bl)
         file.WriteLine(CadTools.StringTable.Gv)
