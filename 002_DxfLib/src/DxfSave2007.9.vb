@@ -243,8 +243,8 @@ Partial Public Class DxfSave2007
 
         ' This shifts the first reference point by the vector from the midpoint of the two
         ' reference points to the text point. For example, first (0,0), second (10,0) and text
-        ' (5,3) give a midpoint of (5,0) and a result of (0,3). The same point is written for both
-        ' the definition point and the text point.
+        ' (5,3) give a midpoint of (5,0) and a result of (0,3). This point is written as the
+        ' definition point; the text point is written from midTextPoint.
         CenterreferencepointPoint = DIMATob.firstreferencepoint + (CenterreferencepointOriginalLenght * CenterreferencepointOriginalDirection)
 
 
@@ -259,9 +259,9 @@ Partial Public Class DxfSave2007
 
 
         file.WriteLine(DxfPDIMX11)
-        file.WriteLine(Replace((CenterreferencepointPoint.X + OffsetVec.X).ToString, DxfPDS, DxfAmerican))
+        file.WriteLine(Replace((DIMATob.midTextPoint.X + OffsetVec.X).ToString, DxfPDS, DxfAmerican))
         file.WriteLine(DxfPDIMY11)
-        file.WriteLine(Replace((CenterreferencepointPoint.Y + OffsetVec.Y).ToString, DxfPDS, DxfAmerican))
+        file.WriteLine(Replace((DIMATob.midTextPoint.Y + OffsetVec.Y).ToString, DxfPDS, DxfAmerican))
         file.WriteLine(DxfPDIMZ11)
         file.WriteLine(DxfZeroValue)
 
@@ -379,8 +379,8 @@ Partial Public Class DxfSave2007
 
             For i1 = 0 To reg1.SegmentPtler.Count - 1
                 ' Region vertices are stored relative to the hatch origin, so the origin is added
-                ' back before writing. Only Origin is added here, not OffsetVec.
-                Dim v1 As ObjLib.Vector = reg1.SegmentPtler(i1) + hatc1.Origin
+                ' back before writing. The document offset is added as well.
+                Dim v1 As ObjLib.Vector = reg1.SegmentPtler(i1) + hatc1.Origin + OffsetVec
 
                 file.WriteLine(DxfPxBorder)
                 file.WriteLine(Replace(v1.X.ToString, DxfPDS, DxfAmerican))
