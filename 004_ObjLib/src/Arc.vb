@@ -337,7 +337,7 @@ Public Class Arc
             _EndAngle -= 2 * Math.PI
         End If
         If _StartAngle = _EndAngle Then
-            _EndAngle += _StartAngle + 0.1
+            _EndAngle = _StartAngle + 0.1
         End If
 
         ' Nothing for an Integer is 0. An arc with ID 0 gets no display list, and Draw paints it
@@ -507,12 +507,12 @@ Public Class Arc
             Else
                 KesikliDraw(MyLineType)
             End If
-            ' Pt still holds the end point written last above, whether the solid or the dashed
-            ' border ran. Both ends of the arc get a point.
+            ' Both ends of the arc get a point, worked out again from the start and end angles.
             Gl.glBegin(Gl.GL_POINTS)
             Dim ccent As Vector = Center + New Vector(_Radius * Math.Cos(_StartAngle), _Radius * Math.Sin(_StartAngle), 0)
+            Dim cend As Vector = Center + New Vector(_Radius * Math.Cos(_EndAngle), _Radius * Math.Sin(_EndAngle), 0)
             Gl.glVertex3f(ccent.X, ccent.Y, ccent.Z)
-            Gl.glVertex3f(Pt.X, Pt.Y, Pt.Z)
+            Gl.glVertex3f(cend.X, cend.Y, cend.Z)
             Gl.glEnd()
 
         End If
@@ -903,7 +903,7 @@ Public Class Arc
         Dim saatyonu = False
         Dim cros = v2.crossProduct(v2, v3)
         If cros.Z < 0 Then
-            saatyonu = False
+            saatyonu = True
         End If
         Dim x1 As New Vector(1, 0, 0)
 
@@ -1198,11 +1198,13 @@ Public Class Arc
                 If _Filled = False Then
                     Gr.DrawLines(pen1, dizicizimNoktalari)
                 Else
-                    Dim FillColor1 = System.Drawing.Color.FromArgb(_Fillcolor.R, _Fillcolor.G, _Fillcolor.B)
+                    Dim usedFill = ResolvedFillColor()
+                    Dim FillColor1 = System.Drawing.Color.FromArgb(usedFill.R, usedFill.G, usedFill.B)
                     Dim polyBrush As New SolidBrush(FillColor1)
 
 
                     Gr.FillPolygon(polyBrush, dizicizimNoktalari)
+                    polyBrush.Dispose()
                     If _Border = True Then
 
                         Gr.DrawLines(pen1, dizicizimNoktalari)
@@ -1238,9 +1240,11 @@ Public Class Arc
                     dizicizimNoktalari = cizimNoktalari.ToArray()
 
 
-                    Dim FillColor1 = System.Drawing.Color.FromArgb(_Fillcolor.R, _Fillcolor.G, _Fillcolor.B)
+                    Dim usedFill = ResolvedFillColor()
+                    Dim FillColor1 = System.Drawing.Color.FromArgb(usedFill.R, usedFill.G, usedFill.B)
                     Dim polyBrush As New SolidBrush(FillColor1)
                     Gr.FillPolygon(polyBrush, dizicizimNoktalari)
+                    polyBrush.Dispose()
 
 
                 End If
@@ -1276,6 +1280,12 @@ Public Class Arc
         cizimNoktalari = Nothing
     End Sub
 
+
+    Private Function ResolvedFillColor() As AciColor
+        If _Fillcolor.Index <> 0 And _Fillcolor.Index <> 256 Then Return _Fillcolor
+        If (_Color.Index <> 0 And _Color.Index <> 256) Or _Color.UseTrueColor Then Return _Color
+        Return _Layer.color
+    End Function
 
     Public Overrides Sub GetProperties(ByRef Prop As ArrayList)
         Dim sablon = New ArrayList
