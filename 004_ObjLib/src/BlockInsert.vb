@@ -274,7 +274,7 @@ Public Class BlockInsert
         Gl.glRotated(Me.Angle.X, 1, 0, 0)
         Gl.glRotated(Me.Angle.Y, 0, 1, 0)
         Gl.glRotated(Me.Angle.Z, 0, 0, 1)
-        Draw()
+        drawalt()
         Gl.glPopMatrix()
         Origin = t1
         Angle = t2
@@ -709,6 +709,7 @@ Public Class BlockInsert
                     Gr.TranslateTransform(CSng(X1), CSng(-y1))
                     font1 = New Font(TxtObj.TextStyle.FontName, newsize, FontStyle.Regular)
                     Gr.DrawString(TxtObj.textStr, font1, Brushes.Black, 0, 0)
+                    font1.Dispose()
                     ' Undoes the text offset so the next text starts from the insert transform.
                     Gr.TranslateTransform(CSng(-X1), CSng(y1))
                 End If
@@ -761,14 +762,15 @@ Public Class BlockInsert
                     If color1.R = 255 And color1.G = 255 And color1.B = 255 Then color1 = Drawing.Color.Black
                 End If
 
-                pen1 = New Pen(color1, pen1.Width)
+                Dim pen2 As New Pen(color1, pen1.Width)
                 If Obj.Type <> EntTypes.Text Then
-                    Obj.Print(Gr, pen1, New Vector(0, 0, 0), New Vector(scale1.X * scale2.X, scale1.Y * scale2.Y, 1 * scale2.Z))
+                    Obj.Print(Gr, pen2, New Vector(0, 0, 0), New Vector(scale1.X * scale2.X, scale1.Y * scale2.Y, 1 * scale2.Z))
                 Else
                     If CType(Obj, TextObj).AttributeName = "Insert" Then
-                        Obj.Print(Gr, pen1, New Vector(0, 0, 0), New Vector(scale1.X * scale2.X, scale1.Y * scale2.Y, 1 * scale2.Z))
+                        Obj.Print(Gr, pen2, New Vector(0, 0, 0), New Vector(scale1.X * scale2.X, scale1.Y * scale2.Y, 1 * scale2.Z))
                     End If
                 End If
+                pen2.Dispose()
             Else
                 Dim insertobject1 As BlockInsert = Obj
                 For Each Bufferobj2 As IntPtr In insertobject1.blok1.Objects
@@ -799,8 +801,9 @@ Public Class BlockInsert
                             If color1.R = 255 And color1.G = 255 And color1.B = 255 Then color1 = Drawing.Color.Black
                         End If
 
-                        pen1 = New Pen(color1, pen1.Width)
-                        C1.Print(Gr, pen1, New Vector(0, 0, 0), New Vector(scale1.X * scale2.X, scale1.Y * scale2.Y, 1 * scale2.Z))
+                        Dim pen3 As New Pen(color1, pen1.Width)
+                        C1.Print(Gr, pen3, New Vector(0, 0, 0), New Vector(scale1.X * scale2.X, scale1.Y * scale2.Y, 1 * scale2.Z))
+                        pen3.Dispose()
                         C1 = Nothing
                     Else
                         Dim insertobject2 As BlockInsert
@@ -848,6 +851,8 @@ Public Class BlockInsert
         End Get
         Set(ByVal value As String)
             blok1 = ActiveDoc1.GetBlock(value)
+            BlockName = value
+            BBoxupdate()
 
 
             Me.regen()
