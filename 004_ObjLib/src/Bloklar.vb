@@ -98,9 +98,9 @@ Public Class Block
                             Gl.glEnd()
                             Gl.glDisable(Gl.GL_TEXTURE_2D)
                         End If
-                        Gl.glDisable(Gl.GL_ALPHA_TEST)
-                        Gl.glPopMatrix()
                     End If
+                    Gl.glDisable(Gl.GL_ALPHA_TEST)
+                    Gl.glPopMatrix()
                 Case ObjectType.TextObject
                     Dim text1 As TextObj = ent
                     ' Only texts whose AttributeName equals ada.adp.BF go into the list; texts
@@ -390,7 +390,12 @@ Public Class BlockPrev
 
         With bl1
             For Each ob In Objects
-                Dim ent_clone As Entity = ob
+                Dim ent_src As Entity = ob
+                Dim copy1 As Object = Nothing
+                ent_src.Clone(copy1)
+                Dim ent_clone As Entity = copy1
+                ent_clone._Layer = ent_src._Layer
+                ent_clone.Color = ent_src.Color
                 Dim gch As New GCHandle
                 ' Each entity gets a normal GCHandle whose IntPtr becomes its Handle, as Block
                 ' expects. The handle keeps the entity reachable until GCHandle.Free is
@@ -418,12 +423,11 @@ Public Class BlockPrev
         If ID = 0 Then Exit Sub
         Gl.glDeleteLists(ID, 1)
         Gl.glNewList(ID, Gl.GL_COMPILE)
+        Gl.glPushMatrix()
         Dim scale1 As Vector = New Vector(1, 1, 1)
         If Fixscale = True Then scale1 = Scale * FixsHeight
         For Each ptr1 In Objects
-            Dim gch As GCHandle
-            gch = GCHandle.FromIntPtr(ptr1)
-            Dim ent As Entity = gch.Target
+            Dim ent As Entity = ptr1
             Select Case ent.Type
                 Case ObjectType.cizgi
                 Case ObjectType.cizgi3d
