@@ -39,6 +39,7 @@ Public Class BumpMap
 
             image = System.Drawing.Image.FromFile(FileName)
             loadimage(image, bumpStrong)
+            image.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -120,6 +121,7 @@ Public Class BumpMap
                 Next x
 
             Next y
+            bmp1.Dispose()
             bmp1 = Nothing
         Catch ex As Exception
         End Try
