@@ -172,7 +172,9 @@ Public Class TextBoxYeni
         padread.Width = padread.Width
         padread.Height = padread.Height
         ''' FOR MENU TEXT 
-        e.Graphics.DrawString(_label, VBox.Font, New SolidBrush(ForeColor), 1, 1)
+        Using labelBrush As New SolidBrush(ForeColor)
+            e.Graphics.DrawString(_label, VBox.Font, labelBrush, 1, 1)
+        End Using
 
 
         ' Maps the value to pixels along the track, which needs MaxValue above MinValue. Example:
@@ -182,13 +184,15 @@ Public Class TextBoxYeni
 
         Dim grect As New Rectangle(_labelsize + 1, 2, tbw - 4, Me.Height - 5)
 
-        e.Graphics.FillRectangle(New SolidBrush(Color.White), grect)
+        e.Graphics.FillRectangle(Brushes.White, grect)
         e.Graphics.DrawRectangle(Pens.Gray, grect)
 
         Dim orect As New Rectangle(_labelsize + 2, 3, offset, Me.Height - 6)
-        e.Graphics.FillRectangle(New SolidBrush(_color), orect)
+        Using fillBrush As New SolidBrush(_color)
+            e.Graphics.FillRectangle(fillBrush, orect)
+        End Using
         Dim arec As New Rectangle(_labelsize + offset, 2, Height - 5, Height - 5)
-        e.Graphics.FillEllipse(New SolidBrush(Color.LightSlateGray), arec)
+        e.Graphics.FillEllipse(Brushes.LightSlateGray, arec)
         e.Graphics.DrawEllipse(Pens.LightGray, arec)
 
         ''' TEXT BOX UPDATE
@@ -289,18 +293,19 @@ Public Class Texture
                 If System.IO.File.Exists(NEWFileName) Then FileName = NEWFileName
             End If
 
-            Dim img As Image = System.Drawing.Image.FromFile(FileName)
+            Using img As Image = System.Drawing.Image.FromFile(FileName)
             If rotate = True Then img.RotateFlip(RotateFlipType.Rotate180FlipX)
             ' Random id in 1000000..1149999, since Rnd() is below 1 and Int(Rnd() * 150000) is at
             ' most 149999.
             Me.glTexture = (1000000 + Math.Abs(Int(Rnd() * 150000)))
             loadimage(img, glTexture)
+            End Using
         Catch exp As Exception
         End Try
     End Sub
     Public Sub loadimage(ByVal image As Image, textureglno As Integer)
         Try
-            Dim resim As Bitmap = New Bitmap(image)
+            Using resim As Bitmap = New Bitmap(image)
             ' One row per pixel in scan order, at index y * width + x, with columns A, R, G, B
             ' scaled to 0..1. Example: pixel (3, 2) of a 10-pixel-wide image is row 23, and a byte
             ' of 128 becomes about 0.502.
@@ -318,9 +323,10 @@ Public Class Texture
                     line += 1
                 Next
             Next
-            resim = Nothing
+            End Using
 
         Catch exp As Exception
+            Throw
         End Try
     End Sub
 
@@ -541,8 +547,8 @@ Public Class ProseduralShader
     Public Overrides Sub GetBump(ByVal triinfo1 As TriInfo, ByVal u As Single, ByVal v As Single, ByVal Nx As Single, ByVal Ny As Single, ByVal Nz As Single, ByRef Cx As Single, ByRef Cy As Single, ByRef Cz As Single)
         Dim coord As Vector = getPixelCoord(triinfo1, New Vector(u, v, 1 - v - u))
 
-        Dim _scalex As Double = 1
-        Dim _scaleY As Double = 1
+        Dim _scalex As Double = ScaleX
+        Dim _scaleY As Double = ScaleY
         Dim b As Integer = coord.X * (Me.MyBumpTexture.width * _scalex)
         Dim c As Integer = coord.Y * (Me.MyBumpTexture.height * _scaleY)
         ' Wraps b into 0..width-1 by keeping the fractional part of b / width. Int floors, so
