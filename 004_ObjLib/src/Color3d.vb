@@ -25,7 +25,7 @@ Public Structure Color3d
         Me.aeb = a
     End Sub
     ''' <summary>
-    ''' Needs exactly three comma-separated numbers, such as "0.5,1,0", parsed with the current
+    ''' Needs exactly three comma-separated numbers, such as "0.5,1,0", parsed with the invariant
     ''' culture. aeb is not assigned here and stays 0.
     ''' </summary>
     Public Sub New(ByVal str As String)
@@ -33,9 +33,9 @@ Public Structure Color3d
         If tokens.Length <> 3 Then
             Throw New ArgumentException("This is not a valid RGB color string.")
         End If
-        Me.R = Double.Parse(tokens(0))
-        Me.G = Double.Parse(tokens(1))
-        Me.B = Double.Parse(tokens(2))
+        Me.R = Double.Parse(tokens(0), System.Globalization.CultureInfo.InvariantCulture)
+        Me.G = Double.Parse(tokens(1), System.Globalization.CultureInfo.InvariantCulture)
+        Me.B = Double.Parse(tokens(2), System.Globalization.CultureInfo.InvariantCulture)
     End Sub
 #End Region
     Shared Operator *(ByVal n As Double, ByVal c As Color3d) As Color3d
@@ -68,11 +68,11 @@ Public Structure Color3d
         End If
     End Function
     ''' <summary>
-    ''' Rounds 255 * d to a byte. For example, 0.5 gives 128. A negative d falls outside the Byte
-    ''' range.
+    ''' Rounds 255 * d to a byte. For example, 0.5 gives 128. A negative d gives
+    ''' 0.
     ''' </summary>
     Public Shared Function ToByte(ByVal d As Double) As Byte
-        Return CType(255 * Legalize(d), Byte)
+        Return CType(255 * Math.Max(0.0, Legalize(d)), Byte)
     End Function
     ''' <summary>
     ''' 1.0 gives 255, and 2.0 gives 510, which is clamped to 255. Negative values are not clamped.
@@ -93,7 +93,7 @@ Public Structure Color3d
     Public Function ToInt32() As Integer
         ' Packs the value as 0xAARRGGBB with alpha forced to 255. For example, (1, 0, 0) gives
         ' &HFFFF0000.
-        Return ((ToInt32(B)) Or ((ToInt32(G)) << 8) Or ((ToInt32(R)) << 16) Or (CType(255, Int32) << 24))
+        Return ((Math.Max(0, ToInt32(B))) Or ((Math.Max(0, ToInt32(G))) << 8) Or ((Math.Max(0, ToInt32(R))) << 16) Or (CType(255, Int32) << 24))
     End Function
     Friend Function toColor() As Drawing.Color
         Return Color.FromArgb(Me.ToInt32())
