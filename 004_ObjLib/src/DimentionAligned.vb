@@ -104,8 +104,8 @@ Public Class DimentionAligned : Inherits Entity
         ' The text style is set before regen, so the first text measurement uses the dimension
         ' style's font.
         TextObj.TextStyle = MyDimStyle.TextStyle
-        BBoxupdate()
         regen()
+        BBoxupdate()
 
         addEntity(Me)
     End Sub
@@ -527,8 +527,8 @@ Public Class DimentionAligned : Inherits Entity
         tempdif = (midTextPoint - p1).norm
         midTextPoint = p1 + (midTextPoint - p1).norm2 * New Vector(tempdif.X * sFactor.X, tempdif.Y * sFactor.Y, tempdif.Z * sFactor.Z)
 
-        BBoxupdate()
         regen()
+        BBoxupdate()
     End Sub
     Public Overrides Sub Rotate(ByVal p1 As Vector, ByVal EksenPt2 As Vector, ByVal Aci As Double)
 
@@ -554,8 +554,8 @@ Public Class DimentionAligned : Inherits Entity
         tempdif = (midTextPoint - p1)
         midTextPoint = rotateVector(tempdif, EksenPt2, Aci) + p1
 
-        BBoxupdate()
         regen()
+        BBoxupdate()
     End Sub
 
     ''' <summary>
@@ -588,8 +588,8 @@ Public Class DimentionAligned : Inherits Entity
         secondreferencepoint = MirrorPoint(secondreferencepoint, p1, p2)
         midTextPoint = MirrorPoint(midTextPoint, p1, p2)
 
-        BBoxupdate()
         regen()
+        BBoxupdate()
     End Sub
 
     Private Function MirrorPoint(ByVal pt As Vector, ByVal lineP1 As Vector, ByVal lineP2 As Vector) As Vector
@@ -648,9 +648,11 @@ Public Class DimentionAligned : Inherits Entity
         toy = CSng(secondreferencepoint.Y * scale1.Y - Panpt.Y)
         ' Reference points print as filled squares one pen width across, centred on the point. Y
         ' is negated because GDI+ y runs downward.
-        Gr.FillRectangle(New SolidBrush(pPen.Color), CSng(fromx - pPen.Width / 2), CSng(-fromy - pPen.Width / 2), pPen.Width, pPen.Width)
+        Using refBrush As New SolidBrush(pPen.Color)
+            Gr.FillRectangle(refBrush, CSng(fromx - pPen.Width / 2), CSng(-fromy - pPen.Width / 2), pPen.Width, pPen.Width)
 
-        Gr.FillRectangle(New SolidBrush(pPen.Color), CSng(tox - pPen.Width / 2), CSng(-toy - pPen.Width / 2), pPen.Width, pPen.Width)
+            Gr.FillRectangle(refBrush, CSng(tox - pPen.Width / 2), CSng(-toy - pPen.Width / 2), pPen.Width, pPen.Width)
+        End Using
 
         fromx = CSng(UzantiBasPt1.X * scale1.X - Panpt.X)
         fromy = CSng(UzantiBasPt1.Y * scale1.Y - Panpt.Y)
@@ -685,8 +687,9 @@ Public Class DimentionAligned : Inherits Entity
             Case LineWeight.ByLayer, LineWeight.Default
                 LW = GetPenWidthPrint(_Layer._LineWeight, pen1)
             Case Else
-                LW = GetPenWidthPrint(MyDimStyle._DimLineKalinlik, pen1)
+                LW = GetPenWidthPrint(MyDimStyle.DimLineLineweight, pen1)
         End Select
+        pPen.Dispose()
         pPen = New Pen(color1, CSng(LW))
 
 
@@ -718,6 +721,7 @@ Public Class DimentionAligned : Inherits Entity
         End If
 
         ' The arrow pen reuses the dimension-line width worked out above.
+        pPen.Dispose()
         pPen = New Pen(color1, CSng(LW))
 
         ' The arrow size is scaled by scale1.X only.
@@ -756,8 +760,10 @@ Public Class DimentionAligned : Inherits Entity
         TextObj.Height = MyDimStyle.TextHeight * scaler2 * MyDimStyle.DimScaleOverall
         TextObj.Selected = Selected
         TextObj.TextStyle = MyDimStyle.TextStyle
+        pPen.Dispose()
         pPen = New Pen(color1, LW)
         TextObj.Print(Gr, pPen, Panpt, scale1)
+        pPen.Dispose()
 
     End Sub
 
