@@ -173,6 +173,10 @@ Public Class DimentionDiameter : Inherits Entity
         TopRightBPt.Y = -100000000000.0
         BottonLeftBPt.X = 100000000000.0
         BottonLeftBPt.Y = 100000000000.0
+        temp3 = definitionPoint
+        temp4 = definitionPoint
+        DimPt1 = firstreferencepoint
+        DimPt2 = secondreferencepoint
         If firstreferencepoint.X < BottonLeftBPt.X Then BottonLeftBPt.X = (firstreferencepoint.X)
         If firstreferencepoint.Y < BottonLeftBPt.Y Then BottonLeftBPt.Y = (firstreferencepoint.Y)
         If secondreferencepoint.X < BottonLeftBPt.X Then BottonLeftBPt.X = (secondreferencepoint.X)
@@ -518,6 +522,7 @@ Public Class DimentionDiameter : Inherits Entity
             End Select
             If col.R = 255 And col.G = 255 And col.B = 255 Then col = System.Drawing.Color.Black
         End If
+        pen2.Dispose()
         pen2 = New System.Drawing.Pen(col, pw)
         ' Only scale1.X scales the arrows, so they keep their shape under unequal X and Y print
         ' scales.
@@ -556,8 +561,10 @@ Public Class DimentionDiameter : Inherits Entity
         TextObj.Height = MyDimStyle.TextHeight * DimTextScale * MyDimStyle.DimScaleOverall
         TextObj.Selected = Selected
         TextObj.TextStyle = MyDimStyle.TextStyle
+        pen2.Dispose()
         pen2 = New System.Drawing.Pen(col, pw)
         TextObj.Print(Gr, pen2, Panpt, scale1)
+        pen2.Dispose()
     End Sub
     Public Overrides Sub GetProperties(ByRef Prop As ArrayList)
         Dim proparra As New ArrayList
