@@ -155,7 +155,7 @@ Public Class DimentionLinear
                 DimP1 = UzantiPt1
                 DimP2 = UzantiPt2
                 DimP1.Y = DimP2.Y
-            Case 90
+            Case 90, -90
 
                 DimVector = New Vector(0, 1, 0)
 
@@ -768,8 +768,10 @@ Public Class DimentionLinear
         y2 = (secondreferencepoint.Y * scale1.Y) - Panpt.Y
 
         ' Each reference point prints as a filled square one pen width wide.
-        Gr.FillRectangle(New SolidBrush(pen2.Color), x1 - pen2.Width / 2, -y1 - pen2.Width / 2, pen2.Width, pen2.Width)
-        Gr.FillRectangle(New SolidBrush(pen2.Color), x2 - pen2.Width / 2, -y2 - pen2.Width / 2, pen2.Width, pen2.Width)
+        Using br As New SolidBrush(pen2.Color)
+            Gr.FillRectangle(br, x1 - pen2.Width / 2, -y1 - pen2.Width / 2, pen2.Width, pen2.Width)
+            Gr.FillRectangle(br, x2 - pen2.Width / 2, -y2 - pen2.Width / 2, pen2.Width, pen2.Width)
+        End Using
 
         x1 = (UzantiBasPt1.X * scale1.X) - Panpt.X
         y1 = (UzantiBasPt1.Y * scale1.Y) - Panpt.Y
@@ -781,7 +783,7 @@ Public Class DimentionLinear
         x2 = (UzantiSonPt2.X * scale1.X) - Panpt.X
         y2 = (UzantiSonPt2.Y * scale1.Y) - Panpt.Y
         Gr.DrawLine(pen2, x1, -y1, x2, -y2)
-        pen2 = Nothing
+        pen2.Dispose()
 
         If Class1.ActiveDoc1.MonochromePrint Then
             pColor = Color.Black
@@ -802,7 +804,7 @@ Public Class DimentionLinear
             Case -2, -1
                 Kalinlik = GetPenWidthPrint(_Layer._LineWeight, pen1)
             Case Else
-                Kalinlik = GetPenWidthPrint(MyDimStyle._DimLineKalinlik, pen1)
+                Kalinlik = GetPenWidthPrint(MyDimStyle.DimLineLineweight, pen1)
         End Select
 
         pen2 = New Pen(pColor, Kalinlik)
@@ -832,6 +834,7 @@ Public Class DimentionLinear
                 pColor = Color.Black
             End If
         End If
+        pen2.Dispose()
         pen2 = New Pen(pColor, Kalinlik)
 
         Dim Olcu As Double
@@ -879,8 +882,10 @@ Public Class DimentionLinear
         TextObj.TextStyle = MyDimStyle.TextStyle
 
         ' The text uses the width computed for the dimension line.
+        pen2.Dispose()
         pen2 = New Pen(pColor, Kalinlik)
         TextObj.Print(Gr, pen2, Panpt, scale1)
+        pen2.Dispose()
         Gr.ResetTransform()
 
     End Sub
