@@ -72,12 +72,16 @@ Partial Public Class DimentionOption
         ' The swatch is a square with a side of the item height minus 5, placed 15 px from the
         ' left. The label then starts just to the right of it.
         quadBounds = New Rectangle(15, e.Bounds.Top + 2, e.Bounds.Height - 5, e.Bounds.Height - 5)
-        e.Graphics.FillRectangle(New System.Drawing.SolidBrush(MyColor), quadBounds)
+        Using swatchBrush As New System.Drawing.SolidBrush(MyColor)
+            e.Graphics.FillRectangle(swatchBrush, quadBounds)
+        End Using
         e.Graphics.DrawRectangle(System.Drawing.Pens.Black, quadBounds)
+        MyFont.Dispose()
         MyFont = New Font(MyFontFamily, MyFontSize, System.Drawing.FontStyle.Regular)
         e.Graphics.DrawString(LayerName, MyFont, System.Drawing.Brushes.Black, New RectangleF(e.Bounds.X + quadBounds.Width + 22, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height))
         e.DrawFocusRectangle()
 
+        MyFont.Dispose()
         MyFont = Nothing
     End Sub
 
@@ -107,8 +111,11 @@ Partial Public Class DimentionOption
         MyFont = New System.Drawing.Font(MyFontFamily, 8, Drawing.FontStyle.Regular)
 
         e.Graphics.DrawLine(MyPen, New Point(e.Bounds.X + 5, e.Bounds.Y + e.Bounds.Height / 2), New Point(e.Bounds.X + 40, e.Bounds.Y + e.Bounds.Height / 2))
+        MyFont.Dispose()
         MyFont = New Font(MyFontFamily, 8, System.Drawing.FontStyle.Regular)
         e.Graphics.DrawString(LayerName, MyFont, System.Drawing.Brushes.Black, New RectangleF(e.Bounds.X + 50, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height))
+        MyFont.Dispose()
+        MyPen.Dispose()
 
     End Sub
 
@@ -182,7 +189,7 @@ Partial Public Class DimentionOption
 
     ''' <summary>
     ''' Fills every control from DimStyle1 and redraws the preview. arw stays True from here until
-    ''' after the buffers are swapped.
+    ''' after the buffers are swapped, or until an error ends the update.
     ''' </summary>
     Public Sub dimlistUpdate(ByVal DimStyle1 As DimensionStyle)
         Try
@@ -460,6 +467,7 @@ Partial Public Class DimentionOption
             dimFont = New Font(dimFontName, dimFontSize, FontStyle.Regular)
             ' The size is measured in pixels with the style's font at TextHeight.
             tDimlin.DimTextsize = System.Windows.Forms.TextRenderer.MeasureText(tDimlin.DimText, dimFont)
+            dimFont.Dispose()
             dimFont = Nothing
             tDimlin.MyDimStyle = arv
             tDimlin.Layer = LanguageStrings.ByLayerSpecialTerm
@@ -542,7 +550,7 @@ Partial Public Class DimentionOption
 
             arw = False
         Catch ex As Exception
-
+            arw = False
         End Try
     End Sub
 
