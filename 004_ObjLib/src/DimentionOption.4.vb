@@ -275,14 +275,18 @@ Partial Public Class DimentionOption
         ' The swatch is a square with side Bounds.Height - 5, drawn at x = 15. The text begins 22
         ' pixels to the right of it.
         Dim r As Rectangle = New Rectangle(15, e.Bounds.Top + 2, e.Bounds.Height - 5, e.Bounds.Height - 5)
-        e.Graphics.FillRectangle(New SolidBrush(myColor), r)
+        Using brush As New SolidBrush(myColor)
+            e.Graphics.FillRectangle(brush, r)
+        End Using
         ' Add a border to Help display the Alpha Color.
         e.Graphics.DrawRectangle(Pens.Black, r)
 
+        fnt.Dispose()
         fnt = New Font(fmly, fontHeight, sty)
         e.Graphics.DrawString(deger, fnt, Brushes.Black, New RectangleF(e.Bounds.X + r.Width + 22, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height))
 
         e.DrawFocusRectangle()
+        fnt.Dispose()
         fnt = Nothing
 
     End Sub
@@ -314,9 +318,10 @@ Partial Public Class DimentionOption
         Double.TryParse(TextBoxExtBeyond.Text, arv.ExtLineExtend)
         Double.TryParse(TextBoxCenterMarkSize.Text, arv.CenterMarkSize)
         Double.TryParse(TextBoxArrowSize.Text, arv.ArrowSize)
-        ' Unlike the fields around it, this uses Parse, so empty or non-numeric text throws
-        ' FormatException.
-        arv.DimScaleOverall = Double.Parse(TextBoxScaleOveral.Text)
+        ' Unlike the fields around it, the scale keeps its previous value when the text does not
+        ' parse.
+        Dim olcek As Double
+        If Double.TryParse(TextBoxScaleOveral.Text, olcek) Then arv.DimScaleOverall = olcek
 
         arv._DimLineKalinlik = DimKalinlikAyarla(arv.DimLineLineweight)
         arv._ExtLineKalinlik = DimKalinlikAyarla(arv.ExtLineLineweight)
