@@ -139,53 +139,55 @@ Partial Public Class DimentionOption
 
         Select Case selectionState
             Case 0
-                Dim ArrowPen As New Pen(Color.Black, 1)
+                Dim ArrowPen As Pen = Pens.Black
 
                 Dim ArrowPoints As Point() = {New Point(19, CInt(e.Bounds.Top + e.Bounds.Height / 2)),
                                               New Point(9, e.Bounds.Top + 3),
                                               New Point(9, e.Bounds.Bottom - 3)}
                 e.Graphics.FillPolygon(Brushes.Black, ArrowPoints)
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(9, e.Bounds.Y + e.Bounds.Height / 2))
+                e.Graphics.DrawLine(ArrowPen, New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(9, e.Bounds.Y + e.Bounds.Height / 2))
                 otext = OkunaDegerler.okunanDegerler.DotFilled
             Case 1
-                Dim ArrowPen As New Pen(Color.Black, 1)
+                Dim ArrowPen As Pen = Pens.Black
                 Dim ArrowPoints As Point() = {New Point(18, CInt(e.Bounds.Top + e.Bounds.Height / 2)),
                                               New Point(9, e.Bounds.Top + 4),
                                               New Point(9, e.Bounds.Bottom - 4)}
-                e.Graphics.DrawPolygon(New Pen(Color.Black, 1), ArrowPoints)
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(9, e.Bounds.Y + e.Bounds.Height / 2))
+                e.Graphics.DrawPolygon(ArrowPen, ArrowPoints)
+                e.Graphics.DrawLine(ArrowPen, New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(9, e.Bounds.Y + e.Bounds.Height / 2))
                 otext = OkunaDegerler.okunanDegerler.DotOpen
             ' Same glyph as case 1; only the label tells the two entries apart.
             Case 2
-                Dim ArrowPen As New Pen(Color.Black, 1)
+                Dim ArrowPen As Pen = Pens.Black
                 Dim ArrowPoints As Point() = {New Point(18, CInt(e.Bounds.Top + e.Bounds.Height / 2)),
                                               New Point(9, e.Bounds.Top + 4),
                                               New Point(9, e.Bounds.Bottom - 4)}
-                e.Graphics.DrawPolygon(New Pen(Color.Black, 1), ArrowPoints)
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(9, e.Bounds.Y + e.Bounds.Height / 2))
+                e.Graphics.DrawPolygon(ArrowPen, ArrowPoints)
+                e.Graphics.DrawLine(ArrowPen, New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(9, e.Bounds.Y + e.Bounds.Height / 2))
                 otext = OkunaDegerler.okunanDegerler.DotOpen30
             Case 3
-                Dim ArrowPen As New Pen(Color.Black, 1)
+                Dim ArrowPen As Pen = Pens.Black
                 e.Graphics.FillEllipse(Brushes.Black, New Rectangle(9, e.Bounds.Y + 3, 9, 9))
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(8, e.Bounds.Y + e.Bounds.Height / 2))
+                e.Graphics.DrawLine(ArrowPen, New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(8, e.Bounds.Y + e.Bounds.Height / 2))
                 otext = OkunaDegerler.okunanDegerler.DotOriginIndicator
             Case 4
-                Dim ArrowPen As New Pen(Color.Black, 1)
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), New Point(10, e.Bounds.Bottom - 3), New Point(14, e.Bounds.Y + 3))
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(12, e.Bounds.Y + e.Bounds.Height / 2))
+                Dim ArrowPen As Pen = Pens.Black
+                e.Graphics.DrawLine(ArrowPen, New Point(10, e.Bounds.Bottom - 3), New Point(14, e.Bounds.Y + 3))
+                e.Graphics.DrawLine(ArrowPen, New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(12, e.Bounds.Y + e.Bounds.Height / 2))
                 otext = OkunaDegerler.okunanDegerler.DotOriginIndicator2
             Case 5
-                Dim ArrowPen As New Pen(Color.Black, 1)
-                e.Graphics.DrawArc(New Pen(Color.Black, 1), New Rectangle(9, e.Bounds.Y + 3, 9, 9), 0, 360)
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(8, e.Bounds.Y + e.Bounds.Height / 2))
+                Dim ArrowPen As Pen = Pens.Black
+                e.Graphics.DrawArc(ArrowPen, New Rectangle(9, e.Bounds.Y + 3, 9, 9), 0, 360)
+                e.Graphics.DrawLine(ArrowPen, New Point(0, e.Bounds.Y + e.Bounds.Height / 2), New Point(8, e.Bounds.Y + e.Bounds.Height / 2))
                 otext = OkunaDegerler.okunanDegerler.DotOriginIndicator3
             ' Draws the label only, with no glyph.
             Case 6
                 otext = OkunaDegerler.okunanDegerler.CustomBlock
         End Select
 
+        drawFont.Dispose()
         drawFont = New Font(drawFontFamily, 8, FontStyle.Regular)
         e.Graphics.DrawString(otext, drawFont, Brushes.Black, New RectangleF(e.Bounds.X + 21, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height))
+        drawFont.Dispose()
     End Sub
 
     Private Sub ExtEndArrowsHead_DrawItem(sender As Object, e As DrawItemEventArgs)
@@ -259,7 +261,7 @@ Partial Public Class DimentionOption
     End Sub
 
     Private Sub yeniStildenbtn_Click(sender As Object, e As EventArgs)
-        ' Any exception ends the method silently with no message to the user.
+        ' Any exception ends the method and its message is shown to the user.
         Try
             Dim apple As DimensionStyle
             ' The counter is raised before anything can fail, so an exception below leaves it
@@ -338,7 +340,7 @@ Partial Public Class DimentionOption
             ' Selects the last entry in the collection's enumeration order.
             DimensionStyleSelectCombo.SelectedIndex = DimensionStyleSelectCombo.Items.Count - 1
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
