@@ -351,11 +351,11 @@ Public Class ENH_profil
         Gl.glColor3f(1, 0, 1)
         Gl.glBegin(Gl.GL_LINE_STRIP)
 
-        Gl.glVertex3f(KotPtlerUTM(0).X * YatayOlcek, KotPtlerUTM(0).Z * DikeyOlcek, 0)
+        Gl.glVertex3f(0, KotPtlerUTM(0).Z * DikeyOlcek, 0)
 
         ReDim GercekNoktalar(KotPtlerUTM.Count - 1)
 
-        GercekNoktalar(0) = New Vector(KotPtlerUTM(0).X * YatayOlcek, KotPtlerUTM(0).Z * DikeyOlcek, 0)
+        GercekNoktalar(0) = New Vector(0, KotPtlerUTM(0).Z * DikeyOlcek, 0)
         For i As Integer = 1 To KotPtlerUTM.Count - 1
 
             Dim Pt1 As Vector = KotPtlerUTM(i - 1)
@@ -379,11 +379,11 @@ Public Class ENH_profil
 
         ' Closes the outline along the baseline.
         Gl.glVertex3f(x * YatayOlcek, 0, 0)
-        Gl.glVertex3f(KotPtlerUTM(0).X * YatayOlcek, 0, 0)
+        Gl.glVertex3f(0, 0, 0)
         Gl.glEnd()
 
         x = 0
-        BayrakCiz(x, KotPtlerUTM(0).Z + 10 * DikeyOlcek)
+        BayrakCiz(x, KotPtlerUTM(0).Z + 10)
         For i As Integer = 1 To KotPtlerUTM.Count - 1
 
             Dim Pt1 As Vector = KotPtlerUTM(i - 1)
@@ -395,7 +395,7 @@ Public Class ENH_profil
 
             ' Only indices listed in Someler get a flag; the first point always gets one.
             If Someler.Contains(i) Then
-                BayrakCiz(x, KotPtlerUTM(i).Z + 4 * DikeyOlcek)
+                BayrakCiz(x, KotPtlerUTM(i).Z + 4)
             End If
 
         Next
@@ -657,11 +657,11 @@ Public Class ENH_profil
                     Tablo = ActiveDoc1.AddText
                     Tablo.AlignmentPoint = 3
                     If j = 1 Then
-                        Tablo.Position = New Vector(BastanMesafeler(i) * YatayOlcek, -j * 10 + 3.75, 0)
+                        Tablo.Position = New Vector(BastanMesafeler(pindex2) * YatayOlcek, -j * 10 + 3.75, 0)
                         Tablo.Text = ada.adp.abR & i
                         If i = 1 Then
                             Tablo.Text = ada.adp.abr_2
-                            Tablo.Position = New Vector(BastanMesafeler(i - 1) * YatayOlcek + 2, -j * 10 + 3.75, 0)
+                            Tablo.Position = New Vector(BastanMesafeler(pindex) * YatayOlcek + 2, -j * 10 + 3.75, 0)
                         End If
                         ' A label equal to ada.adp.BF is not added.
                         If Tablo.Text <> ada.adp.BF Then Tablo.Add()
