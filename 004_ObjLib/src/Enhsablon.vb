@@ -125,11 +125,12 @@ Public Class Enhsablon
     End Sub
 
     Public Overrides Sub BBoxupdate()
-        ' Fixed 200 by 200 box centred on Origin, whatever the span or scales.
-        BOundingBox.X = Origin.X - 100
-        BOundingBox.Y = Origin.Y - 100
-        BOundingBox.Width = 200
-        BOundingBox.Height = 200
+        ' Box around the drawn curve: x from -300 to 300 and y from 0 to MaxParabol·300² about Origin.
+        Dim h As Double = MaxParabol * 300 ^ 2
+        BOundingBox.X = Origin.X - 300
+        BOundingBox.Y = Origin.Y + Math.Min(0, h)
+        BOundingBox.Width = 600
+        BOundingBox.Height = Math.Abs(h)
     End Sub
 
     Public Overrides Sub EkrandaCizim(ByVal PolyPoints() As ObjLib.PolylineVertex, ByVal newMousePt As ObjLib.Vector)
