@@ -23,7 +23,7 @@ Public Class EnumDescriptionTypeConverter
             Return GetEnumValue(MyBase.EnumType, DirectCast(value, String))
         End If
         If TypeOf value Is [Enum] Then
-            Return GetEnumDescription(DirectCast(value, [Enum]))
+            Return value
         End If
         Return MyBase.ConvertFrom(context, culture, value)
     End Function
