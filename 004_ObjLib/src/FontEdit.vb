@@ -60,6 +60,9 @@ Public Class FontEdit
             Exit Sub
         End If
 
+        Dim yaziBoyu As Double
+        If Not Double.TryParse(FontEditHeight.Text, yaziBoyu) Then Exit Sub
+
         ActiveDoc1.SendCommandSzkc("GstlIşınla" & Chr(13))
 
         TextStyle = FontEditTextStyle.SelectedItem
@@ -80,7 +83,7 @@ Public Class FontEdit
         TaslakText.textStr = FontEditText.Text
         ' The height text converts implicitly, so it must parse as a number. It is read even while
         ' the annotative box has disabled the field.
-        TaslakText.FontSize = FontEditHeight.Text
+        TaslakText.FontSize = yaziBoyu
 
         ActiveDoc1.ActiveTextStyleName = FontEditTextStyle.Text
         ActiveDoc1.SendCommandSzkc("_TxtStyle" & Chr(13))
@@ -219,6 +222,7 @@ Public Class FontEdit
                                                                 Color.FromArgb(255, 88, 88, 88), _
                                                                 Color.FromArgb(255, 155, 155, 155))
         e.Graphics.FillRectangle(Fırca, 0, 0, Me.Width, Me.Height)
+        Fırca.Dispose()
     End Sub
 
 
@@ -239,10 +243,15 @@ Public Class FontEdit
         e.Graphics.Clear(Color.FromArgb(255, 90, 90, 90))
         e.Graphics.FillRectangle(Brush, 0, 0, Label1.Width, Label1.Height)
 
-        Dim FontFamilyEsya As New Font(New FontFamily(popupFontAyar), 8, FontStyle.Regular)
+        Brush.Dispose()
+
+        Dim Aile As New FontFamily(popupFontAyar)
+        Dim FontFamilyEsya As New Font(Aile, 8, FontStyle.Regular)
 
         ' Draws the form's Text over the cleared label, not the label's own text.
         e.Graphics.DrawString(Text, FontFamilyEsya, Brushes.White, New Point(1, 1))
+        FontFamilyEsya.Dispose()
+        Aile.Dispose()
 
     End Sub
 
