@@ -415,7 +415,10 @@ Public Class RenkEditor
         ' Inset one pixel from the top and shrunk by one in each size. Bounds at top 0 of 20 by 13
         ' give a swatch at (1, 1) of 19 by 12.
         Dim boundsMalzemes As New Rectangle(1, e.Bounds.Top + 1, e.Bounds.Width - 1, e.Bounds.Height - 1)
-        e.Graphics.FillRectangle(New SolidBrush(renkMalzemes), boundsMalzemes)
+        Using brushMalzemes As New SolidBrush(renkMalzemes)
+            e.Graphics.FillRectangle(brushMalzemes, boundsMalzemes)
+        End Using
+        fnt.Dispose()
     End Sub
 
 End Class
