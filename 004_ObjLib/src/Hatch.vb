@@ -849,10 +849,9 @@ Public Class Hatch
                     End If
                     Dim ref1 As New Vector(1, 0, 0)
                     Dim aci1 = CadTools.GetAngle(ref1, (intpt1 - startArc.Center).norm()) * Math.PI / 180
-                    ' For an arc running past 2π, hits anywhere from 0 up to arcend are accepted
-                    ' in this branch.
+                    ' For an arc running past 2π, hits are retried one turn up in this branch.
                     If arcend > (360.0F / 180.0F * Math.PI) Then
-                        If aci1 >= 0.0! And aci1 <= arcend Then
+                        If aci1 + (360.0F / 180.0F * Math.PI) >= arcstart And aci1 + (360.0F / 180.0F * Math.PI) <= arcend Then
                             If IntersectionBoundControl(cizgNok_Start, cizgNok_end, intpt1 + New Vector(-1, -1, 0), intpt1 + New Vector(1, 1, 0), intpt1) Then
                                 Out = intpt1
                                 Return True
@@ -862,7 +861,7 @@ Public Class Hatch
 
                         Dim ref12 As New Vector(1, 0, 0)
                         Dim aci12 = CadTools.GetAngle(ref12, (intpt2 - startArc.Center).norm()) * Math.PI / 180
-                        If aci12 >= 0.0! And aci12 <= arcend Then
+                        If aci12 + (360.0F / 180.0F * Math.PI) >= arcstart And aci12 + (360.0F / 180.0F * Math.PI) <= arcend Then
                             If IntersectionBoundControl(cizgNok_Start, cizgNok_end, intpt2 + New Vector(-1, -1, 0), intpt2 + New Vector(1, 1, 0), intpt2) Then
                                 Out = intpt2
                                 Return True
@@ -1318,13 +1317,13 @@ ayni1:  Dim kullanildi As Boolean
 
             Dim ilknokta As Vector = points3(0)
 
-            ' Unless the arc's first sample continues from the last collected point (gap at most
-            ' 1e-11), the samples are reversed to keep the outline continuous.
+            ' When the arc's last sample is nearer the last collected point than its first sample,
+            ' the samples are reversed to keep the outline continuous.
             If Noktalar1.Count > 0 Then
                 Dim sonnokta As Vector = Noktalar1(Noktalar1.Count - 1)
                 Dim uzaklikvector As Vector = ilknokta - sonnokta
                 Dim uzaklik1 As Double = uzaklikvector.Lenght
-                If uzaklik1 > distancelimit2 Then
+                If uzaklik1 > distancelimit2 AndAlso (points3(points3.Count - 1) - sonnokta).Lenght < uzaklik1 Then
                     points3.Reverse()
                 End If
             End If
@@ -1525,6 +1524,7 @@ ayni1:  Dim kullanildi As Boolean
             newseg = Nothing
         Next
         KopyaHatch.Origin = New Vector(Origin.X, Origin.Y, Origin.Z)
+        KopyaHatch.Regions = New Collection
 
         KopyaHatch.HatchRegionBul(False)
         KopyaHatch.HatchRegionSirala()
@@ -1715,10 +1715,10 @@ ayni1:  Dim kullanildi As Boolean
                 NoughtHeight = Math.Ceiling((maxHatchArea * 2.5) / (1.0 + nitderah * pattermCarpan))
             End If
             If NoughtWidth > 600 Then
-                NoughtWidth = 200
+                NoughtWidth = 600
             End If
             If NoughtHeight > 600 Then
-                NoughtHeight = 200
+                NoughtHeight = 600
             End If
 
 
@@ -2442,6 +2442,7 @@ atla:
             ' A new brush is made for each triangle, in the pen's color.
             Dim brush As New SolidBrush(pen1.Color)
             gr.FillPolygon(brush, triangle1)
+            brush.Dispose()
 
         Next
 
