@@ -84,8 +84,13 @@ Public Class HatchTabForm
         Dim rect As Rectangle
         rect = New Rectangle(0, 0, Screen.PrimaryScreen.Bounds.Width, Me.Height)
         Dim linGrBrush As Drawing2D.LinearGradientBrush = New Drawing2D.LinearGradientBrush(rect, Color.FromArgb(80, 80, 80), Color.FromArgb(70, 70, 70), Drawing2D.LinearGradientMode.Vertical)
-        Graphics.FromImage(bmpGrad).FillRectangle(linGrBrush, rect)
+        Using grp As Graphics = Graphics.FromImage(bmpGrad)
+            grp.FillRectangle(linGrBrush, rect)
+        End Using
+        linGrBrush.Dispose()
+        Dim eskiResim As Image = ToolHatchToolStrip.BackgroundImage
         ToolHatchToolStrip.BackgroundImage = bmpGrad
+        If eskiResim IsNot Nothing Then eskiResim.Dispose()
         ToolHatchToolStrip.Renderer = New MyBlackRenderer(New ColorTableBlack)
 
     End Sub
@@ -96,7 +101,7 @@ Public Class HatchTabForm
 
     Sub pickButton()
         ActiveDoc1.On = Me.ToolHatchHatchPattern.Text
-        ActiveDoc1.Op = Double.Parse(Me.ToolHatchHatchAngle.Text)
+        ActiveDoc1.Op = Val(Me.ToolHatchHatchAngle.Text)
         ActiveDoc1.UW = Double.Parse(Me.ToolHatchHatchScale.Text)
         ' A zero scale is replaced by 1. Non-numeric text makes Double.Parse throw before this
         ' check.
@@ -212,7 +217,7 @@ Public Class HatchTabForm
                 .FormBorderStyle = Windows.Forms.FormBorderStyle.None
                 .Size = New System.Drawing.Size(ToolHatchListView1.Bounds.Width, 400)
                 .StartPosition = FormStartPosition.Manual
-                .Location = New Point(ToolHatchListView1.Bounds.Left + 4, TabHatch.Bounds.Top + 37)
+                .Location = New Point(ToolHatchListView1.Parent.PointToScreen(ToolHatchListView1.Bounds.Location).X + 4, TabHatch.Parent.PointToScreen(TabHatch.Bounds.Location).Y + 37)
             End With
 
             clwNew.View = View.LargeIcon
@@ -296,8 +301,9 @@ Public Class HatchTabForm
         If Not _islemyapma Then
             ' Empty text is skipped. A comma is turned into a dot before parsing.
             If ToolHatchHatchScale.Text <> "" Then
-                If Not ActiveDoc1 Is Nothing Then _
-                ActiveDoc1.UW = Double.Parse(Replace(ToolHatchHatchScale.Text, ",", "."))
+                Dim olcek As Double
+                If Not ActiveDoc1 Is Nothing AndAlso Double.TryParse(Replace(ToolHatchHatchScale.Text, ",", "."), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, olcek) Then _
+                ActiveDoc1.UW = olcek
             End If
         End If
     End Sub
