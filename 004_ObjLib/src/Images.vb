@@ -505,7 +505,7 @@ cizgisonu2:
                         ' With a fixed ratio the width comes from the cursor and the height is
                         ' width / Ratio. Example: Ratio 2 and width 10 give height 5.
                         If FixSize Then
-                            DistVec = rawcoord - _origin - Points(0)
+                            DistVec = Common.Helper.RotateAroundAxis(rawcoord - _origin, New Vector(0, 0, 1), -_Rotation * PI / 180) - Points(0)
                             Dim tempYR As Double = DistVec.Y
                             tempYR = DistVec.X / tempRatio
                             copiedPts(1) = (copiedPts(0) + New Vector(DistVec.X, 0, 0))
@@ -727,9 +727,13 @@ cizgisonu2:
         Next
         ReDim Ent.Contours(Contours.Count - 1)
         For pts = 1 To Contours.Count - 1
+            ReDim Ent.Contours(pts).Points(Contours(pts).Points.Count - 1)
+            If Contours(pts).TextCoordinate IsNot Nothing Then
+                ReDim Ent.Contours(pts).TextCoordinate(Contours(pts).TextCoordinate.Count - 1)
+                Array.Copy(Contours(pts).TextCoordinate, Ent.Contours(pts).TextCoordinate, Contours(pts).TextCoordinate.Length)
+            End If
             For y As Integer = 0 To Contours(pts).Points.Count - 1
                 Ent.Contours(pts).Points(y).Location = New Vector(Contours(pts).Points(y).Location.X, Contours(pts).Points(y).Location.Y, Contours(pts).Points(y).Location.Z)
-                Ent.Contours(pts).TextCoordinate(y) = New Vector(Contours(pts).Points(y).Location.X, Contours(pts).Points(y).Location.Y, Contours(pts).Points(y).Location.Z)
             Next
         Next
         Obj = Ent
@@ -793,10 +797,10 @@ cizgisonu2:
         ' Swapping corner 0 with 1 and corner 2 with 3 reverses the corner order, so the texture,
         ' which is tied to corner indexes, comes out flipped.
         Dim temppts(3) As Vector
-        temppts(0) = Points(1)
-        temppts(1) = Points(0)
-        temppts(2) = Points(3)
-        temppts(3) = Points(2)
+        temppts(0) = New Vector(-Points(1).X, Points(1).Y, Points(1).Z)
+        temppts(1) = New Vector(-Points(0).X, Points(0).Y, Points(0).Z)
+        temppts(2) = New Vector(-Points(3).X, Points(3).Y, Points(3).Z)
+        temppts(3) = New Vector(-Points(2).X, Points(2).Y, Points(2).Z)
 
         Points = temppts
         BBoxupdate()
@@ -847,6 +851,8 @@ cizgisonu2:
         Gr.DrawImage(bmp, region, New Rectangle(0, 0, bmp.Width, bmp.Height), GraphicsUnit.Pixel)
 
         Gr.ResetTransform()
+        path.Dispose()
+        bmp.Dispose()
         bmp = Nothing
 
     End Sub
@@ -982,8 +988,8 @@ cizgisonu2:
             Case 0
                 ' Google tiles are addressed by tile index, which is the pixel coordinate divided
                 ' by the tile size.
-                Dim tileX As Long = imagesstruct.PixelCoordX / imagesstruct.TileWidth
-                Dim tileY As Long = imagesstruct.PixelCoordY / imagesstruct.TileHeight
+                Dim tileX As Long = Math.Floor(imagesstruct.PixelCoordX / imagesstruct.TileWidth)
+                Dim tileY As Long = Math.Floor(imagesstruct.PixelCoordY / imagesstruct.TileHeight)
                 Dim req As System.Net.HttpWebRequest = CType(System.Net.WebRequest.Create(strUrl & imagesstruct.zoom & KATALOGAYRACI & tileX & KATALOGAYRACI & tileY & GOOGLETILEEKLENTI), System.Net.HttpWebRequest)
                 imgRequest(req, imagesstruct, googlemaplayerimg)
             Case 1
@@ -1015,7 +1021,10 @@ cizgisonu2:
         Try
             Using resp As System.Net.WebResponse = req.GetResponse()
                 Using stream As System.IO.Stream = resp.GetResponseStream()
-                    Dim bmp As System.Drawing.Bitmap = New Bitmap(System.Drawing.Image.FromStream(stream))
+                    Dim bmp As System.Drawing.Bitmap
+                    Using srcImg As System.Drawing.Image = System.Drawing.Image.FromStream(stream)
+                        bmp = New Bitmap(srcImg)
+                    End Using
                     ' Bitmap rows run top-down while OpenGL textures start at the bottom row, so
                     ' the image is flipped before upload; Print flips it back.
                     bmp.RotateFlip(RotateFlipType.RotateNoneFlipY)
@@ -1023,6 +1032,7 @@ cizgisonu2:
                     ' The entry is removed and added again under the same key with the new bitmap,
                     ' carrying over the map fields.
                     InstalledImages.Remove(_ImageName)
+                    If imagestruct1.image IsNot Nothing Then imagestruct1.image.Dispose()
                     Dim imagesstruct As New InstalledImageStructure
                     imagesstruct.image = bmp
                     imagesstruct.ID = imagestruct1.ID
