@@ -87,7 +87,7 @@ Public Class LightIes : Inherits Light
                 LdotN = System.Math.Acos(-LdotN) * 180 / Math.PI + 90
             Case LightType.Area
                 LdotN = System.Math.Acos(-LdotN) * 180 / Math.PI + 90
-            Case LightType.Sun
+            Case LightType.Sun, LightType.Ies
                 LdotN = System.Math.Acos(-LdotN) * 180 / Math.PI + 90
         End Select
 
