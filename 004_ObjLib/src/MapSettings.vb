@@ -87,16 +87,16 @@ Public Class MapSettings
             Case "Google Maps"
                 key1 = GetSetting("OBJECT", "MapSettings", "GoogleKey", "")
                 key2 = GetSetting("OBJECT", "MapSettings", "GoogleSecret", "")
-                ' Stored text converts implicitly to Integer; a non-numeric value throws.
-                tilex = GetSetting("OBJECT", "MapSettings", "GoogleTilex", "0")
-                tiley = GetSetting("OBJECT", "MapSettings", "GoogleTiley", "0")
+                ' Stored text that is not a whole number reads as 0.
+                tilex = TileSize(GetSetting("OBJECT", "MapSettings", "GoogleTilex", "0"))
+                tiley = TileSize(GetSetting("OBJECT", "MapSettings", "GoogleTiley", "0"))
                 ComboTilex.Items.Add("")
                 ComboTiley.Items.Add("")
             Case "OpenStreetMap"
                 key1 = GetSetting("OBJECT", "MapSettings", "OpenStreetKey", "")
                 key2 = GetSetting("OBJECT", "MapSettings", "OpenStreetSecret", "https://maps.example/")
-                tilex = GetSetting("OBJECT", "MapSettings", "OpenStreetTilex", "0")
-                tiley = GetSetting("OBJECT", "MapSettings", "OpenStreetTiley", "0")
+                tilex = TileSize(GetSetting("OBJECT", "MapSettings", "OpenStreetTilex", "0"))
+                tiley = TileSize(GetSetting("OBJECT", "MapSettings", "OpenStreetTiley", "0"))
                 ComboTilex.Items.Add("")
                 ComboTilex.Items.Add("")
                 ComboTilex.Items.Add("")
@@ -106,8 +106,8 @@ Public Class MapSettings
             Case "OpenCycleMap"
                 key1 = GetSetting("OBJECT", "MapSettings", "OpenCycleKey", "")
                 key2 = GetSetting("OBJECT", "MapSettings", "OpenCycleSecret", "http://www.opencyclemap.org")
-                tilex = GetSetting("OBJECT", "MapSettings", "OpenCycleTilex", "0")
-                tiley = GetSetting("OBJECT", "MapSettings", "OpenCycleTiley", "0")
+                tilex = TileSize(GetSetting("OBJECT", "MapSettings", "OpenCycleTilex", "0"))
+                tiley = TileSize(GetSetting("OBJECT", "MapSettings", "OpenCycleTiley", "0"))
                 ComboTilex.Items.Add("")
                 ComboTilex.Items.Add("")
                 ComboTilex.Items.Add("")
@@ -116,8 +116,8 @@ Public Class MapSettings
             Case "Bing Maps"
                 key1 = GetSetting("OBJECT", "MapSettings", "BingKey", "")
                 key2 = GetSetting("OBJECT", "MapSettings", "BingSecret", "")
-                tilex = GetSetting("OBJECT", "MapSettings", "BingTilex", "0")
-                tiley = GetSetting("OBJECT", "MapSettings", "BingTiley", "0")
+                tilex = TileSize(GetSetting("OBJECT", "MapSettings", "BingTilex", "0"))
+                tiley = TileSize(GetSetting("OBJECT", "MapSettings", "BingTiley", "0"))
                 ComboTilex.Items.Add("")
                 ComboTilex.Items.Add("")
                 ComboTiley.Items.Add("")
@@ -138,4 +138,10 @@ Public Class MapSettings
     Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
         Me.Close()
     End Sub
+
+    Private Function TileSize(ByVal text As String) As Integer
+        Dim n As Integer
+        If Not Integer.TryParse(text, n) Then n = 0
+        Return n
+    End Function
 End Class
