@@ -33,7 +33,7 @@ Public Class ObjeYeni
     Public Contours()() As Integer
     Public ContoursTexture()() As Integer
     ''' <summary>
-    ''' Triangles from TriangulateAyarla. When set, Draw uses these instead of f.
+    ''' Triangles from TriangulateAyarla. Draw uses these for the faces they name and f for the rest.
     ''' </summary>
     Public Tri()() As Integer
     Public Materials() As Surface
@@ -53,7 +53,7 @@ Public Class ObjeYeni
     ''' </summary>
     Sub New(ByVal pt As Vector, ByVal ID1 As Integer, ByVal color1 As AciColor, ByVal layer1 As Layers)
         ID = ID1
-        ' Move calls the list named ID + 1, while regen compiles only list ID.
+        ' ID_wire names list ID + 1, while regen compiles only list ID, which Move calls.
         ID_wire = ID1 + 1
         ActiveDoc1.EntityCount += 1
         _Color = color1
@@ -120,10 +120,11 @@ Public Class ObjeYeni
         Select Case ActiveDoc1.RenderMode
             Case Is = RenderModes.Wiremode
                 Gl.glBegin(Gl.GL_TRIANGLES)
-                ' Once Tri is set, even to an empty array, every mode draws only the Tri triangles
-                ' and ignores f, so an empty Tri draws nothing.
-                If Tri Is Nothing Then
+                ' Faces with rows in Tri are drawn from Tri in every mode, and all other faces
+                ' from f.
+                If f IsNot Nothing Then
                     For s2 = 0 To f.Count - 1
+                        If TriHasFace(s2) Then Continue For
                         Dim p1() As Double = pt(f(s2)(0)(0))
                         For a As Integer = 1 To (f(s2).Count - 2)
                             Dim p2() As Double = pt(f(s2)(a)(0))
@@ -141,14 +142,15 @@ Public Class ObjeYeni
                             Gl.glVertex3f(p3(0), p3(1), p3(2))
                         Next
                     Next
-                Else
+                End If
+                If Tri IsNot Nothing Then
                     For s2 = 0 To Tri.Count - 1
                         Dim p1() As Double = pt(Tri(s2)(1))
                         Dim p2() As Double = pt(Tri(s2)(2))
                         Dim p3() As Double = pt(Tri(s2)(3))
-                        ' Only the first Tri triangle's normal is computed, and every later
-                        ' triangle in Tri reuses it.
-                        If s2 = 0 Then
+                        ' The normal is computed at the first Tri row of each face, and the later
+                        ' rows of that face reuse it.
+                        If s2 = 0 OrElse Tri(s2)(0) <> Tri(s2 - 1)(0) Then
                             mesh = mesh.CalcNormal(New Vector(p1(0), p1(1), p1(2)), _
                                                    New Vector(p2(0), p2(1), p2(2)), _
                                                    New Vector(p3(0), p3(1), p3(2)))
@@ -161,8 +163,9 @@ Public Class ObjeYeni
                 End If
                 Gl.glEnd()
             Case Is = RenderModes.ShadedWireMode
-                If Tri Is Nothing Then
+                If f IsNot Nothing Then
                     For s = 0 To f.Count - 1
+                        If TriHasFace(s) Then Continue For
                         Dim p1() As Double = pt(f(s)(0)(0))
                         Dim surf As Surface = Materials(f(s)(0)(5))
                         For a As Integer = 1 To (f(s).Count - 2)
@@ -202,12 +205,13 @@ Public Class ObjeYeni
 
                         Next
                     Next
-                Else
+                End If
+                If Tri IsNot Nothing Then
                     For s2 = 0 To Tri.Count - 1
                         Dim p1() As Double = pt(Tri(s2)(1))
                         Dim p2() As Double = pt(Tri(s2)(2))
                         Dim p3() As Double = pt(Tri(s2)(3))
-                        If s2 = 0 Then
+                        If s2 = 0 OrElse Tri(s2)(0) <> Tri(s2 - 1)(0) Then
                             mesh = mesh.CalcNormal(New Vector(p1(0), p1(1), p1(2)), _
                                                     New Vector(p2(0), p2(1), p2(2)), _
                                                     New Vector(p3(0), p3(1), p3(2)))
@@ -239,8 +243,9 @@ Public Class ObjeYeni
                     Next
                 End If
             Case Is = RenderModes.ShadedMode
-                If Tri Is Nothing Then
+                If f IsNot Nothing Then
                     For s = 0 To f.Count - 1
+                        If TriHasFace(s) Then Continue For
                         Dim p1() As Double = pt(f(s)(0)(0))
                         Dim t1() As Double = vt(f(s)(0)(1))
                         Dim surf As Surface = Materials(f(s)(0)(5))
@@ -296,12 +301,13 @@ Public Class ObjeYeni
                             End If
                         Next
                     Next
-                Else
+                End If
+                If Tri IsNot Nothing Then
                     For s2 = 0 To Tri.Count - 1
                         Dim p1() As Double = pt(Tri(s2)(1))
                         Dim p2() As Double = pt(Tri(s2)(2))
                         Dim p3() As Double = pt(Tri(s2)(3))
-                        If s2 = 0 Then
+                        If s2 = 0 OrElse Tri(s2)(0) <> Tri(s2 - 1)(0) Then
                             mesh = mesh.CalcNormal(New Vector(p1(0), p1(1), p1(2)), _
                                                     New Vector(p2(0), p2(1), p2(2)), _
                                                     New Vector(p3(0), p3(1), p3(2)))
@@ -368,9 +374,8 @@ Public Class ObjeYeni
             tridata.vt(i)(1) = Me.vt(i)(1)
         Next
         If Not vn Is Nothing Then
-            ' Normals are copied only when there is one per point. Otherwise the clone's vn stays
-            ' an array of Nothing entries.
-            If Me.vn.Count = Me.pt.Count Then
+            ' Every normal from index 1 on is copied, whatever the number of points.
+            If Me.vn.Count > 0 Then
                 For i = 1 To Me.vn.Count - 1
                     If Not vn(i) Is Nothing Then
                         ReDim tridata.vn(i)(2)
@@ -477,8 +482,8 @@ Public Class ObjeYeni
 
     End Sub
     ''' <summary>
-    ''' Triangulates face fno with every contour as a hole. Tri is rebuilt from scratch on each
-    ''' call, so only the last call's result remains.
+    ''' Triangulates face fno with each of its own contours as a hole. Rows of other faces in Tri
+    ''' are kept, and earlier rows of face fno are replaced.
     ''' </summary>
     Sub TriangulateAyarla(ByVal fno As Integer)
         If Not Contours Is Nothing Then
@@ -495,6 +500,7 @@ Public Class ObjeYeni
             coll1.Add(region1)
 
             For i = 0 To Contours.Count - 1
+                If Contours(i)(0) <> fno Then Continue For
 
                 region1 = New reginfo
 
@@ -510,16 +516,22 @@ Public Class ObjeYeni
             Next
 
             tris = TriangulateEarClipping.Triangulate(coll1)
-            ' An empty result gives an empty array, not Nothing, so Draw still takes the Tri
-            ' branch.
-            ReDim Tri(0 To tris.Count - 1)
+            ' An empty result leaves no rows for face fno, so Draw takes that face from f.
+            Dim kept As New List(Of Integer())
+            If Tri IsNot Nothing Then
+                For Each row In Tri
+                    If row(0) <> fno Then kept.Add(row)
+                Next
+            End If
+            ReDim Tri(0 To kept.Count + tris.Count - 1)
+            kept.CopyTo(Tri)
             Dim p1 As Object
             Dim p2 As Object
             Dim p3 As Object
             Dim t1 As Integer
             Dim t2 As Integer
             Dim t3 As Integer
-            Dim sıra As Integer = 0
+            Dim sıra As Integer = kept.Count
             For Each tr In tris
 
                 If tr.P1_Obj = 1 Then
@@ -574,6 +586,13 @@ Public Class ObjeYeni
         End If
 
     End Sub
+    Private Function TriHasFace(ByVal fno As Integer) As Boolean
+        If Tri Is Nothing Then Return False
+        For Each row In Tri
+            If row(0) = fno Then Return True
+        Next
+        Return False
+    End Function
     Public Overrides Function GetList() As String
         Return ""
     End Function
@@ -664,7 +683,7 @@ Public Class ObjeYeni
         BBoxGen.Z = td
     End Sub
     ''' <summary>
-    ''' Draws a preview at the shifted position from list ID_wire, then restores Center and matrix,
+    ''' Draws a preview at the shifted position from list ID, then restores Center and matrix,
     ''' so nothing is committed.
     ''' </summary>
     Public Overrides Sub Move(ByVal dx As Double, ByVal dy As Double, ByVal dz As Double)
@@ -682,7 +701,7 @@ Public Class ObjeYeni
 
         Gl.glPushMatrix()
         Gl.glMultMatrixf(matrix)
-        Gl.glCallList(ID_wire)
+        Gl.glCallList(ID)
         Gl.glPopMatrix()
         Center = OldCenter
         matrix(12) = Center.X
@@ -775,9 +794,9 @@ Public Class ObjeYeni
         If GrupNo = 0 And MMothNo = 0 Then
             For s1 = 0 To f.Count - 1
                 For a1 = 0 To f(s1).Count - 1
-                    ' And binds tighter than Or, so a corner matches when it is in group 0 with
-                    ' smoothing 0, or has smoothing 1 in any group.
-                    If f(s1)(a1)(3) = GrupNo And f(s1)(a1)(4) = MMothNo Or f(s1)(a1)(4) = 1 Then
+                    ' A corner matches when it is in group 0 with smoothing 0 or 1 and its face is
+                    ' not yet listed for its point.
+                    If f(s1)(a1)(3) = GrupNo And (f(s1)(a1)(4) = MMothNo Or f(s1)(a1)(4) = 1) And Not ptinFacesList(f(s1)(a1)(0)).Contains(s1) Then
                         f(s1)(a1)(4) = 1
                         ptinFacesList(f(s1)(a1)(0)).Add(s1)
                         If Not ptids.Contains(f(s1)(a1)(0)) Then
@@ -895,8 +914,8 @@ Public Class ObjeYeni
 
     End Sub
     ''' <summary>
-    ''' Appends one triangle to f. Corner t takes fields 1 to 6 from corner t of face benzerf by
-    ''' position, not from the corner that supplied its point.
+    ''' Appends one triangle to f. Corner t takes fields 1 to 6 from the corner of face benzerf
+    ''' that holds its point.
     ''' </summary>
     Sub yenifaceUret3(ByVal benzerf As Integer, ByVal p1 As Integer, ByVal p2 As Integer, ByVal p3 As Integer)
         Dim yenic As Integer = f.Count
@@ -914,12 +933,19 @@ Public Class ObjeYeni
                     f(yenic)(t)(0) = p3
             End Select
 
-            f(yenic)(t)(1) = f(benzerf)(t)(1)
-            f(yenic)(t)(2) = f(benzerf)(t)(2)
-            f(yenic)(t)(3) = f(benzerf)(t)(3)
-            f(yenic)(t)(4) = f(benzerf)(t)(4)
-            f(yenic)(t)(5) = f(benzerf)(t)(5)
-            f(yenic)(t)(6) = f(benzerf)(t)(6)
+            Dim c As Integer = t
+            For k = 0 To f(benzerf).Count - 1
+                If f(benzerf)(k)(0) = f(yenic)(t)(0) Then
+                    c = k
+                    Exit For
+                End If
+            Next
+            f(yenic)(t)(1) = f(benzerf)(c)(1)
+            f(yenic)(t)(2) = f(benzerf)(c)(2)
+            f(yenic)(t)(3) = f(benzerf)(c)(3)
+            f(yenic)(t)(4) = f(benzerf)(c)(4)
+            f(yenic)(t)(5) = f(benzerf)(c)(5)
+            f(yenic)(t)(6) = f(benzerf)(c)(6)
             f(yenic)(t)(7) = 0
         Next
     End Sub
