@@ -201,6 +201,7 @@ Public Class PhysicsForm
     ''' ComboBox1.Text; that box starts hidden.
     ''' </summary>
     Private Sub AddHinge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HingeToolStripMenuItem.Click
+        If ActiveDoc1 Is Nothing Then Exit Sub
         Dim MyObj1 As ObjeYeni = Nothing
         Dim MyObj2 As ObjeYeni = Nothing
         For Each OBJDRAWN7 As ObjeYeni In ActiveDoc1.ObjDoc11
@@ -237,6 +238,7 @@ Public Class PhysicsForm
     ''' Same body lookup as AddHinge.
     ''' </summary>
     Private Sub AddGear(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GearToolStripMenuItem.Click
+        If ActiveDoc1 Is Nothing Then Exit Sub
         Dim MyObj1 As ObjeYeni = Nothing
         Dim MyObj2 As ObjeYeni = Nothing
         For Each OBJDRAWN7 As ObjeYeni In ActiveDoc1.ObjDoc11
@@ -268,6 +270,7 @@ Public Class PhysicsForm
     ''' Adds one motor for each object in ObjDoc11, not just the first.
     ''' </summary>
     Private Sub AddMotor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MotorToolStripMenuItem.Click
+        If ActiveDoc1 Is Nothing Then Exit Sub
         For Each OBJDRAWN7 As ObjeYeni In ActiveDoc1.ObjDoc11
             If Not ActiveMainform1.BulletPhysics Is Nothing Then
                 ActiveMainform1.BulletPhysics.AddMotorConstraint(OBJDRAWN7)
@@ -279,6 +282,7 @@ Public Class PhysicsForm
     ''' Same body lookup as AddHinge.
     ''' </summary>
     Private Sub AddSlider(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SliderToolStripMenuItem.Click
+        If ActiveDoc1 Is Nothing Then Exit Sub
         Dim MyObj1 As ObjeYeni = Nothing
         Dim MyObj2 As ObjeYeni = Nothing
         For Each OBJDRAWN7 As ObjeYeni In ActiveDoc1.ObjDoc11
@@ -310,6 +314,7 @@ Public Class PhysicsForm
     ''' Same body lookup as AddHinge.
     ''' </summary>
     Private Sub AddUniversal(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UniversalToolStripMenuItem.Click
+        If ActiveDoc1 Is Nothing Then Exit Sub
         Dim MyObj1 As ObjeYeni = Nothing
         Dim MyObj2 As ObjeYeni = Nothing
         For Each OBJDRAWN7 As ObjeYeni In ActiveDoc1.ObjDoc11
@@ -340,6 +345,7 @@ Public Class PhysicsForm
     ''' Same body lookup as AddHinge.
     ''' </summary>
     Private Sub AddHinge2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Hinge2ToolStripMenuItem.Click
+        If ActiveDoc1 Is Nothing Then Exit Sub
         Dim MyObj1 As ObjeYeni = Nothing
         Dim MyObj2 As ObjeYeni = Nothing
         For Each OBJDRAWN7 As ObjeYeni In ActiveDoc1.ObjDoc11
@@ -371,6 +377,7 @@ Public Class PhysicsForm
     ''' Same body lookup as AddHinge.
     ''' </summary>
     Private Sub AddP2p(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PointToPointToolStripMenuItem.Click
+        If ActiveDoc1 Is Nothing Then Exit Sub
         Dim MyObj1 As ObjeYeni = Nothing
         Dim MyObj2 As ObjeYeni = Nothing
         For Each OBJDRAWN7 As ObjeYeni In ActiveDoc1.ObjDoc11
@@ -402,6 +409,7 @@ Public Class PhysicsForm
     ''' Same body lookup as AddHinge.
     ''' </summary>
     Private Sub AddConeTwist(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConeTwistToolStripMenuItem.Click
+        If ActiveDoc1 Is Nothing Then Exit Sub
         Dim MyObj1 As ObjeYeni = Nothing
         Dim MyObj2 As ObjeYeni = Nothing
         For Each OBJDRAWN7 As ObjeYeni In ActiveDoc1.ObjDoc11
@@ -434,6 +442,7 @@ Public Class PhysicsForm
     ''' call.
     ''' </summary>
     Private Sub AddG6dof(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Generic6DofToolStripMenuItem.Click
+        If ActiveDoc1 Is Nothing Then Exit Sub
         For Each OBJDRAWN7 As ObjeYeni In ActiveDoc1.ObjDoc11
             If Not ActiveMainform1.BulletPhysics Is Nothing Then
                 ActiveMainform1.BulletPhysics.AddG6dofConstraint(OBJDRAWN7)
@@ -447,6 +456,7 @@ Public Class PhysicsForm
     ''' lookup as AddHinge.
     ''' </summary>
     Private Sub AddG6doflimited(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FixedToolStripMenuItem.Click
+        If ActiveDoc1 Is Nothing Then Exit Sub
         Dim MyObj1 As ObjeYeni = Nothing
         Dim MyObj2 As ObjeYeni = Nothing
         For Each OBJDRAWN7 As ObjeYeni In ActiveDoc1.ObjDoc11
@@ -478,6 +488,7 @@ Public Class PhysicsForm
     ''' Adds one motor hinge for each object in ObjDoc11.
     ''' </summary>
     Private Sub AddMotorHinge(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MotorHingeToolStripMenuItem.Click
+        If ActiveDoc1 Is Nothing Then Exit Sub
         For Each OBJDRAWN7 As ObjeYeni In ActiveDoc1.ObjDoc11
             If Not ActiveMainform1.BulletPhysics Is Nothing Then
                 ActiveMainform1.BulletPhysics.AddMotorHingeConstraint(OBJDRAWN7)
