@@ -367,7 +367,9 @@ Public Class PointEnt
         i = (X * scale1.X - Panpt.X) - pk / 2
         j = (Y * scale1.Y - Panpt.Y) - pk / 2
         ' j is negated because GDI y grows downward while model y grows upward.
-        Gr.FillRectangle(New SolidBrush(pen1.Color), i, -j, pk, pk)
+        Using br As New SolidBrush(pen1.Color)
+            Gr.FillRectangle(br, i, -j, pk, pk)
+        End Using
     End Sub
 
     ''' <summary>
