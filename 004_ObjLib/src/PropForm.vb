@@ -94,12 +94,13 @@ Public Class PropForm
     End Sub
 
     Public Sub clearSelection()
-        ' The arrays are left as one-element arrays holding Nothing, not as Nothing. Checks such
-        ' as "PropertyGridObjeArray IsNot Nothing" therefore still pass after clearing.
-        ReDim mSelectedOBJS(0)
+        ' PropertyGridObjeArray and TutileOBJS are left as one-element arrays holding Nothing, not
+        ' as Nothing. Checks such as "PropertyGridObjeArray IsNot Nothing" therefore still pass
+        ' after clearing. The selection becomes empty and there is no saved pre-filter selection.
+        ReDim mSelectedOBJS(-1)
         ReDim PropertyGridObjeArray(0)
         ReDim TutileOBJS(0)
-        ReDim turileMSelectedOBJS(0)
+        turileMSelectedOBJS = Nothing
     End Sub
 
     Private Sub modeless_dialog_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
@@ -281,6 +282,11 @@ Public Class PropForm
                     objecttypee = 7
                 End If
                 Dim id_ = 0
+                ' The current selection is saved before narrowing, unless the grid already shows
+                ' an earlier narrowed set, so that choosing the first entry later can restore it.
+                If selectedObjects IsNot TutileOBJS Then
+                    turileMSelectedOBJS = selectedObjects
+                End If
                 ' TutileOBJS starts as one slot holding Nothing and grows by one per match. With
                 ' no matches, the grid is given a one-element array containing Nothing rather than
                 ' an empty array.
@@ -297,16 +303,11 @@ Public Class PropForm
                     End If
                 Next
 
+                selectedObjects = TutileOBJS
+                formPropGrid.SuspendLayout()
+                formPropGrid.Invalidate()
+                formPropGrid.ResumeLayout()
             End If
-
-            ' The current selection is saved before narrowing, so that choosing the first entry
-            ' later can restore it.
-            turileMSelectedOBJS = selectedObjects
-
-            selectedObjects = TutileOBJS
-            formPropGrid.SuspendLayout()
-            formPropGrid.Invalidate()
-            formPropGrid.ResumeLayout()
         Catch ee As Exception
 
         End Try
@@ -374,6 +375,7 @@ Public Class PropForm
                                 Dim datavalue As AttributeStructureShort = data.Value
                                 If datavalue.Name = e.ChangedItem.Label Then
                                     datavalue.DefaultValue = e.ChangedItem.Value
+                                    activEnty.xData(data.Key) = datavalue
                                     Exit For
                                 End If
                             Next
@@ -493,8 +495,9 @@ Public Class PropForm
 
                 Else
 
-                    ' This branch is reached when fewer than two objects are selected. The single
-                    ' type's label is added after the list was cleared above.
+                    ' This branch is reached when fewer than two objects are selected. The list is
+                    ' cleared here and then the single type's label is added.
+                    objectDropDown.Items.Clear()
                     Select Case CallByName(formPropGrid.SelectedObject, ReplacerSharp.Replacer.SP(), CallType.Get)
                         Case EntityType.Arc
                             objectDropDown.Items.Add(ReplacerSharp.Replacer.iU())
