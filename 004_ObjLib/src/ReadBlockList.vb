@@ -119,11 +119,17 @@ Public Module ReadBlockList
 
         ' A binary file gets only a message. Nothing is parsed, and the empty collection from
         ' InitializeCollections is returned.
+        Try
         If IsBinary(filestream) Then
             MsgBox(Class1.GetStr(adp.HK_3()))
         Else
             ' Reads the whole file a second time, through its own handle, just to count its lines.
-            GlobalRedingLineNumber = File.ReadAllLines(FileName).Count
+            Using countReader As New StreamReader(New FileStream(FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                GlobalRedingLineNumber = 0
+                While countReader.ReadLine() IsNot Nothing
+                    GlobalRedingLineNumber += 1
+                End While
+            End Using
             FileNameLenght = 0
             ' Code page 1254 is used unless the stream starts with a byte order mark, which
             ' overrides it because detectEncodingFromByteOrderMarks is True.
@@ -171,6 +177,7 @@ Public Module ReadBlockList
 
             End While
         End If
+        Finally
 
         ' Close the file.
         If layersb IsNot Nothing Then layersb.Close()
@@ -180,6 +187,7 @@ Public Module ReadBlockList
 
         layersb = Nothing
         filestream = Nothing
+        End Try
 
         ' * Return List of Blocks
         Return MyBlokCollection
@@ -503,6 +511,7 @@ Public Module ReadBlockList
         End While
 
         If NewLType.name IsNot Nothing AndAlso Not MyLineTypeCollection.Contains(NewLType.name) Then
+            If NewLType.segments Is Nothing Then NewLType.segments = New Collection
 
             ' Pattern length is the sum of the absolute dash lengths; type 1 entries add 0.
             NewLType.Lenght = 0
@@ -650,9 +659,8 @@ Public Module ReadBlockList
 #Region "Binary Routine"
 
     ''' <summary>
-    ''' Returns True when the first 18 bytes, taken one byte per character, equal adp.hs(). At least
-    ''' 18 bytes are needed: ReadBytes returns fewer on a short file, and the indexing below then
-    ''' throws IndexOutOfRangeException. The reader is not closed, because closing a BinaryReader
+    ''' Returns True when the first 18 bytes, taken one byte per character, equal adp.hs(). A file
+    ''' shorter than 18 bytes gives False. The reader is not closed, because closing a BinaryReader
     ''' closes the stream that opendxfBlocks still reads. The position is set back to 0 so that the
     ''' text reader starts at the first byte.
     ''' </summary>
@@ -661,6 +669,10 @@ Public Module ReadBlockList
 
         ' get the first bytes from the file
         Dim buf As Byte() = reader.ReadBytes(22)
+        If buf.Length < 18 Then
+            reader.BaseStream.Position = 0
+            Return False
+        End If
         ' convert to string
         Dim sb As New System.Text.StringBuilder(18)
         Dim idx As Integer = 0
@@ -843,7 +855,7 @@ Public Module ReadBlockList
             End Select
         End While
 
-        Dim strd As AttributeStructureShort = CType(MyAttributeCollection(Attribute.Name), AttributeStructureShort)
+        Dim strd As AttributeStructureShort = CType(MyAttributeCollection(System.Text.Encoding.UTF8.GetString(System.Text.Encoding.Default.GetBytes(Attribute.Name))), AttributeStructureShort)
         Attribute.InsertPt = strd.InsertPt
         Attribute.Type = strd.Type
         Attribute.TypeValue = strd.TypeValue
@@ -1223,6 +1235,7 @@ Public Module ReadBlockList
                         read_()
                     Case 70    '   * BITMASK - values may be bitmasked.
                         Dim Bitm As Double = Val(ReadingLineValue)
+                        If (CInt(Bitm) And 1) = 1 Then bCloseFlag = True
                         Select Case Bitm
                             Case 0
                             Case 1
@@ -1665,6 +1678,7 @@ Public Module ReadBlockList
                             Case Else
                                 ded = CType(dimflag, DimensionType)
                         End Select
+                        ded = CType(dimflag, DimensionType)
                         read_()
 
                     Case 51
@@ -2190,13 +2204,11 @@ Public Module ReadBlockList
 
                     ' * Entity Data 
                     Case 1001
-                        ' Collection.Add takes the item first and the key second, so the value
-                        ' read is the key and adp.ID() is the item. A repeated value raises
-                        ' ArgumentException, and the empty Catch below ends this entry silently.
-                        tmpentitydata.Add(adp.ID(), ReadingLineValue)
+                        ' The values are added without keys, so repeated values are all kept.
+                        tmpentitydata.Add(ReadingLineValue)
                         read_()
                     Case 1000
-                        tmpentitydata.Add(adp.Id(), ReadingLineValue)
+                        tmpentitydata.Add(ReadingLineValue)
                         read_()
                     Case Else
                         read_()
@@ -2260,7 +2272,10 @@ Public Module ReadBlockList
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
+            While Not SayacPointCode = 0
+                read_()
+            End While
         End Try
 
     End Sub
