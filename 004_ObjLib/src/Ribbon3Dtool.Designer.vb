@@ -691,7 +691,7 @@ Partial Class Ribbon3Dtool
         Me.SolidtoolUCSWorld.ImageTransparentColor = System.Drawing.Color.White
         Me.SolidtoolUCSWorld.Name = "SolidtoolUCSWorld"
         Me.SolidtoolUCSWorld.Size = New System.Drawing.Size(168, 38)
-        Me.SolidtoolUCSWorld.Tag = "_Shade_Edged"
+        Me.SolidtoolUCSWorld.Tag = "_Shade"
         Me.SolidtoolUCSWorld.Text = "Shade"
         '
         'SolidtoolFace
@@ -701,7 +701,7 @@ Partial Class Ribbon3Dtool
         Me.SolidtoolFace.ImageTransparentColor = System.Drawing.Color.White
         Me.SolidtoolFace.Name = "SolidtoolFace"
         Me.SolidtoolFace.Size = New System.Drawing.Size(168, 38)
-        Me.SolidtoolFace.Tag = "_Shade"
+        Me.SolidtoolFace.Tag = "_Shade_Edged"
         Me.SolidtoolFace.Text = "Shade Edged"
         '
         'SolidtoolUCSLocal
