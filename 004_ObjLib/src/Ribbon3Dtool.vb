@@ -74,7 +74,7 @@ Public Class Ribbon3Dtool
                             Dim ll As Entity = DirectCast(GCHandle.FromIntPtr(chl).Target, Entity)
                             If ll.Selected Then
                                 If ll.Type = ObjectType.ObjeYeni Then
-                                    DirectCast(ll, ObjeYeni).EditMode = True
+                                    DirectCast(ll, ObjeYeni).EditMode = False
                                     ll.MoveEnd(0, 0, 0)
                                     ' In object mode the child is also deselected; the face branch
                                     ' keeps it selected.
