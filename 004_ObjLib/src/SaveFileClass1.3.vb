@@ -201,8 +201,8 @@ Partial Public Class SaveFileClass1
     ''' that many attributes.
     ''' </summary>
     Public Sub open_entities_insert(ByVal Fileno As Integer)
-        ' Any failure while reading an insert is shown in a message box and is not rethrown, so
-        ' the caller carries on with the next read.
+        ' Any failure while reading an insert is shown in a message box and then rethrown, so
+        ' the caller does not carry on reading from the middle of a record.
         Try
 
 
@@ -280,6 +280,7 @@ Partial Public Class SaveFileClass1
 
         Catch ex As Exception
             MsgBox(kapaliDosyaAcilamaz & ex.Message)
+            Throw
 
         End Try
     End Sub
