@@ -400,12 +400,17 @@ Partial Public Class SaveFileClass1
         FilePut(FileNo, 5)
     End Sub
     ''' <summary>
-    ''' Writes tag 20 and a count taken from the active document's cameras, then one record for each
+    ''' Writes tag 20 and the number of layers across all layouts, then one record for each
     ''' layer of every layout.
     ''' </summary>
     Public Sub save_camera(ByVal Fileno As Integer)
 
-        Dim CameraName As Integer = host.ActiveDocument.Cameras.count
+        Dim CameraName As Integer = 0
+        For Each olay As SayfaStructure In host.Layouts
+            For Each kat As Layers In olay.LayerCollection.Values
+                CameraName += 1
+            Next
+        Next
         FilePut(Fileno, 20)
         FilePut(Fileno, CameraName)
         For Each olay As SayfaStructure In host.Layouts
