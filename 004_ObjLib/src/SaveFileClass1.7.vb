@@ -93,7 +93,7 @@ Partial Public Class SaveFileClass1
 
         If Not useVisibleLayers Then vOrigin = Class1.ActiveDoc1.aAL
         yaz = New Ver1Polyline
-        yaz.Points = obj.Points
+        yaz.Points = obj.Points.Clone()
         For x As Integer = 0 To yaz.Points.Count - 1
             yaz.Points(x).Location += vOrigin
         Next
@@ -141,16 +141,16 @@ Partial Public Class SaveFileClass1
         Dim DimTextLength As Integer = 0
 
         Dim yaz As New Ver1Leader
-        ' With more than four vertices, the third point of the entity itself is replaced by a
-        ' marker carrying TypeAlt in Y. This happens before the points are copied and shifted, so
-        ' the marker is shifted by vOrigin as well.
-        If obj.vertexler.Count > 4 Then
-            obj.points(2).Location = New Vector(-99009976.0F, obj.TypeAlt, 0)
-        End If
-        yaz.points = obj.points
+        ' With more than four vertices, the third saved point is replaced by a marker carrying
+        ' TypeAlt in Y. This happens after the points are copied and shifted, so the marker is
+        ' not shifted by vOrigin.
+        yaz.points = obj.points.Clone()
         For x As Integer = 0 To yaz.points.Count - 1
             yaz.points(x).Location += vOrigin
         Next
+        If obj.vertexler.Count > 4 Then
+            yaz.points(2).Location = New Vector(-99009976.0F, obj.TypeAlt, 0)
+        End If
         yaz.DimText = System.Text.Encoding.UTF8.GetBytes(obj.DimText & ada.adp.wu)
         ' As with MText, this is the upper bound of the UTF-8 byte array.
         DimTextLength = yaz.DimText.Count - 1
@@ -186,7 +186,7 @@ Partial Public Class SaveFileClass1
         If Not useVisibleLayers Then vOrigin = Class1.ActiveDoc1.aAL
 
         yaz = New Ver1Polyline
-        yaz.Points = obj.Points
+        yaz.Points = obj.Points.Clone()
         For x As Integer = 0 To yaz.Points.Count - 1
             yaz.Points(x).Location += vOrigin
         Next
@@ -230,7 +230,7 @@ Partial Public Class SaveFileClass1
         If Not useVisibleLayers Then vOrigin = Class1.ActiveDoc1.aAL
         Dim yaz As New Ver1Multiline
 
-        yaz.Points = obj.Points
+        yaz.Points = obj.Points.Clone()
         For x As Integer = 0 To yaz.Points.Count - 1
             yaz.Points(x).Location += vOrigin
         Next
