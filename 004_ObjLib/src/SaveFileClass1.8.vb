@@ -121,9 +121,17 @@ Partial Public Class SaveFileClass1
         FilePut(Fileno, 0)
         FilePut(Fileno, tmp2)
         FilePut(Fileno, tmp1)
-        ' This count includes every segment, even those the loop below skips.
-        FilePut(Fileno, Kesitli.Segments.Count)
+        ' This count includes only the segments that the loop below writes.
         Dim i As Integer
+        Dim yazilanSayi As Integer = 0
+        For i = 1 To Kesitli.Segments.Count
+            Dim lyn0 As Entity = Kesitli.Segments(i).AAy
+            Select Case lyn0.Type
+                Case EntityType.Line, EntityType.PolyLine_3dPolyline, EntityType.Arc, EntityType.Circle
+                    yazilanSayi += 1
+            End Select
+        Next
+        FilePut(Fileno, yazilanSayi)
         ' Collection indexes start at 1.
         For i = 1 To Kesitli.Segments.Count
             ' Only planes are explicitly skipped. Types not listed here, such as ellipses, write
