@@ -35,12 +35,6 @@ Partial Public Class SaveFileClass1
             If ltype.description = BF() Then
                 ltype.description = wu()
             End If
-            ' Descriptions shorter than 2 characters are replaced on the object itself, not only
-            ' in the file.
-            If ltype.description.Length < 2 Then
-                ltype.description = wu()
-
-            End If
 
             Dim descriptionbyte As Byte() = System.Text.Encoding.UTF8.GetBytes(ltype.description & wu())
             Dim descriptionlength As Integer = descriptionbyte.Count - 1
@@ -205,8 +199,9 @@ Partial Public Class SaveFileClass1
 
                 End With
             Catch ex As Exception
-                ' After an error the loop goes on from wherever the file position now is.
+                ' After an error the message is shown and reading of blocks stops.
                 MsgBox(ex.Message)
+                Exit Do
             End Try
         Loop
         CallByName(CallByName(Materials1, EB(), CallType.Get), Eo(), CallType.Method)
@@ -266,7 +261,7 @@ Partial Public Class SaveFileClass1
                 surfaceTextures.Add(smtx, smtx.ID.ToString(),,)
             Else
                 ' The fields are still read to move past this record. The texture already in the
-                ' shared list is used, keyed by its own ID.
+                ' shared list is used, keyed by the ID from the file.
                 Dim smtx As New Texture
 
 
@@ -277,7 +272,7 @@ Partial Public Class SaveFileClass1
                 FileGet(Fileno, smtx.RepeatX)
                 FileGet(Fileno, smtx.RepeatY)
                 Dim mytxtr As Texture = SurfacesTextures(SurfaceTextureNameStr)
-                surfaceTextures.Add(mytxtr, mytxtr.ID.ToString(),,)
+                surfaceTextures.Add(mytxtr, smtx.ID.ToString(),,)
             End If
 
 
