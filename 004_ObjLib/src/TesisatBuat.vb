@@ -92,11 +92,11 @@ Public Class TesisatBuat
         x1 = Angle.Z * Math.PI / 180
         maxx1 = P.X
         maxy1 = P.Y
-        ' The far corners of the local box are rotated about Z and moved by Origin. At 90°, the
-        ' corner (2,0) becomes (0,2) plus Origin.
-        P111 = Functions.RotatebyZ(New Vector(maxx1, 0, 0), New Vector(0, 0, 1), x1) + Origin
-        P222 = Functions.RotatebyZ(New Vector(maxx1, maxy1, 0), New Vector(0, 0, 1), x1) + Origin
-        P333 = Functions.RotatebyZ(New Vector(0, maxy1, 0), New Vector(0, 0, 1), x1) + Origin
+        ' The far corners of the local box are rotated about Z in local coordinates. At 90°, the
+        ' corner (2,0) becomes (0,2).
+        P111 = Functions.RotatebyZ(New Vector(maxx1, 0, 0), New Vector(0, 0, 1), x1)
+        P222 = Functions.RotatebyZ(New Vector(maxx1, maxy1, 0), New Vector(0, 0, 1), x1)
+        P333 = Functions.RotatebyZ(New Vector(0, maxy1, 0), New Vector(0, 0, 1), x1)
         If diger.X > P111.X Then
             diger.X = P111.X
         End If
@@ -135,8 +135,8 @@ Public Class TesisatBuat
         End If
         ' ------------
 
-        x3 = Math.Abs(diger.X + Origin.X - P.X)
-        y3 = Math.Abs(diger.Y + Origin.Y - P.Y)
+        x3 = Math.Abs(diger.X - P.X)
+        y3 = Math.Abs(diger.Y - P.Y)
 
         ' A size under 0.001 becomes 0.01, so the box never has zero width or height.
         If x3 < 0.001 Then x3 = 0.01
@@ -192,11 +192,11 @@ Public Class TesisatBuat
         End If
 
 
-        Gl.glDisable(Gl.GL_LINE_STIPPLE)
-
         'matrix pop
         Gl.glPopMatrix()
         Move(0, 0, 0)
+
+        Gl.glDisable(Gl.GL_LINE_STIPPLE)
 
 
     End Sub
@@ -328,7 +328,7 @@ Public Class TesisatBuat
             semby = STipiSembolYolu
             For i As Integer = 0 To SembolYolu.Count - 1
                 ' Each SembolYolu entry must be a handle value for an entity.
-                Dim TempHan As System.Runtime.InteropServices.GCHandle = Runtime.InteropServices.GCHandle.FromIntPtr(CInt(SembolYolu(i)))
+                Dim TempHan As System.Runtime.InteropServices.GCHandle = Runtime.InteropServices.GCHandle.FromIntPtr(New IntPtr(CLng(SembolYolu(i))))
                 Dim TempObj As Entity = CType(TempHan.Target, Entity)
                 semby = semby & STipiAyiraci & CStr(TempObj.ID)
             Next
