@@ -119,7 +119,7 @@ Public Class TesisatKablo
         Else
             ' Mode 9 is GL_POLYGON, used for filled outlines.
             Gl.glBegin(9)
-            For i As Integer = 1 To vertexler.Count() - 2
+            For i As Integer = 1 To vertexler.Count() - 1
                 Gl.glVertex3f(vertexler(i).Location.X + dx, vertexler(i).Location.Y + dy, vertexler(i).Location.Z + dz)
             Next
             Gl.glEnd()
@@ -135,6 +135,7 @@ Public Class TesisatKablo
             Points(i).Location.Y = Points(i).Location.Y + dy
             Points(i).Location.Z = Points(i).Location.Z + dz
         Next
+        regenVertex()
     End Sub
     Public Overrides Sub MoveGrip(ByVal GripNo As Integer, ByVal Pt As Vector, ByVal rawcoord As Vector)
 
