@@ -120,6 +120,10 @@ Public Class TesisatPano
             Dim MyObj As Entity = H.Target
             If MyObj.Type = TipTextObj Then
                 Dim texto As TextObj = MyObj
+                Dim eskiStr = texto.textStr
+                Dim eskiOrigin = texto.Origin
+                Dim eskiHeight = texto.Height
+                Dim eskiAciZ = texto.Angle.Z
                 If texto.AttributeName <> "" Then
                     Dim bul As AttributeStructure = CType(ActiveDoc1.getatt(texto.AttributeName), AttributeStructure)
                     Dim k As Integer = Attributes.Count - 1
@@ -137,6 +141,10 @@ Public Class TesisatPano
                 End If
 
                 texto.Print2(Gr, pen1, Origin, Angle, Panpt, New Vector(scale1.X, scale1.Y, 1), ScaleF)
+                texto.textStr = eskiStr
+                texto.Origin = eskiOrigin
+                texto.Height = eskiHeight
+                texto.Angle.Z = eskiAciZ
             End If
         Next
     End Sub
