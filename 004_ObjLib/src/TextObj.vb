@@ -90,10 +90,9 @@ Public Class TextObj : Inherits Entity
         Dim BBoxUp As Vector
         BBoxUp.X = -1.0E+11
         BBoxUp.Y = -1.0E+11
-        ' Corner points are built only while Points(1) has zero length, which in practice means
-        ' the first call. Later calls reuse the stored corners and only rotate and translate them
-        ' again. A change of text, size or style therefore does not resize the corners here.
-        If Points(1).Lenght = 0 Then BBoxupdate2()
+        ' Corner points are rebuilt on every call, then rotated and translated. A change of
+        ' text, size or style therefore resizes the corners here.
+        BBoxupdate2()
         Dim Pts(3) As Vector
         GetRealBoundingBox(Pts(0), Pts(1), Pts(2), Pts(3))
         For cnt1 As Integer = 0 To 3
@@ -352,11 +351,10 @@ Public Class TextObj : Inherits Entity
                 End If
                 ' TimerFlashDurum works as a flag here: a nonzero value draws the caret and 0
                 ' hides it. The caret sits osizX × 2 left of character BeamPos2 + 1. With BeamPos2
-                ' equal to the text length no i matches, so no caret is drawn after the last
-                ' character.
-                If (i = BeamPos2 + 1) And TimerFlashDurum Then
+                ' equal to the text length the caret sits osizX × 2 left of the end of the text.
+                If ((i = BeamPos2 + 1) Or (i = BeamPos2 And i = Len(Me.textStr))) And TimerFlashDurum Then
                     Gl.glColor3f(BeamColor.X, BeamColor.Y, BeamColor.Z)
-                    Dim arrow1X = aX - (osizX * 2.0), arrowY = ayy - osizX, arrowY2 = ayy + FontSize + osizX
+                    Dim arrow1X = If(i = BeamPos2, Total, aX) - (osizX * 2.0), arrowY = ayy - osizX, arrowY2 = ayy + FontSize + osizX
                     Gl.glBegin(Gl.GL_LINES)
                     Gl.glVertex3f(CSng(arrow1X), CSng(arrowY), 0.0F)
                     Gl.glVertex3f(CSng(arrow1X), CSng(arrowY2), 0.0F)
@@ -431,7 +429,8 @@ Public Class TextObj : Inherits Entity
             harfwidth = 0.0
             If harf <> Ef_2 And harf <> sT And Asc(harf) > 33 Then
                 Dim FontSymbol1 As Byte = Asc(harf)
-                Dim str As Fonts = TextStyle.AlnoRenFont.Fontlar.Item(xa & FontSymbol1)
+                Dim str As Fonts = Nothing
+                If TextStyle.AlnoRenFont.Fontlar.Contains(fontbold & xa & FontSymbol1) Then str = TextStyle.AlnoRenFont.Fontlar.Item(fontbold & xa & FontSymbol1)
                 If Not str Is Nothing Then
                     str.x = Total
                     str.y = 0
@@ -771,6 +770,7 @@ Public Class TextObj : Inherits Entity
         Gr.TranslateTransform(0.0F, CSng(-ytranslate))
         ' This path draws with the system font named by the style, not with the vector glyphs.
         Gr.DrawString(Me.textStr, Font1, System.Drawing.Brushes.Black, 0.0F, 0.0F)
+        Font1.Dispose()
         Gr.ResetTransform()
     End Sub
 #Region "Properties"
@@ -872,8 +872,10 @@ Public Class TextObj : Inherits Entity
             Return Math.Round(Origin.Z, 4)
         End Get
         Set(ByVal value As Double)
-            ' Only the field changes here; the display list keeps the old Z until the next regen.
+            ' The display list is rebuilt with the new Z.
             Origin.Z = value
+            regen()
+            BBoxupdate()
         End Set
     End Property
     <DisplayName("Rotation")> _
