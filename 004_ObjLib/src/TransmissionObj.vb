@@ -410,19 +410,19 @@ Public Class TransmissionObj
                 Dim startKesitP, EndKesitP As Vector
                 If Abs(angel1 - 90) < 45 Or Abs(angel1 - 270) < 45 Then
                     If Birimvec.Y > 0 Then
-                        startKesitP = uzatmaPlakaCizgisi + New Vector(0.8 * uzatmaPlakasiLength * 1.5 * 20 * scale1, -24 * scale1, 0)
-                        EndKesitP = uzatmaPlakaCizgisi + New Vector(0.8 * uzatmaPlakasiLength * 1.5 * 20 * scale1, -50 * scale1, 0)
+                        startKesitP = uzatmaPlakaCizgisi + New Vector(0.8 * uzatmaPlakasiLength * 1.5, -24 * scale1, 0)
+                        EndKesitP = uzatmaPlakaCizgisi + New Vector(0.8 * uzatmaPlakasiLength * 1.5, -50 * scale1, 0)
                     Else
-                        startKesitP = uzatmaPlakaCizgisi + New Vector(0.8 * uzatmaPlakasiLength * 1.5 * 20 * scale1, 36 * scale1, 0)
-                        EndKesitP = uzatmaPlakaCizgisi + New Vector(0.8 * uzatmaPlakasiLength * 1.5 * 20 * scale1, 10 * scale1, 0)
+                        startKesitP = uzatmaPlakaCizgisi + New Vector(0.8 * uzatmaPlakasiLength * 1.5, 36 * scale1, 0)
+                        EndKesitP = uzatmaPlakaCizgisi + New Vector(0.8 * uzatmaPlakasiLength * 1.5, 10 * scale1, 0)
                     End If
                 Else
                     If Birimvec.X > 0 Then
-                        startKesitP = uzatmaPlakaCizgisi + New Vector(0.5 * uzatmaPlakasiLength * 1.5 * 20 * scale1, -24 * scale1, 0)
-                        EndKesitP = uzatmaPlakaCizgisi + New Vector(0.5 * uzatmaPlakasiLength * 1.5 * 20 * scale1, 6 * scale1, 0)
+                        startKesitP = uzatmaPlakaCizgisi + New Vector(0.5 * uzatmaPlakasiLength * 1.5, -24 * scale1, 0)
+                        EndKesitP = uzatmaPlakaCizgisi + New Vector(0.5 * uzatmaPlakasiLength * 1.5, 6 * scale1, 0)
                     Else
-                        startKesitP = uzatmaPlakaCizgisi + New Vector(-0.5 * uzatmaPlakasiLength * 1.5 * 20 * scale1 - 80 * scale1, -24 * scale1, 0)
-                        EndKesitP = uzatmaPlakaCizgisi + New Vector(-0.5 * uzatmaPlakasiLength * 1.5 * 20 * scale1 - 80 * scale1, 6 * scale1, 0)
+                        startKesitP = uzatmaPlakaCizgisi + New Vector(-0.5 * uzatmaPlakasiLength * 1.5 - 80 * scale1, -24 * scale1, 0)
+                        EndKesitP = uzatmaPlakaCizgisi + New Vector(-0.5 * uzatmaPlakasiLength * 1.5 - 80 * scale1, 6 * scale1, 0)
                     End If
 
                 End If
@@ -739,6 +739,9 @@ Public Class TransmissionObj
             Me.Points(i).Location.Z = Me.Points(i).Location.Z + dz
         Next
 
+        Call regenVertex()
+        Call BBoxupdate()
+        Call regen()
     End Sub
 
     Public Overrides Sub MoveGrip(ByVal GripNo As Integer, ByVal Pt As Vector, ByVal rawcoord As Vector)
@@ -826,6 +829,8 @@ Public Class TransmissionObj
                             endpointcontrol = newcnt.xDataNew(Class1.BilesenAdı)
                         End If
 
+                        RG.Dispose()
+                        Pth.Dispose()
                         Pth = Nothing
                     Next
 
@@ -1038,10 +1043,10 @@ Public Class TransmissionObj
                 ' A cloned busbar is named NewBilesenNo + 1, so connection checks can tell it
                 ' apart from the source bar.
                 normdia.xDataNew(Class1.BilesenAdı) = newbusbarnumber + 1
-                Class1.ActiveDoc1.RootDataForm.BarGrup.addNewBBSDataCon(Me)
+                Class1.ActiveDoc1.RootDataForm.BarGrup.addNewBBSDataCon(normdia)
             Case Else
 
-                Class1.ActiveDoc1.RootDataForm.OtomasyonBaglanti.addNewBBSDataCon(Me)
+                Class1.ActiveDoc1.RootDataForm.OtomasyonBaglanti.addNewBBSDataCon(normdia)
 
         End Select
 
