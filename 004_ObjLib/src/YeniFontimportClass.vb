@@ -57,6 +57,7 @@ Public Class YeniFontimportClass
                 font_style = FontStyle.Bold Or FontStyle.Italic
             End If
 
+            font1.Dispose()
             font1 = New Font(fontismi, 1, font_style, GraphicsUnit.Pixel)
             Dim italic As Boolean = False
             ' italic is true only on the pass whose style key equals the italic one, not on
@@ -98,6 +99,9 @@ Public Class YeniFontimportClass
             End While
         Next
 
+        font1.Dispose()
+        grp.Dispose()
+        frm.Dispose()
         gPath = Nothing
         mf.Fontlar = mfs
         mfs = Nothing
@@ -341,19 +345,34 @@ Public Class YeniFontimportClass
         Layers = LayersY
         LayersY = Nothing
 
+        Dim parent(Layers.Count - 1) As Integer
         For j = 2 To Layers.Count - 1
 
-            Dim stay As Integer = 0
-            For jj = 0 To Layers(j).SegmentPtler.Count - 1
-                If TestPtinPolygon(Layers(1).SegmentPtler, Layers(j).SegmentPtler(jj)) = True Then
-                    stay += 1
+            Dim depth As Integer = 0
+            Dim parent_area As Double = Double.MaxValue
+            For kk = 1 To Layers.Count - 1
+                If kk = j Then Continue For
+                Dim stay As Integer = 0
+                For jj = 0 To Layers(j).SegmentPtler.Count - 1
+                    If TestPtinPolygon(Layers(kk).SegmentPtler, Layers(j).SegmentPtler(jj)) = True Then
+                        stay += 1
+                    End If
+                Next
+
+                ' A contour lies inside another only when every one of its points does.
+                If stay = Layers(j).SegmentPtler.Count Then
+                    depth += 1
+                    If Layers(kk).RegionArea < parent_area Then
+                        parent_area = Layers(kk).RegionArea
+                        parent(j) = kk
+                    End If
                 End If
             Next
 
 
-            ' A contour counts as a hole only when every one of its points lies inside the outer
-            ' contour. Any point outside leaves it as a separate filled shape.
-            If stay = Layers(j).SegmentPtler.Count Then
+            ' A contour inside an odd number of others is a hole of the smallest one holding it.
+            ' Otherwise it stays a separate filled shape.
+            If depth Mod 2 = 1 Then
                 Layers(j).Counter = True
             End If
         Next
@@ -366,9 +385,9 @@ Public Class YeniFontimportClass
         ' Build the projection referred Contours -
         For i = 1 To ModifiedFontData.Contours.Count - 1
             ModifiedFontData.Contours(i).RegionNo = i
-            ' The outer contour is triangulated together with its holes. Every other contour is
-            ' triangulated on its own below.
-            If (i = 1) Or (ModifiedFontData.Contours(i).Counter = True) Then
+            ' The outer contour is triangulated together with its holes. Every other filled
+            ' contour is triangulated below together with its own holes.
+            If (i = 1) Or (ModifiedFontData.Contours(i).Counter = True AndAlso parent(i) = 1) Then
                 carray.Add(ModifiedFontData.Contours(i), Nothing, Nothing, Nothing)
             End If
 
@@ -385,6 +404,11 @@ Public Class YeniFontimportClass
             If ModifiedFontData.Contours(i).Counter = False Then
 
                 carray.Add(ModifiedFontData.Contours(i), Nothing, Nothing, Nothing)
+                For kk = 2 To ModifiedFontData.Contours.Count - 1
+                    If ModifiedFontData.Contours(kk).Counter = True AndAlso parent(kk) = i Then
+                        carray.Add(ModifiedFontData.Contours(kk), Nothing, Nothing, Nothing)
+                    End If
+                Next
                 lstT = TriangulateEarClipping.Triangulate(carray)
                 For Each Toii In lstT
                     ModifiedFontData.triangles.Add(Toii)
