@@ -17,13 +17,18 @@ Namespace AlnoRen
                 ' With Option Compare Text these Tag tests ignore case. One value draws a gradient
                 ' with a border, another only the border, and any other only the caption.
                 If HeaderPanel.Tag = StringTable.GetString1079() Then
-                    Dim gradientBrush As LinearGradientBrush = New LinearGradientBrush(headerRect, Color.FromArgb(150, 150, 150), Color.FromArgb(90, 90, 90), LinearGradientMode.Vertical)
-                    e.Graphics.FillRectangle(gradientBrush, headerRect)
-                    e.Graphics.DrawRectangle(New Pen(Color.FromArgb(30, 30, 30)), New Rectangle(2, 2, headerRect.Width - 4, headerRect.Height - 4))
+                    Using gradientBrush As LinearGradientBrush = New LinearGradientBrush(headerRect, Color.FromArgb(150, 150, 150), Color.FromArgb(90, 90, 90), LinearGradientMode.Vertical)
+                        e.Graphics.FillRectangle(gradientBrush, headerRect)
+                    End Using
+                    Using borderPen As Pen = New Pen(Color.FromArgb(30, 30, 30))
+                        e.Graphics.DrawRectangle(borderPen, New Rectangle(2, 2, headerRect.Width - 4, headerRect.Height - 4))
+                    End Using
 
                 End If
                 If HeaderPanel.Tag = StringTable.GetString1239() Then
-                    e.Graphics.DrawRectangle(New Pen(Color.FromArgb(30, 30, 30)), New Rectangle(2, 2, headerRect.Width - 4, headerRect.Height - 4))
+                    Using borderPen As Pen = New Pen(Color.FromArgb(30, 30, 30))
+                        e.Graphics.DrawRectangle(borderPen, New Rectangle(2, 2, headerRect.Width - 4, headerRect.Height - 4))
+                    End Using
                 End If
                 e.Graphics.DrawString(StringTable.StringAt2726(), HeaderFont, Brushes.White, New Point(3, 2))
 
