@@ -163,6 +163,8 @@ Partial Public Class Form1
         _contextMenu.Items.Add(tsmi)
         _contextMenu.Items.Add(tsmi2)
         _contextMenu.Items.Item(0).[Select]()
+        Dim shownMenu As ContextMenuStrip = _contextMenu
+        AddHandler shownMenu.Closed, Sub(s As Object, ev As ToolStripDropDownClosedEventArgs) Me.BeginInvoke(New MethodInvoker(AddressOf shownMenu.Dispose))
         _contextMenu.Show(ActiveGlControl, CadPointWin.X + 40, CadPointWin.Y + 12)
 
         _contextMenu = Nothing
@@ -209,7 +211,7 @@ Partial Public Class Form1
         Dim pophey As New Bitmap(w, h)
 
         Gl.glPixelStorei(Gl.GL_PACK_SWAP_BYTES, 1)
-        Gl.glReadPixels(CInt(0), CInt(0), CInt(pophey.Width - 1), CInt(pophey.Height - 1), Gl.GL_RGB, Gl.GL_UNSIGNED_BYTE, pixels)
+        Gl.glReadPixels(CInt(0), CInt(0), CInt(pophey.Width), CInt(pophey.Height), Gl.GL_RGB, Gl.GL_UNSIGNED_BYTE, pixels)
 
         ' Copy pixels to system bitmap
         Dim bmd As BitmapData = pophey.LockBits(New Rectangle(Nothing, pophey.Size), ImageLockMode.WriteOnly, PixelFormat.Format24bppRgb)
@@ -346,8 +348,11 @@ Partial Public Class Form1
 
             End If
         End If
-        ' This only drops the local reference. When the EPSG branch ran,
-        ' planlamaobj.BackGroundimageBmp still holds the bitmap.
+        ' When the EPSG branch ran, planlamaobj.BackGroundimageBmp still holds the bitmap;
+        ' otherwise it is disposed here.
+        If My.Forms.MainWindow.planlamaobj Is Nothing OrElse epsg_code <> 4326 Then
+            pophey.Dispose()
+        End If
         pophey = Nothing
         view.View = p
     End Sub
@@ -381,7 +386,7 @@ Partial Public Class Form1
         Gl.glPixelStorei(Gl.GL_PACK_SWAP_BYTES, 1)
         ' GDI+ stores Format24bppRgb pixels as blue, green, red bytes, so reading GL_BGR puts the
         ' channels where the printed bitmap expects them.
-        Gl.glReadPixels(CInt(0), CInt(0), CInt(pophey.Width - 1), CInt(pophey.Height - 1), Gl.GL_BGR, Gl.GL_UNSIGNED_BYTE, pixels)
+        Gl.glReadPixels(CInt(0), CInt(0), CInt(pophey.Width), CInt(pophey.Height), Gl.GL_BGR, Gl.GL_UNSIGNED_BYTE, pixels)
 
         ' Copy pixels to system bitmap
         Dim bmd As BitmapData = pophey.LockBits(New Rectangle(Nothing, pophey.Size), ImageLockMode.WriteOnly, PixelFormat.Format24bppRgb)
