@@ -59,7 +59,7 @@ Partial Public Class Form1
             RibbonSetup.MainForm.SonGlListNo += 1
             .GlID = RibbonSetup.MainForm.SonGlListNo
 
-            .Owner = RibbonSetup.MainForm.activePage.id
+            .Owner = Me.lastPageCount
 
         End With
 
