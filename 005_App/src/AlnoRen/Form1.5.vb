@@ -50,6 +50,7 @@ Partial Public Class Form1
 
                 Dim SelReg As reginfo = EntityCommands.Texts(selectRegion)
                 SelReg.MainRegion = True
+                Dim IcRegs As New ArrayList
                 For I = 1 To EntityCommands.Texts.Count
                     If I <> selectRegion Then
                         Dim IcidemiReg As Boolean = True
@@ -62,6 +63,7 @@ Partial Public Class Form1
 
                             End If
                         Next
+                        If IcidemiReg Then IcRegs.Add(SubReg)
 
                     End If
                 Next
@@ -83,7 +85,7 @@ Partial Public Class Form1
                     End If
                 Next
                 For Each reg As reginfo In EntityCommands.Texts
-                    If reg.MainRegion = False Then
+                    If reg.MainRegion = False AndAlso IcRegs.Contains(reg) Then
                         Dim AddedList As New ArrayList
                         For J = 0 To reg.segmentNolar.Count - 1
                             If AddedList.Contains(reg.segmentNolar(J)) = False Then AddedList.Add(reg.segmentNolar(J))
