@@ -16,10 +16,12 @@ Partial Public Class Form1
         activePage = ActivePages(ActiveTab.ToString)
         ' Keeps the page's first viewport slot and its active viewport in step before the page is
         ' redrawn.
-        If activePage.ViewPort(0).ID = activePage.activeViewPort.ID Then
-            activePage.ViewPort(0) = activePage.activeViewPort
-        Else
-            activePage.activeViewPort = activePage.ViewPort(0)
+        If activePage.ViewPort(0) IsNot Nothing Then
+            If activePage.ViewPort(0).ID = activePage.activeViewPort.ID Then
+                activePage.ViewPort(0) = activePage.activeViewPort
+            Else
+                activePage.activeViewPort = activePage.ViewPort(0)
+            End If
         End If
 
         RibbonSetup.MainForm.activePage.ActiveLayerIndex = GeometryHelpers.ActiveDoc1.Layers.Item(0)
@@ -253,6 +255,8 @@ Partial Public Class Form1
             If rectheight > 100000000 Then
                 rectheight = viewport1.Height * 4
             End If
+
+            viewport1.ScreenRect = New RectangleF(minx, miny, rectwidth, rectheight)
 
         End If
     End Sub
