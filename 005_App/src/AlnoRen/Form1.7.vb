@@ -41,9 +41,9 @@ Partial Public Class Form1
                 images1 = New ObjLib.Images
                 Dim pts1(3) As ObjLib.Vector
                 pts1(0) = New ObjLib.Vector(rec1.X, rec1.Y)
-                pts1(1) = New ObjLib.Vector(rec1.X + rec1.Width, rec1.Y + rec1.Height)
+                pts1(1) = New ObjLib.Vector(rec1.X + rec1.Width, rec1.Y)
                 pts1(2) = New ObjLib.Vector(rec1.X + rec1.Width, rec1.Y + rec1.Height)
-                pts1(3) = New ObjLib.Vector(rec1.X, rec1.Y)
+                pts1(3) = New ObjLib.Vector(rec1.X, rec1.Y + rec1.Height)
                 With images1
                     ._ImageName = StringTable.CachedString1499()
                     ' The origin is the mean of the four corners, and Points are stored relative
@@ -230,9 +230,11 @@ Partial Public Class Form1
 
                             ent.Print(Gr, Entpen2, pt, New ObjLib.Vector(scale1, scale1))
                             Gr.Restore(Gs)
+                            Entpen2.Dispose()
                             Entpen2 = Nothing
                         End If
                     Next
+                    LayerPen.Dispose()
                 End If 'If layer1.Plot = True Then
             End If
         Next 'Loop over layers
@@ -242,6 +244,7 @@ Partial Public Class Form1
 skip1:
         If mainform1.ActivePrintPrev.PrintAreaMethod = 2 Then
             Dim rectPrint As RectangleF = mainform1.ActivePrintPrev.PrinterWindowRect
+            Dim fillBrush As New SolidBrush(Color.White)
             Dim x1 As Double = (rectPrint.X - 100000) * scale1 - pt.X
             Dim y1 As Double = (rectPrint.Y - 100000) * scale1 - pt.Y
             Dim x2 As Double = rectPrint.X * scale1 - pt.X
@@ -251,7 +254,7 @@ skip1:
             Dim x4 As Double = (rectPrint.X - 100000) * scale1 - pt.X
             Dim y4 As Double = (rectPrint.Y + 100000) * scale1 - pt.Y
             Dim pointsFill() As PointF = {New PointF(x1, -y1), New PointF(x2, -y2), New PointF(x3, -y3), New PointF(x4, -y4)}
-            Gr.FillPolygon(New SolidBrush(Color.White), pointsFill)
+            Gr.FillPolygon(fillBrush, pointsFill)
 
             x1 = (rectPrint.X + rectPrint.Width) * scale1 - pt.X
             y1 = (rectPrint.Y - 100000) * scale1 - pt.Y
@@ -262,7 +265,7 @@ skip1:
             x4 = (rectPrint.X + rectPrint.Width) * scale1 - pt.X
             y4 = (rectPrint.Y + 100000) * scale1 - pt.Y
             pointsFill = {New PointF(x1, -y1), New PointF(x2, -y2), New PointF(x3, -y3), New PointF(x4, -y4)}
-            Gr.FillPolygon(New SolidBrush(Color.White), pointsFill)
+            Gr.FillPolygon(fillBrush, pointsFill)
 
             x1 = (rectPrint.X - 100000) * scale1 - pt.X
             y1 = (rectPrint.Y + rectPrint.Height) * scale1 - pt.Y
@@ -273,7 +276,7 @@ skip1:
             x4 = (rectPrint.X - 100000) * scale1 - pt.X
             y4 = (rectPrint.Y + rectPrint.Height + 100000) * scale1 - pt.Y
             pointsFill = {New PointF(x1, -y1), New PointF(x2, -y2), New PointF(x3, -y3), New PointF(x4, -y4)}
-            Gr.FillPolygon(New SolidBrush(Color.White), pointsFill)
+            Gr.FillPolygon(fillBrush, pointsFill)
 
             x1 = (rectPrint.X - 100000) * scale1 - pt.X
             y1 = (rectPrint.Y - 100000) * scale1 - pt.Y
@@ -284,7 +287,8 @@ skip1:
             x4 = (rectPrint.X - 100000) * scale1 - pt.X
             y4 = (rectPrint.Y) * scale1 - pt.Y
             pointsFill = {New PointF(x1, -y1), New PointF(x2, -y2), New PointF(x3, -y3), New PointF(x4, -y4)}
-            Gr.FillPolygon(New SolidBrush(Color.White), pointsFill)
+            Gr.FillPolygon(fillBrush, pointsFill)
+            fillBrush.Dispose()
 
         End If 'If mainform1.ActivePrintPrev.PrintAreaMethod = 2 Then
 
