@@ -287,7 +287,7 @@ Partial Public Class Form1
 
         End Try
 
-        ' Any exception in this block ends activation silently at the failing step, so later steps
+        ' Any exception in this block is traced and ends activation at the failing step, so later steps
         ' such as undo buttons, map tiles and panels are skipped.
         Try
             RibbonSetup.MainForm = Me
@@ -441,7 +441,7 @@ Partial Public Class Form1
             ' active viewport.
             scaleFactor = activePage.activeViewPort.ScaleFactor.X
         Catch ex As Exception
-
+            System.Diagnostics.Trace.TraceError("form_activate: " & ex.ToString())
         End Try
     End Sub
 
