@@ -507,6 +507,7 @@ Partial Public Class MainForm
         newltypeForm.Location = New Point(CInt(System.Windows.Forms.Cursor.Position.X - Int(newltypeForm.Width / 2)), System.Windows.Forms.Cursor.Position.Y + 20)
 
         newltypeForm.ShowDialog()
+        newltypeForm.Dispose()
 
     End Sub
 
@@ -523,13 +524,18 @@ Partial Public Class MainForm
         Try
 
 
-            Dim key As RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey(StringTable.GetString1359())
+            Using key As RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey(StringTable.GetString1359())
 
-            key.SetValue(StringTable.DefaultCommandText(), StringTable.CachedString527(), RegistryValueKind.String)
+                key.SetValue(StringTable.DefaultCommandText(), StringTable.CachedString527(), RegistryValueKind.String)
+            End Using
 
-            My.Computer.Registry.ClassesRoot.CreateSubKey(StringTable.StringAt2531()).SetValue(StringTable.DefaultCommandText(), Application.ExecutablePath & StringTable.StringAt2532(), RegistryValueKind.String)
+            Using key2 As RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey(StringTable.StringAt2531())
+                key2.SetValue(StringTable.DefaultCommandText(), Application.ExecutablePath & StringTable.StringAt2532(), RegistryValueKind.String)
+            End Using
 
-            My.Computer.Registry.ClassesRoot.CreateSubKey(StringTable.StringAt2533()).SetValue(StringTable.DefaultCommandText(), Application.StartupPath & StringTable.StringAt2534())
+            Using key3 As RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey(StringTable.StringAt2533())
+                key3.SetValue(StringTable.DefaultCommandText(), Application.StartupPath & StringTable.StringAt2534())
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message)
