@@ -408,6 +408,7 @@ Partial Public Class MainForm
                 ' The dialog opens 142 pixels below the cursor.
                 fs.Location = New Point(System.Windows.Forms.Cursor.Position.X, System.Windows.Forms.Cursor.Position.Y + 142)
                 fs.ShowDialog()
+                fs.Dispose()
             ElseIf stringA = StringTable.DirectCommandTag() Then
                 CadCommandHelper.StartCommand(StringTable.DirectCommandTag())
             ElseIf stringA = StringTable.GetString2316() Then
@@ -416,6 +417,7 @@ Partial Public Class MainForm
                 Dim fs As System.Windows.Forms.Form = New LineWeightForm
                 fs.Location = New Point(System.Windows.Forms.Cursor.Position.X, System.Windows.Forms.Cursor.Position.Y + 142)
                 fs.ShowDialog()
+                fs.Dispose()
             ElseIf stringA = StringTable.GetString2323() Then
                 PluginLauncher.LoadMainForm()
             ElseIf stringA = StringTable.StringAt2552() Then
@@ -423,6 +425,7 @@ Partial Public Class MainForm
                 Dim fs As System.Windows.Forms.Form = New MultiLineForm
                 fs.Location = New Point(System.Windows.Forms.Cursor.Position.X, System.Windows.Forms.Cursor.Position.Y + 142)
                 fs.ShowDialog()
+                fs.Dispose()
                 RibbonSetup.ActiveDrawing.GlControlActive = False
             ElseIf stringA = StringTable.GetString2331() Then
                 Dim fwf2 As System.Drawing.Point = New Point
@@ -516,10 +519,13 @@ Partial Public Class MainForm
                Color.FromArgb(50, 50, 50), Color.FromArgb(20, 20, 20),
                System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(Brush, addtabbutton_rectangle)
+        Brush.Dispose()
         If GetLabelRibbonResize().Tag = StringTable.GetString1079() Then
             ' When the label is in the highlighted state, an 18x15 translucent square is drawn
             ' behind the 12x12 icon at Width-24.
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(50, 255, 255, 255)), New Rectangle(GetLabelRibbonResize().Width - 26, 2, 18, 15))
+            Using highlightBrush As New SolidBrush(Color.FromArgb(50, 255, 255, 255))
+                e.Graphics.FillRectangle(highlightBrush, New Rectangle(GetLabelRibbonResize().Width - 26, 2, 18, 15))
+            End Using
         End If
         ' A height of exactly 124 selects the first icon. Any other height selects the second.
         If MainTabControl.Height = 124 Then
@@ -546,6 +552,7 @@ Partial Public Class MainForm
                 Color.FromArgb(200, 200, 200), Color.FromArgb(140, 140, 140),
                 System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(Brush, addtabbutton_rectangle)
+        Brush.Dispose()
     End Sub
 
     ''' <summary>
@@ -586,8 +593,11 @@ Partial Public Class MainForm
                 Dim bf1 As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
                 bf1.Binder = New ProfileSettingsBinder()
                 Dim fls As New System.IO.FileStream(Application.StartupPath & StringTable.StringAt2555(), System.IO.FileMode.Open)
-                GeometryHelpers.GlobalSettingsCollection = bf1.Deserialize(fls)
-                fls.Close()
+                Try
+                    GeometryHelpers.GlobalSettingsCollection = bf1.Deserialize(fls)
+                Finally
+                    fls.Close()
+                End Try
                 ' A VB Collection is 1-based, so index 1 makes the first stored profile the active
                 ' one.
                 GeometryHelpers.ActiveGlobalSettings = CType(GeometryHelpers.GlobalSettingsCollection(1), ObjLib.GlobalSettingsStructure)
