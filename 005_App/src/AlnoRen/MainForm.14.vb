@@ -32,6 +32,8 @@ Partial Public Class MainForm
         Dim f As System.Drawing.FontFamily
         f = New System.Drawing.FontFamily(StringTable.CachedString1521())
         fnt = New Font(f, 8, FontStyle.Regular)
+        fnt.Dispose()
+        f.Dispose()
 
         ' All pickers share one popup field, so only one popup is open at a time. The previous one
         ' is closed before the field is replaced so it does not stay on screen.
@@ -176,6 +178,11 @@ Partial Public Class MainForm
                                 G.DrawImage(ImageResources.GetBitmap71(), New Point(ButtonStrip.Width - 20, 8))
                                 ButtonStrip.Image = NewImage
                                 NewImage = Nothing
+                                G.Dispose()
+                                re.Dispose()
+                                koyulycizerpen.Dispose()
+                                fnt.Dispose()
+                                f.Dispose()
                                 Exit Sub
                             End If
                             ' The visible, frozen and locked icons sit 20 px apart at x 3, 23 and
@@ -378,6 +385,11 @@ Partial Public Class MainForm
                 G.DrawImage(ImageResources.GetBitmap71(), New Point(ButtonStrip.Width - 20, 8))
                 ButtonStrip.Image = NewImage
                 NewImage = Nothing
+                G.Dispose()
+                re.Dispose()
+                koyulycizerpen.Dispose()
+                fnt.Dispose()
+                f.Dispose()
             End With
         End If
 
