@@ -27,6 +27,10 @@ Partial Public Class MainForm
             custoncolorform = Nothing
         End If
         custoncolorform = New Form
+        AddHandler custoncolorform.Disposed, Sub(s As Object, ev As EventArgs)
+                                                 handlers.HeaderFont.Dispose()
+                                                 sgFont.Dispose()
+                                             End Sub
         custoncolorform.Tag = StringTable.StringAt2556()
         custoncolorform.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         custoncolorform.ShowInTaskbar = False
@@ -63,7 +67,7 @@ Partial Public Class MainForm
 
 
         ' With no scrollbar, the list takes the 18 pixels the scrollbar would otherwise use.
-        If itn < 234 Then
+        If itn <= 234 Then
             With handlers.LineTypeList
                 .Width += 18
             End With
