@@ -193,7 +193,7 @@ Partial Public Class MainForm
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -321,7 +321,7 @@ Partial Public Class MainForm
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub OnSetCoordModeOneClick(ByVal sender As Object, ByVal e As EventArgs)
@@ -337,7 +337,7 @@ Partial Public Class MainForm
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -355,7 +355,7 @@ Partial Public Class MainForm
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
