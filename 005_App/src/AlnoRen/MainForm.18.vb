@@ -446,12 +446,15 @@ Partial Public Class MainForm
             ' The border is inset 2 px. With a form width of 200, it draws at 196 x 14.
             Dim headerRect As New RectangleF(1.0F, 1.0F, Host.custoncolorform.Width, 18.0F)
             If HeaderPanel.Tag = StringTable.GetString1079() Then
-                Dim brush As New LinearGradientBrush(headerRect, Color.FromArgb(150, 150, 150), Color.FromArgb(90, 90, 90), LinearGradientMode.Vertical)
-                e.Graphics.FillRectangle(brush, headerRect)
-                e.Graphics.DrawRectangle(New Pen(Color.FromArgb(30, 30, 30)), New Rectangle(2, 2, CInt(headerRect.Width - 4), CInt(headerRect.Height - 4)))
+                Using brush As New LinearGradientBrush(headerRect, Color.FromArgb(150, 150, 150), Color.FromArgb(90, 90, 90), LinearGradientMode.Vertical), borderPen As New Pen(Color.FromArgb(30, 30, 30))
+                    e.Graphics.FillRectangle(brush, headerRect)
+                    e.Graphics.DrawRectangle(borderPen, New Rectangle(2, 2, CInt(headerRect.Width - 4), CInt(headerRect.Height - 4)))
+                End Using
             End If
             If HeaderPanel.Tag = StringTable.GetString1239() Then
-                e.Graphics.DrawRectangle(New Pen(Color.FromArgb(30, 30, 30)), New Rectangle(2, 2, CInt(headerRect.Width - 4), CInt(headerRect.Height - 4)))
+                Using borderPen As New Pen(Color.FromArgb(30, 30, 30))
+                    e.Graphics.DrawRectangle(borderPen, New Rectangle(2, 2, CInt(headerRect.Width - 4), CInt(headerRect.Height - 4)))
+                End Using
             End If
             e.Graphics.DrawString(StringTable.LoadString1857(), HeaderFont, Brushes.White, New Point(3, 2))
         End Sub
