@@ -154,6 +154,7 @@ Partial Public Class MainForm
         If GeometryHelpers.GetStr(StringTable.GetString2372()) = StringTable.DefaultValue() Then
             MsgBox(GeometryHelpers.GetStr(StringTable.GetString2373()))
             Me.Close()
+            Exit Sub
         End If
         Me.SetStyle(ControlStyles.DoubleBuffer, True)
 
@@ -170,6 +171,8 @@ Partial Public Class MainForm
         Dim lineargradientbrush2 As LinearGradientBrush = New LinearGradientBrush(bmp.GetBounds(Drawing.GraphicsUnit.Pixel), Color.FromArgb(120, 120, 120), Color.FromArgb(60, 60, 60), LinearGradientMode.Horizontal)
         Dim g2 As Graphics = Graphics.FromImage(bmp2)
         g2.FillRectangle(lineargradientbrush2, bmp2.GetBounds(Drawing.GraphicsUnit.Pixel))
+        g2.Dispose() : lineargradientbrush2.Dispose() : bmp2.Dispose()
+        g.Dispose() : lineargradientbrush.Dispose() : bmp.Dispose()
         For Each tsi As Object In MainFileContextMenu.Items
             If tsi.GetType = GetType(ToolStripMenuItem) Then
                 For Each dd As Object In tsi.DropDownItems
