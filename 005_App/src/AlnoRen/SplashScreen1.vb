@@ -88,7 +88,7 @@ Public Class SplashScreen1
         Dim langstr As String = GetSetting("AlnoRen PC", "Settings", "Language", "en-US")
 
         If langstr = "" Then
-            If System.Globalization.CultureInfo.CurrentCulture.ThreeLetterISOLanguageName = "ENU" Then
+            If System.Globalization.CultureInfo.CurrentCulture.ThreeLetterWindowsLanguageName = "ENU" Then
                 langstr = "en-US"
             Else
                 langstr = "de-DE"
