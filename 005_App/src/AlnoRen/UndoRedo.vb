@@ -293,7 +293,7 @@ Public Class UndoRedo
 
     ''' <summary>
     ''' Applies the inverse of every entry at the current level. An exception stops the remaining
-    ''' entries of that level without a message, but the view is still refreshed afterwards.
+    ''' entries of that level and shows its message, but the view is still refreshed afterwards.
     ''' </summary>
     Sub Undo()
         Try
@@ -583,10 +583,10 @@ Public Class UndoRedo
                                     Dim radius1 As Single = N2
                                     Dim boolval As Boolean = GeometryHelpers.FindCircle_3Point(pt1, pt2, pt3, center1, radius1)
                                     N2 = radius1
-                                    ' A new circle is applied only when GripNo is above 1 and
+                                    ' A new circle is applied only when GripNo is 1 or above and
                                     ' FindCircle_3Point finds a circle through the three points.
                                     ' Otherwise the arc keeps its center, radius and angles.
-                                    If (ei.GripNo > 1) And boolval Then
+                                    If (ei.GripNo >= 1) And boolval Then
                                         Dim vec1, vec2 As Vector
                                         vec1 = (pt3 - pt2).norm
                                         vec2 = (pt1 - pt2).norm
@@ -749,7 +749,7 @@ Public Class UndoRedo
             Next
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
         ' This runs outside the Try, so the list and view are refreshed even after a failure.
@@ -761,7 +761,7 @@ Public Class UndoRedo
 
     ''' <summary>
     ''' Reapplies every entry at the current level with the opposite sign or direction from Undo.
-    ''' Errors end the loop silently, and the view is still refreshed.
+    ''' Errors end the loop with a message, and the view is still refreshed.
     ''' </summary>
     Sub redo()
         Try
@@ -888,6 +888,9 @@ Public Class UndoRedo
                                     Pt.Location += CType(ei.DegisenObje, Vector)
                                     Poly1.Points(ei.GripNo) = Pt
                                     Poly1.regenVertex()
+                                    If Poly1.TypeAlt = 756 Then
+                                        Poly1.direk_etiket_guncelle()
+                                    End If
 
                                 Case 13
                                     Dim Poly1 As MultiLine = CType(Ent0, MultiLine)
@@ -954,9 +957,9 @@ Public Class UndoRedo
                                     Dim radius1 As Single = N2
                                     Dim boolval As Boolean = GeometryHelpers.FindCircle_3Point(pt1, pt2, pt3, center1, radius1)
                                     N2 = radius1
-                                    ' As in undo, the new circle is applied only for GripNo above
-                                    ' 1 when a circle is found.
-                                    If (ei.GripNo > 1) And boolval Then
+                                    ' As in undo, the new circle is applied only for GripNo 1 or
+                                    ' above when a circle is found.
+                                    If (ei.GripNo >= 1) And boolval Then
                                         Dim vec1, vec2 As Vector
                                         vec1 = (pt3 - pt2).norm
                                         vec2 = (pt1 - pt2).norm
@@ -1049,6 +1052,7 @@ Public Class UndoRedo
                                     pt = ldr.points(ei.GripNo)
                                     pt.Location += CType(ei.DegisenObje, Vector)
                                     ldr.points(ei.GripNo) = pt
+                                    ldr.DimDataUpdate()
                                     ldr.BBoxupdate()
 
                             End Select
@@ -1102,7 +1106,8 @@ Public Class UndoRedo
 
             Next
 
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
         ' This runs outside the Try, so the view is refreshed even when an entry failed.
