@@ -317,9 +317,9 @@ Partial Module CadCommandHelper
                                         If entity.Type = 40 Then
                                             ent = entity
                                             ' InputBox returns a string. An empty reply, including
-                                            ' Cancel, or non-numeric text cannot convert to Double
-                                            ' and raises an InvalidCastException.
-                                            Dim _CurrentNumber As Double = InputBox(StringTable.CachedString526(), StringTable.CachedString527(), 0)
+                                            ' Cancel, or non-numeric text leaves the value at 0.
+                                            Dim _CurrentNumber As Double = 0
+                                            Double.TryParse(InputBox(StringTable.CachedString526(), StringTable.CachedString527(), 0), _CurrentNumber)
                                             If _CurrentNumber > 0 Then
                                                 ' The factor is the entered length divided by the
                                                 ' measured one: measuring 20 and entering 50 gives
@@ -447,6 +447,9 @@ Partial Module CadCommandHelper
                             If bnds Then
                                 changeFlag = True
                             End If
+                        Else
+                            ' Parallel lines have no intersection, so the endpoints stay as picked.
+                            changeFlag = True
                         End If
                         ' Otherwise, the endpoint of each line nearer the intersection is moved
                         ' onto it. A line (0,0)–(4,0) meeting the other at (5,0) gets its end
