@@ -83,15 +83,15 @@ Partial Module CadCommandHelper
                         Dim distx As Double = 0
                         Dim disty As Double = 0
                         If PrimaryInput.Text <> StringTable.CachedString122() Then
-                            ' Unlike Val above, Double.Parse throws FormatException when the typed
-                            ' text is not a number, so the first point needs clean numeric input
-                            ' or the default text.
-                            distx = Double.Parse(PrimaryInput.Text)
+                            ' Unlike Val above, typed text that is not a number is not accepted
+                            ' here and no point is stored, so the first point needs clean numeric
+                            ' input or the default text.
+                            If Not Double.TryParse(PrimaryInput.Text, distx) Then Return 1
                         Else
                             distx = RibbonSetup.MainForm.newMousePt.X
                         End If
                         If SecondaryInput.Text <> StringTable.CachedString122() Then
-                            disty = Double.Parse(SecondaryInput.Text)
+                            If Not Double.TryParse(SecondaryInput.Text, disty) Then Return 1
                         Else
                             disty = RibbonSetup.MainForm.newMousePt.Y
                         End If
@@ -849,12 +849,14 @@ Partial Module CadCommandHelper
                             RibbonSetup.MainForm.currentOTRACTPt = RibbonSetup.MainForm.TaslakText.Origin
                             RibbonSetup.MainForm.TaslakText.Text = StringTable.CachedString122()
                         Case StringTable.CachedString638()
-                            If IsDrawingActive = False And RibbonSetup.MainForm.CadPolylinePoints.Count > 3 Then
+                            If (IsDrawingActive = False Or SecondaryInput.Text = StringTable.CachedString122()) And RibbonSetup.MainForm.CadPolylinePoints.Count > 3 Then
                                 RibbonSetup.MainForm.TaslakText.Angle.Z = GeometryHelpers.GetAngle(New Vector(1, 0, 0), (RibbonSetup.MainForm.CadPolylinePoints(3).Location - RibbonSetup.MainForm.TaslakText.Origin).norm)
-                            Else
+                            ElseIf SecondaryInput.Text <> StringTable.CachedString122() Then
                                 ' Double.Parse throws FormatException if the typed rotation is not
                                 ' a number.
                                 RibbonSetup.MainForm.TaslakText.Angle.Z = Double.Parse(SecondaryInput.Text)
+                            Else
+                                RibbonSetup.MainForm.TaslakText.Angle.Z = WorldMaxY
                             End If
                             ' The rotation is kept for the next text's default rotation prompt.
                             WorldMaxY = RibbonSetup.MainForm.TaslakText.Angle.Z
@@ -898,6 +900,8 @@ Partial Module CadCommandHelper
 
                                 Dim rgn As System.Drawing.Region = New System.Drawing.Region(gp)
                                 Dim gırdı As Boolean = rgn.IsVisible(CSng(RibbonSetup.MainForm.RawCoord.X), CSng(RibbonSetup.MainForm.RawCoord.Y))
+                                rgn.Dispose()
+                                gp.Dispose()
                                 If gırdı Then
                                     RibbonSetup.MainForm.TaslakText.GetBeamPosition(RibbonSetup.MainForm.RawCoord)
                                     ' Exit Function here returns the Integer default of 0, not 1,
@@ -947,6 +951,8 @@ Partial Module CadCommandHelper
 
                                     Dim rgn As System.Drawing.Region = New System.Drawing.Region(gp)
                                     Dim gırdı As Boolean = rgn.IsVisible(CSng(RibbonSetup.MainForm.RawCoord.X), CSng(RibbonSetup.MainForm.RawCoord.Y))
+                                    rgn.Dispose()
+                                    gp.Dispose()
                                     If gırdı Then
                                         ' A click inside the edited text's box exits with 0 and
                                         ' leaves the edit open; only clicks outside both boxes
@@ -970,6 +976,8 @@ Partial Module CadCommandHelper
 
                                     Dim rgn As System.Drawing.Region = New System.Drawing.Region(gp)
                                     Dim gırdı As Boolean = rgn.IsVisible(CSng(RibbonSetup.MainForm.RawCoord.X), CSng(RibbonSetup.MainForm.RawCoord.Y))
+                                    rgn.Dispose()
+                                    gp.Dispose()
                                     If gırdı Then
                                         Exit Function
                                     End If
