@@ -261,7 +261,7 @@ Partial Module CadCommandHelper
                         p2 = .CadPolylinePoints(2).Location
                         genislik = Abs(p2.X - p1.X)
                         yukseklik = Abs(p2.Y - p1.Y)
-                        My.Forms.MainWindow.ActivePrintPrev.PrinterWindowRect = New RectangleF(CSng(p1.X), CSng(p2.Y), CSng(genislik), CSng(yukseklik))
+                        My.Forms.MainWindow.ActivePrintPrev.PrinterWindowRect = New RectangleF(CSng(Min(p1.X, p2.X)), CSng(Min(p1.Y, p2.Y)), CSng(genislik), CSng(yukseklik))
                         .CadPolylinePoints = New PolylineVertex(0) {}
                         .DrawingMode = 0
                         ' The point list and mode are reset before the preview opens modeless,
@@ -515,8 +515,8 @@ Partial Module CadCommandHelper
                                 End If
                             Case Keys.Delete
                                 ' Delete removes at least one character, the one at the caret, and
-                                ' needs BeamPos below length - 1.
-                                If CType(RubberBandPreview.MtextPreview, TextObj).BeamPos < metin.Length - 1 Then
+                                ' needs BeamPos below length.
+                                If CType(RubberBandPreview.MtextPreview, TextObj).BeamPos < metin.Length Then
                                     If metin.Length > 0 And bas > -1 Then
                                         Dim fark As Integer = son - bas
                                         If fark = 0 Then
@@ -546,11 +546,12 @@ Partial Module CadCommandHelper
                                         harfler.RemoveAt(bas + 1)
                                     Next
                                     ' Return inserts CachedString659 instead of the key text and
-                                    ' duplicates the next info entry for it. Every typed character
+                                    ' duplicates the next info entry for it, or the current one at
+                                    ' the end of the text. Every typed character
                                     ' then gets a copy of the bilgiler entry on its left.
                                     If tus = Keys.Return Then
                                         harfler.Insert(bas + 1, StringTable.CachedString659())
-                                        bilgiler.Insert(bas + 1, bilgiler(bas + 1))
+                                        bilgiler.Insert(bas + 1, If(bas + 1 < bilgiler.Count, bilgiler(bas + 1), bilgiler(bas)))
                                     Else
                                         harfler.Insert(bas + 1, yazi)
                                     End If
