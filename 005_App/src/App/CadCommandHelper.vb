@@ -111,7 +111,7 @@ Partial Module CadCommandHelper
                 RibbonSetup.MainForm.BlockEditBaslandi = False
                 ObjLib.GeometryHelpers.ShowBlockManagerForm() : Return 1
             Case StringTable.GetString185
-                RibbonSetup.MainForm.DrawingMode = 2035 : RibbonSetup.MainForm.DrawingMode_alt = 0 : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString186) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString139 : CommandCounter = 0 : RibbonSetup.MainForm.Flag_Polyline = 0 : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {}
+                RibbonSetup.MainForm.DrawingMode = 2035 : RibbonSetup.MainForm.DrawingMode_alt = 0 : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString186) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString139 : CommandCounter = 0 : RibbonSetup.MainForm.Flag_Polyline = 0 : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {} : Return 1
             Case StringTable.GetString187
                 ObjLib.GeometryHelpers.ShowAttributeForm() : Return 1
             Case StringTable.DesignCenterWord
@@ -136,7 +136,7 @@ Partial Module CadCommandHelper
                     CanvasDrawing.BlockInsertTool.blok1 = CType(RibbonSetup.MainForm.BlokCollection(ObjLib.BlockInsertForm.BlockName), ObjLib.Block) : CanvasDrawing.BlockInsertTool._Layer = RibbonSetup.MainForm.activePage.LayerCollection(StringTable.GetString125) : CanvasDrawing.BlockInsertTool._Color = New ObjLib.AciColor(256)
                     ' regen runs after the block, scale, layer and color are set, so the first
                     ' preview is built from them. DrawingMode_alt returns to drawingmode_alt_last.
-                    CanvasDrawing.BlockInsertTool.regen() : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {} : RibbonSetup.MainForm.DrawingMode = 9 : RibbonSetup.MainForm.DrawingMode_alt = RibbonSetup.MainForm.drawingmode_alt_last : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString192) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString193
+                    CanvasDrawing.BlockInsertTool.regen() : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {} : RibbonSetup.MainForm.DrawingMode = 9 : RibbonSetup.MainForm.DrawingMode_alt = RibbonSetup.MainForm.drawingmode_alt_last : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString192) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString193 : Return 1
                 End If
             Case StringTable.GetString194, StringTable.GetString195, StringTable.GetString196, StringTable.GetString197
                 ' History records the first alias, not the typed w, so all four words are stored
@@ -163,8 +163,8 @@ Partial Module CadCommandHelper
                 ' past 1920, so X becomes 1920 - 400 - 50 = 1470.
                 If p1.X + FontEdit1.Width > Screen.PrimaryScreen.Bounds.Width Then p1.X = Screen.PrimaryScreen.Bounds.Width - FontEdit1.Width - 50
                 If p1.Y + FontEdit1.Height > Screen.PrimaryScreen.Bounds.Height Then p1.Y = Screen.PrimaryScreen.Bounds.Height - FontEdit1.Height - 50
-                If FontEdit1.Location.X < 0 Then p1.X = 0
-                If FontEdit1.Location.Y < 0 Then p1.Y = 0
+                If p1.X < 0 Then p1.X = 0
+                If p1.Y < 0 Then p1.Y = 0
                 FontEdit1.Location = p1 : FontEdit1.FontEditText.Focus() : FontEdit1.Show(My.Forms.MainWindow) : Return 1
             Case StringTable.GetString199
                 ' Recorded under GetString198, the word of the branch above, not GetString199.
@@ -254,7 +254,7 @@ Partial Module CadCommandHelper
                 SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString160) & StringTable.GetString145) : RubberBandPreview.LinearDimPreview.dimensionType = ObjLib.DimensionType.Linear : RubberBandPreview.LinearDimPreview.MyDimStyle = RibbonSetup.MainForm.CurrentDimStyle : RubberBandPreview.LinearDimPreview._Color = New ObjLib.AciColor(256) : Return 1
             Case StringTable.GetString223, StringTable.GetString224
                 RibbonSetup.MainForm.LastCommandEkle(w) : RibbonSetup.MainForm.DrawingMode = 19 : RibbonSetup.MainForm.DrawingMode_alt = 2 : RibbonSetup.MainForm.Flag_Polyline = 0 : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {} : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString160) & StringTable.GetString145)
-                RubberBandPreview.AlignedDimPreview.dimensionType = ObjLib.DimensionType.Angular : RubberBandPreview.AlignedDimPreview.MyDimStyle = RibbonSetup.MainForm.CurrentDimStyle : RubberBandPreview.AlignedDimPreview._Color = New ObjLib.AciColor(256) : Return 1
+                RubberBandPreview.AlignedDimPreview.dimensionType = ObjLib.DimensionType.Aligned : RubberBandPreview.AlignedDimPreview.MyDimStyle = RibbonSetup.MainForm.CurrentDimStyle : RubberBandPreview.AlignedDimPreview._Color = New ObjLib.AciColor(256) : Return 1
             Case StringTable.GetString225, StringTable.GetString226
                 RibbonSetup.MainForm.LastCommandEkle(w)
                 ' With no command running (mode 0) this word starts its own tool, mode 1609, and
@@ -263,7 +263,7 @@ Partial Module CadCommandHelper
                 If RibbonSetup.MainForm.DrawingMode = 0 Then
                     RibbonSetup.MainForm.DrawingMode = 1609 : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString227) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString139 : CommandCounter = 0 : RibbonSetup.MainForm.Flag_Polyline = 0 : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {}
                 Else
-                    RibbonSetup.MainForm.DrawingMode = 19 : RibbonSetup.MainForm.DrawingMode_alt = 3 : RibbonSetup.MainForm.Flag_Polyline = 0 : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {} : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString227) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString139 : RubberBandPreview.RadiusDimPreview.dimensionType = ObjLib.DimensionType.Angular
+                    RibbonSetup.MainForm.DrawingMode = 19 : RibbonSetup.MainForm.DrawingMode_alt = 3 : RibbonSetup.MainForm.Flag_Polyline = 0 : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {} : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString227) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString139 : RubberBandPreview.RadiusDimPreview.dimensionType = ObjLib.DimensionType.Radius
                     RubberBandPreview.RadiusDimPreview.MyDimStyle = RibbonSetup.MainForm.CurrentDimStyle : RubberBandPreview.RadiusDimPreview._Color = New ObjLib.AciColor(256)
                 End If
                 Return 1
@@ -275,7 +275,7 @@ Partial Module CadCommandHelper
                     RibbonSetup.MainForm.DrawingMode = 1610 : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString227) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString139 : CommandCounter = 0 : RibbonSetup.MainForm.Flag_Polyline = 0 : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {}
                 Else
                     RibbonSetup.MainForm.DrawingMode = 19 : RibbonSetup.EmptySetting = StringTable.GetString139 : RibbonSetup.MainForm.DrawingMode_alt = 4 : RibbonSetup.MainForm.Flag_Polyline = 0 : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {} : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString227) & StringTable.GetString145)
-                    RubberBandPreview.DiameterDimPreview.dimensionType = ObjLib.DimensionType.Angular : RubberBandPreview.DiameterDimPreview.MyDimStyle = RibbonSetup.MainForm.CurrentDimStyle : RubberBandPreview.DiameterDimPreview._Color = New ObjLib.AciColor(256)
+                    RubberBandPreview.DiameterDimPreview.dimensionType = ObjLib.DimensionType.Diameter : RubberBandPreview.DiameterDimPreview.MyDimStyle = RibbonSetup.MainForm.CurrentDimStyle : RubberBandPreview.DiameterDimPreview._Color = New ObjLib.AciColor(256)
                 End If
                 Return 1
 
@@ -287,7 +287,7 @@ Partial Module CadCommandHelper
                     RibbonSetup.MainForm.DrawingMode = 1611 : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString232) & StringTable.GetString145) : RibbonSetup.EmptySetting = StringTable.GetString139 : CommandCounter = 0 : RibbonSetup.MainForm.Flag_Polyline = 0 : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {}
                 Else
                     RibbonSetup.MainForm.DrawingMode = 19 : RibbonSetup.EmptySetting = StringTable.GetString139 : RibbonSetup.MainForm.DrawingMode_alt = 5 : RibbonSetup.MainForm.Flag_Polyline = 0 : RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {} : SetCommandLineText(StringTable.GetString143, 0, GetStr(StringTable.GetString232) & StringTable.GetString145)
-                    RubberBandPreview.AngularDimPreview.dimensionType = ObjLib.DimensionType.Diameter : RubberBandPreview.AngularDimPreview.MyDimStyle = RibbonSetup.MainForm.CurrentDimStyle : RubberBandPreview.AngularDimPreview._Color = New ObjLib.AciColor(256)
+                    RubberBandPreview.AngularDimPreview.dimensionType = ObjLib.DimensionType.Angular : RubberBandPreview.AngularDimPreview.MyDimStyle = RibbonSetup.MainForm.CurrentDimStyle : RubberBandPreview.AngularDimPreview._Color = New ObjLib.AciColor(256)
                 End If
                 Return 1
 
