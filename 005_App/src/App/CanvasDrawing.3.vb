@@ -117,9 +117,9 @@ Partial Module CanvasDrawing
                 If RibbonSetup.EmptySetting = StringTable.CachedString430() Then
                     If SelectionOps.PendingSelectionIds.Count <> 0 Then
                         SelectionOps.DrawHighlight(SelectionOps.PendingSelectionIds.Item(0))
-                        ' Returning here skips the active-entity redraw and the final
-                        ' glDisable(GL_BLEND) below.
-                        Exit Sub
+                        ' Leaving the Select here still runs the active-entity redraw and the
+                        ' final glDisable(GL_BLEND) below.
+                        Exit Select
                     End If
                 End If
                 Gl.glColor3f(1, 1, 1)
