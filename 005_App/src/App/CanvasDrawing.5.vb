@@ -175,7 +175,7 @@ Partial Module CanvasDrawing
 
         If viewPort.View = ViewPortName.ObjectUCS AndAlso ((RibbonSetup.MainForm.CoordinatUCSStyle = 3) Or LCase(RibbonSetup.EmptySetting).Contains(StringTable.GetKeyword())) Then
             Dim p0, p1, p2, norm As Vector
-            If LCase(RibbonSetup.EmptySetting).Contains(StringTable.GetKeyword()) And RibbonSetup.MainForm.CadPolylinePoints.Count > 1 Then
+            If LCase(RibbonSetup.EmptySetting).Contains(StringTable.GetKeyword()) And RibbonSetup.MainForm.CadPolylinePoints.Count > 2 Then
                 ' The triangle lies in a plane parallel to XZ through CadPolylinePoints(2), so the
                 ' cursor is projected onto that plane.
                 p0 = New Vector(-10000, 0, -10000) + RibbonSetup.MainForm.CadPolylinePoints(2).Location
@@ -192,7 +192,7 @@ Partial Module CanvasDrawing
                 res3 = res3.norm()
                 res4 = res4.norm()
                 p0 = (res2 * -10000) + (res3 * -10000)
-                p1 = (res3 * 10000) + (res3 * -10000)
+                p1 = (res2 * 10000) + (res3 * -10000)
                 p2 = (res4 * 10000)
             End If
 
@@ -203,7 +203,7 @@ Partial Module CanvasDrawing
                 res = RibbonSetup.MainForm.cameraPos + t1 * dir
             ElseIf norm.TriIntersect(org, dir, p2, p1, p0, t1, norm) Then
                 res = RibbonSetup.MainForm.cameraPos + t1 * dir
-            ElseIf norm.TriIntersect(org, dir, p2, p1, p0, t1, norm) Then
+            ElseIf RibbonSetup.MainForm.CadPolylinePoints.Count > 2 Then
                 p0 = New Vector(0, -10000, -10000) + RibbonSetup.MainForm.CadPolylinePoints(2).Location
                 p1 = New Vector(0, 10000, -10000) + RibbonSetup.MainForm.CadPolylinePoints(2).Location
                 p2 = New Vector(0, 0, 20000) + RibbonSetup.MainForm.CadPolylinePoints(2).Location
