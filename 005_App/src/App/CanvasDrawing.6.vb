@@ -476,6 +476,8 @@ Partial Module CanvasDrawing
                 DrawTextBox(My.Forms.B.CommandLine.Text.Split("["c)(0), commandlineLoc, 18, 1)
             End If
 
+        Else
+            Gl.glDisable(GL.GL_LINE_STIPPLE)
         End If
     End Sub
 
