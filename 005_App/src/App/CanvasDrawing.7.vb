@@ -26,7 +26,7 @@ Partial Module CanvasDrawing
 
         ' The mouse distance is split into components along the UCS axes. For example, a length of
         ' 5 at 53.13 degrees gives 3 and 4.
-        Dim xMesafe As Single = cosinus * (MousePointVectorNorm2)
+        Dim xMesafe As Double = cosinus * (MousePointVectorNorm2)
         Dim YMesafe As Double = sinus * (MousePointVectorNorm2)
         ' A locked primary input replaces the X component with the typed value. Val reads the
         ' leading number and yields 0 for text that does not start with one.
@@ -281,9 +281,8 @@ Partial Module CanvasDrawing
                         RibbonSetup.MainForm.TextDegerGirisi.Width = System.Windows.Forms.TextRenderer.MeasureText(txt, RibbonSetup.MainForm.TextDegerGirisi.Font).Width
                         RibbonSetup.MainForm.TextDegerGirisi.SelectionStart = 0
                         ' This leaves the last two characters out of the selection. Text shorter
-                        ' than two characters makes the value negative, and TextBox rejects a
-                        ' negative length with an exception.
-                        RibbonSetup.MainForm.TextDegerGirisi.SelectionLength = Len(RibbonSetup.MainForm.TextDegerGirisi.Text) - 2
+                        ' than two characters gets an empty selection.
+                        RibbonSetup.MainForm.TextDegerGirisi.SelectionLength = Math.Max(0, Len(RibbonSetup.MainForm.TextDegerGirisi.Text) - 2)
                         RibbonSetup.MainForm.TextDegerGirisi.Focus()
                     Else
                         Dim vt As Vector = w + New Vector(10 / RibbonSetup.MainForm.activePage.activeViewPort.ScaleFactor.X, -10 / RibbonSetup.MainForm.activePage.activeViewPort.ScaleFactor.X, 0)
@@ -338,14 +337,17 @@ Partial Module CanvasDrawing
         Dim u As Double
         If z > 0 Then
             Gl.glBegin(Gl.GL_LINE_STRIP)
-            ' 5.625 is 360/64. The loop stops at the last step not past y+z, so the arc can end up
-            ' to 5.625 degrees short. For example, z = 10 gives vertices at 0 and 5.625 only. When
+            ' 5.625 is 360/64. The loop stops at the last step not past y+z, and a final vertex at
+            ' y+z completes the arc. For example, z = 10 gives vertices at 0, 5.625 and 10. When
             ' z = 0, no arc is drawn.
             For u = y To y + z Step 5.625
                 vect1.X = w.X + x * Cos(u * PI / 180)
                 vect1.Y = w.Y + x * Sin(u * PI / 180)
                 Gl.glVertex3f(vect1.X, vect1.Y, 0)
             Next
+            vect1.X = w.X + x * Cos((y + z) * PI / 180)
+            vect1.Y = w.Y + x * Sin((y + z) * PI / 180)
+            Gl.glVertex3f(vect1.X, vect1.Y, 0)
             Gl.glEnd()
         End If
         If z < 0 Then
@@ -355,6 +357,9 @@ Partial Module CanvasDrawing
                 vect1.Y = w.Y + x * Sin(u * PI / 180)
                 Gl.glVertex3f(vect1.X, vect1.Y, 0)
             Next
+            vect1.X = w.X + x * Cos((y + z) * PI / 180)
+            vect1.Y = w.Y + x * Sin((y + z) * PI / 180)
+            Gl.glVertex3f(vect1.X, vect1.Y, 0)
             Gl.glEnd()
         End If
         ' Only the start-angle radius is drawn. The end side is left open.
@@ -406,6 +411,8 @@ Partial Module CanvasDrawing
                 Exit Sub
             End If
             RibbonSetup.MainForm.TextDegerGirisi.Text = txt
+            RibbonSetup.MainForm.TextDegerGirisi.SelectionStart = 0
+            RibbonSetup.MainForm.TextDegerGirisi.SelectionLength = Len(RibbonSetup.MainForm.TextDegerGirisi.Text)
             If Not (CadCommandHelper.SecondaryInput.Lock) Then
                 txt = Math.Round(RibbonSetup.MainForm.newMousePt.Y, 4)
             Else
