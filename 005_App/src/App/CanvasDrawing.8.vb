@@ -403,9 +403,8 @@ Namespace App
             Dim tw As Single = 0.0
             Dim cstrarr = str.ToCharArray() ' buna gerek yok
             For i = 0 To str.Length - 1
-                ' Widths are taken by position in the string, not by character code. _charWidths
-                ' needs at least str.Length entries.
-                tw += CallByName(_charWidths(i), StringTable.StringAt2618(), CallType.Get)
+                ' Widths are taken by character code, matching the display-list offsets below.
+                tw += CallByName(_charWidths(Asc(str(i))), StringTable.StringAt2618(), CallType.Get)
             Next
             Gl.glPushMatrix()
             ' Shifting left by half the total width centres the text on origin.X.
