@@ -435,7 +435,7 @@ Partial Module CanvasDrawing
             Gl.glReadPixels(mx - (genislik / 2), RibbonSetup.MainForm.ActiveGlControl.Height - my - (yukseklik / 2), genislik, yukseklik, Gl.GL_RGB, Gl.GL_UNSIGNED_BYTE, EntityCommands.Palette)
 
             ' Steps three bytes at a time; i, i+1 and i+2 are the R, G and B of one pixel.
-            For i = 0 To (genislik * yukseklik * 3 - 1) - 3 Step 3
+            For i = 0 To genislik * yukseklik * 3 - 3 Step 3
                 If Not (EntityCommands.Palette(i) = fgg.X And EntityCommands.Palette(i + 1) = fgg.Y And EntityCommands.Palette(i + 2) = fgg.Z) Then 'zemin rengi değilse
                     ' Each pixel's bytes are turned back into a key for HandlesByColor as R +
                     ' G·256 + B·65536 minus 1000000. For example, R=65, G=66, B=15 gives 1000001 −
