@@ -144,6 +144,8 @@ Partial Module CanvasDrawing
                 Gl.glVertex2d(CDbl(CallByName(CallByName(My.Forms.MainWindow.TesisatObj, App.Resources.StringTable.StringAt2600(), CallType.Get), App.Resources.StringTable.GetString847(), CallType.Get)), CDbl(CallByName(CallByName(My.Forms.MainWindow.TesisatObj, App.Resources.StringTable.StringAt2600(), CallType.Get), App.Resources.StringTable.GetString756(), CallType.Get)))
                 Gl.glVertex2d(CDbl(CallByName(CallByName(My.Forms.MainWindow.TesisatObj, App.Resources.StringTable.StringAt2601(), CallType.Get), App.Resources.StringTable.GetString847(), CallType.Get)), CDbl(CallByName(CallByName(My.Forms.MainWindow.TesisatObj, App.Resources.StringTable.StringAt2601(), CallType.Get), App.Resources.StringTable.GetString756(), CallType.Get)))
                 Gl.glEnd()
+                RibbonSetup.MainForm.activePage.activeViewPort.View = x
+                SceneRenderer.ApplyViewport(RibbonSetup.MainForm.activePage.activeViewPort)
                 Exit Sub
             End If
 
