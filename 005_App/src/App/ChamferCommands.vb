@@ -120,6 +120,7 @@ Module ChamferCommands
                     ' vpoint already lies on the segment's line, so being inside the box means it
                     ' falls between the segment's ends.
                     Dim b1 As RectangleF = New RectangleF(LineObject1.BOundingBox.X - 0.1, LineObject1.BOundingBox.Y - 0.1, LineObject1.BOundingBox.Width + 0.2, LineObject1.BOundingBox.Height + 0.2)
+                    Dim ikinciParca As PolyLineObj = Nothing
                     ' Corner inside the segment: the segment is split there and the piece between
                     ' Cuu and the corner is dropped. Corner outside it (the Else branch): the end
                     ' nearer the corner is moved to Cuu.
@@ -195,6 +196,7 @@ Module ChamferCommands
                             glid = GeometryHelpers.GetGlID()
                             Dim drw As PolyLineObj = New PolyLineObj(obTypes.PolyLine, glid, yayVertexler, False, polObj._Layer, polObj._Color, False, polObj.MyLineType, polObj._LineWeight)
                             RibbonSetup.MainForm.UndoClass.Ekle(drw, drw, Nothing, UndoRedoEvent.Add, RibbonSetup.MainForm.UndoClass.SiraNo)
+                            ikinciParca = drw
                         End If
                         ' A picked Line is split into two lines. One runs from vpoint to the far
                         ' end as a new line, and the original is shortened to end at Cuu.
@@ -230,14 +232,31 @@ Module ChamferCommands
                         uz = LineObject1.EndPt - vpoint
                         Dim uzlk2 As Double = uz.norm2
                         If uzlk1 < uzlk2 Then
-                            RibbonSetup.MainForm.UndoClass.Ekle(LineObject1, Cuu - LineObject1.StartPt, Nothing, UndoRedoEvent.StartPt, RibbonSetup.MainForm.UndoClass.SiraNo)
+                            If LineObject1.ID <> 0 Then RibbonSetup.MainForm.UndoClass.Ekle(LineObject1, Cuu - LineObject1.StartPt, Nothing, UndoRedoEvent.StartPt, RibbonSetup.MainForm.UndoClass.SiraNo)
                             LineObject1.StartPt = Cuu
                         Else
-                            RibbonSetup.MainForm.UndoClass.Ekle(LineObject1, Cuu - LineObject1.EndPt, Nothing, UndoRedoEvent.EndPt, RibbonSetup.MainForm.UndoClass.SiraNo)
+                            If LineObject1.ID <> 0 Then RibbonSetup.MainForm.UndoClass.Ekle(LineObject1, Cuu - LineObject1.EndPt, Nothing, UndoRedoEvent.EndPt, RibbonSetup.MainForm.UndoClass.SiraNo)
                             LineObject1.EndPt = Cuu
                         End If
                         LineObject1.BBoxupdate()
                         LineObject1.regen()
+                        If LineObject1.ID = 0 Then
+                            Dim polObj As PolyLineObj = secilObje.SelectedObject
+                            Dim tsft As New PolyLineObj
+                            polObj.Clone(tsft)
+                            Dim iUc As Integer = iVertex1
+                            If uzlk1 >= uzlk2 Then iUc = (iVertex1 + 1) Mod polObj.Points.Count
+                            Dim noktalar() As PolylineVertex = CType(polObj.Points.Clone(), PolylineVertex())
+                            Dim vtx As PolylineVertex = New PolylineVertex
+                            vtx.Location = Cuu
+                            vtx.Bulge = noktalar(iUc).Bulge
+                            noktalar(iUc) = vtx
+                            polObj.Points = noktalar
+                            polObj.BBoxupdate()
+                            polObj.regenVertex()
+                            polObj.regen()
+                            RibbonSetup.MainForm.UndoClass.Ekle(tsft, polObj, Nothing, UndoRedoEvent.Modify, RibbonSetup.MainForm.UndoClass.SiraNo)
+                        End If
                     End If
 
                     ' This repeats the same steps for the second pick, using Cuu2 and
@@ -246,9 +265,13 @@ Module ChamferCommands
                     If b2.Contains(New PointF(vpoint.X, vpoint.Y)) Then
                         If LineObject2.ID = 0 Then
                             Dim polObj As PolyLineObj = secilObje2.SelectedObject
+                            Dim WillDrawEdges As Integer = iVertex2
+                            If ikinciParca IsNot Nothing AndAlso secilObje.SelectedObject.ID = polObj.ID AndAlso iVertex2 > iVertex1 Then
+                                polObj = ikinciParca
+                                WillDrawEdges = iVertex2 - iVertex1
+                            End If
                             Dim tsft As New PolyLineObj
                             polObj.Clone(tsft)
-                            Dim WillDrawEdges As Integer = iVertex2
                             Dim yeniVertexler(0) As PolylineVertex
                             Dim vertexIndex As Integer = 0
                             Dim d1 As Vector = polObj.Points(WillDrawEdges).Location - Cuu2
@@ -330,14 +353,35 @@ Module ChamferCommands
                         uz = LineObject2.EndPt - vpoint
                         Dim uzlk2 As Double = uz.norm2
                         If uzlk1 < uzlk2 Then
-                            RibbonSetup.MainForm.UndoClass.Ekle(LineObject2, Cuu2 - LineObject2.StartPt, Nothing, UndoRedoEvent.StartPt, RibbonSetup.MainForm.UndoClass.SiraNo)
+                            If LineObject2.ID <> 0 Then RibbonSetup.MainForm.UndoClass.Ekle(LineObject2, Cuu2 - LineObject2.StartPt, Nothing, UndoRedoEvent.StartPt, RibbonSetup.MainForm.UndoClass.SiraNo)
                             LineObject2.StartPt = Cuu2
                         Else
-                            RibbonSetup.MainForm.UndoClass.Ekle(LineObject2, Cuu2 - LineObject2.EndPt, Nothing, UndoRedoEvent.EndPt, RibbonSetup.MainForm.UndoClass.SiraNo)
+                            If LineObject2.ID <> 0 Then RibbonSetup.MainForm.UndoClass.Ekle(LineObject2, Cuu2 - LineObject2.EndPt, Nothing, UndoRedoEvent.EndPt, RibbonSetup.MainForm.UndoClass.SiraNo)
                             LineObject2.EndPt = Cuu2
                         End If
                         LineObject2.BBoxupdate()
                         LineObject2.regen()
+                        If LineObject2.ID = 0 Then
+                            Dim polObj As PolyLineObj = secilObje2.SelectedObject
+                            Dim iUc As Integer = iVertex2
+                            If uzlk1 >= uzlk2 Then iUc = (iVertex2 + 1) Mod polObj.Points.Count
+                            If ikinciParca IsNot Nothing AndAlso secilObje.SelectedObject.ID = polObj.ID AndAlso iVertex2 > iVertex1 Then
+                                polObj = ikinciParca
+                                iUc = iVertex2 - iVertex1 + If(uzlk1 >= uzlk2, 1, 0)
+                            End If
+                            Dim tsft As New PolyLineObj
+                            polObj.Clone(tsft)
+                            Dim noktalar() As PolylineVertex = CType(polObj.Points.Clone(), PolylineVertex())
+                            Dim vtx As PolylineVertex = New PolylineVertex
+                            vtx.Location = Cuu2
+                            vtx.Bulge = noktalar(iUc).Bulge
+                            noktalar(iUc) = vtx
+                            polObj.Points = noktalar
+                            polObj.BBoxupdate()
+                            polObj.regenVertex()
+                            polObj.regen()
+                            RibbonSetup.MainForm.UndoClass.Ekle(tsft, polObj, Nothing, UndoRedoEvent.Modify, RibbonSetup.MainForm.UndoClass.SiraNo)
+                        End If
                     End If
                 End If
             End If
