@@ -55,7 +55,7 @@ Module RotateTool
     Sub ApplyRotation()
         CadCommandHelper.IsDirty = False
         RibbonSetup.MainForm.SecimGrips.Clear()
-        Dim xAxis As Vector
+        Dim xAxis As New Vector(1, 0, 0)
         Dim direction As Vector
         Dim angle As Double = 0
         Dim delta As Vector
@@ -256,7 +256,6 @@ Module ScaleTool
                         Case secimTip.ObjeSec
                             solid.BBoxupdate()
                             solid.regen()
-                            RibbonSetup.MainForm.UndoClass.Ekle(solid, 1, CanvasDrawing.DisplayCenter, UndoRedoEvent.Scale, RibbonSetup.MainForm.UndoClass.SiraNo)
                         Case secimTip.YuzeyNormal
                     End Select
 
