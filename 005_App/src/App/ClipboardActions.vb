@@ -16,6 +16,17 @@ Module ClipboardActions
     Public ScaleComboBox As ToolStripComboBox
     Public EmptyBounds As Rectangle = New Rectangle(0, 0, 0, 0)
 
+    ' Attribute handles placed on the clipboard by the last Cut or Copy.
+    Private AttributeClipboardHandles As New System.Collections.Generic.List(Of GCHandle)
+
+    ' Releases the attribute handles of the previous clipboard entry before it is replaced.
+    Private Sub FreeAttributeClipboardHandles()
+        For Each h As GCHandle In AttributeClipboardHandles
+            If h.IsAllocated Then h.Free()
+        Next
+        AttributeClipboardHandles.Clear()
+    End Sub
+
     ''' <summary>
     ''' Cut puts the cursor point, the page's layer handles, the selected entity handles and the
     ''' attribute handles on the clipboard. It then takes each selected entity off its layer and
@@ -68,9 +79,11 @@ Module ClipboardActions
 
             Dim Attributes As New Collection
 
+            FreeAttributeClipboardHandles()
             For Each item In RibbonSetup.MainForm.AttributeCollection
                 Dim AttGc As GCHandle = Nothing
                 AttGc = GCHandle.Alloc(item)
+                AttributeClipboardHandles.Add(AttGc)
                 ' Keyed by attribute name so that paste can look each one up with att.Name.
                 Attributes.Add(GCHandle.ToIntPtr(AttGc), item.Name)
             Next
@@ -115,9 +128,11 @@ Module ClipboardActions
             dataObj.SetData(Resources.StringTable.GetString812(), SecilenCizgiler)
 
             Dim Attributes As New Collection
+            FreeAttributeClipboardHandles()
             For Each item In RibbonSetup.MainForm.AttributeCollection
                 Dim AttGc As GCHandle = Nothing
                 AttGc = GCHandle.Alloc(item)
+                AttributeClipboardHandles.Add(AttGc)
                 Attributes.Add(GCHandle.ToIntPtr(AttGc), item.Name)
             Next
             dataObj.SetData(Resources.StringTable.GetString809(), Attributes)
