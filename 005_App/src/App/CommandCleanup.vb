@@ -242,6 +242,7 @@ Namespace App
                 ' Handles whose target is gone are gathered first and removed afterwards, outside
                 ' the enumeration of the same CollectionEntities. Only visible, unfrozen, unlocked
                 ' layers are purged.
+                If RibbonSetup.MainForm.activePage.LayerCollection IsNot Nothing Then
                 For Each sayfa In RibbonSetup.MainForm.activePage.LayerCollection.Values
                     If sayfa.IsVisible And sayfa.isFrozen = False And sayfa.IsLocked = False Then
                         Dim list As New ArrayList
@@ -263,6 +264,7 @@ Namespace App
                         list = Nothing
                     End If
                 Next
+                End If
 
                 ' During block editing, every member of the edited block is deselected and its GL
                 ' list is rebuilt from the block name.
@@ -640,6 +642,7 @@ Namespace App
                                                                             Dim txt = entY.textStr
                                                                             If entY.Uniqid = KatId Then
                                                                                 list.Add(insertPtr3)
+                                                                                RibbonSetup.MainForm.UndoClass.Ekle(entY, Nothing, Nothing, CType(1, UndoRedoEvent), RibbonSetup.MainForm.UndoClass.SiraNo)
                                                                             End If
                                                                         End If
                                                                     Case 9
@@ -647,6 +650,7 @@ Namespace App
                                                                             Dim entY = CType(ent3, BlockInsert)
                                                                             If entY.Attributes.ContainsKey(StringTable.GetString868()) AndAlso CInt(entY.Attributes(StringTable.GetString868()).DefaultValue) = KatId Then
                                                                                 list.Add(insertPtr3)
+                                                                                RibbonSetup.MainForm.UndoClass.Ekle(entY, Nothing, Nothing, CType(1, UndoRedoEvent), RibbonSetup.MainForm.UndoClass.SiraNo)
                                                                             End If
                                                                         End If
                                                                 End Select
@@ -745,6 +749,7 @@ Namespace App
                                     t1 = GCHandle.FromIntPtr(pointptr)
                                     Dim ent1 = CType(t1.Target, Entity)
                                     If ent1 IsNot Nothing Then
+                                        ent1._Layer.CollectionEntities.Remove(list.Item(i))
                                         Select Case ent1.Type
                                             Case 48
                                             Case 9
