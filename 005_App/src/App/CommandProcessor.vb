@@ -62,6 +62,7 @@ Friend Module CommandProcessor
             w = Replace(w, StringTable.GetString741, StringTable.CachedString122, , , CompareMethod.Text)
 
             deg = Split(w, StringTable.CachedString635, , CompareMethod.Text)
+            deg(0) = Replace(deg(0), StringTable.CachedString426, StringTable.CachedString425)
             deg(1) = Replace(deg(1), StringTable.CachedString426, StringTable.CachedString425)
             Dim angle As Double = Double.Parse(deg(1))
             Dim cadpolylinePtCount As Integer = RibbonSetup.MainForm.CadPolylinePoints.Count - 1
@@ -141,15 +142,15 @@ Friend Module CommandProcessor
 
             Case 1, 3, 300, 301
 
-                ' States 90 and 92 read the first width. In both, the typed value is doubled
+                ' States 90 and 92 read the first width. In state 92 the typed value is doubled
                 ' before it is stored, and state 92 shows half of the stored value. When w equals
                 ' CachedString122, the previous WorldMinX and WorldMinY stay.
                 If RibbonSetup.MainForm.Flag_Polyline = 90 Or RibbonSetup.MainForm.Flag_Polyline = 92 Then
 
                     If w <> StringTable.CachedString122 Then
 
-                        CadCommandHelper.WorldMinX = duzMesafe * 2
-                        CadCommandHelper.WorldMinY = duzMesafe * 2
+                        CadCommandHelper.WorldMinX = If(RibbonSetup.MainForm.Flag_Polyline = 92, duzMesafe * 2, duzMesafe)
+                        CadCommandHelper.WorldMinY = If(RibbonSetup.MainForm.Flag_Polyline = 92, duzMesafe * 2, duzMesafe)
                     End If
                     If RibbonSetup.MainForm.Flag_Polyline = 90 Then
                         CadCommandHelper.SetCommandLineText(StringTable.CachedString143, Keys.None, StringTable.GetString742 & Math.Round(CadCommandHelper.WorldMinY, 2).ToString & StringTable.CachedString427)
@@ -248,7 +249,7 @@ Friend Module CommandProcessor
                     ' This drops the last point by shrinking the array by one, then redraws the
                     ' overlay from the current mouse positions.
                     Dim pinp_index As Integer = RibbonSetup.MainForm.CadPolylinePoints.Count - 1
-                    ReDim Preserve RibbonSetup.MainForm.CadPolylinePoints(pinp_index - 1)
+                    If pinp_index > 0 Then ReDim Preserve RibbonSetup.MainForm.CadPolylinePoints(pinp_index - 1)
                     CanvasDrawing.DrawOverlay(RibbonSetup.MainForm.CurMouseWinPt, RibbonSetup.MainForm.newMousePt)
 
                     Exit Sub
@@ -795,7 +796,7 @@ Friend Module CommandProcessor
                     Case StringTable.CachedString655, StringTable.GetString752
                         Dim pinp_index As Integer = RibbonSetup.MainForm.CadPolylinePoints.Count - 1
                         ' This drops the last point before HandleCommand runs.
-                        ReDim Preserve RibbonSetup.MainForm.CadPolylinePoints(pinp_index - 1)
+                        If pinp_index > 0 Then ReDim Preserve RibbonSetup.MainForm.CadPolylinePoints(pinp_index - 1)
                         CadCommandHelper.HandleCommand(StringTable.CachedString122)
 
                 End Select
