@@ -62,7 +62,6 @@ Namespace App
 
             Gl.glLineWidth(1.0F)
             Gl.glColor3f(1, 1, 1)
-            Gl.glPopAttrib()
 
             Dim secimnop As Integer = 0
 
@@ -238,7 +237,7 @@ Namespace App
             ' segment id.
             If fggh < 0 Then
                 EntityCommands.SelectedHandles.Clear()
-                For fggf As Integer = 0 To pixelStates.Count - 1
+                For fggf As Integer = 0 To pixelStates.Count - 1 Step 3
 
                     If pixelStates(fggf) = 2 Then
                         fsdfds(0) = pixels(fggf)
@@ -509,7 +508,7 @@ Namespace App
                             Dim seg1EndPt As ObjLib.Vector = seg1.points(seg1.points.Count)
                             Dim seg1MidPt As ObjLib.Vector = seg1.points(2)
                             Dim kyield As Boolean = True
-                            If Math.Abs(seg1BasPt.X - seg1MidPt.X) < toleranc And Math.Abs(seg1BasPt.Y - seg1MidPt.Y) < toleranc And Math.Abs(seg1BasPt.Z - seg1MidPt.Z) < toleranc Then GoTo fdsfd72
+                            If Math.Abs(seg1BasPt.X - seg1MidPt.X) < toleranc And Math.Abs(seg1BasPt.Y - seg1MidPt.Y) < toleranc And Math.Abs(seg1BasPt.Z - seg1MidPt.Z) < toleranc Then Continue For
                             For Each seg2 As ObjLib.SegmentlerStr In EntityCommands.Dimensions
                                 If seg2.SecimID <> seg1.SecimID Then
                                     For jjj As Integer = 1 To seg2.points.Count
@@ -742,13 +741,13 @@ fdsfd72:
 
                 Dim pts As ObjLib.Vector
                 pts = angle_steps(0)
-                ' Points are generated start to end. If the first is more than 1e-11 from the
+                ' Points are generated start to end. If the last is nearer than the first to the
                 ' current chain end, the arc joins by its other end and is added reversed. On an
                 ' empty list nothing is reversed.
                 If x.Count > 0 Then
                     Dim ptr1 As ObjLib.Vector = x.Item(x.Count - 1)
                     Dim ptr2 As ObjLib.Vector = (pts - ptr1)
-                    If ptr2.Lenght > toleranc Then angle_steps.Reverse()
+                    If ptr2.Lenght > (angle_steps(angle_steps.Count - 1) - ptr1).Lenght Then angle_steps.Reverse()
                 End If
                 For acc As Integer = 0 To angle_steps.Count - 1
                     x.Add(angle_steps(acc))
