@@ -167,17 +167,21 @@ Partial Module DrawingCommands
     Public Sub CommitPolylineGripEdit()
         ' Every selected index is handled, stopping at the first one past the end of SecimGrips.
         ' Nothing here catches exceptions, so a failed late-bound call reaches the caller.
+        Dim eskiGrips As Object = RibbonSetup.MainForm.SecimGrips
+        Dim silinenler As New List(Of ObjLib.SecimInfo)
         For i As Integer = 0 To RibbonSetup.MainForm.SelectedGlListNo.Count - 1
-            If RibbonSetup.MainForm.SelectedGlListNo(i) > RibbonSetup.MainForm.SecimGrips.Count - 1 Then
+            If RibbonSetup.MainForm.SelectedGlListNo(i) > eskiGrips.Count - 1 Then
                 Exit For
             End If
-
-            Dim gc As Runtime.InteropServices.GCHandle = Runtime.InteropServices.GCHandle.FromIntPtr(CType(CallByName(RibbonSetup.MainForm.SecimGrips(RibbonSetup.MainForm.SelectedGlListNo(i)), StringTable.GetString843(), CallType.Get), IntPtr))
+            Dim secilen As ObjLib.SecimInfo = eskiGrips(RibbonSetup.MainForm.SelectedGlListNo(i))
+            Dim gc As Runtime.InteropServices.GCHandle = Runtime.InteropServices.GCHandle.FromIntPtr(CType(CallByName(secilen, StringTable.GetString843(), CallType.Get), IntPtr))
 
             Dim pl As ObjLib.Entity = gc.Target
-            Dim KesilecekVertexNo As Integer = CallByName(RibbonSetup.MainForm.SecimGrips(RibbonSetup.MainForm.SelectedGlListNo(i)), StringTable.GetString846(), CallType.Get)
-            Dim V1 As Integer = CallByName(RibbonSetup.MainForm.SecimGrips(RibbonSetup.MainForm.SelectedGlListNo(i)), StringTable.GetString845(), CallType.Get)
-            Dim V2 As Integer = CallByName(RibbonSetup.MainForm.SecimGrips(RibbonSetup.MainForm.SelectedGlListNo(i)), StringTable.CachedString542(), CallType.Get)
+            Dim KesilecekVertexNo As Integer = CallByName(secilen, StringTable.GetString846(), CallType.Get)
+            ' Vertices already removed before this one from the same entity move it down.
+            KesilecekVertexNo -= silinenler.Where(Function(s) s.ObjeNo = secilen.ObjeNo AndAlso s.GripNo < secilen.GripNo).Count()
+            Dim V1 As Integer = CallByName(secilen, StringTable.GetString845(), CallType.Get)
+            Dim V2 As Integer = CallByName(secilen, StringTable.CachedString542(), CallType.Get)
             ' KesilecekVertexNo counts from 1; zero means there is no vertex to remove.
             If pl.Type = 3 AndAlso KesilecekVertexNo > 0 Then
                 Dim plObje As Object = pl
@@ -209,6 +213,7 @@ Partial Module DrawingCommands
                     Next
                     RibbonSetup.MainForm.SecimGrips = yenisec
                     EntityCommands.AddGrips(CType(plObje, ObjLib.Entity))
+                    silinenler.Add(secilen)
                 End If
             End If
         Next
