@@ -344,6 +344,7 @@ Partial Module DrawingCommands
                                     Dim lineç As ObjLib.AttributeStructureShort = bis.Attributes(StringTable.GetString1053())
                                     Dim dsl = lineç.DefaultValue.ToString.Split("|")
                                     lineç.DefaultValue = StringTable.CachedString122()
+                                    bis.Attributes(StringTable.GetString1053()) = lineç
                                     Dim direk_tip_tag As String = CType(bis.Attributes(StringTable.GetString968()).DefaultValue, String)
 
 
