@@ -40,9 +40,9 @@ Partial Module DrawingCommands
                                 CallByName(My.Forms.MainWindow.Edsobj, StringTable.GetString1070(), CallType.Method, targetBlock)
                                 targetBlock.regen()
                             End If
-                            ' Returns here without running the target handling below or the reset
-                            ' of the document value at the end.
-                            Exit Sub
+                            ' Skips the target handling below and goes straight to the reset of the
+                            ' document value at the end.
+                            GoTo ResetDocValue
                         ElseIf direktipi = StringTable.GetString783() Then
                             If templateBlock.Attributes.ContainsKey(StringTable.GetString1071()) Then
                                 DimLevel = Val(templateBlock.Attributes(StringTable.GetString868()).DefaultValue)
@@ -51,7 +51,7 @@ Partial Module DrawingCommands
                                 If Not targetBlock Is Nothing Then
                                     CallByName(My.Forms.MainWindow.Edsobj, StringTable.GetString1070(), CallType.Method, targetBlock)
                                 End If
-                                Exit Sub
+                                GoTo ResetDocValue
                             End If
                         ElseIf templateBlock.Attributes.ContainsKey(StringTable.GetString1071()) Then
                             Dim direkblok_dim_key As Integer = Val(templateBlock.Attributes(StringTable.GetString1071()).DefaultValue)
@@ -166,6 +166,7 @@ Partial Module DrawingCommands
                 End If
             End If
         End If
+ResetDocValue:
         If CallByName(GeometryHelpers.ActiveDoc1, StringTable.CachedString573(), CallType.Get) = 10000 Then
             CallByName(GeometryHelpers.ActiveDoc1, StringTable.CachedString573(), CallType.Let, 0)
         End If
