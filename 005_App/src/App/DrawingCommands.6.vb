@@ -555,6 +555,7 @@ Partial Module DrawingCommands
 
         newSolid3d.BBoxupdate()
         newSolid3d.regen()
+        AddEntity(newSolid3d)
 
         MainForm.glControlPaint()
 
