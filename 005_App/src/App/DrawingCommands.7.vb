@@ -28,7 +28,7 @@ Partial Friend Module DrawingCommands
         ' Inside block editing the entity gets handle 0 instead of a new GL id.
         If RibbonSetup.MainForm.BlockEditBaslandi = True Then mHand = 0
 
-        Dim sectionScale = ScalHsl.ENHObj.GenelAlan_Olcek
+        Dim sectionScale = If(ScalHsl.ENHObj IsNot Nothing, ScalHsl.ENHObj.GenelAlan_Olcek, Nothing)
         Dim mHeight As Double = 12 * sectionScale
         Dim blPt As Vector = RibbonSetup.MainForm.RawCoord
         Dim trPt As Vector = RibbonSetup.MainForm.RawCoord + New Vector(0.0, 100.0, 0.0)
