@@ -18,6 +18,7 @@ Partial Module DrawingCommands
         ' below are not applied to it.
         If RibbonSetup.MainForm.AttributeCollection.Contains(ObjLib.AttributeForm.AttributeName) = False Then
             At = New ObjLib.AttributeStructure
+            At.Type = ObjLib.CadObjTypes.ATTDEF
             At.Name = ObjLib.AttributeForm.AttributeName
             At.DefaultValue = ObjLib.AttributeForm.DefaultValue
             At.Promt = ObjLib.AttributeForm.Promt
@@ -47,6 +48,7 @@ Partial Module DrawingCommands
         End If
         ' Every call draws a fresh ID, even when an existing attribute is reused.
         At.ID = ObjLib.GeometryHelpers.GetGlID()
+        If RibbonSetup.MainForm.AttributeCollection.Contains(At.Name) Then RibbonSetup.MainForm.AttributeCollection.Remove(At.Name)
         RibbonSetup.MainForm.AttributeCollection.Add(At, At.Name)
         RibbonSetup.EmptySetting = App.Resources.StringTable.GetStatusText()
         ' DrawingMode 0 and a one-slot CadPolylinePoints end the pick sequence. The commands here
