@@ -215,6 +215,10 @@ Partial Module DrawingCommands
                 v = Nothing
 
                 CallByName(tesisatyetkili, StringTable.GetString998(), CallType.Method)
+                RibbonSetup.MainForm.glControlPaint()
+                RibbonSetup.MainForm.DrawingMode = ObjLib.DrawingMode.none
+                RibbonSetup.MainForm.CadPolylinePoints = New ObjLib.PolylineVertex(0) {}
+                Exit Sub
 
 
             Case 2
@@ -350,6 +354,7 @@ Partial Module DrawingCommands
             If RibbonSetup.MainForm.activePage.ActiveLayerIndex Is Nothing Then RibbonSetup.MainForm.activePage.ActiveLayerIndex = RibbonSetup.MainForm.activePage.LayerCollection(StringTable.GetDefaultLayerName())
             If Not RibbonSetup.MainForm.activePage.LayerCollection.ContainsKey(RibbonSetup.MainForm.activePage.ActiveLayerIndex.Name) Then
                 RibbonSetup.MainForm.activePage.ActiveLayerIndex = RibbonSetup.MainForm.activePage.LayerCollection(StringTable.GetDefaultLayerName())
+                Layer = RibbonSetup.MainForm.activePage.ActiveLayerIndex
             Else
                 Layer = RibbonSetup.MainForm.activePage.LayerCollection(RibbonSetup.MainForm.activePage.ActiveLayerIndex.Name)
             End If
