@@ -574,7 +574,7 @@ Partial Module GripMover
                                             oldPoints(2) += New ObjLib.Vector(startPoint.X, 0.0#, 0.0#)
                                         Case 3
                                             If Resim.FixSize Then
-                                                Dim vec1 As ObjLib.Vector = p - Resim._origin - Resim.Points(0)
+                                                Dim vec1 As ObjLib.Vector = PolylineJoiner.RotateVectorAroundAxis(p - Resim._origin, New ObjLib.Vector(0.0#, 0.0#, 1.0#), -Resim._Rotation * Math.PI / 180.0#) - Resim.Points(0)
                                                 Dim heightY As Double = vec1.Y
                                                 ' FixSize derives height from width / Ratio to keep
                                                 ' the aspect. For example, a width of 20 with Ratio
