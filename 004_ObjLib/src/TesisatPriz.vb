@@ -338,7 +338,7 @@ Public Class TesisatPriz
         Get
             semby = ATT_NONE
             For i As Integer = 0 To SembolYolu.Count - 1
-                Dim h As Runtime.InteropServices.GCHandle = Runtime.InteropServices.GCHandle.FromIntPtr(CInt(SembolYolu.Item(i)))
+                Dim h As Runtime.InteropServices.GCHandle = Runtime.InteropServices.GCHandle.FromIntPtr(New IntPtr(CLng(SembolYolu.Item(i))))
                 Dim varBlock As Entity = h.Target
                 semby = semby & ControlChars.Tab & varBlock.ID
             Next
