@@ -401,7 +401,7 @@ STARTSECIM:
         ' against the control height.
         Gl.glReadPixels(x, RibbonSetup.MainForm.ActiveGlControl.Height - y, w, h, Gl.GL_RGB, Gl.GL_UNSIGNED_BYTE, data)
 
-        For i As Integer = 0 To w * h * 3 - 1 - 3 Step 3
+        For i As Integer = 0 To w * h * 3 - 3 Step 3
             If data(i) <> bkRenk.X Or data(i + 1) <> bkRenk.Y Or data(i + 2) <> bkRenk.Z Then
 
                 ' The id is the pixel's color read as R + G*256 + B*65536, minus 1000000. For
