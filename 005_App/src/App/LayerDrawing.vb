@@ -147,7 +147,7 @@ Module LayerDrawing
         ' gives each new layer a fresh GlID.
         sender.LG_Layercount += 1
         layer1.GlID = sender.LG_Layercount
-        layer1.Owner = SayfaSB.id
+        layer1.Owner = sender.SF_Count
 
         SayfaSB.LayerCollection.Add(StringTable.DefaultLayerName(), layer1)
         layer1 = Nothing
