@@ -208,8 +208,8 @@ Partial Public Class DiffuseShader
         Dim pixelx As Integer
         Dim pixely As Integer
 
-        Dim scaleX As Double = 1
-        Dim scaleY As Double = 1
+        Dim scaleX As Double = Me.ScaleX
+        Dim scaleY As Double = Me.ScaleY
 
         pixelx = CoordPixel.X * (MyBumpTexture.width * scaleX)
         pixely = CoordPixel.Y * (MyBumpTexture.height * scaleY)
