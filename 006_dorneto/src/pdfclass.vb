@@ -1700,7 +1700,7 @@ segmentlerBitti:
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
-                pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle._DimLineKalinlik, pn2) * scalepage * 0.1
+                pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
         End Select
         x2 = nesne1.DimP1.X * Scale_X
         y2 = nesne1.DimP1.Y * Scale_Y * -1
@@ -1841,7 +1841,7 @@ segmentlerBitti:
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
-                pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle._DimLineKalinlik, pn2) * scalepage * 0.1
+                pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
         End Select
 
         x2 = nesne1.DimP1.X * Scale_X
@@ -2116,7 +2116,7 @@ segmentlerBitti:
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
-                pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle._DimLineKalinlik, pn2) * scalepage * 0.1
+                pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
         End Select
 
         Dim ok1 As Double = nesne1.MyDimStyle.TextHeight * nesne1.MyDimStyle.DimScaleOverall
@@ -2218,7 +2218,7 @@ segmentlerBitti:
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
-                pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle._DimLineKalinlik, pn2) * scalepage * 0.1
+                pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
         End Select
 
 
@@ -2364,7 +2364,7 @@ segmentlerBitti:
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
-                pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle._DimLineKalinlik, pn2) * scalepage * 0.1
+                pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
         End Select
         Dim ok1 As Double = nesne1.MyDimStyle.TextHeight * nesne1.MyDimStyle.DimScaleOverall
         Dim Fs_width As Double = nesne1.MyDimStyle._DimArrowSize * nesne1.MyDimStyle.LeaderArrow_Scale_Size * nesne1.MyDimStyle.LinearScaleFactor / 4 * nesne1.MyDimStyle.DimScaleOverall
@@ -2497,7 +2497,7 @@ segmentlerBitti:
                     Case LineWeight.ByLayer, LineWeight.ByBlock
                         pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
                     Case Else
-                        pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle._DimLineKalinlik, pn2) * scalepage * 0.1
+                        pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
                 End Select
                 Dim ok1 As Double = nesne1.MyDimStyle.TextHeight * nesne1.MyDimStyle.DimScaleOverall
                 Dim Fs_width As Double = nesne1.MyDimStyle._DimArrowSize * nesne1.MyDimStyle.LeaderArrow_Scale_Size * nesne1.MyDimStyle.LinearScaleFactor / 4 * nesne1.MyDimStyle.DimScaleOverall
