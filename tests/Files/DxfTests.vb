@@ -77,5 +77,52 @@ Namespace Files
             Assert.Equal({"This is a binary DXF file. Only ASCII DXF files can be opened."}, shown)
             Assert.Empty(Ents(doc))
         End Sub
+
+        ''' <summary>A copy of sample.dxf with the given entity records (group code and value lines) added at the end of its
+        ''' ENTITIES section.</summary>
+        Private Function SampleWith(ByVal ParamArray records As String()) As String
+            Dim lines As List(Of String) = IO.File.ReadAllLines(IO.Path.Combine(DataFolder, "sample.dxf")).ToList()
+            Dim at As Integer = lines.IndexOf("ENTITIES")
+            Do : at += 1 : Loop Until lines(at) = "ENDSEC"
+            lines.InsertRange(at - 1, records)
+            Dim path As String = TempFile("added.dxf")
+            IO.File.WriteAllLines(path, lines)
+            Return path
+        End Function
+
+        <Fact> Public Sub ClosedPolyline_ReadClosed()
+            Dim doc As AlnoRen.Form1 = Nothing
+            A.Run(Sub() doc = Import(SampleWith("  0", "POLYLINE", "  5", "60", "330", "1F", "100", "AcDbEntity", "  8", "0", "100", "AcDb2dPolyline",
+                                                " 66", "1", " 70", "1",
+                                                "  0", "VERTEX", "100", "AcDbEntity", "  8", "0", "100", "AcDbVertex", " 10", "0.0", " 20", "70.0",
+                                                "  0", "VERTEX", "100", "AcDbEntity", "  8", "0", "100", "AcDbVertex", " 10", "10.0", " 20", "70.0",
+                                                "  0", "VERTEX", "100", "AcDbEntity", "  8", "0", "100", "AcDbVertex", " 10", "10.0", " 20", "80.0",
+                                                "  0", "SEQEND", "100", "AcDbEntity", "  8", "0")))
+            Assert.Contains("0: PLINE closed 0,70 10,70 10,80", Sigs(doc))
+        End Sub
+
+        <Fact> Public Sub MTextPointingDown_TurnedMinus90Degrees()
+            Dim doc As AlnoRen.Form1 = Nothing
+            A.Run(Sub() doc = Import(SampleWith("  0", "MTEXT", "  5", "60", "330", "1F", "100", "AcDbEntity", "  8", "0", "100", "AcDbMText",
+                                                " 10", "5.0", " 20", "70.0", " 30", "0.0", " 40", "2.5", " 41", "20.0", " 71", "1", "  1", "Down",
+                                                " 11", "0.0", " 21", "-1.0", " 31", "0.0")))
+            Dim text As Mtext = Ents(doc).OfType(Of Mtext)().Single()
+            Assert.Equal(-90, text.Angle.Z, 6)
+        End Sub
+
+        <Fact> Public Sub TaperedPolyline_WrittenAndReadBack_KeepsItsEndWidths()
+            Dim path As String = TempFile("tapered.dxf")
+            Dim back As AlnoRen.Form1 = Nothing
+            A.Run(Sub()
+                      Dim doc = Import(SampleWith("  0", "LWPOLYLINE", "  5", "60", "330", "1F", "100", "AcDbEntity", "  8", "0", "100", "AcDbPolyline",
+                                                  " 90", "3", " 70", "0", " 10", "0.0", " 20", "70.0", " 40", "0.5", " 41", "0.0",
+                                                  " 10", "10.0", " 20", "70.0", " 40", "0.5", " 41", "0.0", " 10", "20.0", " 20", "70.0", " 40", "0.5", " 41", "0.0"))
+                      Call New DxfLib.DxfSave2007().dxfSaveModule(path, A.Main, doc, A.Main.MainProgressBar, 0)
+                      back = Import(path)
+                  End Sub)
+            Dim pl As PolyLineObj = Ents(back).OfType(Of PolyLineObj)().Single(Function(p) p.Points.Length = 3)
+            Assert.Equal({0.5, 0.5, 0.5}, pl.Points.Select(Function(v) v.StartWidth))
+            Assert.Equal({0.0, 0.0, 0.0}, pl.Points.Select(Function(v) v.EndWidth))
+        End Sub
     End Class
 End Namespace
