@@ -216,6 +216,21 @@ Public Class DrawTests
               End Sub)
         Assert.Equal(2, h.HatchScale, 6)
     End Sub
+    ''' <summary>The hatch tab's Pick button with the angle box emptied: the pick starts as HATCH does, the angle read as
+    ''' 0, and a click inside a rectangle makes the hatch.</summary>
+    <Fact> Public Sub Hatch_TabPickWithEmptyAngle_PicksTheArea()
+        A.Word("RECTANGLE") : A.Click(0, 0) : A.Click(4, 3)
+        A.Typed("HATCHEDIT")
+        A.Run(Sub()
+                  Dim f = GeometryHelpers.hatcform
+                  f.ControlFHattchAngle().Text = ""
+                  f.ControlHatcScale().Text = "1"
+                  DirectCast(GetType(HatchTabForm).GetProperty("ToolHatchButtonPick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(f), ToolStripButton).PerformClick()
+              End Sub)
+        A.Click(2, 1) : A.Typed("")
+        Dim h = Assert.IsType(Of Hatch)(A.Ents()(1))
+        Assert.Equal(0, h.HatchAngle, 6)
+    End Sub
     ''' <summary>HATCHEDIT typed with no hatch picked opens the hatch tab, empty, and leaves the command box clear.</summary>
     <Fact> Public Sub HatchEdit_NoHatchPicked_OpensTheHatchTab()
         A.Typed("HATCHEDIT")

@@ -51,6 +51,18 @@ Public Class EntityJobTests
         Assert.Equal(-1, m.Points(0).Bulge, 6) : Box(m, 0, -3, 2, 4)
     End Sub
 
+    ''' <summary>An image 4 by 2 with its origin at a corner, mirrored by the command about the X axis: the image's
+    ''' outline is the reflection, below the axis, not a copy turned about the origin.</summary>
+    <Fact> Public Sub Mirror_Image_OutlineReflected()
+        Add(Function(l, c, t, w) New Images(Class1.GetGlID, New Vector(0, 0, 0), {New Vector(0, 0, 0), New Vector(4, 0, 0), New Vector(4, 2, 0), New Vector(0, 2, 0)}, {New Vector(0, 0, 0), New Vector(1, 0, 0), New Vector(1, 1, 0), New Vector(0, 1, 0)}, l, 1.0, Nothing, c, t, w))
+        Dim img = Assert.IsType(Of Images)(Assert.Single(A.Ents()))
+        Box(img, 0, 0, 4, 2)
+        A.SelectEnts(img)
+        A.Word("MIRROR") : A.Click(-5, 0) : A.Click(5, 0)
+        Dim m = Assert.Single(A.Ents().OfType(Of Images)().Where(Function(p) p IsNot img))
+        Box(m, 0, -2, 4, 2)
+    End Sub
+
     ''' <summary>The three-point circle as its third point reaches DispatchDrawingCommand (mode 40): collinear points
     ''' give no circle and the command waits on.</summary>
     <Fact> Public Sub Circle3P_ThroughThreePoints_CollinearRefused()
