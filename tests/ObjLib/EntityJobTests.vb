@@ -63,6 +63,23 @@ Public Class EntityJobTests
         Box(m, 0, -2, 4, 2)
     End Sub
 
+    ''' <summary>An image with a contour (as a native file gives it), copied by the command: the copy has the contour's
+    ''' points in arrays of its own.</summary>
+    <Fact> Public Sub Copy_ImageWithContour_ContourCopied()
+        Add(Function(l, c, t, w)
+                Dim i As New Images(Class1.GetGlID, New Vector(0, 0, 0), {New Vector(0, 0, 0), New Vector(4, 0, 0), New Vector(4, 2, 0), New Vector(0, 2, 0)}, {New Vector(0, 0, 0), New Vector(1, 0, 0), New Vector(1, 1, 0), New Vector(0, 1, 0)}, l, 1.0, Nothing, c, t, w)
+                i.addContour({New Vector(1, 0.5, 0), New Vector(2, 0.5, 0), New Vector(2, 1.5, 0)})
+                Return i
+            End Function)
+        Dim img = Assert.IsType(Of Images)(Assert.Single(A.Ents()))
+        A.SelectEnts(img)
+        A.Word("COPY") : A.Click(0, 0) : A.Click(0, 3) : A.Enter()
+        Dim m = Assert.Single(A.Ents().OfType(Of Images)().Where(Function(p) p IsNot img))
+        Box(m, 0, 3, 4, 2)
+        Assert.Equal(2, m.Contours.Count) : Assert.NotSame(img.Contours(1).Points, m.Contours(1).Points)
+        Assert.Equal({1.0, 2.0, 2.0}, m.Contours(1).Points.Select(Function(p) p.Location.X))
+    End Sub
+
     ''' <summary>The three-point circle as its third point reaches DispatchDrawingCommand (mode 40): collinear points
     ''' give no circle and the command waits on.</summary>
     <Fact> Public Sub Circle3P_ThroughThreePoints_CollinearRefused()
