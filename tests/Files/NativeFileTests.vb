@@ -64,6 +64,43 @@ Namespace Files
             Assert.Equal(path, doc.FileName)
         End Sub
 
+        ''' <summary>Saving with the document's offset (Form1.kaydirvec, which the writer adds to the written points)
+        ''' leaves the polyline in the drawing where it was.</summary>
+        <Fact> Public Sub Save_WithOffset_PolylineStaysInPlace()
+            Dim path As String = TempFile("offset.enh")
+            Dim before As List(Of String) = Nothing, after As List(Of String) = Nothing
+            A.Run(Sub()
+                      Dim doc = Drawing(path)
+                      doc.kaydirvec = New Vector(10, 20, 0)
+                      before = Sigs(doc)
+                      Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
+                      after = Sigs(doc)
+                  End Sub)
+            Assert.Equal(before, after)
+        End Sub
+
+        ''' <summary>Saving a leader of five points leaves its points as they were (the writer marks its third point in
+        ''' the file only).</summary>
+        <Fact> Public Sub Save_LeaderOfFivePoints_KeepsItsPoints()
+            Dim path As String = TempFile("leader.enh")
+            Dim ld As Leader = Nothing, before As String = "", after As String = ""
+            Dim pts = Function(l As Leader) String.Join(" ", l.points.Select(Function(v) FormattableString.Invariant($"{v.Location.X:0.###},{v.Location.Y:0.###}")))
+            A.Run(Sub()
+                      Dim doc = Drawing(path)
+                      Dim style As Object() = {Nothing, New AciColor, Nothing, LineWeight.ByLayer}
+                      AppFixture.CallApp("App.DrawingCommands", "ReadActiveLayerStyle", style)
+                      Dim v(4) As PolylineVertex
+                      For i As Integer = 0 To 4 : v(i).Location = New Vector(10 * i, 5 * (i Mod 2), 0) : Next
+                      ld = New Leader(18, Class1.GetGlID, v, "Note", style(0), style(1), False, style(2), style(3))
+                      AppFixture.CallApp("App.DrawingCommands", "AddEntity", ld)
+                      before = pts(ld)
+                      Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
+                      after = pts(ld)
+                  End Sub)
+            Assert.Equal("0,0 10,5 20,0 30,5 40,0", before)
+            Assert.Equal(before, after)
+        End Sub
+
         <Fact> Public Sub DemoMode_SaveShowsTheNoticeAndWritesNothing()
             Dim path As String = TempFile("demo.enh")
             Dim shown As List(Of String) = Nothing
