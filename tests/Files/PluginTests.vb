@@ -65,5 +65,27 @@ Namespace Files
             Assert.Equal(0.8, style.widthFactor, 6)
             Assert.Same(CType(Class1.FontCollections(style.FontName), FontConnectionInfo).Fontlar, style.AlnoRenFont.Fontlar)
         End Sub
+
+        ''' <summary>The fill of an imported glyph (YeniFontimportClass.FontProcess, which harfOku runs on each glyph's outline)
+        ''' whose second shape has a hole, as in a percent sign: the hole of the smaller shape stays open.</summary>
+        <Fact> Public Sub FontImport_HoleInTheSmallerShape_StaysOpen()
+            Dim pts As New List(Of Vector), types As New List(Of Integer)
+            For Each sq In {({0.0, 0.0, 10.0}), ({20.0, 0.0, 6.0}), ({22.0, 2.0, 2.0})}
+                Dim x As Double = sq(0), y As Double = sq(1), s As Double = sq(2)
+                pts.AddRange({New Vector(x, y, 0), New Vector(x + s, y, 0), New Vector(x + s, y + s, 0), New Vector(x, y + s, 0)})
+                types.AddRange({0, 1, 1, 129})
+            Next
+            Dim area As Double
+            A.Run(Sub()
+                      Dim g As Fonts = YeniFontimportClass.FontProcess(pts.ToArray(), types.ToArray())
+                      Dim at = Function(r As Integer, c As Integer, i As Integer) If(c = 0, g.Contours(r), g.Contours(r).ChildRegions(c)).SegmentPtler(i)
+                      For Each t As TriangleEski In g.triangles
+                          Dim p1 = at(t.P1_Obj, t.P1_child_Obj, t.P1), p2 = at(t.P2_Obj, t.P2_child_Obj, t.P2), p3 = at(t.P3_Obj, t.P3_child_Obj, t.P3)
+                          area += Math.Abs((p2.X - p1.X) * (p3.Y - p1.Y) - (p3.X - p1.X) * (p2.Y - p1.Y)) / 2
+                      Next
+                  End Sub)
+            ' The square of 10, and the square of 6 without its hole of 2.
+            Assert.Equal(100 + 36 - 4, area, 6)
+        End Sub
     End Class
 End Namespace
