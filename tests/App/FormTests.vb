@@ -156,6 +156,26 @@ Public Class FormTests
               End Sub)
     End Sub
 
+    ''' <summary>The preview's Window button, then the window's corners picked from lower left to upper right: the print
+    ''' window is the picked rectangle, from its lower left corner.</summary>
+    <Fact> Public Sub PrintPreview_WindowPicked_LowerLeftThenUpperRight()
+        A.Run(Sub()
+                  A.Main.ActivePrintPrev = New PrintPreview
+                  A.Main.ActivePrintPrev.Show(A.Main)
+                  Ctl(Of Button)(A.Main.ActivePrintPrev, "ButtonWindow").PerformClick()
+              End Sub)
+        Try
+            A.Click(10, 20) : A.Click(30, 50)
+            A.Run(Sub()
+                      Dim r As RectangleF = A.Main.ActivePrintPrev.PrinterWindowRect
+                      Assert.Equal(10, r.X, 3) : Assert.Equal(20, r.Y, 3)
+                      Assert.Equal(20, r.Width, 3) : Assert.Equal(30, r.Height, 3)
+                  End Sub)
+        Finally
+            A.Run(Sub() A.Main.ActivePrintPrev.Close())
+        End Try
+    End Sub
+
     ''' <summary>The properties palette's grid.</summary>
     Private Function PaletteGrid() As PropertyGrid
         Return CType(GetType(PropForm).GetField("_formPropGrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(GeometryHelpers.PropertyForm), PropertyGrid)

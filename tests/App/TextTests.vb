@@ -122,5 +122,22 @@ Public Class TextTests
         Assert.Equal("ok", t2.textStr)
         Assert.True(t2.Origin.Y < 5)
     End Sub
+    ''' <summary>TEXT with its height typed in the value box (Enter there), then the rotation clicked straight above the
+    ''' insertion point: the text turns to the clicked direction, 90 degrees.</summary>
+    <Fact> Public Sub Text_HeightTypedInTheValueBox_RotationClicked()
+        A.Word("TEXT")
+        A.Click(5, 5)
+        A.Run(Sub()
+                  Dim tb As TextBox = A.Doc.TextDegerGirisi
+                  tb.Text = "2" : A.Doc.TextDegerGirisiIslemYapildi = True
+                  A.Doc.TextDegerGirisi_Keydown_preview(tb, New PreviewKeyDownEventArgs(Keys.Enter))
+              End Sub)
+        A.Click(5, 15)
+        A.Run(Sub()
+                  Assert.Equal(2, A.Doc.TaslakText.FontSize, 6)
+                  Assert.Equal(90, A.Doc.TaslakText.Angle.Z, 6)
+              End Sub)
+        A.Esc()
+    End Sub
 End Class
 End Namespace
