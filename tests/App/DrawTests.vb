@@ -194,6 +194,18 @@ Public Class DrawTests
         Assert.Contains("90" & ChrW(176), d.TextObj.textStr)
         A.Run(Sub() Assert.All(d.TextObj.textStr, Sub(ch) Assert.True(d.TextObj.TextStyle.AlnoRenFont.Fontlar.Contains("_" & Asc(ch)), ch)))
     End Sub
+    ''' <summary>DIMANGULAR on two parallel lines: they have no corner, so the dimension keeps the lines as picked.</summary>
+    <Fact> Public Sub DimAngular_TwoParallelLinesPicked_LinesKept()
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("4,0") : A.Enter()
+        A.Word("LINE") : A.Typed("0,2") : A.Typed("4,2") : A.Enter()
+        A.Word("DIMANGULAR")
+        A.Click(2, 0) : A.Click(2, 2) : A.Click(5, 1)
+        Dim d = Assert.IsType(Of DimentionAngular)(A.Ents()(2))
+        Assert.Equal(0, d.FirstLineStrtPt.X, 6) : Assert.Equal(0, d.FirstLineStrtPt.Y, 6)
+        Assert.Equal(4, d.FirstLineEndPt.X, 6) : Assert.Equal(0, d.FirstLineEndPt.Y, 6)
+        Assert.Equal(0, d.SecondLineStrtPt.X, 6) : Assert.Equal(2, d.SecondLineStrtPt.Y, 6)
+        Assert.Equal(4, d.SecondLineEndPt.X, 6) : Assert.Equal(2, d.SecondLineEndPt.Y, 6)
+    End Sub
     ''' <summary>HATCH inside a rectangle, then a click on the hatch (on a pattern line through the pick point): its
     ''' edit opens filled with its pattern, angle and scale, and a scale typed there with Enter changes the hatch.</summary>
     <Fact> Public Sub Hatch_PickInsideClosedPolyline_EnterTyped()
