@@ -20,6 +20,15 @@ Public Class DrawTests
         Assert.Equal(4, ln.EndPt.X, 6) : Assert.Equal(6, ln.EndPt.Y, 6)
     End Sub
 
+    ''' <summary>A length with a decimal part and an angle, typed as length&lt;angle: the next point lies that length
+    ''' from the last one.</summary>
+    <Fact> Public Sub Line_TypedLengthAndAngle_FractionalLength()
+        A.Word("LINE")
+        A.Typed("1,2") : A.Typed("2.5<90") : A.Enter()
+        Dim ln = Assert.IsType(Of Line)(Assert.Single(A.Ents()))
+        Assert.Equal(1, ln.EndPt.X, 6) : Assert.Equal(4.5, ln.EndPt.Y, 6)
+    End Sub
+
     ''' <summary>RAY and XLINE: a base and two clicks draw two rays (lines) through the base; Enter ends the command.</summary>
     <Fact> Public Sub RayAndXline_BaseTwoClicks_Enter()
         For Each w In {"RAY", "XLINE"}
@@ -58,6 +67,14 @@ Public Class DrawTests
         Assert.Equal({0.0, 2, 2}, pl.Points.Select(Function(v) v.Location.X))
         Assert.Equal({0.0, 0, 2}, pl.Points.Select(Function(v) v.Location.Y))
         Assert.Equal(0, pl.Points(0).Bulge, 6) : Assert.Equal(1, pl.Points(1).Bulge, 6)
+    End Sub
+
+    ''' <summary>PLINE's Width keyword with a start and an end width typed: the first segment takes both as given.</summary>
+    <Fact> Public Sub Polyline_WidthKeyword_StartAndEndWidth()
+        A.Word("PLINE")
+        A.Typed("0,0") : A.Typed("W") : A.Typed("2") : A.Typed("3") : A.Typed("4,0") : A.Enter()
+        Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
+        Assert.Equal(2, pl.Points(0).StartWidth, 6) : Assert.Equal(3, pl.Points(0).EndWidth, 6)
     End Sub
 
     ''' <summary>Two clicked corners finish the rectangle: a closed polyline through the four corners.</summary>

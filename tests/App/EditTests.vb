@@ -136,6 +136,24 @@ Public Class EditTests
         Assert.Equal(3, l.Count) : Seg(l(0), -15, 0, -10, 0) : Seg(l(1), -10, 0, 0, 10) : Seg(l(2), 0, 10, 0, 15)
     End Sub
 
+    ''' <summary>The same corner drawn as two one-segment polylines: both polylines are trimmed to the chamfer line.</summary>
+    <Fact> Public Sub Chamfer_TwoPolylinesAtACorner_BothTrimmed()
+        Dim pl(1) As PolyLineObj
+        A.Run(Sub()
+                  Dim p = D.activePage
+                  For i As Integer = 0 To 1
+                      Dim v(1) As PolylineVertex
+                      v(0).Location = If(i = 0, New Vector(-15, 0, 0), New Vector(0, 1, 0)) : v(1).Location = If(i = 0, New Vector(-1, 0, 0), New Vector(0, 15, 0))
+                      pl(i) = New PolyLineObj(3, Class1.GetGlID, v, False, p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, False, p.ActiveLineType, p.ActiveLineWeight)
+                      D.CizimNesnesiEkleGonder(pl(i))
+                  Next
+              End Sub)
+        A.Word("CHAMFER") : A.Click(-12, 0) : A.Click(0, 12)
+        Assert.Equal({-15.0, 0, -10, 0}, {pl(0).Points(0).Location.X, pl(0).Points(0).Location.Y, pl(0).Points(1).Location.X, pl(0).Points(1).Location.Y}.Select(Function(c) Math.Round(c, 6)))
+        Assert.Equal({0.0, 10, 0, 15}, {pl(1).Points(0).Location.X, pl(1).Points(0).Location.Y, pl(1).Points(1).Location.X, pl(1).Points(1).Location.Y}.Select(Function(c) Math.Round(c, 6)))
+        Seg(Assert.Single(LinesNow()), -10, 0, 0, 10)
+    End Sub
+
     <Fact> Public Sub Explode_Polyline_BecomesLines()
         Dim pl As PolyLineObj = Nothing
         A.Run(Sub()

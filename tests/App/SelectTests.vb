@@ -84,6 +84,25 @@ Public Class SelectTests
         Assert.Equal(New Vector(4, 4, 0), pl.Points(2).Location)
     End Sub
 
+    ''' <summary>Two vertex grips of a picked polyline taken, then Remove Vertex: both vertices go, the others stay.</summary>
+    <Fact> Public Sub Grip_TwoPolylineVertices_RemoveVertex()
+        Dim pl = Add(Function(l, c, t, w)
+                         Dim v(4) As PolylineVertex
+                         For i As Integer = 0 To 4
+                             v(i).Location = New Vector(2 * i, 2 * (i Mod 2), 0)
+                         Next
+                         Return New PolyLineObj(3, Class1.GetGlID, v, False, l, c, False, t, w)
+                     End Function)
+        A.Click(1, 1)
+        Assert.Same(pl, Assert.Single(Selected()))
+        A.Run(Sub()
+                  D.SelectedGlListNo.Clear() : D.SelectedGlListNo.Add(1) : D.SelectedGlListNo.Add(3)
+                  A.Main.RemoveVertexToolStripMenuItem.PerformClick()
+              End Sub)
+        Assert.Equal({0.0, 4, 8}, pl.Points.Select(Function(v) v.Location.X))
+        Assert.Equal({0.0, 0, 0}, pl.Points.Select(Function(v) v.Location.Y))
+    End Sub
+
     ''' <summary>A window dragged left to right selects only what lies wholly inside; dragged right to left (crossing) it
     ''' also selects what it touches.</summary>
     <Fact> Public Sub Window_Inside_Crossing_Touched()
