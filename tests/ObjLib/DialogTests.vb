@@ -325,6 +325,22 @@ Public Class DialogTests
         Assert.Equal("1", ins.Attributes("NO").DefaultValue)
     End Sub
 
+    ''' <summary>ATTDEF twice with the same tag: both tags are placed, and the tag is defined once.</summary>
+    <Fact> Public Sub AttributeDefinition_SameTagTwice_BothPlaced()
+        For Each x In {"1", "5"}
+            A.Word("ATTDEF")
+            A.Run(Sub()
+                      Dim f As AttributeForm = Open(Of AttributeForm)()
+                      C(Of TextBox)(f, "TextTag").Text = "NO"
+                      C(Of CheckBox)(f, "CheckSpecifyOnScreen").Checked = False
+                      C(Of TextBox)(f, "TextX").Text = x : C(Of TextBox)(f, "TextY").Text = "2"
+                      C(Of Button)(f, "ButtonOK").PerformClick()
+                  End Sub)
+        Next
+        Assert.Equal(2, A.Ents().OfType(Of TextObj)().Count(Function(t) t.AttributeName = "NO"))
+        A.Run(Sub() Assert.Equal(1, D.AttributeCollection.Count))
+    End Sub
+
     <Fact> Public Sub AttributeEdit_PickedInsert_ValueWrittenBack()
         Dim l = A.Lines(0, 0, 2, 0)(0)
         MakeBlock("B5", 0, 0, l)
