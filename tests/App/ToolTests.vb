@@ -93,6 +93,24 @@ Public Class ToolTests
         Assert.Empty(A.Ents())
     End Sub
 
+    ''' <summary>A quarter arc about (0,0) of radius 5 whose start (5,0) a grip move (STRETCH) took to (6,1): the entry
+    ''' GripMover.MoveSelectedGrips records for it (grip 1, the start), then undo puts the start back at (5,0).</summary>
+    <Fact> Public Sub Undo_ArcStartGripMove_PutsTheStartBack()
+        Dim a1 As Arc = Nothing
+        A.Run(Sub()
+                  Dim p = D.activePage
+                  Dim c As New Vector(0, 0, 0), r As Single
+                  Class1.FindCircle_3Point(New Vector(6, 1, 0), New Vector(5 * Math.Cos(Math.PI / 4), 5 * Math.Sin(Math.PI / 4), 0), New Vector(0, 5, 0), c, r)
+                  a1 = New Arc(44, Class1.GetGlID, c, r, Math.Atan2(1 - c.Y, 6 - c.X), Math.Atan2(5 - c.Y, -c.X), p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                  D.CizimNesnesiEkleGonder(a1)
+                  D.UndoClass.SiraNo += 1
+                  D.UndoClass.Ekle(a1, 1, New Vector(1, 1, 0), UndoRedoEvent.GripMove, D.UndoClass.SiraNo)
+              End Sub)
+        Button("BtnUndo")
+        Assert.Equal(5, a1.Center.X + a1._Radius * Math.Cos(a1._StartAngle), 4) : Assert.Equal(0, a1.Center.Y + a1._Radius * Math.Sin(a1._StartAngle), 4)
+        Assert.Equal(0, a1.Center.X + a1._Radius * Math.Cos(a1._EndAngle), 4) : Assert.Equal(5, a1.Center.Y + a1._Radius * Math.Sin(a1._EndAngle), 4)
+    End Sub
+
     <Fact> Public Sub LayerOff_SelectionsLayerHidden_LayerOnShowsAll()
         A.SelectEnts(LineOn("B", 0, 0, 2, 0))
         A.Word("LAYOFF")
