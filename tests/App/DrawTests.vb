@@ -260,6 +260,16 @@ Public Class DrawTests
         Dim h = Assert.IsType(Of Hatch)(A.Ents()(1))
         Assert.Equal(0, h.HatchAngle, 6)
     End Sub
+    ''' <summary>HATCH picked inside a rectangle that a second one overlaps across its right side: the second rectangle is
+    ''' no boundary of the hatch (it is not inside the picked one), so nothing right of the picked rectangle is hatched.</summary>
+    <Fact> Public Sub Hatch_PickInsideARectangle_AnOverlappingOneIsNoBoundary()
+        A.Word("RECTANGLE") : A.Click(0, 0) : A.Click(4, 3)
+        A.Word("RECTANGLE") : A.Click(3, 1) : A.Click(6, 2)
+        A.Word("HATCH") : A.Click(1, 1) : A.Typed("")
+        Dim h = Assert.IsType(Of Hatch)(A.Ents().Last())
+        Assert.Equal(1, h.Regions.Count)
+        Assert.Equal(0, h.BOundingBox.X, 6) : Assert.Equal(4, h.BOundingBox.Width, 6)
+    End Sub
     ''' <summary>HATCHEDIT typed with no hatch picked opens the hatch tab, empty, and leaves the command box clear.</summary>
     <Fact> Public Sub HatchEdit_NoHatchPicked_OpensTheHatchTab()
         A.Typed("HATCHEDIT")
