@@ -41,6 +41,19 @@ Public Class EditTests
         Assert.Equal(2, l.Count) : Seg(l(0), 0, 0, 2, 0) : Seg(l(1), 0, 3, 2, 3)
     End Sub
 
+    ''' <summary>COPY of a hatch with an island: the original keeps its one outer region, the island its hole.</summary>
+    <Fact> Public Sub Copy_HatchWithAnIsland_OriginalKeepsItsRegions()
+        A.Word("RECTANGLE") : A.Click(0, 0) : A.Click(10, 10)
+        A.Word("RECTANGLE") : A.Click(3, 3) : A.Click(7, 7)
+        A.Word("HATCH") : A.Click(1, 1) : A.Typed("")
+        Dim h = Assert.Single(A.Ents().OfType(Of Hatch)())
+        Assert.Equal(1, h.Regions.Count)
+        A.SelectEnts(h)
+        A.Word("COPY") : A.Click(0, 0) : A.Click(20, 0) : A.Enter()
+        Assert.Equal(2, A.Ents().OfType(Of Hatch)().Count())
+        Assert.Equal(1, h.Regions.Count)
+    End Sub
+
     <Fact> Public Sub Rotate_BasePointAndDirection()
         A.SelectEnts(A.Lines(0, 0, 2, 0))
         A.Word("ROTATE") : A.Click(0, 0) : A.Click(0, 1)
