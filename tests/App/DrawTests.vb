@@ -201,6 +201,17 @@ Public Class DrawTests
         A.Run(Sub() Assert.All(d.TextObj.textStr, Sub(ch) Assert.True(d.TextObj.TextStyle.AlnoRenFont.Fontlar.Contains("_" & Asc(ch)), ch)))
     End Sub
 
+    ''' <summary>DIMDIAMETER on a circle away from the origin: its box stays around the circle and the text.</summary>
+    <Fact> Public Sub DimDiameter_AwayFromTheOrigin_BoxStaysThere()
+        A.Word("CIRCLE") : A.Typed("20,20") : A.Typed("2")
+        A.Word("DIMDIAMETER")
+        A.Click(22, 20) : A.Click(23, 21)
+        Dim d = Assert.IsType(Of DimentionDiameter)(A.Ents()(1))
+        Assert.Equal("4", d.DimText)
+        Assert.InRange(d.BOundingBox.X, 17.0, 23.0) : Assert.InRange(d.BOundingBox.Y, 17.0, 23.0)
+        Assert.InRange(d.BOundingBox.Width, 0.0, 7.0) : Assert.InRange(d.BOundingBox.Height, 0.0, 7.0)
+    End Sub
+
     <Fact> Public Sub DimAngular_TwoLinesPicked()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("4,0") : A.Enter()
         A.Word("LINE") : A.Typed("0,0") : A.Typed("0,4") : A.Enter()
