@@ -157,6 +157,15 @@ Public Class EntityJobTests
         Assert.Equal(Math.PI, m._StartAngle, 6) : Assert.Equal(2 * Math.PI, m._EndAngle, 6)
     End Sub
 
+    ''' <summary>An arc's chord length set to 0 in its properties: the two angles would meet, so the end becomes the start
+    ''' plus 0.1.</summary>
+    <Fact> Public Sub Arc_ChordLengthSetToZero_EndJustPastTheStart()
+        Add(Function(l, c, t, w) New Arc(2, Class1.GetGlID, New Vector(0, 0, 0), 1, 1, 2, l, c, t, w))
+        Dim arc = Assert.IsType(Of Arc)(Assert.Single(A.Ents()))
+        A.Run(Sub() arc.ChordLenght = 0)
+        Assert.Equal(1, arc._StartAngle, 6) : Assert.Equal(1.1, arc._EndAngle, 6)
+    End Sub
+
     ''' <summary>ELLIPSE: the two ends of an axis, then a point giving the other half axis; ROTATE by 90 degrees about the
     ''' centre turns its box.</summary>
     <Fact> Public Sub Ellipse_ThreePicks_ThenRotated()
