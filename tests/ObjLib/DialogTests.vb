@@ -298,6 +298,25 @@ Public Class DialogTests
         A.Run(Sub() Assert.False(D.BlokCollection.Contains("B3")))
     End Sub
 
+    ''' <summary>An insert switched to another block in its properties (Block Name): that block is in use, so the blocks
+    ''' manager does not delete it.</summary>
+    <Fact> Public Sub BlocksManager_BlockChosenInAnInsertsProperties_NotDeleted()
+        MakeBlock("B4", 0, 0, A.Lines(0, 0, 1, 0))
+        MakeBlock("B5", 0, 0, A.Lines(0, 0, 0, 1))
+        A.Run(Sub()
+                  Dim s As Object() = {Nothing, New AciColor, Nothing, LineWeight.ByLayer}
+                  AppFixture.CallApp("App.DrawingCommands", "ReadActiveLayerStyle", s)
+                  Dim ins As New BlockInsert(New Vector(5, 5, 0), New Vector(1, 1, 1), New Vector(0, 0, 0), "B4", Class1.GetGlID, s(0), s(1), s(2), s(3))
+                  AppFixture.CallApp("App.DrawingCommands", "AddEntity", ins)
+                  ins.Style = "B5"
+              End Sub)
+        Modal(Of BlocksManager)(Sub() CadStart("BLOCKS"), Sub(f)
+                                                                Assert.False(f.DeleteBlock("B5"))
+                                                                C(Of Button)(f, "ButtonClose").PerformClick()
+                                                            End Sub)
+        A.Run(Sub() Assert.True(D.BlokCollection.Contains("B5")))
+    End Sub
+
     ''' <summary>ATTDEF places the tag; the tag made into a block with BLOCK, INSERT gives the insert the attribute
     ''' with its default value.</summary>
     <Fact> Public Sub AttributeDefinition_TypedPoint_PlacesTheTag_InsertCarriesItsDefault()
