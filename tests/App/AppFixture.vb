@@ -98,7 +98,11 @@ Public Class AppFixture
 
     ''' <summary>A new drawing, as File > New makes it (DrawingCommands2.CreateNewDrawing), active from now on.</summary>
     Public Function NewDrawing() As AlnoRen.Form1
-        Run(Sub() CallApp("App.DrawingCommands2", "CreateNewDrawing", ""))
+        ' Each new window cascades further down; put it at the top left so that its view stays on the screen.
+        Run(Sub()
+                CallApp("App.DrawingCommands2", "CreateNewDrawing", "")
+                Doc.Location = Point.Empty
+            End Sub)
         Return Doc
     End Function
 
