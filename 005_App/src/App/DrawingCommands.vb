@@ -115,6 +115,7 @@ Partial Module DrawingCommands
 
             Dim a3 As New ObjLib.Vector(0, 0, 1)
             cross = cross.crossProduct(kese_yon1, a3)
+            kese_yon2 = kese_yon2.crossProduct(aske_vec, a3)
 
 
             If ObjLib.GeometryHelpers.intersection_line_line_no_bbox(RibbonSetup.MainForm.CadPolylinePoints(vertex_son).Location,
@@ -124,9 +125,9 @@ Partial Module DrawingCommands
                                         New ObjLib.Vector(PolyOrta.X + cross.X, PolyOrta.Y + cross.Y, 0),
                                         CenterPoint, say1) Then
 
-                ' The bulge is the distance from the chord midpoint to the found centre divided by
-                ' half the chord. For example, a distance of 5 and a chord of 20 give 10, so the
-                ' bulge is 0.5. The sign comes from the Z of (centre - last) x (first - last).
+                ' The bulge is the sagitta of the arc divided by half the chord. For example, a
+                ' sagitta of 5 and a chord of 20 give 10, so the bulge is 0.5. It is positive when the
+                ' chord (first - last) turns left of the incoming direction (counter-clockwise).
                 Dim carpan As Double
                 Dim payda As Double
                 carpan = Math.Sqrt((PolyOrta.X - CenterPoint.X) ^ 2 + (PolyOrta.Y - CenterPoint.Y) ^ 2)
@@ -141,7 +142,12 @@ Partial Module DrawingCommands
                 ara4 = RibbonSetup.MainForm.CadPolylinePoints(1).Location - RibbonSetup.MainForm.CadPolylinePoints(vertex_son).Location
                 son_cross = ara3.crossProduct(ara3, ara4)
 
-                If son_cross.Z > 0 Then
+                Dim yaricap As Double = Math.Sqrt(carpan ^ 2 + payda ^ 2)
+                Dim yay_yonu As New ObjLib.Vector
+                yay_yonu = ara4.crossProduct(ara4, aske_vec)
+                If son_cross.Z * yay_yonu.Z < 0 Then carpan = yaricap + carpan Else carpan = yaricap - carpan
+
+                If yay_yonu.Z < 0 Then
                     RibbonSetup.MainForm.CadPolylinePoints(POLYLINE_VERTEX_SAYI).Bulge = carpan / payda
                 Else
                     RibbonSetup.MainForm.CadPolylinePoints(POLYLINE_VERTEX_SAYI).Bulge = -carpan / payda
