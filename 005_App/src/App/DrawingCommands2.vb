@@ -61,21 +61,28 @@ Partial Module DrawingCommands2
                     Dim yeniouta As Integer = FreeFile()
 
                     FileOpen(yeniouta, openfile1.FileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
-                    ' In Binary mode an Integer takes the next 4 bytes, and record number -1 means
-                    ' read at the current position. The header is consumed strictly in order:
-                    ' length, block, second length, project block.
-                    FileGet(yeniouta, open_, -1)
-                    ' binraydata(open_) declares an upper bound, so the array has open_ + 1
-                    ' elements and FileGet fills all of them. A stored length of 8 therefore
-                    ' consumes 9 bytes before the next Integer is read.
-                    Dim binraydata(open_) As Byte
-                    ' Reading the first block moves the file position onto the second length
-                    ' field.
-                    FileGet(yeniouta, binraydata)
+                    Dim binraydata2() As Byte
+                    Try
+                        ' In Binary mode an Integer takes the next 4 bytes, and record number -1 means
+                        ' read at the current position. The header is consumed strictly in order:
+                        ' length, block, second length, project block.
+                        FileGet(yeniouta, open_, -1)
+                        ' binraydata(open_) declares an upper bound, so the array has open_ + 1
+                        ' elements and FileGet fills all of them. A stored length of 8 therefore
+                        ' consumes 9 bytes before the next Integer is read.
+                        Dim binraydata(open_) As Byte
+                        ' Reading the first block moves the file position onto the second length
+                        ' field.
+                        FileGet(yeniouta, binraydata)
 
-                    FileGet(yeniouta, proje_, -1)
-                    Dim binraydata2(proje_) As Byte
-                    FileGet(yeniouta, binraydata2)
+                        FileGet(yeniouta, proje_, -1)
+                        ReDim binraydata2(proje_)
+                        FileGet(yeniouta, binraydata2)
+                    Catch
+                        FileClose(yeniouta)
+                        Application.UseWaitCursor = False
+                        Throw
+                    End Try
 
                     ' FileClose with no argument closes every file opened through FileOpen, not
                     ' only yeniouta.
@@ -143,13 +150,20 @@ Partial Module DrawingCommands2
                     Dim yeniouta As Integer = FreeFile()
 
                     FileOpen(yeniouta, openfile1.FileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
-                    FileGet(yeniouta, open_, -1)
-                    Dim binraydata(open_) As Byte
-                    FileGet(yeniouta, binraydata)
+                    Dim binraydata2() As Byte
+                    Try
+                        FileGet(yeniouta, open_, -1)
+                        Dim binraydata(open_) As Byte
+                        FileGet(yeniouta, binraydata)
 
-                    FileGet(yeniouta, proje_, -1)
-                    Dim binraydata2(proje_) As Byte
-                    FileGet(yeniouta, binraydata2)
+                        FileGet(yeniouta, proje_, -1)
+                        ReDim binraydata2(proje_)
+                        FileGet(yeniouta, binraydata2)
+                    Catch
+                        FileClose(yeniouta)
+                        Application.UseWaitCursor = False
+                        Throw
+                    End Try
 
                     FileClose()
                     Dim project_data As String = System.Text.Encoding.UTF8.GetString(binraydata2)
