@@ -76,6 +76,7 @@ Partial Module EntityCommands
                     yenisegment2.points = New Collection
                     ' With no points, the closing piece runs the whole line from StartPt to EndPt.
                     If yenisiralamaListesi.Count = 0 Then
+                        oncekiKonum = ln.StartPt
                         yenisegment2.points.Add(ln.StartPt)
                     Else
                         yenisegment2.points.Add(oncekiKonum)
@@ -138,6 +139,7 @@ Partial Module EntityCommands
                     yenisegment2.Obje = ln
                     yenisegment2.points = New Collection
                     If yenisiralamaListesi.Count = 0 Then
+                        oncekiKonum = ln.StartPt
                         yenisegment2.points.Add(ln.StartPt)
                     Else
                         yenisegment2.points.Add(oncekiKonum)
@@ -210,6 +212,7 @@ Partial Module EntityCommands
                     yenisegment2.Obje = ln
                     yenisegment2.points = New Collection
                     If yenisiralamaListesi.Count = 0 Then
+                        oncekiKonum = yon_1
                         yenisegment2.points.Add(yon_1)
                     Else
                         yenisegment2.points.Add(oncekiKonum)
@@ -680,7 +683,7 @@ Partial Module EntityCommands
                             yenisegment.Obje = ar
                             yenisegment.points = New Collection()
                             ' Example: a major axis point whose norm2 is 10 with fi = 90 gives the
-                            ' point (0, 5, 0).
+                            ' point (0, 5, 0) from m_center.
                             Dim uzunluk As Double = ar.m_MajorAxisPt.norm2 / 2
 
                             Dim majorAxisLength As Double = uzunluk * ar.Ratio * 2
@@ -700,7 +703,7 @@ Partial Module EntityCommands
                             ' where the circle's empty case holds two.
                             Dim nx As Double = uzunluk * cos_fi * cosfi - majorAxisLength * sin_fi * sinfi
                             Dim ny As Double = uzunluk * cos_fi * sinfi + majorAxisLength * sin_fi * cosfi
-                            yenisegment.points.Add(New Vector(nx, ny, 0))
+                            yenisegment.points.Add(ar.m_center + New Vector(nx, ny, 0))
                             sayici += 1
                             yenisegment.SecimID = sayici
                             Dimensions.Add(yenisegment, sayici)
