@@ -201,13 +201,13 @@ Partial Module EntityCommands
 
                 End If
             Next
-            GeometryHelpers.ColorDrawing = False
-            GeometryHelpers.ColorDrawingYapiliyor = False
-            ' Puts back the mouse point and raw coordinate saved before picking.
-            RibbonSetup.MainForm.newMousePt = newMousePtbackup
-            RibbonSetup.MainForm.RawCoord = selectedbodybackup
-
         End If
+        GeometryHelpers.ColorDrawing = False
+        GeometryHelpers.ColorDrawingYapiliyor = False
+        ' Puts back the mouse point and raw coordinate saved before picking.
+        RibbonSetup.MainForm.newMousePt = newMousePtbackup
+        RibbonSetup.MainForm.RawCoord = selectedbodybackup
+
     End Sub
 
     Sub BuildDisplayList()
@@ -252,10 +252,9 @@ Partial Module EntityCommands
 
         If SingleObject.Type <> 46 AndAlso SingleObject.GroupNo >= 0 Then
 
-            ' The counter rises before the lookup, so it still advances when no colour is
-            ' assigned.
-            FaceCount += 1
-            If CanvasDrawing.HandlesByColor.Contains(SingleObject.Handle.ToString) = False Then
+            ' The counter rises only when a colour is assigned, so the keys stay 1 to Count.
+            If CanvasDrawing.HandlesByColor.Cast(Of Object)().Contains(SingleObject.Handle) = False Then
+                FaceCount += 1
                 ' The key is the count string, so a colour read back and decoded to its count
                 ' finds the entity handle.
                 CanvasDrawing.HandlesByColor.Add(SingleObject.Handle, FaceCount.ToString)
