@@ -126,7 +126,7 @@ Partial Module EntityCommands
                                         Dim ln2 As New Line
                                         ln2.StartPt = a
                                         ln2.EndPt = b2
-                                        AddLineIntersections(ln, ln2, ln)
+                                        AddLineIntersections(ln, ln2, ry)
 
                                     Case EntityType.POLYLINE
                                         Dim pl As PolyLineObj = ent
@@ -188,7 +188,7 @@ Partial Module EntityCommands
                                         Dim ln2 As New Line
                                         ln2.StartPt = a2
                                         ln2.EndPt = b2
-                                        AddLineIntersections(ln, ln2, ln)
+                                        AddLineIntersections(ln, ln2, rx)
 
                                     Case EntityType.POLYLINE
                                         Dim pl As PolyLineObj = ent
@@ -534,10 +534,10 @@ Partial Module EntityCommands
                                         ln.StartPt = ry.StartPt
                                         ln.EndPt = b
                                         ' Rays and construction lines meet the spline through
-                                        ' AddLineCircleIntersections with the spline itself as
+                                        ' AddSplineIntersections with the spline itself as
                                         ' both target and owner. Their segments are cut off at
                                         ' 10000 units like everywhere else.
-                                        AddLineCircleIntersections(ln, sp, sp, -1)
+                                        AddSplineIntersections(ln, sp, sp, -1)
 
                                     Case EntityType.XLINE
                                         Dim rx As ConstLine = ent
@@ -547,7 +547,7 @@ Partial Module EntityCommands
                                         Dim ln As New Line
                                         ln.StartPt = a
                                         ln.EndPt = b
-                                        AddLineCircleIntersections(ln, sp, sp, -1)
+                                        AddSplineIntersections(ln, sp, sp, -1)
 
                                     Case EntityType.POLYLINE
                                         Dim pl As PolyLineObj = ent
@@ -622,7 +622,7 @@ Partial Module EntityCommands
                                         Dim l2 As Line = ent
                                         ' A plain line is passed against the whole ellipse with
                                         ' -1. Rays and construction lines go to
-                                        ' AddLineCircleIntersections with the ellipse.
+                                        ' AddEllipseIntersections with the ellipse.
                                         AddEllipseIntersections(l2, el, el, -1)
 
                                     Case EntityType.RAY
@@ -632,7 +632,7 @@ Partial Module EntityCommands
                                         Dim ln As New Line
                                         ln.StartPt = ry.StartPt
                                         ln.EndPt = b
-                                        AddLineCircleIntersections(ln, el, el, -1)
+                                        AddEllipseIntersections(ln, el, el, -1)
 
                                     Case EntityType.XLINE
                                         Dim rx As ConstLine = ent
@@ -642,7 +642,7 @@ Partial Module EntityCommands
                                         Dim ln As New Line
                                         ln.StartPt = a
                                         ln.EndPt = b
-                                        AddLineCircleIntersections(ln, el, el, -1)
+                                        AddEllipseIntersections(ln, el, el, -1)
 
                                     Case EntityType.POLYLINE
                                         Dim pl As PolyLineObj = ent
