@@ -161,8 +161,10 @@ Partial Module EntityCommands
                             ' single grip sits at StartPt with Z forced to 0.
                             RibbonSetup.MainForm.SecimKaresiCizilebilir = False
                             RibbonSetup.MainForm.secimiptal()
-                            My.Forms.MainWindow.ENHObj.ChangeDirekClosedPolySeleceted = Nothing
-                            My.Forms.MainWindow.ENHObj.ChangeDirekPoliSelected = Nothing
+                            If My.Forms.MainWindow.ENHObj IsNot Nothing Then
+                                My.Forms.MainWindow.ENHObj.ChangeDirekClosedPolySeleceted = Nothing
+                                My.Forms.MainWindow.ENHObj.ChangeDirekPoliSelected = Nothing
+                            End If
                             Secim.Selected = True
                             Dim handl = Secim.Handle
                             RibbonSetup.MainForm.activePage.SecilenCizgiler.Add(handl)
