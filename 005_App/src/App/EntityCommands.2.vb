@@ -130,6 +130,7 @@ Partial Module EntityCommands
                                 ' index test are both always evaluated.
                                 If CallByName(inspectedobj, StringTable.StringAt2621(), CallType.Get) And pointIndex = CallByName(CallByName(inspectedobj, StringTable.GetString1138(), CallType.Get), StringTable.GetString983(), CallType.Get) - 1 Then _
                                     pointTMP1 = CType(CallByName(CallByName(inspectedobj, StringTable.GetString1138(), CallType.Get, 0), StringTable.VertexPointName(), CallType.Get), Vector)
+                                If Not CType(CallByName(inspectedobj, StringTable.StringAt2621(), CallType.Get), Boolean) AndAlso pointIndex = CallByName(CallByName(inspectedobj, StringTable.GetString1138(), CallType.Get), StringTable.GetString983(), CallType.Get) - 1 Then Exit For
                                 ' Example: vertices (0,0,0) and (6,4,0) give the midpoint (3,2,0),
                                 ' coded 2.
                                 Dim MiddlePoint As Vector = (pointTMP + pointTMP1) / 2
@@ -219,12 +220,12 @@ Partial Module EntityCommands
                             SnapEngine.SnapToCircleQuadrants(pointarr, circleobj, mousex, mousey, nPoint, findedobject, findede, findedtype)
                             If findede Then MatrixHistory.Add({nPoint.X, nPoint.Y, nPoint.Z, 4})
                         End If
-                        If OSNAPMODES.Tangent Then
+                        If OSNAPMODES.Tangent AndAlso RibbonSetup.MainForm.CadPolylinePoints.Count() > 1 Then
                             Dim tangentcircle As Circle = CType(inspectedobj, Circle)
                             Dim tangent1 As Vector, tangent2 As Vector
-                            ' The tangent source is the last point of CadPolylinePoints, so that
-                            ' list must hold at least one point. With an empty list the index
-                            ' becomes -1.
+                            ' The tangent source is the last point of CadPolylinePoints, so
+                            ' tangent points are sought only when a point has been placed there
+                            ' (index 0 is a placeholder).
                             Dim lastPoint As Vector = RibbonSetup.MainForm.CadPolylinePoints(RibbonSetup.MainForm.CadPolylinePoints.Count() - 1).Location
                             ' Both tangent points are added only when GetTangentPoints returns
                             ' True. They are coded 4 (nearest), not as a separate tangent kind.
