@@ -125,6 +125,7 @@ Partial Module EntityCommands
                         ' b selects the outer (r+R) or inner (r-R) tangency. For R=2 and r=3 with
                         ' b=1, h = Sqrt(25-9) = 4. A negative radicand makes Sqrt return NaN.
                         Dim h = Sqrt(Pow(r + b * circle1._radius, 2) - Pow(r, 2))
+                        If Double.IsNaN(h) Then Continue For
                         Dim pt = circle1.Center + m * h * norm + n * r * cross
                         RibbonSetup.MainForm.CircleKomut(pt, r)
                     Next
@@ -158,6 +159,7 @@ Partial Module EntityCommands
                     ' Sqrt(25-9) = 4 along the line. Each i draws both ±h circles, so eight are
                     ' drawn in all.
                     Dim h = Sqrt(Pow(r + m * circle1._radius, 2) - Pow(offset1 - n * r, 2))
+                    If Double.IsNaN(h) Then Continue For
                     Dim cross1 = norm1.crossProduct(norm1, New ObjLib.Vector(0, 0, 1)) * -1
                     Dim v = circle1.Center + (offset1 - n * r) * norm1 + cross1 * h
                     RibbonSetup.MainForm.CircleKomut(v, r)
@@ -216,17 +218,17 @@ Partial Module EntityCommands
             PickPoints.Add(RibbonSetup.MainForm.newMousePt)
             PickNearestCircleTwoEnds()
         ElseIf lineCount = 2 And RibbonSetup.EmptySetting = App.Resources.StringTable.Br() Then
-            ' A vertical line gets a slope of 0.1. len2 starts at 0, so adding 0.1 also leaves it
-            ' at 0.1.
+            ' A vertical line gets an infinite slope. len2 starts at 0, so adding infinity also
+            ' leaves it infinite.
             If Line1.EndPt.X <> Line1.StartPt.X Then
                 len1 = (Line1.EndPt.Y - Line1.StartPt.Y) / (Line1.EndPt.X - Line1.StartPt.X)
             Else
-                len1 = 0.1
+                len1 = Double.PositiveInfinity
             End If
             If Line2.EndPt.X <> Line2.StartPt.X Then
                 len2 = (Line2.EndPt.Y - Line2.StartPt.Y) / (Line2.EndPt.X - Line2.StartPt.X)
             Else
-                len2 += 0.1
+                len2 += Double.PositiveInfinity
             End If
             ' Under Br, two lines proceed only when their slopes are equal.
             If len1 <> len2 Then
