@@ -155,7 +155,7 @@ Partial Module EntityCommands
         ' window on a 600-high control reads from (384, 284).
         Gl.glReadPixels(w - y / 2, RibbonSetup.MainForm.ActiveGlControl.Height - x - z / 2, y, z, Gl.GL_RGB, Gl.GL_UNSIGNED_BYTE, Palette)
 
-        For i As Integer = 0 To y * z * 3 - 1 - 3 Step 3
+        For i As Integer = 0 To y * z * 3 - 3 Step 3
             If Not (Palette(i) = renkByte.X And Palette(i + 1) = renkByte.Y And Palette(i + 2) = renkByte.Z) Then
 
                 ' The inverse of the colour coding: id = R + G·256 + B·65536 − 1000000. Ids at or
