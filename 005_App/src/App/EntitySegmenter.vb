@@ -739,7 +739,7 @@ Module EntitySegmenter
                         Dim xx1 As Double = rx * cosrad * cosbeta1 - ry * sinrad * sinbeta1
                         Dim yy1 As Double = rx * cosrad * sinbeta1 + ry * sinrad * cosbeta1
 
-                        Dim vec3 As ObjLib.Vector = New ObjLib.Vector(xx1, yy1, 0.0)
+                        Dim vec3 As ObjLib.Vector = New ObjLib.Vector(line.m_center.X + xx1, line.m_center.Y + yy1, 0.0)
 
                         ' Unlike the circle's whole-shape piece, this piece holds one point, not
                         ' two.
@@ -1187,7 +1187,7 @@ Module EntitySegmenter
                                                 Dim tempLine2 As New ObjLib.Line()
                                                 tempLine2.StartPt = ls1
                                                 tempLine2.EndPt = ls22
-                                                EntityCommands.AddLineIntersections(tempLine, tempLine2, tempLine)
+                                                EntityCommands.AddLineIntersections(tempLine, tempLine2, RayLine)
                                             Case ObjLib.EntityType.PolyLine
                                                 Dim line2 As ObjLib.PolyLineObj = h
                                                 EntityCommands.AddPolyLineIntersections(tempLine, line2, RayLine, -1)
@@ -1276,7 +1276,7 @@ Module EntitySegmenter
                                                 Dim tempLine2 As New ObjLib.Line()
                                                 tempLine2.StartPt = ls1
                                                 tempLine2.EndPt = ls22
-                                                EntityCommands.AddLineIntersections(tempLine, tempLine2, tempLine)
+                                                EntityCommands.AddLineIntersections(tempLine, tempLine2, ConstLine)
 
                                             Case ObjLib.EntityType.PolyLine
                                                 Dim line As ObjLib.PolyLineObj = h
@@ -1489,7 +1489,7 @@ Module EntitySegmenter
                                                 tempLine.StartPt = line.StartPt
                                                 tempLine.EndPt = ls2
 
-                                                EntityCommands.AddLineCircleIntersections(tempLine, paralel1, paralel1, -1)
+                                                EntityCommands.AddSplineIntersections(tempLine, paralel1, paralel1, -1)
 
                                             Case ObjLib.EntityType.ConstLine
                                                 Dim line As ObjLib.ConstLine = h
@@ -1502,7 +1502,7 @@ Module EntitySegmenter
                                                 tempLine.StartPt = ls1
                                                 tempLine.EndPt = ls2
 
-                                                EntityCommands.AddLineCircleIntersections(tempLine, paralel1, paralel1, -1)
+                                                EntityCommands.AddSplineIntersections(tempLine, paralel1, paralel1, -1)
 
                                             Case ObjLib.EntityType.PolyLine
                                                 Dim line As ObjLib.PolyLineObj = h
@@ -1623,7 +1623,7 @@ Module EntitySegmenter
                                                 tempLine.StartPt = line.StartPt
                                                 tempLine.EndPt = ls2
 
-                                                EntityCommands.AddLineCircleIntersections(tempLine, paralel1, paralel1, -1)
+                                                EntityCommands.AddEllipseIntersections(tempLine, paralel1, paralel1, -1)
 
                                             Case ObjLib.EntityType.ConstLine
                                                 Dim line As ObjLib.ConstLine = h
@@ -1636,7 +1636,7 @@ Module EntitySegmenter
                                                 tempLine.StartPt = ls1
                                                 tempLine.EndPt = ls2
 
-                                                EntityCommands.AddLineCircleIntersections(tempLine, paralel1, paralel1, -1)
+                                                EntityCommands.AddEllipseIntersections(tempLine, paralel1, paralel1, -1)
 
                                             Case ObjLib.EntityType.PolyLine
                                                 Dim line As ObjLib.PolyLineObj = h
