@@ -281,8 +281,10 @@ Module FilletCommand
                         Dim uzak As Double = (Line1.StartPt - intsctn).norm2
                         Dim yakin As Double = (Line1.EndPt - intsctn).norm2
                         If uzak < yakin Then
+                            If A1.Type = ObjType.LINE Then RibbonSetup.MainForm.UndoClass.Ekle(Line1, f1 - Line1.StartPt, Nothing, UndoRedoEvent._startPoint_degistir, RibbonSetup.MainForm.UndoClass.SiraNo)
                             Line1.StartPt = f1
                         Else
+                            If A1.Type = ObjType.LINE Then RibbonSetup.MainForm.UndoClass.Ekle(Line1, f1 - Line1.EndPt, Nothing, UndoRedoEvent._endPoint_degistir, RibbonSetup.MainForm.UndoClass.SiraNo)
                             Line1.EndPt = f1
                         End If
                         Line1.BBoxupdate()
