@@ -28,9 +28,14 @@ Namespace App
                         Dim fmt As Runtime.Serialization.Formatters.Binary.BinaryFormatter
                         fmt = New Runtime.Serialization.Formatters.Binary.BinaryFormatter
                         Dim fs As IO.FileStream = New FileStream(aln & StringTable.StringAt2676() & str & StringTable.StringAt2677(), FileMode.Open)
-                        agli = CType(fmt.Deserialize(fs), FontConnectionInfo)
-                        GeometryHelpers.FontCollections.Add(agli, agli.FontName)
-                        fs.Close()
+                        Try
+                            agli = CType(fmt.Deserialize(fs), FontConnectionInfo)
+                            If GeometryHelpers.FontCollections.Contains(agli.FontName) = False Then
+                                GeometryHelpers.FontCollections.Add(agli, agli.FontName)
+                            End If
+                        Finally
+                            fs.Close()
+                        End Try
                     End If
 
                 End If
@@ -91,6 +96,7 @@ Namespace App
                                         ' Prevent unnecessary segmentation where the arc is actually a circle
                                         If dblStartAngle = dblEndAngle Then
                                             dblStartAngle = 0
+                                            dblEndAngle = 2 * Math.PI
                                             dblIncAngle = 15 * Math.PI / 180
                                         End If
 
@@ -133,6 +139,7 @@ Namespace App
                                         'Prevent unnecessary segmentation where the arc is actually a circle
                                         If dblStartAngle = dblEndAngle Then
                                             dblEndAngle = 0
+                                            dblStartAngle = 2 * Math.PI
                                             dblIncAngle = 15 * Math.PI / 180
                                         End If
 
