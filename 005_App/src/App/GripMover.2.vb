@@ -144,6 +144,7 @@ Partial Module GripMover
                                     ' profile, then set back to lineX further down. The span
                                     ' labels below work from lineX + dx instead.
                                     Dim lineX As Double = line.StartPt.X
+                                    Dim lineY As Double = line.StartPt.Y
                                     line.StartPt.X = targetPt.X
                                     Dim Kotpt() As ObjLib.KotPtStructure
                                     Kotpt = CallByName(RibbonSetup.MainForm.SecilenENHProfilObj, StringTable.GetString1086(), CallType.Get)
@@ -175,7 +176,7 @@ Partial Module GripMover
                                     ' Each matching item and the item after it get the same method
                                     ' call, so the entries on both sides of the moved pole are
                                     ' processed.
-                                    For i As Object = 1 To lastIndex
+                                    For i As Object = 0 To lastIndex
                                         Dim profileItem As Object = CallByName(RibbonSetup.MainForm.SecilenENHProfilObj, StringTable.GetItemsString(), CallType.Get, i)
                                         If CallByName(profileItem, StringTable.GetString1162(), CallType.Get) = line.ID Then
                                             If i > 0 Then
@@ -253,6 +254,7 @@ Partial Module GripMover
                                             Gl.glEnd()
                                         End If
                                     End If
+                                    line.StartPt.Y = lineY
                                     Exit For
                                 End If
                             Next
