@@ -9,8 +9,8 @@ Partial Module GripMover
 
     ''' <summary>
     ''' Applies a grip drag to every selected grip's entity. p is the target point in drawing
-    ''' coordinates. Any exception ends processing of the remaining grips and skips the refresh
-    ''' steps, with no message.
+    ''' coordinates. An exception while editing one grip is traced and ends that grip's edit;
+    ''' the remaining grips and the refresh steps still run.
     ''' </summary>
     Public Sub ApplyGripEdit(ByVal X As Integer, ByVal y As Integer, ByVal p As ObjLib.Vector)
         Try
@@ -29,6 +29,7 @@ Partial Module GripMover
             ' number and undoes as one step.
             RibbonSetup.MainForm.UndoClass.SiraNo += 1
             For K As Integer = 0 To RibbonSetup.MainForm.SelectedGlListNo.Count - 1 Step 1
+                Try
                 ' An index past the grip list ends the loop with Exit For. Later selected grips
                 ' are skipped too, not just this one.
                 If RibbonSetup.MainForm.SelectedGlListNo.Item(K) > RibbonSetup.MainForm.SecimGrips.Count - 1 Then Exit For
@@ -319,9 +320,9 @@ Partial Module GripMover
                                                     attr.DefaultValue = 0
                                                     blk.Attributes(StringTable.GetString1071()) = attr
                                                     blk.regen()
-                                                    ' CDbl throws on non-numeric text. The outer Catch
-                                                    ' then silently abandons the rest of the edit,
-                                                    ' including the view refresh.
+                                                    ' CDbl throws on non-numeric text. The per-grip Catch
+                                                    ' then traces it and ends this grip's edit; the
+                                                    ' other grips and the view refresh still run.
                                                     If CDbl(oldValue) <> 0 Then
                                                         Dim linked As ObjLib.BlockInsert = FindBlockWithValue(oldValue)
                                                         If linked IsNot Nothing Then
@@ -871,6 +872,9 @@ Partial Module GripMover
                     CizimTemp.Modified = True
                     CizimTemp.regen()
                 End If
+                Catch ex As Exception
+                    System.Diagnostics.Trace.WriteLine(ex.ToString())
+                End Try
             Next
 
             ' Grip markers move only after all entity edits are done.
