@@ -9,8 +9,8 @@ Imports Tao.OpenGl
 Namespace App
 Partial Module GripMover
     Public Sub MoveSelectedGrips(ByVal mousex As Integer, ByVal mousey As Integer, ByVal cursorPosition As Vector)
-        ' Any exception ends the call silently. Entities already edited keep their changes, and
-        ' SelectedGlListNo is not cleared.
+        ' An exception while editing one grip is traced and ends that grip's edit; the remaining
+        ' grips and the refresh steps still run.
         Try
             Dim oldDrawingMode As Integer = RibbonSetup.MainForm.DrawingMode
             ' Snap resolution runs with DrawingMode 100. Afterwards the mode is set to 0, whatever
@@ -23,6 +23,7 @@ Partial Module GripMover
             ' Incremented once per call, so every grip moved here shares one undo sequence number.
             RibbonSetup.MainForm.UndoClass.SiraNo += 1
             For i As Integer = 0 To RibbonSetup.MainForm.SelectedGlListNo.Count - 1
+                Try
                 ' The first index past SecimGrips stops the loop, so the selected entries after it
                 ' are skipped too.
                 If RibbonSetup.MainForm.SelectedGlListNo(i) > RibbonSetup.MainForm.SecimGrips.Count - 1 Then
@@ -42,16 +43,20 @@ Partial Module GripMover
                         Case EntityType.ARC
 
                             With nesne
+                                Dim undoGrip As Integer = 0
+                                Dim undoDelta As Vector = Nothing
                                 Select Case gripno
                                     Case 1
                                         ' ardışık islem yapmak için
-                                        RibbonSetup.MainForm.UndoClass.Ekle(nesne, 1, cursorPosition - CType(.startposition, Vector), UndoRedoEvent.Grip, RibbonSetup.MainForm.UndoClass.SiraNo)
-                                        ' Assigned after the undo entry, so the stored delta is
+                                        undoGrip = 1
+                                        undoDelta = cursorPosition - CType(.startposition, Vector)
+                                        ' Assigned after the delta is taken, so the stored delta is
                                         ' measured from the old start point.
                                         .startposition = cursorPosition
                                     Case 2
                                         ' ardışık islem yapmak için
-                                        RibbonSetup.MainForm.UndoClass.Ekle(nesne, 2, cursorPosition - CType(.endposition, Vector), UndoRedoEvent.Grip, RibbonSetup.MainForm.UndoClass.SiraNo)
+                                        undoGrip = 2
+                                        undoDelta = cursorPosition - CType(.endposition, Vector)
                                         .endposition = cursorPosition
                                     Case 3
 
@@ -96,11 +101,16 @@ Partial Module GripMover
                                         Dim tempp As Vector = .startposition
                                         .startposition = .endposition
                                         .endposition = tempp
+                                        If undoGrip > 0 Then undoGrip = 3 - undoGrip
                                     End If
                                 ElseIf .startposition.Ih > .endposition.Ih Then
                                     Dim tempp As Vector = .startposition
                                     .startposition = .endposition
                                     .endposition = tempp
+                                    If undoGrip > 0 Then undoGrip = 3 - undoGrip
+                                End If
+                                If undoGrip > 0 Then
+                                    RibbonSetup.MainForm.UndoClass.Ekle(nesne, undoGrip, undoDelta, UndoRedoEvent.Grip, RibbonSetup.MainForm.UndoClass.SiraNo)
                                 End If
                                 If gripno = 3 Then
                                     If .sweepangle = 0 Then
@@ -246,6 +256,9 @@ Partial Module GripMover
                     nesne.regen()
 
                 End If
+                Catch ex As Exception
+                    System.Diagnostics.Trace.WriteLine(ex.ToString())
+                End Try
 
 
             Next
