@@ -52,6 +52,7 @@ Namespace App
                         If ent.Type = 48 And ent.Selected Then
                             Dim pole As ObjLib.Direk = CType(ent, ObjLib.Direk)
                             Dim originalX As Double = DirectCast(pole, ObjLib.Line).StartPt.X
+                            Dim originalY As Double = DirectCast(pole, ObjLib.Line).StartPt.Y
                             ' StartPt.X is shifted for the preview and put back before the loop
                             ' exits.
                             DirectCast(pole, ObjLib.Line).StartPt.X += dx
@@ -90,8 +91,9 @@ Namespace App
                                     End If
                                 End If
                             Next
-                            ' Only X is restored from the saved value.
+                            ' X and Y are restored from the saved values.
                             DirectCast(pole, ObjLib.Line).StartPt.X = originalX
+                            DirectCast(pole, ObjLib.Line).StartPt.Y = originalY
                             Exit For
                         End If
                     Next
@@ -260,9 +262,8 @@ Namespace App
                                     Dim ss As Short
 
                                     Dim ax As ObjLib.Vector = RibbonSetup.GlobalSettings.Window_2D_Model_Space.background
-                                    ' The background swap tests the layer's index here too, not
-                                    ' the entity's.
-                                    ss = ent._Layer.color.Index
+                                    ' The background swap tests the entity's own index here.
+                                    ss = ent._Color.Index
                                     Select Case ss
                                         Case 0
                                             If ax.X = 0 And ax.Y = 0 And ax.Z = 0 Then
@@ -304,6 +305,7 @@ Namespace App
 
             Catch ex As Exception
                 ' Any error shows its message, and the remaining entities are not processed.
+                glEndList()
                 MsgBox(ex.Message)
             End Try
 
