@@ -360,10 +360,10 @@ Module OffsetTool
             newCIR.Selected = True
             Dim veri = GetGlID()
             newCIR.ID = veri
-            Dim entityHandle As GCHandle = GCHandle.Alloc(newCIR)
-            results.CollectionEntities.Add(GCHandle.ToIntPtr(entityHandle))
-            newCIR.Handle = GCHandle.ToIntPtr(entityHandle)
-            If val2 < newCIR._radius Then
+            If newCIR._radius + val2 > 0 Then
+                Dim entityHandle As GCHandle = GCHandle.Alloc(newCIR)
+                results.CollectionEntities.Add(GCHandle.ToIntPtr(entityHandle))
+                newCIR.Handle = GCHandle.ToIntPtr(entityHandle)
                 newCIR._radius = newCIR._radius + val2
                 newCIR.BBoxupdate()
                 newCIR.regen()
@@ -407,10 +407,10 @@ Module OffsetTool
             newCIR.Selected = True
             Dim veri = GetGlID()
             newCIR.ID = veri
-            Dim entityHandle As GCHandle = GCHandle.Alloc(newCIR)
-            results.CollectionEntities.Add(GCHandle.ToIntPtr(entityHandle))
-            newCIR.Handle = GCHandle.ToIntPtr(entityHandle)
-            If val2 < newCIR._Radius Then
+            If newCIR._Radius + val2 > 0 Then
+                Dim entityHandle As GCHandle = GCHandle.Alloc(newCIR)
+                results.CollectionEntities.Add(GCHandle.ToIntPtr(entityHandle))
+                newCIR.Handle = GCHandle.ToIntPtr(entityHandle)
                 newCIR._Radius = newCIR._Radius + val2
                 newCIR.BBoxupdate()
                 newCIR.regen()
