@@ -95,7 +95,8 @@ Module PolylineJoiner
 
                         If FindNearbyEndpoint(p, point1, seciliÇizgiHandle, cakisanVertexIndex) = True Then
                             sayi += 1
-                        ElseIf FindNearbyEndpoint(p, point2, seciliÇizgiHandle, cakisanVertexIndex) = True Then
+                        End If
+                        If FindNearbyEndpoint(p, point2, seciliÇizgiHandle, cakisanVertexIndex) = True Then
                             sayi += 1
                         End If
 
@@ -282,7 +283,7 @@ Module PolylineJoiner
                                 ReDim Preserve spts(sptsI)
                                 spts(sptsI) = Nothing
                                 spts(sptsI).Location = New Vector(p.Points(i).Location.X, p.Points(i).Location.Y, p.Points(i).Location.Z)
-                                spts(sptsI).Bulge = p.Points(i).Bulge
+                                spts(sptsI).Bulge = -p.Points(i - 1).Bulge
                                 sptsI += 1
                             Next
 
@@ -478,10 +479,10 @@ Module PolylineJoiner
                                             ReDim Preserve spts(sptsI)
                                             spts(sptsI) = Nothing
                                             spts(sptsI).Location = New Vector(p1.Points(0).Location.X, p1.Points(0).Location.Y, p1.Points(0).Location.Z)
-                                            spts(sptsI).Bulge = p1.Points(0).Bulge
                                             sptsI += 1
 
                                         End If
+                                        spts(sptsI - 1).Bulge = p1.Points(0).Bulge
 
                                         For i = 1 To p1.Points.Count - 2
                                             ReDim Preserve spts(sptsI)
@@ -497,20 +498,20 @@ Module PolylineJoiner
                                     Else
 
                                         'cakisan lineİ
-                                        If Not (Math.Abs(spts(spts.Count - 1).Location.X - p1.Points(0).Location.X) < 0.0001 And Math.Abs(spts(spts.Count - 1).Location.Y - p1.Points(0).Location.Y) < 0.0001 And Math.Abs(spts(spts.Count - 1).Location.Z - p1.Points(0).Location.Z) < 0.0001) Then
+                                        If Not (Math.Abs(spts(spts.Count - 1).Location.X - p1.Points(p1.Points.Count - 1).Location.X) < 0.0001 And Math.Abs(spts(spts.Count - 1).Location.Y - p1.Points(p1.Points.Count - 1).Location.Y) < 0.0001 And Math.Abs(spts(spts.Count - 1).Location.Z - p1.Points(p1.Points.Count - 1).Location.Z) < 0.0001) Then
                                             ReDim Preserve spts(sptsI)
                                             spts(sptsI) = Nothing
                                             spts(sptsI).Location = New Vector(p1.Points(p1.Points.Count - 1).Location.X, p1.Points(p1.Points.Count - 1).Location.Y, p1.Points(p1.Points.Count - 1).Location.Z)
-                                            spts(sptsI).Bulge = p1.Points(p1.Points.Count - 1).Bulge
                                             sptsI += 1
 
                                         End If
+                                        spts(sptsI - 1).Bulge = -p1.Points(p1.Points.Count - 2).Bulge
 
                                         For i = p1.Points.Count - 2 To 1 Step -1
                                             ReDim Preserve spts(sptsI)
                                             spts(sptsI) = Nothing
                                             spts(sptsI).Location = New Vector(p1.Points(i).Location.X, p1.Points(i).Location.Y, p1.Points(i).Location.Z)
-                                            spts(sptsI).Bulge = p1.Points(i).Bulge
+                                            spts(sptsI).Bulge = -p1.Points(i - 1).Bulge
                                             sptsI += 1
                                         Next
 
@@ -654,6 +655,7 @@ gec:
                     PolyObj.regen()
                     PolyObj.regenVertex()
                     PolyObj.BBoxupdate()
+                    MainForm.UndoClass.Ekle(PolyObj, Nothing, Nothing, UndoRedoEvent.EklenmisObje, MainForm.UndoClass.SiraNo)
 
                 End If
 
@@ -666,6 +668,7 @@ gec:
                     PolyObj.regen()
                     PolyObj.regenVertex()
                     PolyObj.BBoxupdate()
+                    MainForm.UndoClass.Ekle(PolyObj, Nothing, Nothing, UndoRedoEvent.EklenmisObje, MainForm.UndoClass.SiraNo)
 
                 End If
 
@@ -675,6 +678,7 @@ gec:
                     PolyObj.regen()
                     PolyObj.regenVertex()
                     PolyObj.BBoxupdate()
+                    MainForm.UndoClass.Ekle(PolyObj, Nothing, Nothing, UndoRedoEvent.EklenmisObje, MainForm.UndoClass.SiraNo)
                 End If
 
             End If
@@ -875,7 +879,7 @@ gec:
                                         points(1).Bulge = 0
 
                                         Dim idpoly As Integer = GeometryHelpers.GetGlID()
-                                        Dim polygon As New PolyLineObj(3, idpoly, points, True, p._Layer, p._Color, 0, p.MyLineType, p._LineWeight)
+                                        Dim polygon As New PolyLineObj(3, idpoly, points, False, p._Layer, p._Color, 0, p.MyLineType, p._LineWeight)
                                         polygon.BBoxupdate()
                                         polygon.regenVertex()
                                         polygon.regen()
@@ -921,13 +925,15 @@ gec:
 
                     Case 44 'ARC
                         Dim p As ArcEntity = obj
-                        Dim seg As Double = Math.Abs(p._StartAngle - p._EndAngle) / GeometryHelpers.segmentsayisi
+                        Dim span As Double = p._EndAngle - p._StartAngle
+                        If span < 0 Then span += 2 * Math.PI
+                        Dim seg As Double = span / GeometryHelpers.segmentsayisi
                         Dim points(0) As PolylineVertex
                         Dim i As Integer = 0
                         Dim pt As Vector
                         ' Samples the arc from _StartAngle toward _EndAngle in steps of seg
                         ' radians, which is segmentsayisi equal parts of the span.
-                        For ang = p._StartAngle To p._EndAngle Step seg
+                        For ang = p._StartAngle To p._StartAngle + span Step seg
                             pt = p.Center + New Vector(p._Radius * Math.Cos(ang), p._Radius * Math.Sin(ang), 0)
                             ReDim Preserve points(i)
                             points(i) = Nothing
@@ -1013,9 +1019,7 @@ gec:
 
                     Case 10 'HATCH
                         Dim p As Hatch = obj
-                        ' The hatch takes a new SiraNo, and entities handled after it in this loop
-                        ' also use the new number.
-                        MainForm.UndoClass.SiraNo += 1
+                        ' The hatch and its pieces use the command's SiraNo.
                         p.explodeMode = True
                         p.explodeHatch()
                         p.explodeMode = False
