@@ -379,7 +379,7 @@ Module RibbonSetup
         MainWindow.Ribbon.ToolStripInsertDesignCenter.BackgroundImage = CreateGradientImage(MainWindow.Ribbon.ToolStripInsertDesignCenter.Width, MainWindow.Ribbon.ToolStripInsertDesignCenter.Height)
         MainWindow.Ribbon.ToolStripInsertPlugin.Renderer = GeometryHelpers.ColorClass
         MainWindow.Ribbon.ToolStripInsertPlugin.Width += 200
-        MainWindow.Ribbon.ToolStripInsertPlugin.BackgroundImage = CreateGradientImage(MainWindow.Ribbon.ToolStripInsertPlugin.Width, MainWindow.Ribbon.ToolStripInsertDesignCenter.Height)
+        MainWindow.Ribbon.ToolStripInsertPlugin.BackgroundImage = CreateGradientImage(MainWindow.Ribbon.ToolStripInsertPlugin.Width, MainWindow.Ribbon.ToolStripInsertPlugin.Height)
         WalkToolStripItems(MainWindow.Ribbon.ToolStripInsertBlock)
         WalkToolStripItems(MainWindow.Ribbon.ToolStripInsertBlockDef)
         WalkToolStripItems(MainWindow.Ribbon.ToolStripInsertDesignCenter)
@@ -388,9 +388,9 @@ Module RibbonSetup
     Public Sub LayoutViewPanels()
         MainWindow.Ribbon.PanelViewPalettes.initialSize(MainWindow.Ribbon.ToolStripViewPalettes, 0, 97, StringTable.CachedString1587(), StringTable.CachedString1587(), ImageResources.GetBitmap55())
         MainWindow.Ribbon.PanelForms.initialSize(MainWindow.Ribbon.toolStrip2, 0, 97, StringTable.CachedString1589(), StringTable.CachedString1589(), ImageResources.GetBitmap55())
-        ' Only a saved value with exactly one entry is restored. Otherwise the two default panels
-        ' are placed.
-        Dim defPageIndex = 1
+        ' Only a saved value with exactly two entries, one per panel below, is restored. Otherwise
+        ' the two default panels are placed.
+        Dim defPageIndex = 2
         CType(MainWindow.Ribbon.PageTabs, TabControl).SelectedTab = CType(MainWindow.Ribbon.PageTabs, TabControl).TabPages(StringTable.CachedString1588())
         Dim tb = CType(MainWindow.Ribbon.PageTabs, TabControl).SelectedTab
         tb.Controls.Clear()
@@ -543,12 +543,13 @@ Module RibbonSetup
     Public Function CreateGradientImage(w As Integer, h As Integer) As Image
         Dim bit As New Bitmap(w, h, Imaging.PixelFormat.Format32bppArgb)
         Dim rect As New Rectangle(0, 0, w, h)
-        Dim penLazy0 As New Drawing2D.LinearGradientBrush(rect,
+        Using penLazy0 As New Drawing2D.LinearGradientBrush(rect,
                                                           Color.FromArgb(240, 240, 240),
                                                           Color.FromArgb(240, 240, 240),
-                                                          Drawing2D.LinearGradientMode.Vertical)
-        Dim graph As Graphics = Graphics.FromImage(bit)
-        graph.FillRectangle(penLazy0, rect)
+                                                          Drawing2D.LinearGradientMode.Vertical),
+              graph As Graphics = Graphics.FromImage(bit)
+            graph.FillRectangle(penLazy0, rect)
+        End Using
         Return bit
     End Function
     Public Sub WalkToolStripItems(butonToolStrip As ToolStrip)
