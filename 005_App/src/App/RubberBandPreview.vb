@@ -322,7 +322,6 @@ Module RubberBandPreview
                     ' An axis-aligned rectangle from the first pick to the cursor. Exit Sub skips
                     ' everything after the Select.
                     Case 0
-                        Gl.glBegin(Gl.GL_LINE_LOOP)
                         Dim p0, p1 As Vector
                         p0 = RibbonSetup.MainForm.CadPolylinePoints(1).Location
                         p1 = x
@@ -2526,12 +2525,12 @@ Module RubberBandPreview
                 s0 = RibbonSetup.Vertices(i)
                 s1 = RibbonSetup.Vertices(i + 1)
 
-                ' k stops at segmentsayisi - 1 because each quad also reads slot k + 1.
-                For k = 1 To segmentsayisi - 1
+                ' The last quad wraps from slot segmentsayisi back to slot 1, closing the tube.
+                For k = 1 To segmentsayisi
                     Dim p0 As Vector = ar_rad(i).OuterPoints(k)
                     Dim p1 As Vector = ar_rad(i + 1).OuterPoints(k)
-                    Dim p2 As Vector = ar_rad(i + 1).OuterPoints(k + 1)
-                    Dim p3 As Vector = ar_rad(i).OuterPoints(k + 1)
+                    Dim p2 As Vector = ar_rad(i + 1).OuterPoints((k Mod segmentsayisi) + 1)
+                    Dim p3 As Vector = ar_rad(i).OuterPoints((k Mod segmentsayisi) + 1)
 
                     Gl.glBegin(Gl.GL_LINE_LOOP)
                     Gl.glColor3f(1, 1, 1)
