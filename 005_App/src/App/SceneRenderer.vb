@@ -249,9 +249,9 @@ Module SceneRenderer
                                         renk3ucoordH.Y = Entity._Color.gl_g
                                         renk3ucoordH.Z = Entity._Color.gl_b
                                         renk3ucoord = RibbonSetup.GlobalSettings.Window_2D_Model_Space.background
-                                        ' The contrast swap tests the layer's colour index even
-                                        ' though the colour here comes from the entity.
-                                        Select Case lyr.color.Index
+                                        ' The contrast swap tests the entity's colour index, as
+                                        ' the colour here comes from the entity.
+                                        Select Case Entity._Color.Index
                                             Case 0
                                                 If renk3ucoord.X = 0 And renk3ucoord.Y = 0 And renk3ucoord.Z = 0 Then
                                                     renk3ucoordH = New Vector(1, 1, 1)
@@ -280,6 +280,9 @@ Module SceneRenderer
                                             GeometryHelpers.colorActivedrawingWidth = Entity.kalinlik
                                             Gl.glLineWidth(Entity.kalinlik)
                                             Gl.glPointSize(Entity.kalinlik)
+                                        Else
+                                            Gl.glLineWidth(Entity._Layer.Kalinlik)
+                                            Gl.glPointSize(Entity._Layer.Kalinlik)
                                         End If
                                     Else
                                         Gl.glLineWidth(Entity._Layer.Kalinlik)
@@ -376,6 +379,7 @@ Module SceneRenderer
                 For Each ptr As IntPtr In Layer.CollectionEntities
                     ramHandle = GCHandle.FromIntPtr(ptr)
                     Dim rm As Entity = ramHandle.Target
+                    If rm Is Nothing Then Continue For
                     Select Case rm.Type
                         Case EntityType.Line
                             CType(rm, Line).vboHazirlik(CoklumCizgiArrayColors, CoklumCizgiArrayCoords, Vbo_Index, ByteIndex)
@@ -1042,7 +1046,7 @@ Module SceneRenderer
         Dim size As Double = 12 / w.ScaleFactor.X
         Dim cbSize As Double = 30 / w.ScaleFactor.X
         Dim rectsize As Double = 100 / w.ScaleFactor.X
-        Dim P As Vector = CanvasDrawing.PickWorldPoint(w.Left, w.Left, w)
+        Dim P As Vector = CanvasDrawing.PickWorldPoint(w.Left, w.Top, w)
         ' The marker is offset 30 / ScaleFactor.X units on both axes from the picked corner point.
         P = P + New Vector(cbSize, cbSize, 0)
         Gl.glPushMatrix()
