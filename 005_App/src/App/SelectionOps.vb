@@ -42,12 +42,12 @@ Namespace App
                         Dim segment = CType(EntityCommands.Dimensions(selectionId.ToString), SegmentlerStr)
                         Dim segments As New Collection
                         Dim sıra As Integer = 0
-                        ' Segments are grouped by equal Obje.EK, in Dimensions order, and sıra
+                        ' Segments are grouped by the same Obje, in Dimensions order, and sıra
                         ' becomes the picked segment's 1-based position in that group. Below,
                         ' position 1 and position segments.Count are treated as the object's two
                         ' ends, and anything between them as an inner piece.
                         For Each v As SegmentlerStr In EntityCommands.Dimensions
-                            If segment.Obje.EK = v.Obje.EK Then
+                            If segment.Obje Is v.Obje Then
                                 segments.Add(v, v.SecimID)
                                 If v.SecimID = segment.SecimID Then sıra = segments.Count
                             End If
@@ -92,9 +92,9 @@ Namespace App
                                 RibbonSetup.MainForm.UndoClass.Ekle(t, Nothing, Nothing, UndoRedoEvent.Deleted, RibbonSetup.MainForm.UndoClass.SiraNo)
 
                             ' The picked piece's two ends are turned into parameter angles, and a
-                            ' new Ellipse with the same centre, axis and ratio is built between
-                            ' the angles of points(1) and points(2). The full ellipse then leaves
-                            ' its layer.
+                            ' new Ellipse with the same centre, axis and ratio is built from the
+                            ' angle of points(2) around to that of points(1), as for the circle,
+                            ' so the picked piece goes. The full ellipse then leaves its layer.
                             Case EntityType.Elips
                                 Dim t = CType(segment.Obje, Ellipse)
                                 Dim arc = CType(segments.Item(sıra), SegmentlerStr)
@@ -114,10 +114,10 @@ Namespace App
                                 Dim tmp As Vector = arc.points(1) - t.m_center
                                 Dim tmp1 As Vector = arc.points(2) - t.m_center
 
-                                ' The denominator aa·(sin² + cos²) reduces to aa. Asin only yields
+                                ' The denominator −b·(sin² + cos²) reduces to −b. Asin only yields
                                 ' [−π/2, π/2], so the branches below use the point's side of the
                                 ' centre, in the ellipse's own frame, to put angle3 in [0, 2π).
-                                Dim angle3 As Double = Math.Asin((tmp.X * sin1 - tmp.Y * sin2) / (aa * sin1 * sin1 + aa * sin2 * sin2))
+                                Dim angle3 As Double = Math.Asin((tmp.X * sin1 - tmp.Y * sin2) / (-b * sin1 * sin1 - b * sin2 * sin2))
 
                                 If (PolylineJoiner.RotateVectorAroundAxis(tmp, New Vector(0, 0, 1), -axis) + t.m_center).X < t.m_center.X Then
                                     If angle3 < 0 Then
@@ -138,15 +138,34 @@ Namespace App
                                     End If
                                 End If
 
-                                Dim angle4 As Double = Math.Asin((tmp1.X * sin1 - tmp1.Y * sin2) / (aa * sin1 * sin1 + aa * sin2 * sin2))
+                                Dim angle4 As Double = Math.Asin((tmp1.X * sin1 - tmp1.Y * sin2) / (-b * sin1 * sin1 - b * sin2 * sin2))
 
-                                ' angle4 comes straight from Asin. Adding 2π when it falls below
-                                ' angle3 keeps the end at or above the start, e.g. 5.78 and 0.3
-                                ' become 5.78 and 6.58.
-                                If angle4 < angle3 Then angle4 += Math.PI * 2
+                                If (PolylineJoiner.RotateVectorAroundAxis(tmp1, New Vector(0, 0, 1), -axis) + t.m_center).X < t.m_center.X Then
+                                    If angle4 < 0 Then
+                                        angle4 = angle4 * -1
+                                        angle4 = Math.PI + angle4
+                                    Else
 
-                                Dim ArcStartAngle As Double = angle3
-                                Dim ArcEndAngle As Double = angle4
+                                        angle4 = Math.PI - angle4
+                                    End If
+                                Else
+
+                                    If angle4 < 0 Then
+                                        angle4 = angle4 * -1
+                                        angle4 = Math.PI * 2 - angle4
+                                    Else
+
+                                        angle4 = angle4
+                                    End If
+                                End If
+
+                                ' angle4 is put in [0, 2π) the same way. The kept arc starts at
+                                ' angle4; adding 2π when angle3 falls below it keeps the end at or
+                                ' above the start, e.g. 5.78 and 0.3 become 5.78 and 6.58.
+                                If angle3 < angle4 Then angle3 += Math.PI * 2
+
+                                Dim ArcStartAngle As Double = angle4
+                                Dim ArcEndAngle As Double = angle3
 
                                 Dim newmyid = GeometryHelpers.GetGlID()
 
@@ -687,7 +706,7 @@ Namespace App
         ''' <summary>
         ''' Recompiles the display list numbered RibbonSetup.ErrorCodeEmpty from every segment in
         ''' EntityCommands.Dimensions, each drawn in its id colour. GL_COMPILE_AND_EXECUTE also
-        ''' draws the list at once. Any exception is swallowed.
+        ''' draws the list at once. An exception ends the list and is swallowed.
         ''' </summary>
         Public Sub BuildDisplayList()
             Try
@@ -821,6 +840,7 @@ Namespace App
                 Gl.glEndList()
 
             Catch ex As Exception
+                Gl.glEndList()
             End Try
 
         End Sub
@@ -1160,7 +1180,14 @@ Namespace App
             Next
             TrimSelectedEntities()
             sr = New RectangleF
-            ' s0 and s1 were never added to a layer; their two GCHandles are freed here.
+            ' s0 and s1 were never added to a layer; they leave SecilenCizgiler and their two
+            ' GCHandles are freed here.
+            If RibbonSetup.MainForm.activePage.SecilenCizgiler.Contains(s0.Handle.GetHashCode.ToString) Then
+                RibbonSetup.MainForm.activePage.SecilenCizgiler.Remove(s0.Handle.GetHashCode.ToString)
+            End If
+            If RibbonSetup.MainForm.activePage.SecilenCizgiler.Contains(s1.Handle.GetHashCode.ToString) Then
+                RibbonSetup.MainForm.activePage.SecilenCizgiler.Remove(s1.Handle.GetHashCode.ToString)
+            End If
             Dim nena As Runtime.InteropServices.GCHandle
             nena = Runtime.InteropServices.GCHandle.FromIntPtr(s0.Handle)
             nena.Free()
