@@ -54,7 +54,9 @@ Module SelectionPicker
             Tao.OpenGl.Gl.glEndList()
             ObjLib.GeometryHelpers.ColorDrawing = False
         Catch ex As Exception
-
+            Tao.OpenGl.Gl.glEndList()
+            ObjLib.GeometryHelpers.ColorDrawing = False
+            MessageBox.Show(ex.Message)
         End Try
 #End Region
 
