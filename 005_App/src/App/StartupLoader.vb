@@ -157,8 +157,8 @@ Namespace App
         End Sub
 
         Public Sub LoadActivePlugin()
-            ' The existence check is for a different file than the one loaded below.
-            If File.Exists(Application.StartupPath & StringTable.StringAt2706()) Then
+            ' The existence check is for the same file as the one loaded below.
+            If File.Exists(Application.StartupPath & StringTable.StringAt2711()) Then
                 Try
                     Dim plugin As Object = Activator.CreateInstance(Assembly.LoadFrom(Application.StartupPath & StringTable.StringAt2711()).GetType(StringTable.StringAt2712()))
                     ' The plugin is handed to ActiveMainform1 before it adds its tab.
