@@ -636,12 +636,11 @@ Module UcsGizmoRenderer
                         Dim newVector0 As New ObjLib.Vector(matrix(0), matrix(1), matrix(2))
                         Dim newVector1 As New ObjLib.Vector(matrix(4), matrix(5), matrix(6))
                         Dim newVector2 As New ObjLib.Vector(matrix(8), matrix(9), matrix(10))
-                        Dim X1_ As New ObjLib.Vector
-                        Dim Y1_ As New ObjLib.Vector
-                        Dim Z1_ As New ObjLib.Vector
+                        Dim X1_ As New ObjLib.Vector(1, 0, 0)
+                        Dim Y1_ As New ObjLib.Vector(0, 1, 0)
+                        Dim Z1_ As New ObjLib.Vector(0, 0, 1)
 
-                        ' The rotation axes are the world unit axes only in UCS style. Otherwise
-                        ' they keep the value of a new ObjLib.Vector.
+                        ' The rotation axes are the world unit axes in every style.
                         If RibbonSetup.MainForm.CoordinatUCSStyle = ObjLib.UCS_WCS.UCS Then
                             X1_ = New ObjLib.Vector(1, 0, 0)
                             Y1_ = New ObjLib.Vector(0, 1, 0)
@@ -711,8 +710,6 @@ Module UcsGizmoRenderer
 
                         End If
 
-
-                        Gl.glPopMatrix()
 
                     End If
                     If RibbonSetup.MainForm.DrawingMode = ObjLib.SCALE_3D Then
