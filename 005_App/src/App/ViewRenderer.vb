@@ -102,7 +102,7 @@ Module ViewRenderer
             emission = New Single() {0.1#, 0.1#, 0.1#, 1.0#}
             shininess = 200.0#
             Gl.glDisable(Gl.GL_COLOR_MATERIAL)
-            Gl.glColorMaterial(Gl.GL_FRONT, 2097152)
+            Gl.glColorMaterial(Gl.GL_FRONT, Gl.GL_AMBIENT_AND_DIFFUSE)
 
             Gl.glMaterialfv(Gl.GL_FRONT_AND_BACK, Gl.GL_AMBIENT, ambient)
             Gl.glMaterialfv(Gl.GL_FRONT_AND_BACK, Gl.GL_DIFFUSE, diffuse)
@@ -242,14 +242,17 @@ Module ViewRenderer
 
                                     If hali3dSecili Then
                                         ' A solid with its own weight overrides the layer width
-                                        ' only when the two differ. Otherwise the layer width set
-                                        ' above stays.
+                                        ' only when the two differ. Otherwise the layer width is
+                                        ' set again, as a solid before it may have changed it.
                                         If entityy._LineWeight <> ObjLib.LineWeight.ByLayer Then
 
                                             If entityy.kalinlik <> entityy._Layer.Kalinlik Then
                                                 ObjLib.GeometryHelpers.colorActivedrawingWidth = entityy.kalinlik
                                                 Gl.glLineWidth(entityy.kalinlik)
                                                 Gl.glPointSize(entityy.kalinlik)
+                                            Else
+                                                Gl.glLineWidth(entityy._Layer.Kalinlik)
+                                                Gl.glPointSize(entityy._Layer.Kalinlik)
                                             End If
                                         Else
                                             Gl.glLineWidth(entityy._Layer.Kalinlik)
@@ -336,7 +339,7 @@ Module ViewRenderer
                                             Dim dblg As Double = entityy._Color.gl_g
                                             Dim dblb As Double = entityy._Color.gl_b
                                             Dim clr As Vector = RibbonSetup.GlobalSettings.Window_2D_Model_Space.background
-                                            Select Case de.color.Index
+                                            Select Case entityy._Color.Index
                                                 Case 0
                                                     If (clr.X = 0) And (clr.Y = 0) And (clr.Z = 0) Then
                                                         dblr = 1.0#
@@ -363,6 +366,9 @@ Module ViewRenderer
                                                 ObjLib.GeometryHelpers.colorActivedrawingWidth = entityy.kalinlik
                                                 Gl.glLineWidth(entityy.kalinlik)
                                                 Gl.glPointSize(entityy.kalinlik)
+                                            Else
+                                                Gl.glLineWidth(entityy._Layer.Kalinlik)
+                                                Gl.glPointSize(entityy._Layer.Kalinlik)
                                             End If
                                         Else
                                             Gl.glLineWidth(entityy._Layer.Kalinlik)
@@ -507,9 +513,8 @@ Module ViewRenderer
                     If entityy Is Nothing = False Then
                         If entityy.Type = EntTypeEnum.SOLID3D Then
                             Dim _Solid3d As Solid3d = entityy
-                            ' Only the translation, elements 12 to 14 of the column-major matrix,
-                            ' is added to each vertex for this test. The rest of the matrix is not
-                            ' applied.
+                            ' Each vertex is placed by the whole column-major matrix, its
+                            ' rotation and scale columns and its translation in 12 to 14.
                             Dim TransformX As Single = _Solid3d.matrix(12)
                             Dim TransformY As Single = _Solid3d.matrix(13)
                             Dim Transformz As Single = _Solid3d.matrix(14)
@@ -518,15 +523,17 @@ Module ViewRenderer
                             ' reads past the end. An empty list leaves allpointsin True, and such
                             ' a solid counts as inside.
                             For v As Integer = 0 To _Solid3d.pt.Count - 1 Step 3
-                                Dim _vector As ObjLib.Vector = CanvasDrawing.ProjectToWindow(_Solid3d.pt(v) + TransformX, _Solid3d.pt(v + 1) + TransformY, _Solid3d.pt(v + 2) + Transformz)
+                                Dim px As Double = _Solid3d.pt(v)
+                                Dim py As Double = _Solid3d.pt(v + 1)
+                                Dim pz As Double = _Solid3d.pt(v + 2)
+                                Dim _vector As ObjLib.Vector = CanvasDrawing.ProjectToWindow(_Solid3d.matrix(0) * px + _Solid3d.matrix(4) * py + _Solid3d.matrix(8) * pz + TransformX, _Solid3d.matrix(1) * px + _Solid3d.matrix(5) * py + _Solid3d.matrix(9) * pz + TransformY, _Solid3d.matrix(2) * px + _Solid3d.matrix(6) * py + _Solid3d.matrix(10) * pz + Transformz)
                                 Dim rtt As Boolean = False
                                 ' Comparisons are strict, so a vertex on the edge counts as
                                 ' outside. A vertex passes only when its window X and Y both lie
-                                ' between MouseWinPt and the current mouse position, with the
-                                ' current position the larger. A drag ending at smaller
-                                ' coordinates matches no vertex.
-                                If _vector.X > RibbonSetup.MainForm.MouseWinPt.X And _vector.X < e.X Then
-                                    If _vector.Y < e.Y And _vector.Y > RibbonSetup.MainForm.MouseWinPt.Y Then
+                                ' between MouseWinPt and the current mouse position, in
+                                ' whichever direction the drag went.
+                                If _vector.X > Math.Min(RibbonSetup.MainForm.MouseWinPt.X, e.X) And _vector.X < Math.Max(RibbonSetup.MainForm.MouseWinPt.X, e.X) Then
+                                    If _vector.Y < Math.Max(RibbonSetup.MainForm.MouseWinPt.Y, e.Y) And _vector.Y > Math.Min(RibbonSetup.MainForm.MouseWinPt.Y, e.Y) Then
                                         rtt = True
                                     End If
                                 End If
@@ -675,10 +682,13 @@ Module ViewRenderer
                             Dim Transformz As Single = _Solid3d.matrix(14)
                             Dim allpointsin As Boolean = True
                             For v As Integer = 0 To _Solid3d.pt.Count - 1 Step 3
-                                Dim _vector As ObjLib.Vector = CanvasDrawing.ProjectToWindow(_Solid3d.pt(v) + TransformX, _Solid3d.pt(v + 1) + TransformY, _Solid3d.pt(v + 2) + Transformz)
+                                Dim px As Double = _Solid3d.pt(v)
+                                Dim py As Double = _Solid3d.pt(v + 1)
+                                Dim pz As Double = _Solid3d.pt(v + 2)
+                                Dim _vector As ObjLib.Vector = CanvasDrawing.ProjectToWindow(_Solid3d.matrix(0) * px + _Solid3d.matrix(4) * py + _Solid3d.matrix(8) * pz + TransformX, _Solid3d.matrix(1) * px + _Solid3d.matrix(5) * py + _Solid3d.matrix(9) * pz + TransformY, _Solid3d.matrix(2) * px + _Solid3d.matrix(6) * py + _Solid3d.matrix(10) * pz + Transformz)
                                 Dim rtt As Boolean = False
-                                If _vector.X > RibbonSetup.MainForm.MouseWinPt.X And _vector.X < e.X Then
-                                    If _vector.Y < e.Y And _vector.Y > RibbonSetup.MainForm.MouseWinPt.Y Then
+                                If _vector.X > Math.Min(RibbonSetup.MainForm.MouseWinPt.X, e.X) And _vector.X < Math.Max(RibbonSetup.MainForm.MouseWinPt.X, e.X) Then
+                                    If _vector.Y < Math.Max(RibbonSetup.MainForm.MouseWinPt.Y, e.Y) And _vector.Y > Math.Min(RibbonSetup.MainForm.MouseWinPt.Y, e.Y) Then
                                         rtt = True
                                     End If
                                 End If
@@ -688,13 +698,14 @@ Module ViewRenderer
                                 End If
                             Next
                             If allpointsin = True Then
-                                ' Solids already selected are added again, since nothing here
-                                ' checks Selected or existing entries. The handle goes to
+                                ' Solids already selected are skipped. The handle goes to
                                 ' SecilenCizgiler and the object to secilen3dObjeler, so both
                                 ' lists grow together.
-                                _Solid3d.Selected = True
-                                RibbonSetup.MainForm.activePage.SecilenCizgiler.Add(_Solid3d.Handle)
-                                RibbonSetup.MainForm.secilen3dObjeler.Add(_Solid3d)
+                                If _Solid3d.Selected = False Then
+                                    _Solid3d.Selected = True
+                                    RibbonSetup.MainForm.activePage.SecilenCizgiler.Add(_Solid3d.Handle)
+                                    RibbonSetup.MainForm.secilen3dObjeler.Add(_Solid3d)
+                                End If
                             End If
                         End If
                     End If
