@@ -165,6 +165,7 @@ Module mitab
         Dim prox As Object = CallByName(CallByName(ObjLib.GeometryHelpers.ActiveMainform1, StringTable.GetString857(), CallType.Get), StringTable.GetString858(), CallType.Get)
         Dim multiplierX As Object = CallByName(CallByName(ObjLib.GeometryHelpers.ActiveMainform1, StringTable.GetString857(), CallType.Get), StringTable.GetString859(), CallType.Get)
         Dim multiplierY As Object = CallByName(CallByName(ObjLib.GeometryHelpers.ActiveMainform1, StringTable.GetString857(), CallType.Get), StringTable.GetString860(), CallType.Get)
+        Dim formMultiplierY As Object = multiplierY
         Dim selectedItems As Object = CallByName(CallByName(CallByName(ObjLib.GeometryHelpers.ActiveDoc1, StringTable.GetString861(), CallType.Get), StringTable.GetString862(), CallType.Get), StringTable.GetString863(), CallType.Get)
         Dim actlinetype As ObjLib.CizgiTipi = CType(CallByName(ObjLib.GeometryHelpers.ActiveDoc1, StringTable.GetString864(), CallType.Get, 1), ObjLib.CizgiTipi)
         Dim layerList As Dictionary(Of String, ObjLib.Layers) = CType(CallByName(CallByName(ObjLib.GeometryHelpers.ActiveDoc1, StringTable.GetString865(), CallType.Get), StringTable.GetString866(), CallType.Get), Dictionary(Of String, ObjLib.Layers))
@@ -194,7 +195,7 @@ Module mitab
             secnesnehandle = CLng(mitab_c_read_feature(tabFileHandle, CInt(tabFeatureHandle)))
             ' A zero feature handle ends the import at that feature, and polylines already built
             ' for earlier features are not removed.
-            If secnesnehandle = Nothing Then Space(255) : Exit Sub
+            If secnesnehandle = Nothing Then Space(255) : mitab_c_close(tabFileHandle) : Exit Sub
             mitab_c_get_type(secnesnehandle)
             intPartCount = mitab_c_get_parts(secnesnehandle)
             For j = 0 To intFieldCount - 1
@@ -222,9 +223,7 @@ Module mitab
                 ' The Y scale depends on the raw Y before scaling. Above 48 it is 0.0013, from 46
                 ' to 48 it is 0.00125, from 44 to 46 it is 0.0012, and from 20 to 36 it is
                 ' 1050/1000000 = 0.00105. Each band excludes its lower bound and includes its
-                ' upper one, so Y = 48 gets 0.00125. A Y of 20 or less matches no case and keeps
-                ' the previous value, which carries over from earlier points and features, or is
-                ' the form's value for the very first point.
+                ' upper one, so Y = 48 gets 0.00125. A Y of 20 or less takes the form's value.
                 Select Case pt1.Y 'yukardaki x ile bir ilgisi olmayan değerlerdir. Çakışıyor diye yaptım. Bu sayıda başka radarlı dosyası yok şimdilik
                     Case Is > 48 : multiplierY = 0.0013
                     Case Is > 46 : multiplierY = 0.00125
@@ -234,6 +233,7 @@ Module mitab
                     Case Is > 38 : multiplierY = 0.001080723704313767
                     Case Is > 36 : multiplierY = 0.001050183850824416
                     Case Is > 20 : multiplierY = 1050 / 1000000
+                    Case Else : multiplierY = formMultiplierY
                 End Select
                 ' Each point is scaled by 1e8, shifted by prox, then scaled per axis. For (32.5,
                 ' 39.9) the scaling gives (3.25e9, 3.99e9). After prox is subtracted, X is
