@@ -62,6 +62,7 @@ Public Class MySaveDialogControl
         End If
 
         PageSetupDialog1.PageSettings = ObjLib.Class1.DefaultPdfSetting
+        PrintDocument1.DefaultPageSettings = ObjLib.Class1.DefaultPdfSetting
 
         ComboBox1.Items.Clear()
         For Each i In PrintDocument1.PrinterSettings.PaperSizes
@@ -420,10 +421,10 @@ Public Class MySaveDialogControl
 
     End Sub
     Public Sub ButtonPick_Click(sender As Object, e As EventArgs) Handles ButtonPick.Click
-        ' Reads the stored scaleFixtoPaper before it is replaced from the check box below. A ratio
-        ' like "1:50" becomes scalepage 0.02 only when fit to paper was off. Text without a ratio
+        ' Reads the check box, which is also copied into scaleFixtoPaper below. A ratio
+        ' like "1:50" becomes scalepage 0.02 only when fit to paper is off. Text without a ratio
         ' goes through the same separator swap as SetPageSizeText.
-        If pdfclass.scaleFixtoPaper = False Then
+        If Me.CheckBoxFitToPaper.Checked = False Then
             If pdfclass.ScaleOlcek.Contains(StringTable.GetString5()) Then
                 Dim Args() As String = pdfclass.ScaleOlcek.Split(":")
                 pdfclass.scalepage = Args(0) / Args(1)
