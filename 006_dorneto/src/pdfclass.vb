@@ -149,7 +149,8 @@ Public Class pdfclass
         ' Example: page 210 mm wide, extents from 0 to 1000 give 0.21.
         Dim scale1 As Double = page.Width.Centimeter * 10 / (PT2.X - PT1.X)
 
-        ' Mode 0 starts the page at the top-left corner of the view extents: minimum X, maximum Y.
+        ' Mode 0 starts the page at the lower-left corner of the view extents: PT1 is their upper-left
+        ' and PT2 their lower-right corner, so minimum X and minimum Y.
         If ExtentMode = 0 Then
             StartPt = New Vector(PT1.X, PT2.Y)
         End If
@@ -170,10 +171,10 @@ Public Class pdfclass
         End If
 
         If PageOri = 0 Then
-            ' Drawing-unit window the page covers: its width is the page height divided by scale1
-            ' and its height the page width divided by scale1. Example: 297 mm / 0.21 is about
-            ' 1414 units. RectangleF stores Single, so very large coordinates lose precision.
-            ActiveDoc1.Extents1 = New System.Drawing.RectangleF(StartPt.X, StartPt.Y, (page.Height.Millimeter / scale1), (page.Width.Millimeter / scale1))
+            ' Drawing-unit window the page covers: its width is the page width divided by scale1
+            ' and its height the page height divided by scale1. Example: 210 mm / 0.21 is about
+            ' 1000 units. RectangleF stores Single, so very large coordinates lose precision.
+            ActiveDoc1.Extents1 = New System.Drawing.RectangleF(StartPt.X, StartPt.Y, (page.Width.Millimeter / scale1), (page.Height.Millimeter / scale1))
         Else
             ActiveDoc1.Extents1 = New System.Drawing.RectangleF(StartPt.X, StartPt.Y, (page.Height.Millimeter / scale1), (page.Width.Millimeter / scale1))
         End If
@@ -621,7 +622,7 @@ Public Class pdfclass
                         ' Save and Restore bracket the translate and rotate calls so the text
                         ' transform does not leak into later drawing. They must stay paired.
                         gfx.Save()
-                        gfx.TranslateTransform(xtext, -ytext)
+                        gfx.TranslateTransform(xtext, ytext)
                         gfx.RotateTransform(-(segmentnext.TextRotation + angle_))
                         gfx.TranslateTransform(0, -segmentnext.TextHeight * LScale * scalepage / 2)
                         gfx.DrawString(segmentnext.degerStr, myDrawingFont, New PdfSharp.Drawing.XSolidBrush(pen1.Color), 0, 0)
@@ -1357,10 +1358,10 @@ segmentlerBitti:
                 Pointsx(i2) = New PdfSharp.Drawing.XPoint(xP, yP)
             Next
             If nesne1.Closed Then
-                ReDim Preserve Pointsx(nesne1.vertexler.Count)
+                ReDim Preserve Pointsx(nesne1.cizgiler(i).Count)
                 Dim xP = nesne1.cizgiler(i)(0).X * Scale_X
                 Dim yP = nesne1.cizgiler(i)(0).Y * Scale_Y * -1
-                Pointsx(nesne1.vertexler.Count - 1) = New PdfSharp.Drawing.XPoint(xP, yP)
+                Pointsx(nesne1.cizgiler(i).Count) = New PdfSharp.Drawing.XPoint(xP, yP)
             End If
 
             gfx.DrawLines(pen1, Pointsx)
@@ -1437,7 +1438,7 @@ segmentlerBitti:
         Dim yp1 As Double
         ' The step gives twice as many chords as Class1.segmentsayisi. Example: full circle with
         ' 36 gives π/36, 72 chords. Sweeps of 1e-5 radians or less draw nothing.
-        Dim angle_ As Double = Math.Abs(StartAngle1 - EndAngle1) / Class1.segmentsayisi / 2.0
+        Dim angle_ As Double = If(StartAngle1 > EndAngle1, EndAngle1 + 2 * Math.PI - StartAngle1, EndAngle1 - StartAngle1) / Class1.segmentsayisi / 2.0
         Dim p1 As Vector
         Dim p2 As Vector
         If angle_ > 0.00001 Then
@@ -1585,7 +1586,7 @@ segmentlerBitti:
                         Brush1 = New PdfSharp.Drawing.XSolidBrush(PdfSharp.Drawing.XColor.FromArgb(0, 0, 0))
                     End If
 
-                    HarfYaz(gfx, Brush1, Scale_X, nesne1, charx, finfo, Nothing, nesne1.FontSize, pen1)
+                    HarfYaz(gfx, Brush1, scalepage, nesne1, charx, finfo, Nothing, nesne1.FontSize, pen1)
 
                 Else   'donanimli harflerin renk ve sureklerini bul veTextStyle uygula
 
@@ -1600,20 +1601,18 @@ segmentlerBitti:
 
 
                         Else
-                            If nesne1.Color.Index = ACI_Internals.white Then
+                            If syin.Color.Index = ACI_Internals.white Then
                                 Brush1 = New PdfSharp.Drawing.XSolidBrush(PdfSharp.Drawing.XColor.FromArgb(0, 0, 0))
                             Else
                                 Brush1 = New PdfSharp.Drawing.XSolidBrush(PdfSharp.Drawing.XColor.FromArgb(syin.Color.R, syin.Color.G, syin.Color.B))
                             End If
-
-                            Brush1 = New PdfSharp.Drawing.XSolidBrush(PdfSharp.Drawing.XColor.FromArgb(syin.Color.R, syin.Color.G, syin.Color.B))
                         End If
                     End If
                     If ForceColorBlack = True Then
                         Brush1 = New PdfSharp.Drawing.XSolidBrush(PdfSharp.Drawing.XColor.FromArgb(0, 0, 0))
                     End If
                     ' Inline style size times the text's font size times its X scale.
-                    HarfYaz(gfx, Brush1, Scale_X, nesne1, charx, syin.Fonts, syin, syin.FontSize * nesne1.FontSize * nesne1.Scale.X, pen1)
+                    HarfYaz(gfx, Brush1, scalepage, nesne1, charx, syin.Fonts, syin, syin.FontSize * nesne1.FontSize * nesne1.Scale.X, pen1)
                 End If
             Next
 
@@ -1649,7 +1648,7 @@ segmentlerBitti:
         If ForceColorBlack Then
             pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         End If
-        pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+        pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
         Select Case nesne1.MyDimStyle.ExtLineLineweight
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 ' Width is the looked-up weight × page scale × 0.1.
@@ -1657,6 +1656,7 @@ segmentlerBitti:
             Case Else
                 pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.ExtLineLineweight, pn2) * scalepage * 0.1
         End Select
+        pn2.Dispose()
 
 
         Dim x1 As Double = nesne1.firstreferencepoint.X * Scale_X
@@ -1695,13 +1695,14 @@ segmentlerBitti:
         If ForceColorBlack Then
             pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         End If
-        pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+        pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
         Select Case nesne1.MyDimStyle.ExtLineLineweight
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
                 pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
         End Select
+        pn2.Dispose()
         x2 = nesne1.DimP1.X * Scale_X
         y2 = nesne1.DimP1.Y * Scale_Y * -1
         x3 = nesne1.Dimp1_text.X * Scale_X
@@ -1743,7 +1744,7 @@ segmentlerBitti:
         If CBool(ActiveDoc1.AllBlack) = True Then
             pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         Else
-            Select Case nesne1.MyDimStyle.DimLineColor.Index
+            Select Case nesne1.MyDimStyle.TextColor.Index
                 Case ACI_Internals.ByBlock, ACI_Internals.ByLayer
                     pn1.Color = PdfSharp.Drawing.XColor.FromArgb(nesne1._Layer.color.R, nesne1._Layer.color.G, nesne1._Layer.color.B)
                 Case Else
@@ -1794,13 +1795,14 @@ segmentlerBitti:
         If ForceColorBlack Then
             pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         End If
-        pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+        pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
         Select Case nesne1.MyDimStyle.ExtLineLineweight
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
                 pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.ExtLineLineweight, pn2) * scalepage * 0.1
         End Select
+        pn2.Dispose()
 
         Dim x1 As Double = nesne1.firstreferencepoint.X * Scale_X
         Dim y1 As Double = nesne1.firstreferencepoint.Y * Scale_Y * -1
@@ -1836,13 +1838,14 @@ segmentlerBitti:
         If ForceColorBlack Then
             pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         End If
-        pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+        pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
         Select Case nesne1.MyDimStyle.ExtLineLineweight
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
                 pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
         End Select
+        pn2.Dispose()
 
         x2 = nesne1.DimP1.X * Scale_X
         y2 = nesne1.DimP1.Y * Scale_Y * -1
@@ -1882,7 +1885,7 @@ segmentlerBitti:
         If CBool(ActiveDoc1.AllBlack) = True Then
             pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         Else
-            Select Case nesne1.MyDimStyle.DimLineColor.Index
+            Select Case nesne1.MyDimStyle.TextColor.Index
                 Case ACI_Internals.ByBlock, ACI_Internals.ByLayer
                     pn1.Color = PdfSharp.Drawing.XColor.FromArgb(nesne1._Layer.color.R, nesne1._Layer.color.G, nesne1._Layer.color.B)
                 Case Else
@@ -1926,13 +1929,13 @@ segmentlerBitti:
         gfx.RotateAtTransform(angle_, New PdfSharp.Drawing.XPoint(0, 0))
 
         ' The shared block scale is multiplied into every helper's scale while DrawBlock runs, and
-        ' is set back to 1 afterwards, not to its earlier value.
+        ' is set back to its earlier value afterwards.
         blockScaleX = nesne1.Scale.X
         blockScaleY = nesne1.Scale.Y
         DrawBlock(gfx, scalepage, pen1, nesne1.blok1, nesne1)
 
-        blockScaleX = 1
-        blockScaleY = 1
+        blockScaleX = scl_X
+        blockScaleY = scl_Y
         gfx.Restore()
 
     End Sub
@@ -2083,18 +2086,22 @@ segmentlerBitti:
                 pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
             End If
         End If
-        pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+        pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
         Select Case nesne1.MyDimStyle.ExtLineLineweight
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
                 pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.ExtLineLineweight, pn2) * scalepage * 0.1
         End Select
+        pn2.Dispose()
 
         Dim x1 As Double = nesne1.midTextPoint.X * Scale_X
         Dim y1 As Double = nesne1.midTextPoint.Y * Scale_Y * -1
         Dim x2 As Double = nesne1.firstreferencepoint.X * Scale_X
         Dim y2 As Double = nesne1.firstreferencepoint.Y * Scale_Y * -1
+        If ForceColorBlack Then
+            pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
+        End If
 
         gfx.DrawLine(pn1, New PdfSharp.Drawing.XPoint(x1, y1), New PdfSharp.Drawing.XPoint(x2, y2))
 
@@ -2111,13 +2118,14 @@ segmentlerBitti:
                 pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
             End If
         End If
-        pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+        pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
         Select Case nesne1.MyDimStyle.ExtLineLineweight
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
                 pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
         End Select
+        pn2.Dispose()
 
         Dim ok1 As Double = nesne1.MyDimStyle.TextHeight * nesne1.MyDimStyle.DimScaleOverall
         Dim Fs_width As Double = nesne1.MyDimStyle._DimArrowSize * nesne1.MyDimStyle.LeaderArrow_Scale_Size * nesne1.MyDimStyle.LinearScaleFactor / 4 * nesne1.MyDimStyle.DimScaleOverall
@@ -2137,7 +2145,7 @@ segmentlerBitti:
         If CBool(ActiveDoc1.AllBlack) = True Then
             pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         Else
-            Select Case nesne1.MyDimStyle.DimLineColor.Index
+            Select Case nesne1.MyDimStyle.TextColor.Index
                 Case ACI_Internals.ByBlock, ACI_Internals.ByLayer
                     pn1.Color = PdfSharp.Drawing.XColor.FromArgb(nesne1._Layer.color.R, nesne1._Layer.color.G, nesne1._Layer.color.B)
                 Case Else
@@ -2146,6 +2154,9 @@ segmentlerBitti:
             If pn1.Color.R = 255 And pn1.Color.G = 255 And pn1.Color.B = 255 Then
                 pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
             End If
+        End If
+        If ForceColorBlack Then
+            pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         End If
         With nesne1.TextObj
             .Height = nesne1.MyDimStyle.TextHeight * nesne1.MyDimStyle.DimScaleOverall
@@ -2181,18 +2192,22 @@ segmentlerBitti:
                 pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
             End If
         End If
-        pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+        pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
         Select Case nesne1.MyDimStyle.ExtLineLineweight
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
                 pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.ExtLineLineweight, pn2) * scalepage * 0.1
         End Select
+        pn2.Dispose()
 
         Dim x1 As Double = nesne1.midTextPoint.X * Scale_X
         Dim y1 As Double = nesne1.midTextPoint.Y * Scale_Y * -1
         Dim x2 As Double = nesne1.firstreferencepoint.X * Scale_X
         Dim y2 As Double = nesne1.firstreferencepoint.Y * Scale_Y * -1
+        If ForceColorBlack Then
+            pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
+        End If
         gfx.DrawLine(pn1, New PdfSharp.Drawing.XPoint(x1, y1), New PdfSharp.Drawing.XPoint(x2, y2))
         x1 = nesne1.definitionPoint.X * Scale_X
         y1 = nesne1.definitionPoint.Y * Scale_Y * -1
@@ -2213,13 +2228,14 @@ segmentlerBitti:
                 pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
             End If
         End If
-        pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+        pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
         Select Case nesne1.MyDimStyle.ExtLineLineweight
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
                 pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
         End Select
+        pn2.Dispose()
 
 
         Dim ok1 As Double = nesne1.MyDimStyle.TextHeight * nesne1.MyDimStyle.DimScaleOverall
@@ -2244,7 +2260,7 @@ segmentlerBitti:
         If CBool(ActiveDoc1.AllBlack) = True Then
             pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         Else
-            Select Case nesne1.MyDimStyle.DimLineColor.Index
+            Select Case nesne1.MyDimStyle.TextColor.Index
                 Case ACI_Internals.ByBlock, ACI_Internals.ByLayer
                     pn1.Color = PdfSharp.Drawing.XColor.FromArgb(nesne1._Layer.color.R, nesne1._Layer.color.G, nesne1._Layer.color.B)
                 Case Else
@@ -2253,6 +2269,9 @@ segmentlerBitti:
             If pn1.Color.R = 255 And pn1.Color.G = 255 And pn1.Color.B = 255 Then
                 pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
             End If
+        End If
+        If ForceColorBlack Then
+            pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         End If
         With nesne1.TextObj
             .Height = nesne1.MyDimStyle.TextHeight * nesne1.MyDimStyle.DimScaleOverall
@@ -2288,15 +2307,19 @@ segmentlerBitti:
                 pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
             End If
         End If
-        pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+        pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
         Select Case nesne1.MyDimStyle.ExtLineLineweight
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
                 pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.ExtLineLineweight, pn2) * scalepage * 0.1
         End Select
+        pn2.Dispose()
         Dim x2, x3 As Double
         Dim y2, y3 As Double
+        If ForceColorBlack Then
+            pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
+        End If
         x2 = nesne1.UzantiBasPt1.X * Scale_X
         y2 = nesne1.UzantiBasPt1.Y * Scale_Y * -1
         x3 = nesne1.UzantiSonPt1.X * Scale_X
@@ -2317,7 +2340,7 @@ segmentlerBitti:
         arc1._Radius = nesne1.offset
 
         ' The arc step here is sweep / segmentsayisi, half as fine as in save_entities_arc.
-        Dim angle_ As Double = Math.Abs(arc1._StartAngle - arc1._EndAngle) / Class1.segmentsayisi
+        Dim angle_ As Double = If(arc1._StartAngle > arc1._EndAngle, arc1._EndAngle + 2 * Math.PI - arc1._StartAngle, arc1._EndAngle - arc1._StartAngle) / Class1.segmentsayisi
         Dim p1 As Vector
         Dim p2 As Vector
         If angle_ > 0.00001 Then
@@ -2359,13 +2382,14 @@ segmentlerBitti:
                 pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
             End If
         End If
-        pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+        pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
         Select Case nesne1.MyDimStyle.ExtLineLineweight
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
                 pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
         End Select
+        pn2.Dispose()
         Dim ok1 As Double = nesne1.MyDimStyle.TextHeight * nesne1.MyDimStyle.DimScaleOverall
         Dim Fs_width As Double = nesne1.MyDimStyle._DimArrowSize * nesne1.MyDimStyle.LeaderArrow_Scale_Size * nesne1.MyDimStyle.LinearScaleFactor / 4 * nesne1.MyDimStyle.DimScaleOverall
 
@@ -2393,7 +2417,7 @@ segmentlerBitti:
         If CBool(ActiveDoc1.AllBlack) = True Then
             pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         Else
-            Select Case nesne1.MyDimStyle.DimLineColor.Index
+            Select Case nesne1.MyDimStyle.TextColor.Index
                 Case ACI_Internals.ByBlock, ACI_Internals.ByLayer
                     pn1.Color = PdfSharp.Drawing.XColor.FromArgb(nesne1._Layer.color.R, nesne1._Layer.color.G, nesne1._Layer.color.B)
                 Case Else
@@ -2402,6 +2426,9 @@ segmentlerBitti:
             If pn1.Color.R = 255 And pn1.Color.G = 255 And pn1.Color.B = 255 Then
                 pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
             End If
+        End If
+        If ForceColorBlack Then
+            pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         End If
         With nesne1.TextObj
             .Height = nesne1.MyDimStyle.TextHeight * nesne1.MyDimStyle.DimScaleOverall
@@ -2440,13 +2467,17 @@ segmentlerBitti:
                 pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
             End If
         End If
-        pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+        pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
         Select Case nesne1.MyDimStyle.ExtLineLineweight
             Case LineWeight.ByLayer, LineWeight.ByBlock
                 pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
             Case Else
                 pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.ExtLineLineweight, pn2) * scalepage * 0.1
         End Select
+        pn2.Dispose()
+        If ForceColorBlack Then
+            pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
+        End If
         Select Case nesne1.TypeAlt
             Case Leader.LeaderType.None
                 Dim x2, x3 As Double
@@ -2492,13 +2523,14 @@ segmentlerBitti:
                         pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
                     End If
                 End If
-                pn2 = New System.Drawing.Pen(New System.Drawing.SolidBrush(System.Drawing.Color.Black), pen1.Width)
+                pn2 = New System.Drawing.Pen(System.Drawing.Color.Black, pen1.Width)
                 Select Case nesne1.MyDimStyle.ExtLineLineweight
                     Case LineWeight.ByLayer, LineWeight.ByBlock
                         pn1.Width = Class1.GetPenWidthPrint(nesne1._Layer._LineWeight, pn2) * scalepage * 0.1
                     Case Else
                         pn1.Width = Class1.GetPenWidthPrint(nesne1.MyDimStyle.DimLineLineweight, pn2) * scalepage * 0.1
                 End Select
+                pn2.Dispose()
                 Dim ok1 As Double = nesne1.MyDimStyle.TextHeight * nesne1.MyDimStyle.DimScaleOverall
                 Dim Fs_width As Double = nesne1.MyDimStyle._DimArrowSize * nesne1.MyDimStyle.LeaderArrow_Scale_Size * nesne1.MyDimStyle.LinearScaleFactor / 4 * nesne1.MyDimStyle.DimScaleOverall
                 Dim x1 As Double = nesne1.points(0).Location.X * Scale_X
@@ -2515,7 +2547,7 @@ segmentlerBitti:
         If CBool(ActiveDoc1.AllBlack) = True Then
             pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         Else
-            Select Case nesne1.MyDimStyle.DimLineColor.Index
+            Select Case nesne1.MyDimStyle.TextColor.Index
                 Case ACI_Internals.ByBlock, ACI_Internals.ByLayer
                     pn1.Color = PdfSharp.Drawing.XColor.FromArgb(nesne1._Layer.color.R, nesne1._Layer.color.G, nesne1._Layer.color.B)
                 Case Else
@@ -2525,6 +2557,9 @@ segmentlerBitti:
             If pn1.Color.R = 255 And pn1.Color.G = 255 And pn1.Color.B = 255 Then
                 pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
             End If
+        End If
+        If ForceColorBlack Then
+            pn1.Color = PdfSharp.Drawing.XColor.FromArgb(0, 0, 0)
         End If
         With nesne1.TextObj
             .Height = nesne1.MyDimStyle.TextHeight * nesne1.MyDimStyle.DimScaleOverall
@@ -2572,7 +2607,7 @@ segmentlerBitti:
         End If
 
         Dim str1 As String = text1.TextStyle.FontName
-        Dim size1 As Double = Fontsize1 * scalepage * 1.3
+        Dim size1 As Double = Fontsize1 * Scale_X * 1.3
         Dim myFont1 As PdfSharp.Drawing.XFont = Nothing
 
 
