@@ -69,6 +69,18 @@ Public Class DrawTests
         Assert.Equal(0, pl.Points(0).Bulge, 6) : Assert.Equal(1, pl.Points(1).Bulge, 6)
     End Sub
 
+    ''' <summary>The Arc keyword, then CL: the polyline closes with the arc that leaves the last point along the incoming
+    ''' direction, here the half circle from (10,0) up and round to (0,0) (bulge 1 on the last vertex).</summary>
+    <Fact> Public Sub Polyline_ArcKeywordThenClose_ClosingArc()
+        A.Word("PLINE")
+        A.Typed("0,0") : A.Typed("10,-10") : A.Typed("10,0") : A.Typed("A") : A.Typed("CL")
+        Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
+        Assert.True(pl.Closed)
+        Assert.Equal(1, pl.Points(2).Bulge, 6)
+        ' The closing arc is drawn: the drawn points run on past (10,0) and end at the start.
+        Assert.True(pl.vertexler.Length > 5) : Assert.Equal(0, pl.vertexler.Last().Location.norm2, 6)
+    End Sub
+
     ''' <summary>PLINE's Width keyword with a start and an end width typed: the first segment takes both as given.</summary>
     <Fact> Public Sub Polyline_WidthKeyword_StartAndEndWidth()
         A.Word("PLINE")
