@@ -46,6 +46,22 @@ Namespace Files
             Assert.Equal(doc.TextStyles.Values.Single().FontName, back.TextStyles.Values.Single().FontName)
         End Sub
 
+        ''' <summary>File > Open on a drawing file cut short: the open fails reading its header (the error goes on to the
+        ''' caller), and the file is let go and the wait cursor cleared.</summary>
+        <Fact> Public Sub Open_FileCutShort_FileLetGoAndCursorCleared()
+            Dim path As String = TempFile("cut.enh")
+            Dim wait As Boolean
+            A.Run(Sub()
+                      Dim doc = Drawing(path)
+                      Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
+                      IO.File.WriteAllBytes(path, IO.File.ReadAllBytes(path).Take(40).ToArray())
+                      Record.Exception(Sub() Answer(AddressOf MainItem("OpenToolStripMenuItem").PerformClick, Choose(path)))
+                      wait = Application.UseWaitCursor
+                  End Sub)
+            Assert.False(wait)
+            IO.File.Open(path, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Dispose()
+        End Sub
+
         ''' <summary>File > Save As with a .enh name, past the demo check (the flag the check reads is cleared for the step
         ''' only): the drawing is written under that name and the document takes it.</summary>
         <Fact> Public Sub SaveAs_EnhName_WritesTheDrawing()
