@@ -203,6 +203,41 @@ Public Class ViewTests
         Assert.Equal(30, ln.StartPt.X, 9) : Assert.Equal(20, ln.StartPt.Y, 9)
     End Sub
 
+    ''' <summary>OSNAP with Midpoint only: a click near the last vertex of an open polyline gives the point clicked (no
+    ''' segment runs on from that vertex, so it is no midpoint).</summary>
+    <Fact> Public Sub Osnap_Midpoint_OpenPolylineEnd_NoSnap()
+        A.Run(Sub()
+                  Dim v(2) As PolylineVertex
+                  v(0).Location = New Vector(0, 0, 0) : v(1).Location = New Vector(10, 0, 0) : v(2).Location = New Vector(10, 10, 0)
+                  Dim p = A.Doc.activePage
+                  A.Doc.CizimNesnesiEkleGonder(New PolyLineObj(3, Class1.GetGlID, v, False, p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, False, p.ActiveLineType, p.ActiveLineWeight))
+                  A.Doc.OSNAP = True : A.Doc.OSNAP_MODES = New ObjSnaps With {.Midpoint = True} : A.Doc.SNAP = False
+              End Sub)
+        A.Word("LINE")
+        Dim q As Point = A.Pixel(10, 10) : q.Offset(2, -2)
+        MouseClick(q)
+        A.Typed("20,5") : A.Enter()
+        Dim ln = A.Ents().OfType(Of Line)().Single()
+        Assert.NotEqual(New Vector(10, 10, 0), ln.StartPt)
+        Assert.InRange(ln.StartPt.X, 10, 11) : Assert.InRange(ln.StartPt.Y, 10, 11)
+    End Sub
+
+    ''' <summary>OSNAP with Tangent only: before LINE has its first point, a click near a circle gives the point clicked, not
+    ''' a tangent point from the origin.</summary>
+    <Fact> Public Sub Osnap_Tangent_NoPointYet_NoSnap()
+        A.Run(Sub()
+                  Dim p = A.Doc.activePage
+                  A.Doc.CizimNesnesiEkleGonder(New Circle(1, Class1.GetGlID, New Vector(10, 0, 0), 5, p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight))
+                  A.Doc.OSNAP = True : A.Doc.OSNAP_MODES = New ObjSnaps With {.Tangent = True} : A.Doc.SNAP = False
+              End Sub)
+        A.Word("LINE")
+        Dim q As Point = A.Pixel(7.5, Math.Sqrt(18.75)) : q.Offset(2, -2)
+        MouseClick(q)
+        A.Typed("20,5") : A.Enter()
+        Dim ln = A.Ents().OfType(Of Line)().Single()
+        Assert.InRange((ln.StartPt - New Vector(7.5, Math.Sqrt(18.75), 0)).Lenght, 0.1, 1)
+    End Sub
+
     ''' <summary>A right click with no command offers to repeat the last one (LINE runs again); the history window
     ''' lists the command and opens on the screen, from Command line > Command History and from the "..." button at the
     ''' command line's left (the control on top under the button's middle gets the click).</summary>
