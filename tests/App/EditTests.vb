@@ -123,6 +123,18 @@ Public Class EditTests
         Assert.Equal(2, l.Count) : Seg(l(0), 2, -1, 2, 1) : Seg(l(1), 0, 0, 2, 0)
     End Sub
 
+    ''' <summary>A ray and an xline trimmed at a vertical xline: each keeps its part beyond the edge, as a line.</summary>
+    <Fact> Public Sub Trim_RayAndXlineAtAnXline_CutAtTheEdge()
+        A.Run(Sub() D.SNAP = False)
+        A.Word("XLINE") : A.Click(5, 0) : A.Click(5, 5) : A.Enter()
+        A.Word("RAY") : A.Click(0, 0) : A.Click(10, 0) : A.Enter()
+        A.Word("XLINE") : A.Click(0, 2) : A.Click(10, 2) : A.Enter()
+        A.SelectEnts(A.Ents().OfType(Of ConstLine)().First(Function(x) x.EndPt.X = 5))
+        A.Word("TRIM") : A.Click(2, 0) : A.Click(2, 2)
+        Dim l = LinesNow().Where(Function(x) x.GetType() Is GetType(Line)).ToList()
+        Assert.Equal(2, l.Count) : Seg(l(0), 5, 0, 10000, 0) : Seg(l(1), 5, 2, 10000, 2)
+    End Sub
+
     <Fact> Public Sub Extend_SelectedBoundary_PickedLineReachesIt()
         Dim ln = A.Lines(0, 0, 2, 0, 3, -1, 3, 1)
         A.SelectEnts(ln(1))
