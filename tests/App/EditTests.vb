@@ -135,6 +135,22 @@ Public Class EditTests
         Assert.Equal(2, l.Count) : Seg(l(0), 5, 0, 10000, 0) : Seg(l(1), 5, 2, 10000, 2)
     End Sub
 
+    ''' <summary>An ellipse with semi-axes 5 and 3, crossed by a circle of radius 4 (at the parameters ±t and π ± t,
+    ''' cos t = √7/4) and by an xline along its major axis (at 0 and π). The piece picked, from π - t to π, goes: the
+    ''' ellipse becomes the arc from π around to π - t.</summary>
+    <Fact> Public Sub Trim_EllipseAtACircleAndAnXline_PickedPieceGoes()
+        A.Run(Sub() D.SNAP = False)
+        A.Word("ELLIPSE") : A.Click(-5, 0) : A.Click(5, 0) : A.Click(0, 3)
+        A.Word("CIRCLE") : A.Typed("0,0") : A.Typed("4")
+        A.Word("XLINE") : A.Click(0, 0) : A.Click(10, 0) : A.Enter()
+        A.SelectEnts(A.Ents().Where(Function(e) Not TypeOf e Is Ellipse).ToArray())
+        A.Word("TRIM") : A.Click(5 * Math.Cos(2.7), 3 * Math.Sin(2.7))
+        Dim el = Assert.Single(A.Ents().OfType(Of Ellipse)())
+        Dim t = Math.Acos(Math.Sqrt(7 / 16))
+        Assert.InRange(el.m_startAngle, Math.PI - 0.01, Math.PI + 0.01)
+        Assert.InRange(el.m_endAngle, 3 * Math.PI - t - 0.01, 3 * Math.PI - t + 0.01)
+    End Sub
+
     <Fact> Public Sub Extend_SelectedBoundary_PickedLineReachesIt()
         Dim ln = A.Lines(0, 0, 2, 0, 3, -1, 3, 1)
         A.SelectEnts(ln(1))
