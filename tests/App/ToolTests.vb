@@ -111,6 +111,24 @@ Public Class ToolTests
         Assert.Equal(0, a1.Center.X + a1._Radius * Math.Cos(a1._EndAngle), 4) : Assert.Equal(5, a1.Center.Y + a1._Radius * Math.Sin(a1._EndAngle), 4)
     End Sub
 
+    ''' <summary>An arc picked, then a leader whose first point is the arc's start (5,0): a click there takes both grips and a
+    ''' click at (6,1) puts both there (the arc's grip, edited first, does not stop the leader's).</summary>
+    <Fact> Public Sub Grip_ArcStartAndLeaderPoint_BothMove()
+        Dim a1 As Arc = Nothing, ld As Leader = Nothing
+        A.Run(Sub()
+                  Dim p = D.activePage
+                  Dim v(1) As PolylineVertex
+                  v(0).Location = New Vector(5, 0, 0) : v(1).Location = New Vector(9, -4, 0)
+                  a1 = New Arc(44, Class1.GetGlID, New Vector(0, 0, 0), 5, 0, Math.PI / 2, p.LayerCollection("0"), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                  ld = New Leader(18, Class1.GetGlID, v, "", p.LayerCollection("0"), p.ActiveColorIndex, False, p.ActiveLineType, p.ActiveLineWeight)
+                  D.CizimNesnesiEkleGonder(a1) : D.CizimNesnesiEkleGonder(ld)
+                  D.SNAP = False
+              End Sub)
+        A.Click(0, 5) : A.Click(7, -2) : A.Click(5, 0) : A.Click(6, 1)
+        Assert.Equal(6, a1.Center.X + a1._Radius * Math.Cos(a1._StartAngle), 4) : Assert.Equal(1, a1.Center.Y + a1._Radius * Math.Sin(a1._StartAngle), 4)
+        Assert.Equal(6, ld.points(0).Location.X, 4) : Assert.Equal(1, ld.points(0).Location.Y, 4)
+    End Sub
+
     <Fact> Public Sub LayerOff_SelectionsLayerHidden_LayerOnShowsAll()
         A.SelectEnts(LineOn("B", 0, 0, 2, 0))
         A.Word("LAYOFF")
