@@ -129,6 +129,19 @@ Public Class ToolTests
         Assert.Equal(6, ld.points(0).Location.X, 4) : Assert.Equal(1, ld.points(0).Location.Y, 4)
     End Sub
 
+    ''' <summary>A point picked, then a line ending at it (10,0): a click there takes both grips and a click at (12,3) still
+    ''' puts the line's end there when the point's grip edit fails.</summary>
+    <Fact> Public Sub Grip_PointAndLineEnd_LineEndMoves()
+        A.Run(Sub()
+                  Dim p = D.activePage
+                  D.CizimNesnesiEkleGonder(New PointEnt(New Vector(10, 0, 0), 2, Class1.GetGlID, p.LayerCollection("0"), p.ActiveColorIndex, 0))
+                  D.SNAP = False
+              End Sub)
+        Dim l = LineOn("0", 0, 0, 10, 0)
+        A.Click(10, 0) : A.Click(5, 0) : A.Click(10, 0) : A.Click(12, 3)
+        At(l, 0, 0, 12, 3)
+    End Sub
+
     <Fact> Public Sub LayerOff_SelectionsLayerHidden_LayerOnShowsAll()
         A.SelectEnts(LineOn("B", 0, 0, 2, 0))
         A.Word("LAYOFF")
