@@ -42,4 +42,27 @@ Public Class StartTests
         Assert.NotEqual(before, after)
     End Sub
 
+    ''' <summary>A font file in the Font folder under another name than the font it holds (an installed font copied as
+    ''' "txt copy.gfon"): the start's font loading (FontLoader.LoadAllFonts, from the splash screen) goes through.</summary>
+    <Fact> Public Sub Start_FontFileUnderAnotherName_FontsLoad()
+        Dim file As String = IO.Path.Combine(Application.StartupPath, "Font", "txt copy.gfon")
+        Using fs As New IO.FileStream(file, IO.FileMode.Create)
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(fs, New ObjLib.FontConnectionInfo With {.FontName = StringTable.GetStandardFontName(), .Fontlar = New Collection})
+        End Using
+        Try
+            A.Run(Sub()
+                      ' The loading forgets the active drawing (GeometryHelpers.DegerAta): it is given back for the other tests.
+                      Dim doc As Object = ObjLib.Class1.ActiveDoc1
+                      Try
+                          AppFixture.CallApp("App.FontLoader", "LoadAllFonts")
+                      Finally
+                          ObjLib.Class1.ActiveDoc1 = doc
+                      End Try
+                  End Sub)
+            Assert.True(ObjLib.Class1.FontCollections.Contains(StringTable.GetStandardFontName()))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class
