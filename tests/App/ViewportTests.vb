@@ -98,6 +98,20 @@ Public Class ViewportTests
         Assert.True(lit)
     End Sub
 
+    ''' <summary>Line weights shown (LWT): a line of 0.00 mm, the layer's width, drawn after a 2.11 mm line is drawn thin.</summary>
+    <Fact> Public Sub LineWeights_Shown_ThinLineAfterAHeavyOne_DrawnThin()
+        A.Run(Sub() A.Doc.activePage.ActiveLineWeight = LineWeight.Lw211)
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("10,0") : A.Enter()
+        A.Run(Sub() A.Doc.activePage.ActiveLineWeight = LineWeight.Lw000)
+        A.Word("LINE") : A.Typed("0,5") : A.Typed("10,5") : A.Enter()
+        A.Run(Sub()
+                  A.Doc.GRID = False : A.Doc.ShowLineWeight = True
+                  A.Doc.glControlPaint()
+              End Sub)
+        Dim p As Point = A.Pixel(5, 5)
+        Assert.NotEqual(A.ViewPixels(p), A.ViewPixels(p + New Size(0, 5)))
+    End Sub
+
     ''' <summary>After an OBJ import (File > Import > OBJ File) and a click that picks a solid, Shaded and the mouse over
     ''' the view: the move's pick pass (select mode, lighting on) returns.</summary>
     <Fact> Public Sub RenderMode_ShadedAfterObjImport_MouseMoveAnswers()
