@@ -112,6 +112,28 @@ Public Class ViewportTests
         Assert.NotEqual(A.ViewPixels(p), A.ViewPixels(p + New Size(0, 5)))
     End Sub
 
+    ''' <summary>On a white background (Options), a line in colour 7 on a red layer is drawn black, not white.</summary>
+    <Fact> Public Sub WhiteBackground_LineInColour7_DrawnBlack()
+        A.Run(Sub()
+                  A.Doc.activePage.ActiveLayerIndex.color = New AciColor(1)
+                  A.Doc.activePage.ActiveColorIndex = New AciColor(7)
+              End Sub)
+        A.Word("LINE") : A.Typed("0,5") : A.Typed("10,5") : A.Enter()
+        Dim colors As GlobalSettingColors = CType(AppFixture.CallApp("App.RibbonSetup", "GlobalSettings"), GlobalSettingsStructure).Window_2D_Model_Space
+        Dim bg As Vector = colors.background, p As Point = A.Pixel(5, 5)
+        Dim onLine, beside As Byte()
+        Try
+            A.Run(Sub()
+                      colors.background = New Vector(1, 1, 1) : A.Doc.GRID = False
+                      A.Doc.glControlPaint()
+                  End Sub)
+            onLine = A.ViewPixels(p) : beside = A.ViewPixels(p + New Size(0, 5))
+        Finally
+            colors.background = bg
+        End Try
+        Assert.NotEqual(beside, onLine)
+    End Sub
+
     ''' <summary>After an OBJ import (File > Import > OBJ File) and a click that picks a solid, Shaded and the mouse over
     ''' the view: the move's pick pass (select mode, lighting on) returns.</summary>
     <Fact> Public Sub RenderMode_ShadedAfterObjImport_MouseMoveAnswers()
