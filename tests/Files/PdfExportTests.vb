@@ -92,6 +92,47 @@ Namespace Files
             Assert.Equal({"Sample text", "100"}, Texts(pdf, page).Select(Function(t) t.Trim()))
         End Sub
 
+        ''' <summary>The export as ShowForm runs it when the dialog closes on an A4 portrait page fitted to the display's extents;
+        ''' the page's straight segments, in millimetres.</summary>
+        Private Function Export(ByVal doc As AlnoRen.Form1) As List(Of Vector())
+            Dim path As String = TempFile("export.pdf")
+            A.Run(Sub()
+                      Dim pdfType As Type = Reflection.Assembly.LoadFrom(AppFolder & Str("CachedString1418")).GetType(Str("CachedString1419"))
+                      Dim setting = Sub(name As String, value As Object) pdfType.GetField(name, Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, value)
+                      setting("Document1", doc) : setting("filename1", path)
+                      setting("PageSizeWidth", 595.0) : setting("PageSizeHeight", 842.0) : setting("PageOri", 0)
+                      setting("ExtentMode", 0) : setting("scaleFixtoPaper", True)
+                      pdfType.GetMethod("FileSavePdf").Invoke(Nothing, Nothing)
+                  End Sub)
+            Dim segs As New List(Of Vector()), cur As Vector
+            For Each o In Ops(ContentReader.ReadContent(PdfReader.Open(path, PdfDocumentOpenMode.Import).Pages(0))).Where(Function(x) x.OpCode.Name = "m" OrElse x.OpCode.Name = "l")
+                Dim p As New Vector(Num(o.Operands(0)), Num(o.Operands(1)), 0)
+                If o.OpCode.Name = "l" Then segs.Add({cur, p})
+                cur = p
+            Next
+            Return segs
+        End Function
+
+        ''' <summary>A portrait page fitted to a drawing 100 wide shows it 141 high: the line 130 above the first is drawn too.</summary>
+        <Fact> Public Sub PortraitPage_LineInItsUpperPart_IsDrawn()
+            Dim doc = A.NewDrawing()
+            A.Lines(0, 0, 100, 10, 0, 130, 100, 140)
+            Dim s As Double = 595 / 72 * 25.4 / 100
+            Assert.Equal(2, Export(doc).Where(Function(g) Math.Abs(Math.Abs(g(1).X - g(0).X) - 100 * s) < 0.01).Count())
+        End Sub
+
+        ''' <summary>A closed square multiline is drawn back to its start and nowhere else: no line out to the drawing's origin.</summary>
+        <Fact> Public Sub ClosedMultiline_DrawsNoLineToTheOrigin()
+            Dim doc = A.NewDrawing()
+            A.Run(Sub()
+                      Dim p = doc.activePage, pts(3) As PolylineVertex
+                      For i As Integer = 0 To 3 : pts(i).Location = New Vector(If(i = 1 OrElse i = 2, 80, 60), If(i < 2, 5, 25), 0) : Next
+                      doc.CizimNesnesiEkleGonder(New MultiLine(13, Class1.GetGlID, pts, True, p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, False, p.ActiveLineType, p.ActiveLineWeight))
+                  End Sub)
+            Dim all = Export(doc).SelectMany(Function(g) g).ToList()
+            Assert.Equal(all.Max(Function(v) v.X) - all.Min(Function(v) v.X), all.Max(Function(v) v.Y) - all.Min(Function(v) v.Y), 2)
+        End Sub
+
         ''' <summary>The PDF button of the output toolbar, in demo mode: the notice, and the plug-in is not loaded.</summary>
         <Fact> Public Sub PdfButton_InDemoMode_RefusedBeforeThePlugInLoads()
             Dim msgs As List(Of String) = Nothing
