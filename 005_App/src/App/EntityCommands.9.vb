@@ -75,11 +75,11 @@ Partial Module EntityCommands
                     Dim fark2 As Double = deger.norm2
                     If Math.Abs(fark - (fark1 + fark2)) < 0.1 Then
                         Dim trm As Boolean = False
-                        ' A crossing counts as already listed when it has the same Live value and
+                        ' A crossing counts as already listed when it has the same ID and
                         ' lies within 0.0001 of an existing point. This keeps each crossing once
                         ' per object.
                         For Each trmdeger In SelectionOps.ScratchCollection
-                            If trmdeger.Obje.Live = obje.Live And (CType(trmdeger.Pt, Vector) - point1).norm2 < 0.0001 Then
+                            If trmdeger.Obje.ID = obje.ID And (CType(trmdeger.Pt, Vector) - point1).norm2 < 0.0001 Then
                                 trm = True
                                 Exit For
                             End If
@@ -131,7 +131,7 @@ Partial Module EntityCommands
                     If Math.Abs(fark - (fark1 + fark2)) < 0.1 Then
                         Dim trm As Boolean = False
                         For Each trmdeger In SelectionOps.ScratchCollection
-                            If trmdeger.Obje.Live = obje.Live And (CType(trmdeger.Pt, Vector) - point2).norm2 < 0.0001 Then
+                            If trmdeger.Obje.ID = obje.ID And (CType(trmdeger.Pt, Vector) - point2).norm2 < 0.0001 Then
                                 trm = True
                                 Exit For
                             End If
@@ -212,7 +212,7 @@ Partial Module EntityCommands
 
                         Dim trm As Boolean = False
                         For Each trmdeger In SelectionOps.ScratchCollection
-                            If trmdeger.Obje.Live = obje.Live And (CType(trmdeger.Pt, Vector) - kesismeNoktalari).norm2 < 0.0001 Then
+                            If trmdeger.Obje.ID = obje.ID And (CType(trmdeger.Pt, Vector) - kesismeNoktalari).norm2 < 0.0001 Then
                                 trm = True
                                 Exit For
                             End If
@@ -291,7 +291,7 @@ Partial Module EntityCommands
 
                         Dim trm As Boolean = False
                         For Each trmdeger In SelectionOps.ScratchCollection
-                            If trmdeger.Obje.Live = obje.Live And (CType(trmdeger.Pt, Vector) - kesismeNoktalari).norm2 < 0.0001 Then
+                            If trmdeger.Obje.ID = obje.ID And (CType(trmdeger.Pt, Vector) - kesismeNoktalari).norm2 < 0.0001 Then
                                 trm = True
                                 Exit For
                             End If
@@ -478,7 +478,7 @@ Partial Module EntityCommands
 
                     For Each trmdeger In SelectionOps.ScratchCollection
 
-                        If trmdeger.Obje.Live = obje.Live And (CType(trmdeger.Pt, Vector) - kesisimNoktasi).norm2 < 0.0001 Then
+                        If trmdeger.Obje.ID = obje.ID And (CType(trmdeger.Pt, Vector) - kesisimNoktasi).norm2 < 0.0001 Then
                             uyar = True
                             Exit For
                         End If
