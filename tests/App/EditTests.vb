@@ -28,6 +28,25 @@ Public Class EditTests
         Return A.Ents().OfType(Of Line)().OrderBy(Function(l) Math.Min(l.StartPt.Y, l.EndPt.Y)).ThenBy(Function(l) Math.Min(l.StartPt.X, l.EndPt.X)).ToList()
     End Function
 
+    ''' <summary>The quick access toolbar's Undo.</summary>
+    Private Sub Undo()
+        A.Run(Sub()
+                  Dim q = Application.OpenForms.OfType(Of AlnoRen.quickaccessform)().First()
+                  CType(q.GetType().GetField("_BtnUndo", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(q), ToolStripButton).PerformClick()
+              End Sub)
+    End Sub
+
+    ''' <summary>An arc about (0,0) of radius 10 from start to end (radians), added as the caller API adds it.</summary>
+    Private Function ArcOf(ByVal startAngle As Double, ByVal endAngle As Double) As Arc
+        Dim a1 As Arc = Nothing
+        A.Run(Sub()
+                  Dim p = D.activePage
+                  a1 = New Arc(44, Class1.GetGlID, New Vector(0, 0, 0), 10, startAngle, endAngle, p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                  D.CizimNesnesiEkleGonder(a1)
+              End Sub)
+        Return a1
+    End Function
+
     <Fact> Public Sub Move_BasePointClicked_SecondTyped()
         A.SelectEnts(A.Lines(0, 0, 2, 0))
         A.Word("MOVE") : A.Click(0, 0) : A.Typed("5,5")
@@ -115,12 +134,28 @@ Public Class EditTests
         Assert.Equal(2, l.Count) : Seg(l(0), 0, 0, 2, 0) : Seg(l(1), 0, 1, 2, 1)
     End Sub
 
+    ''' <summary>A circle of radius 2 offset by 3 to the outside: the new circle has radius 5.</summary>
+    <Fact> Public Sub Offset_CircleOutwardPastItsRadius_NewCircle()
+        A.Word("CIRCLE") : A.Typed("0,0") : A.Typed("2")
+        A.Word("OFFSET") : A.Typed("3") : A.Click(2, 0) : A.Click(6, 0)
+        Assert.Equal({2.0, 5}, A.Ents().OfType(Of Circle)().Select(Function(c) Math.Round(c._radius, 6)).OrderBy(Function(r) r))
+    End Sub
+
     <Fact> Public Sub Trim_SelectedEdge_PickedPieceGoes()
         Dim ln = A.Lines(0, 0, 4, 0, 2, -1, 2, 1)
         A.SelectEnts(ln(1))
         A.Word("TRIM") : A.Click(3, 0)
         Dim l = LinesNow()
         Assert.Equal(2, l.Count) : Seg(l(0), 2, -1, 2, 1) : Seg(l(1), 0, 0, 2, 0)
+    End Sub
+
+    ''' <summary>A line across two edges, picked between them: the middle piece goes and both outer pieces stay.</summary>
+    <Fact> Public Sub Trim_LineAcrossTwoEdges_MiddlePieceGoes()
+        Dim ln = A.Lines(0, 0, 10, 0, 3, -1, 3, 1, 7, -1, 7, 1)
+        A.SelectEnts(ln(1), ln(2))
+        A.Word("TRIM") : A.Click(5, 0)
+        Dim l = LinesNow()
+        Assert.Equal(4, l.Count) : Seg(l(2), 0, 0, 3, 0) : Seg(l(3), 7, 0, 10, 0)
     End Sub
 
     ''' <summary>A ray and an xline trimmed at a vertical xline: each keeps its part beyond the edge, as a line.</summary>
@@ -169,6 +204,14 @@ Public Class EditTests
         Assert.Equal(-10, arc.Center.X, 6) : Assert.Equal(10, arc.Center.Y, 6) : Assert.Equal(10, arc._Radius, 6)
     End Sub
 
+    ''' <summary>The fillet of two lines short of their corner, then undo: the arc goes and both lines are as drawn.</summary>
+    <Fact> Public Sub Fillet_TwoLinesAtACorner_UndoPutsThemBack()
+        A.Lines(-15, 0, -1, 0, 0, 1, 0, 15)
+        A.Word("FILLET") : A.Click(-12, 0) : A.Click(0, 12) : Undo()
+        Dim l = LinesNow()
+        Assert.Equal(2, A.Ents().Count) : Seg(l(0), -15, 0, -1, 0) : Seg(l(1), 0, 1, 0, 15)
+    End Sub
+
     ''' <summary>The same corner with the default distances 10 and 10: a chamfer line joins the trimmed ends.</summary>
     <Fact> Public Sub Chamfer_TwoLinesAtACorner_JoinedByAChamferLine()
         A.Lines(-15, 0, -1, 0, 0, 1, 0, 15)
@@ -210,11 +253,57 @@ Public Class EditTests
         Assert.Equal(2, A.Ents().Count) : Seg(l(0), 0, 0, 2, 0) : Seg(l(1), 2, 0, 2, 2)
     End Sub
 
+    ''' <summary>A rectangle and its hatch exploded, then one undo: both are back and none of the pieces is left.</summary>
+    <Fact> Public Sub Explode_RectangleAndHatch_OneUndoBringsBothBack()
+        A.Word("RECTANGLE") : A.Click(0, 0) : A.Click(4, 3)
+        A.Word("HATCH") : A.Click(2, 1) : A.Typed("")
+        Dim before = A.Ents()
+        A.SelectEnts(before.ToArray())
+        A.Word("EXPLODE") : Undo()
+        Assert.Equal(before.OrderBy(Function(e) e.ID), A.Ents().OrderBy(Function(e) e.ID))
+    End Sub
+
     <Fact> Public Sub Join_LinesEndToEnd_BecomeOnePolyline()
         A.SelectEnts(A.Lines(0, 0, 2, 0, 2, 0, 2, 2))
         A.Word("JOIN")
         Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
         Assert.Equal(3, pl.Points.Count)
+    End Sub
+
+    ''' <summary>A quarter arc between two lines, the arc selected first: the three become one polyline.</summary>
+    <Fact> Public Sub Join_ArcBetweenTwoLines_AllThreeJoined()
+        Dim a1 = ArcOf(0, Math.PI / 2)
+        A.SelectEnts(a1) : A.SelectEnts(A.Lines(20, 0, 10, 0, 0, 10, 0, 20))
+        A.Word("JOIN")
+        Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
+        Assert.Equal(4, pl.Points.Count)
+    End Sub
+
+    <Fact> Public Sub Join_ThenUndo_PiecesBackPolylineGone()
+        Dim ln = A.Lines(0, 0, 2, 0, 2, 0, 2, 2)
+        A.SelectEnts(ln)
+        A.Word("JOIN") : Undo()
+        Dim l = LinesNow()
+        Assert.Equal(2, A.Ents().Count) : Seg(l(0), 0, 0, 2, 0) : Seg(l(1), 2, 0, 2, 2)
+    End Sub
+
+    ''' <summary>A quarter arc, then a polyline of two half circles touching the arc's start by its last point: the
+    ''' joined polyline runs the half circles backward, each bulge on its own segment with its sign turned.</summary>
+    <Fact> Public Sub Join_ArcThenPolylineByItsLastPoint_HalfCirclesKept()
+        Dim pl As PolyLineObj = Nothing
+        Dim a1 = ArcOf(0, Math.PI / 2)
+        A.Run(Sub()
+                  Dim p = D.activePage
+                  Dim v(2) As PolylineVertex
+                  v(0).Location = New Vector(30, 0, 0) : v(0).Bulge = 1 : v(1).Location = New Vector(20, 0, 0) : v(1).Bulge = 1 : v(2).Location = New Vector(10, 0, 0)
+                  pl = New PolyLineObj(3, Class1.GetGlID, v, False, p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, False, p.ActiveLineType, p.ActiveLineWeight)
+                  D.CizimNesnesiEkleGonder(pl)
+              End Sub)
+        A.SelectEnts(a1, pl)
+        A.Word("JOIN")
+        Dim j = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
+        Assert.Equal({0.0, 10, 20, 30}, j.Points.Select(Function(v) Math.Round(v.Location.X, 6)))
+        Assert.Equal({-0.414214, -1, -1, 0}, j.Points.Select(Function(v) Math.Round(v.Bulge, 6)))
     End Sub
 
     <Fact> Public Sub MatchProperties_SourceColourGoesToTheTarget()
