@@ -657,9 +657,9 @@ Public Class PolyLineObj
     ''' Rebuilds vertexler from Points. Index 0 is always an empty placeholder, so every reader of
     ''' vertexler starts at 1. Straight vertices are copied one to one. A vertex with a non-zero
     ''' bulge is replaced by the points of its arc, which draw3pArc appends to VertexList; that list
-    ''' exists only while this method runs. A bulge on the last point is skipped because no
-    ''' following point ends its arc. When Closed is set and the last bulge is zero, Points(0) is
-    ''' appended again, so the closing edge becomes an ordinary vertexler segment.
+    ''' exists only while this method runs. A bulge on the last point of an open polyline is
+    ''' skipped because no following point ends its arc; a closed one's ends at Points(0). When
+    ''' Closed is set, Points(0) is appended again, so the closing edge ends on an ordinary vertexler point.
     ''' </summary>
     Sub regenVertex()
 
@@ -686,8 +686,8 @@ Public Class PolyLineObj
                 PV3.EndWidth = b_
                 VertexList.Add(PV3)
             Else
-                If i = Points.Count - 1 Then Exit For
-                Dim j As Integer = i + 1
+                If i = Points.Count - 1 And Not Closed Then Exit For
+                Dim j As Integer = (i + 1) Mod Points.Count
                 ' Arc midpoint: c is the chord midpoint, and r is half the chord times the bulge,
                 ' measured perpendicular to the chord in the XY plane. For chord (0,0)-(2,0) with
                 ' bulge 1, r is 1, so the point lies 1 unit off (1,0) on a half circle.
@@ -705,7 +705,7 @@ Public Class PolyLineObj
             End If
         Next
 
-        If Me.Closed = True AndAlso Points(Points.Count - 1).Bulge = 0 Then
+        If Me.Closed = True Then
 
             Dim PV3 As New PolylineVertex
             PV3.Location = Points(0).Location
