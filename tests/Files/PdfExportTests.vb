@@ -47,18 +47,9 @@ Namespace Files
         End Function
 
         <Fact> Public Sub Drawing_ExportedToPdf_PageHoldsItsPathsAndTexts()
-            Dim path As String = TempFile("drawing.pdf"), doc = A.NewDrawing()
-            A.Run(Sub()
-                      DrawSample(doc, True)
-                      Dim pdfType As Type = Reflection.Assembly.LoadFrom(AppFolder & Str("CachedString1418")).GetType(Str("CachedString1419"))
-                      Activator.CreateInstance(pdfType)
-                      Dim setting = Sub(name As String, value As Object) pdfType.GetField(name, Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, value)
-                      setting("Document1", doc) : setting("filename1", path)
-                      setting("PageSizeWidth", 595.0) : setting("PageSizeHeight", 842.0) : setting("PageOri", 0)
-                      setting("ExtentMode", 0) : setting("scaleFixtoPaper", True)
-                      pdfType.GetMethod("FileSavePdf").Invoke(Nothing, Nothing)
-                  End Sub)
-            Dim pdf As PdfDocument = PdfReader.Open(path, PdfDocumentOpenMode.Import)
+            Dim doc = A.NewDrawing()
+            A.Run(Sub() DrawSample(doc, True))
+            Dim pdf As PdfDocument = PdfReader.Open(ExportFile(doc), PdfDocumentOpenMode.Import)
             Dim page = Ops(ContentReader.ReadContent(pdf.Pages(0))).ToList()
             ' Straight segments of the page (m then l ...), in millimetres of the page's content stream.
             Dim segs As New List(Of Vector())
@@ -93,19 +84,25 @@ Namespace Files
         End Sub
 
         ''' <summary>The export as ShowForm runs it when the dialog closes on an A4 portrait page fitted to the display's extents;
-        ''' the page's straight segments, in millimetres.</summary>
-        Private Function Export(ByVal doc As AlnoRen.Form1) As List(Of Vector())
-            Dim path As String = TempFile("export.pdf")
+        ''' the file it wrote.</summary>
+        Private Function ExportFile(ByVal doc As AlnoRen.Form1) As String
+            Dim path As String = TempFile("drawing.pdf")
             A.Run(Sub()
                       Dim pdfType As Type = Reflection.Assembly.LoadFrom(AppFolder & Str("CachedString1418")).GetType(Str("CachedString1419"))
+                      Activator.CreateInstance(pdfType)
                       Dim setting = Sub(name As String, value As Object) pdfType.GetField(name, Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, value)
                       setting("Document1", doc) : setting("filename1", path)
                       setting("PageSizeWidth", 595.0) : setting("PageSizeHeight", 842.0) : setting("PageOri", 0)
                       setting("ExtentMode", 0) : setting("scaleFixtoPaper", True)
                       pdfType.GetMethod("FileSavePdf").Invoke(Nothing, Nothing)
                   End Sub)
+            Return path
+        End Function
+
+        ''' <summary>The page's straight segments of that export, in millimetres.</summary>
+        Private Function Export(ByVal doc As AlnoRen.Form1) As List(Of Vector())
             Dim segs As New List(Of Vector()), cur As Vector
-            For Each o In Ops(ContentReader.ReadContent(PdfReader.Open(path, PdfDocumentOpenMode.Import).Pages(0))).Where(Function(x) x.OpCode.Name = "m" OrElse x.OpCode.Name = "l")
+            For Each o In Ops(ContentReader.ReadContent(PdfReader.Open(ExportFile(doc), PdfDocumentOpenMode.Import).Pages(0))).Where(Function(x) x.OpCode.Name = "m" OrElse x.OpCode.Name = "l")
                 Dim p As New Vector(Num(o.Operands(0)), Num(o.Operands(1)), 0)
                 If o.OpCode.Name = "l" Then segs.Add({cur, p})
                 cur = p
