@@ -2,7 +2,7 @@ Imports ObjLib
 
 Namespace App
 ''' <summary>
-''' The editing commands (issue 13), each from its word given to StartCommand, with points typed at the command line
+''' The editing commands, each from its word given to StartCommand, with points typed at the command line
 ''' or clicked through the canvas handlers and the selection a pick leaves; then the drawing's entities are checked.
 ''' The entities are put in the drawing as the caller API puts them (Form1.CizimNesnesiEkleGonder).
 ''' </summary>

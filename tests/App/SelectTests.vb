@@ -2,7 +2,7 @@ Imports ObjLib
 
 Namespace App
 ''' <summary>
-''' Selection and grip editing with no command running (issue 3.17), through the canvas handlers as the mouse gives them:
+''' Selection and grip editing with no command running, through the canvas handlers as the mouse gives them:
 ''' a click picks, a second click on a grip takes it and the next click puts it there (DrawingMode 15001 → GripMover.ApplyGripEdit);
 ''' a dragged window selects; the selection's context menu selects similar entities.
 ''' </summary>

@@ -2,7 +2,7 @@ Imports ObjLib
 
 Namespace Files
     ''' <summary>
-    ''' DXF import and export (issue 7, jobs 1.4/1.5): a file opened by DrawingCommands2.ImportCadFile, the App's path once the
+    ''' DXF import and export: a file opened by DrawingCommands2.ImportCadFile, the App's path once the
     ''' Import DXF dialog has given the name (a new drawing window, the reader loaded from the App's folder, okuprogress); a
     ''' drawing written by DxfSave2007.dxfSaveModule.
     ''' </summary>

@@ -3,10 +3,10 @@ Imports ObjLib
 
 Namespace Files
     ''' <summary>
-    ''' DXF export (job 1.5): File > Export > Save DXF and Save As go to MainForm.Saveas, whose .dxf branch calls the
+    ''' DXF export: File > Export > Save DXF and Save As go to MainForm.Saveas, whose .dxf branch calls the
     ''' document's dxffsakla; its demo guard (DrawingCommands2.DemoGuardPlot) refuses in demo mode, and past it loads the
-    ''' writer from the App's folder by its holder names. Clipboard (job 1.8) through the Edit menu's entries, and a new
-    ''' drawing from the quick access toolbar (job 1.1).
+    ''' writer from the App's folder by its holder names. Clipboard through the Edit menu's entries, and a new
+    ''' drawing from the quick access toolbar.
     ''' </summary>
     <Collection("App")>
     Public Class ExportTests

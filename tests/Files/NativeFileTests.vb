@@ -2,7 +2,7 @@ Imports ObjLib
 
 Namespace Files
     ''' <summary>
-    ''' The native drawing file (.enh, jobs 1.2/1.3). Saving is blocked in demo mode, which the App is in without a
+    ''' The native drawing file (.enh). Saving is blocked in demo mode, which the App is in without a
     ''' licence: MainForm.saveFile stops at its check, and the drawing is written behind it with SaveFileClass1.SaveFile
     ''' as saveFile calls it. It is opened by File > Open, its dialog answered with the file's name.
     ''' </summary>

@@ -2,7 +2,7 @@ Imports ObjLib
 
 Namespace Files
     ''' <summary>
-    ''' File > Import > OBJ File (issue 18): the meshes of the OBJ file chosen in its dialog (tests/data/house.obj with its MTL:
+    ''' File > Import > OBJ File: the meshes of the OBJ file chosen in its dialog (tests/data/house.obj with its MTL:
     ''' two objects) are added to the drawing as solids and drawn; the mouse moved over them and a click pick one.
     ''' </summary>
     <Collection("App")>
@@ -63,7 +63,7 @@ Namespace Files
         End Function
 
         ''' <summary>
-        ''' Issue 26: with the imported box picked, a drag on the X axis of the gizmo that View > Forms > Move, Rotate and
+        ''' With the imported box picked, a drag on the X axis of the gizmo that View > Forms > Move, Rotate and
         ''' Scale show (cones, rings, dots) moves the box along X, turns it about X and stretches it along X; the release keeps it.
         ''' </summary>
         <Fact> Public Sub ObjFile_GizmoDrag_MovesTurnsScalesThePickedSolid()
@@ -106,7 +106,7 @@ Namespace Files
         End Sub
 
         ''' <summary>
-        ''' Issue 26: in the perspective view of an OBJ import, View > Forms > View > Orbit makes a left drag turn the view
+        ''' In the perspective view of an OBJ import, View > Forms > View > Orbit makes a left drag turn the view
         ''' (no selection window, nothing picked); after Esc a drag no longer turns it.
         ''' </summary>
         <Fact> Public Sub ObjFile_Orbit_LeftDragTurnsTheView()

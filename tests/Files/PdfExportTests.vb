@@ -7,7 +7,7 @@ Imports PdfSharp.Pdf.IO
 
 Namespace Files
     ''' <summary>
-    ''' PDF export (006, issue 12, job 1.6). The App's PDF button (RunPdfExport) refuses in demo mode; past that check it loads the
+    ''' PDF export (dorneto). The App's PDF button (RunPdfExport) refuses in demo mode; past that check it loads the
     ''' plug-in from its folder by its holder names (CachedString1418/1419) and calls ShowForm, whose page dialog needs a
     ''' printer (none under the test host). The export test loads the plug-in the same way, sets what ShowForm and the
     ''' dialog set on OK (the document, an A4 portrait page in points, the view's extents, fit to paper, the file name)

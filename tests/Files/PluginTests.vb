@@ -2,7 +2,7 @@ Imports ObjLib
 
 Namespace Files
     ''' <summary>
-    ''' The options dialog (001, job 6.10) from the OPTIONS command, and text styles (003, job 6.3) from PluginLauncher.LoadMainForm
+    ''' The options dialog (DialogOptions) from the OPTIONS command, and text styles (FontImport) from PluginLauncher.LoadMainForm
     ''' (what the Format toolbar's text-style button calls), each modal form driven as a user would and closed with its own button.
     ''' </summary>
     <Collection("App")>

@@ -3,7 +3,7 @@ Imports ObjLib
 
 Namespace ObjLibTests
 ''' <summary>
-''' ObjLib's dialogs (issue 6), each opened the way the program opens it (a command word, a toolbar button), filled
+''' ObjLib's dialogs, each opened the way the program opens it (a command word, a toolbar button), filled
 ''' through its controls and confirmed; then the drawing is checked. A modal dialog is filled from a timer on the
 ''' program's thread while ShowDialog waits, and is closed whatever happens.
 ''' </summary>

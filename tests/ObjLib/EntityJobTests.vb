@@ -1,7 +1,7 @@
 Imports ObjLib
 
 ''' <summary>
-''' ObjLib's entity model (issue 4) as the running program joins it: entities drawn by their command words with points
+''' ObjLib's entity model as the running program joins it: entities drawn by their command words with points
 ''' typed or clicked, or put in the drawing on the App's thread with the active layer's style (ReadActiveLayerStyle,
 ''' AddEntity), then edited by the App's commands; the rules these jobs rest on are checked on what the drawing holds.
 ''' </summary>
