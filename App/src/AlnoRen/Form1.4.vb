@@ -315,7 +315,7 @@ Partial Public Class Form1
 
         ' A prompt appears only when there are unsaved changes and the SilmeSorusuSorma option is
         ' off.
-        If Not MyAccessors.MainWindow.Instance().SilmeSorusuSorma And Me.DegisiklikVar Then
+        If Not My.Forms.MainForm.SilmeSorusuSorma And Me.DegisiklikVar Then
             Dim s = MsgBox(StringTable.CachedString1485() + Me.Text + StringTable.CachedString1486() + GetStr(StringTable.CachedString1487()), MsgBoxStyle.YesNoCancel,
                            StringTable.CachedString1488())
             ' MsgBoxResult values: 2 is Cancel, which keeps the form open. 6 is Yes, which saves
@@ -324,7 +324,7 @@ Partial Public Class Form1
                 Return True
 
             ElseIf s = 6 Then
-                MyAccessors.MainWindow.Instance().saveFile(Me, False)
+                My.Forms.MainForm.saveFile(Me, False)
                 RibbonSetup.MainForm = Nothing
                 Return False
             Else

@@ -197,7 +197,7 @@ Public Class UndoRedo
                 ' exists and the level is above zero.
                 If RibbonSetup.MainForm.activePage.UndoRedoCollection.Values.Count > 0 Then
                     If RibbonSetup.MainForm.activePage.UndoRedoDuzey > 0 Then
-                        MyAccessors.Forms.MainScreen.UndoButton.Enabled = True
+                        My.Forms.MainScreen.UndoButton.Enabled = True
 
                     End If
                 End If
@@ -279,7 +279,7 @@ Public Class UndoRedo
             If RibbonSetup.MainForm.activePage.UndoRedoCollection.Count > 0 Then
 
                 If RibbonSetup.MainForm.activePage.UndoRedoDuzey > 0 Then
-                    MyAccessors.Forms.MainScreen.UndoButton.Enabled = True
+                    My.Forms.MainScreen.UndoButton.Enabled = True
 
                 End If
             End If

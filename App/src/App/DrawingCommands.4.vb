@@ -13,9 +13,9 @@ Partial Module DrawingCommands
     Public Sub CreateCableRoute(bsembolid As Boolean, bsembol As ObjLib.Layers, colorx As ObjLib.AciColor, sürekli As Boolean, lintype As ObjLib.CizgiTipi, linthickness As ObjLib.LineWeight)
 
         Dim planlama_kutusu_topraklama As Boolean = False
-        If Not MyAccessors.MainWindow.GetInstance().planlamaobj Is Nothing Then
-            If CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString970(), CallType.Get) Is Nothing = False Then
-                For Each Line1 As ObjLib.PolyLineObj In CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString970(), CallType.Get)
+        If Not My.Forms.MainForm.planlamaobj Is Nothing Then
+            If CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString970(), CallType.Get) Is Nothing = False Then
+                For Each Line1 As ObjLib.PolyLineObj In CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString970(), CallType.Get)
                     ' Option Compare Text makes this = comparison case-insensitive.
                     If CType(Line1.Attributes(StringTable.GetString971()).DefaultValue, String) = StringTable.GetString972() Then
                         planlama_kutusu_topraklama = True
@@ -26,7 +26,7 @@ Partial Module DrawingCommands
 
         End If
 
-        Dim planlama_kutusu As ObjLib.BlockInsert = CType(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString966(), CallType.Get), ObjLib.BlockInsert)
+        Dim planlama_kutusu As ObjLib.BlockInsert = CType(CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString966(), CallType.Get), ObjLib.BlockInsert)
 
         Dim planlama_kutusu_tip As Integer = 0
 
@@ -47,7 +47,7 @@ Partial Module DrawingCommands
                 ' poles, and if the first line is skipped no poles are placed at all.
                 Dim inserterase As Boolean = True
 
-                For Each Lined As ObjLib.PolyLineObj In CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString970(), CallType.Get)
+                For Each Lined As ObjLib.PolyLineObj In CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString970(), CallType.Get)
 
                     Dim sebeke_turu_etiket As String = CType(Lined.Attributes(StringTable.GetString1039()).DefaultValue, String)
                     Dim doseme_sekli As String = CType(Lined.Attributes(StringTable.GetString971()).DefaultValue, String)
@@ -125,7 +125,7 @@ Partial Module DrawingCommands
                                 kullaniciilkayar.DosemeSekli = doseme_sekli
 
                             End If
-                            CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.CachedString576(), CallType.Let, kullaniciilkayar)
+                            CallByName(My.Forms.MainForm.planlamaobj, StringTable.CachedString576(), CallType.Let, kullaniciilkayar)
 
                             ' Only the first matching attribute is parsed into the record.
                             Exit For
@@ -136,7 +136,7 @@ Partial Module DrawingCommands
                         ' The layer is chosen per line from its network type, laying and usage. If
                         ' no such layer exists, the previous bsembol is kept. A hidden target
                         ' layer is made visible so the new spans show.
-                        Dim katman_adi As String = CType(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString1027(), CallType.Get, sebeke_turu_etiket, doseme_sekli, kullanicienum), String)
+                        Dim katman_adi As String = CType(CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString1027(), CallType.Get, sebeke_turu_etiket, doseme_sekli, kullanicienum), String)
                         If RibbonSetup.ActiveDrawing.activePage.LayerCollection.ContainsKey(katman_adi) Then
                             bsembol = RibbonSetup.ActiveDrawing.activePage.LayerCollection(katman_adi)
                             RibbonSetup.ActiveDrawing.activePage.ActiveLayerIndex = bsembol
@@ -146,20 +146,20 @@ Partial Module DrawingCommands
                         End If
 
                         Dim bolcenindirecttag As String = Lined.Etiket
-                        CallByName(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.CachedString570(), CallType.Get), StringTable.CachedString644(), CallType.Method)
+                        CallByName(CallByName(My.Forms.MainForm.planlamaobj, StringTable.CachedString570(), CallType.Get), StringTable.CachedString644(), CallType.Method)
 
                         ' Unlike the parse loop, every matching attribute is passed on here, after
                         ' the call above.
                         For Each key In Lined.Attributes
 
                             If key.Key.Contains(StringTable.CachedString646()) Then
-                                CallByName(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.CachedString570(), CallType.Get), StringTable.CachedString539(), CallType.Method, key.Value.DefaultValue)
+                                CallByName(CallByName(My.Forms.MainForm.planlamaobj, StringTable.CachedString570(), CallType.Get), StringTable.CachedString539(), CallType.Method, key.Value.DefaultValue)
                             End If
                         Next
 
                         Dim InserCounter As Integer = 0
 
-                        Dim historyplc = CType(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.CachedString576(), CallType.Get), iletken_history_type)
+                        Dim historyplc = CType(CallByName(My.Forms.MainForm.planlamaobj, StringTable.CachedString576(), CallType.Get), iletken_history_type)
 
                         Dim stepcount As Integer = 1
                         ' Without grounding, only the last segment is processed, as a single span.
@@ -172,9 +172,9 @@ Partial Module DrawingCommands
                         For i0 = stepcount To RibbonSetup.ActiveDrawing.CadPolylinePoints.Count - 2
 
                             ' Spacing is read again for every segment.
-                            Dim step_i As Double = CType(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString973(), CallType.Get), Double)
+                            Dim step_i As Double = CType(CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString973(), CallType.Get), Double)
                             If planlama_kutusu_tip = 2 Then
-                                step_i = CType(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString974(), CallType.Get), Double)
+                                step_i = CType(CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString974(), CallType.Get), Double)
                             End If
 
 
@@ -196,13 +196,13 @@ Partial Module DrawingCommands
                             ' / 3 = 31.67 each. With it off, they keep the set spacing and the
                             ' last span takes the rest: 40, 40, 15.
                             If Not planlama_kutusu_tip = 2 Then
-                                If CType(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString975(), CallType.Get), Boolean) Then
+                                If CType(CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString975(), CallType.Get), Boolean) Then
                                     step_i = mesafe / direk_sayisi
 
                                 End If
 
                             Else
-                                If CType(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString976(), CallType.Get), Boolean) Then
+                                If CType(CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString976(), CallType.Get), Boolean) Then
                                     step_i = mesafe / direk_sayisi
 
                                 End If
@@ -253,7 +253,7 @@ Partial Module DrawingCommands
                                         plo._alpha = RubberBandPreview.PolylinePreview._alpha
                                 End Select
 
-                                If Not MyAccessors.MainWindow.GetInstance().planlamaobj Is Nothing Then
+                                If Not My.Forms.MainForm.planlamaobj Is Nothing Then
                                     If bolcenindirecttag <> StringTable.CachedString122() Then
 
                                         plo.Etiket = bolcenindirecttag
@@ -262,7 +262,7 @@ Partial Module DrawingCommands
 
                                     ' The span is handed to the planning object before its labels
                                     ' are added and updated.
-                                    CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString1031(), CallType.Method, plo)
+                                    CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString1031(), CallType.Method, plo)
                                     plo.direk_etiket_ekle(plo)
                                     plo.direk_etiket_guncelle()
                                 End If
@@ -277,7 +277,7 @@ Partial Module DrawingCommands
                                 vec_start = p0
                                 vec = vec.norm()
 
-                                Dim blockorjin = CType(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString966(), CallType.Get), ObjLib.BlockInsert)
+                                Dim blockorjin = CType(CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString966(), CallType.Get), ObjLib.BlockInsert)
 
                                 baslangic = 1
                                 If Not planlama_kutusu_topraklama Then
@@ -334,7 +334,7 @@ Partial Module DrawingCommands
 
                                     ' The last pole's origin is kept so line drawing can resume
                                     ' from it.
-                                    CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString1052(), CallType.Let, bis.Origin)
+                                    CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString1052(), CallType.Let, bis.Origin)
 
 
                                     bis.ShowLabel = True
@@ -354,7 +354,7 @@ Partial Module DrawingCommands
                                             ' final pole of the final segment, and only when the
                                             ' planning object's option is set.
                                             If i = direk_sayisi AndAlso i0 = RibbonSetup.ActiveDrawing.CadPolylinePoints.Count - 2 Then
-                                                If CType(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString1054(), CallType.Get), Boolean) Then
+                                                If CType(CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString1054(), CallType.Get), Boolean) Then
 
                                                     Dim sa = bis.Attributes(StringTable.GetString1055())
 
@@ -496,15 +496,15 @@ Partial Module DrawingCommands
             ' ReDim without Preserve leaves two fresh vertices. Point 1 is set to the last pole,
             ' so the next segment starts there.
             ReDim RibbonSetup.ActiveDrawing.CadPolylinePoints(1)
-            RibbonSetup.ActiveDrawing.CadPolylinePoints(1).Location = CType(CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString1052(), CallType.Get), ObjLib.Vector)
+            RibbonSetup.ActiveDrawing.CadPolylinePoints(1).Location = CType(CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString1052(), CallType.Get), ObjLib.Vector)
             Call RibbonSetup.ActiveDrawing.CizimListUpdate(0)
             Call RibbonSetup.ActiveDrawing.glControlPaint()
             Call RibbonSetup.ActiveDrawing.savebackgroundimage()
         Else
             ' With grounding, planning is finished: the lines and box are cleared and both
             ' document states are reset.
-            CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString970(), CallType.Set, New Object() {Nothing})
-            CallByName(MyAccessors.MainWindow.GetInstance().planlamaobj, StringTable.GetString966(), CallType.Set, New Object() {Nothing})
+            CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString970(), CallType.Set, New Object() {Nothing})
+            CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString966(), CallType.Set, New Object() {Nothing})
 
             CallByName(ObjLib.GeometryHelpers.ActiveDoc1, StringTable.CachedString574(), CallType.Let, 0)
             CallByName(ObjLib.GeometryHelpers.ActiveDoc1, StringTable.CachedString573(), CallType.Let, 0)

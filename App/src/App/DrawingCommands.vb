@@ -199,7 +199,7 @@ Partial Module DrawingCommands
                         Exit Select
 
                     Case 505
-                        With MyAccessors.MainWindow.B()
+                        With My.Forms.MainForm
                             Dim _Yer_ = .TesisatObj.Yer
                             _Yer_.TesisatBilgileriGosterir()
                             ' A room is only added when the area is nonzero. Otherwise nothing is
@@ -253,7 +253,7 @@ Partial Module DrawingCommands
                         pl_objx.regenVertex()
                         pl_objx.TypeAlt = RibbonSetup.MainForm.DrawingMode_alt
 
-                        With MyAccessors.MainWindow.B()
+                        With My.Forms.MainForm
                             ' The entity is cloned before it is added to the drawing.
                             .ENHObj.clone_entity(pl_objx)
                         End With
@@ -289,7 +289,7 @@ Partial Module DrawingCommands
                         ' The label and the edit row are created after the entity has been added.
                         pl_objdline.direk_topluyuk_etiket_ekle(pl_objdline)
 
-                        With MyAccessors.MainWindow.B()
+                        With My.Forms.MainForm
                             .Edsobj.edit_row_create_dline(pl_objdline)
                         End With
 
@@ -319,7 +319,7 @@ Partial Module DrawingCommands
                         DrawInstallation(biten_Polyline_Kapali, k_PolyLine_Layer, k_Polyline_Color, Polyline_dolu_mu, k_Polyline_cizgitipi, k_Polyline_Linew)
                         Exit Sub
                     Case 756, 767, 768, 770, 771
-                        With MyAccessors.MainWindow.B()
+                        With My.Forms.MainForm
                             ' With no active plan, these sub-modes are drawn like 781. Otherwise
                             ' the shared reset only happens if CreateCableRoute has set the
                             ' drawing mode to 0.

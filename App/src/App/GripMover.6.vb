@@ -120,7 +120,7 @@ Partial Module GripMover
                     Dim direkTipi As String = mainblok.Attributes(StringTable.CachedString575()).DefaultValue
                     If direkTipi = StringTable.GetString1014() Or direkTipi = StringTable.GetString783() Then
                         If mainblok.Attributes.ContainsKey(StringTable.GetString1207()) Then
-                            If MyAccessors.Forms.EditorForm.ENHObj IsNot Nothing Then CallByName(MyAccessors.Forms.EditorForm.ENHObj, StringTable.GetString1208(), CallType.Let, True)
+                            If My.Forms.EditorForm.ENHObj IsNot Nothing Then CallByName(My.Forms.EditorForm.ENHObj, StringTable.GetString1208(), CallType.Let, True)
                         End If
                     End If
                 End If
@@ -183,8 +183,8 @@ Partial Module GripMover
                                                     line1.direk_etiket_guncelle()
                                                     line1.regen()
 
-                                                    If line1.TypeAlt = EntTypes.AG1_Hat AndAlso MyAccessors.Forms.EditorForm.planlamaobj IsNot Nothing Then
-                                                        CallByName(MyAccessors.Forms.EditorForm.planlamaobj, StringTable.GetString1040(), CallType.Method, line1)
+                                                    If line1.TypeAlt = EntTypes.AG1_Hat AndAlso My.Forms.EditorForm.planlamaobj IsNot Nothing Then
+                                                        CallByName(My.Forms.EditorForm.planlamaobj, StringTable.GetString1040(), CallType.Method, line1)
                                                     End If
 
                                                     RibbonSetup.MainForm.UndoClass.Ekle(line1, 0, New Vector(ptNew.X, ptNew.Y, ptNew.Z), UndoRedoEvent.EditVertex, RibbonSetup.MainForm.UndoClass.SiraNo)
@@ -204,8 +204,8 @@ Partial Module GripMover
                                                     line1.direk_etiket_guncelle()
                                                     line1.regen()
 
-                                                    If line1.TypeAlt = EntTypes.AG1_Hat AndAlso MyAccessors.Forms.EditorForm.planlamaobj IsNot Nothing Then
-                                                        CallByName(MyAccessors.Forms.EditorForm.planlamaobj, StringTable.GetString1040(), CallType.Method, line1)
+                                                    If line1.TypeAlt = EntTypes.AG1_Hat AndAlso My.Forms.EditorForm.planlamaobj IsNot Nothing Then
+                                                        CallByName(My.Forms.EditorForm.planlamaobj, StringTable.GetString1040(), CallType.Method, line1)
                                                     End If
 
                                                     RibbonSetup.MainForm.UndoClass.Ekle(line1, line1.Points.Count - 1, New Vector(ptNew.X, ptNew.Y, ptNew.Z), UndoRedoEvent.EditVertex, RibbonSetup.MainForm.UndoClass.SiraNo)

@@ -1,7 +1,6 @@
 Option Compare Text
 
 Imports ObjLib
-Imports App.MyAccessors
 Imports App.Resources
 
 Namespace App

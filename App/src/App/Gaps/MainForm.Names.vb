@@ -3,21 +3,12 @@
 Namespace AlnoRen
 Partial Public Class MainForm
 
-    ''' <summary>The main window itself, reached as MainWindow.Ribbon (its ribbon panels and tool strips) and MyAccessors.MainWindow.GetInstance()/Instance()/B().</summary>
+    ''' <summary>The main window itself, reached as MainWindow.Ribbon (its ribbon panels and tool strips).</summary>
     Friend ReadOnly Property Ribbon As MainForm
         Get
             Return Me
         End Get
     End Property
-    Friend Function GetInstance() As MainForm
-        Return Me
-    End Function
-    Friend Function Instance() As MainForm
-        Return Me
-    End Function
-    Friend Function B() As MainForm
-        Return Me
-    End Function
     Friend ReadOnly Property CommandInput As System.Windows.Forms.TextBox
         Get
             Return TextBoxKomutGirisi

@@ -66,25 +66,6 @@ Namespace My
 End Namespace
 
 Namespace App
-    ''' <summary>The App's name for My: MyAccessors.Forms, MyAccessors.Application and MyAccessors.MainWindow.</summary>
-    Friend NotInheritable Class MyAccessors
-        Friend Shared ReadOnly Property Forms As Global.My.MyProject.MyForms
-            Get
-                Return Global.My.Forms
-            End Get
-        End Property
-        Friend Shared ReadOnly Property Application As Global.My.MyApplication
-            Get
-                Return Global.My.Application
-            End Get
-        End Property
-        Friend Shared ReadOnly Property MainWindow As Global.AlnoRen.MainForm
-            Get
-                Return Global.My.Forms.MainForm
-            End Get
-        End Property
-    End Class
-
     Partial Module RibbonSetup
         ''' <summary>The drawing document that commands work on (the same field as MainForm here).</summary>
         Public ReadOnly Property ActiveDrawing As AlnoRen.Form1
