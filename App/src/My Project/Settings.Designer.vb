@@ -2,13 +2,13 @@ Option Strict On
 Option Explicit On
 
 
-Namespace App
+Namespace My
 <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "17.11.0.0"),  _
  Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-Partial Friend NotInheritable Class AppSettings
+Partial Friend NotInheritable Class MySettings
     Inherits Global.System.Configuration.ApplicationSettingsBase
     
-    Private Shared defaultInstance As AppSettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New AppSettings()),AppSettings)
+    Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings()),MySettings)
     
 #Region "My.Settings Auto-Save Functionality"
     Private Shared addedHandler As Boolean
@@ -18,12 +18,12 @@ Partial Friend NotInheritable Class AppSettings
     <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
     Private Shared Sub AutoSaveSettings(sender As Global.System.Object, e As Global.System.EventArgs)
         If My.Application.SaveMySettingsOnExit Then
-            SettingsAccessor.Settings.Save()
+            My.Settings.Save()
         End If
     End Sub
 #End Region
     
-    Public Shared Function GetInstance() As AppSettings
+    Public Shared Function GetInstance() As MySettings
         If Not addedHandler Then
             SyncLock addedHandlerLockObject
                 If Not addedHandler Then
@@ -38,12 +38,12 @@ End Class
     
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
-    Friend Module SettingsAccessor
+    Friend Module MySettingsProperty
         
         <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
-        Friend ReadOnly Property Settings() As Global.App.AppSettings
+        Friend ReadOnly Property Settings() As Global.My.MySettings
             Get
-                Return Global.App.AppSettings.GetInstance()
+                Return Global.My.MySettings.GetInstance()
             End Get
         End Property
     End Module
