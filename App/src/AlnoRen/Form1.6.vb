@@ -180,7 +180,7 @@ Partial Public Class Form1
 
             Dim worldscaletext As ToolStripMenuItem = New ToolStripMenuItem
             worldscaletext.Text = GeometryHelpers.GetStr(934)
-            worldscaletext.Image = ImageResources.GetBitmap114()
+            worldscaletext.Image = My.Resources.GetBitmap114()
             AddHandler worldscaletext.Click, Sub() TabEkle()
 
 

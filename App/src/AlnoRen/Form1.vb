@@ -70,11 +70,11 @@ Partial Public Class Form1
     ''' <summary>
     ''' The icon handle is kept in its own field next to the cursor built from it.
     ''' </summary>
-    Private _handCursorHandle As IntPtr = ImageResources.GetBitmap41().GetHicon()
+    Private _handCursorHandle As IntPtr = My.Resources.GetBitmap41().GetHicon()
     Public handcursor As Cursor = IconCursor.FromHicon(_handCursorHandle)
-    Private _zoomOutCursorHandle As IntPtr = ImageResources.GetBitmap121().GetHicon()
+    Private _zoomOutCursorHandle As IntPtr = My.Resources.GetBitmap121().GetHicon()
     Public zoomoutcursor As Cursor = IconCursor.FromHicon(_zoomOutCursorHandle)
-    Private _zoomInCursorHandle As IntPtr = ImageResources.GetBitmap120().GetHicon()
+    Private _zoomInCursorHandle As IntPtr = My.Resources.GetBitmap120().GetHicon()
     Public zoomincursor As Cursor = IconCursor.FromHicon(_zoomInCursorHandle)
     Public Blankcursor As Cursor = Nothing
     Public KomutCollection As New Collection

@@ -848,12 +848,12 @@ Partial Public Class MainForm
 
                 RibbonSetup.MainForm.SNAP = True
 
-                SnapButton.Image = ImageResources.GetBitmap109()
+                SnapButton.Image = My.Resources.GetBitmap109()
             Else
 
                 RibbonSetup.MainForm.SNAP = False
 
-                SnapButton.Image = ImageResources.GetBitmap108()
+                SnapButton.Image = My.Resources.GetBitmap108()
             End If
 
         Catch ex As Exception
@@ -872,13 +872,13 @@ Partial Public Class MainForm
 
                 RibbonSetup.MainForm.GRID = True
 
-                GridButton.Image = ImageResources.GetBitmap38()
+                GridButton.Image = My.Resources.GetBitmap38()
 
             Else
 
                 RibbonSetup.MainForm.GRID = False
 
-                GridButton.Image = ImageResources.GetBitmap37()
+                GridButton.Image = My.Resources.GetBitmap37()
 
             End If
 

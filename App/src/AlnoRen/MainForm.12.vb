@@ -23,10 +23,10 @@ Partial Public Class MainForm
             ' on, so each click flips the state and swaps the icon to match.
             If (RibbonSetup.MainForm.ORTHO = 0) Then
                 RibbonSetup.MainForm.ORTHO = True
-                OrthoButton.Image = ImageResources.GetBitmap76()
+                OrthoButton.Image = My.Resources.GetBitmap76()
             Else
                 RibbonSetup.MainForm.ORTHO = False
-                OrthoButton.Image = ImageResources.GetBitmap75()
+                OrthoButton.Image = My.Resources.GetBitmap75()
             End If
         Catch ex As Exception
 
@@ -37,10 +37,10 @@ Partial Public Class MainForm
         Try
             If (RibbonSetup.MainForm.POLAR = 0) Then
                 RibbonSetup.MainForm.POLAR = True
-                PolarButton.Image = ImageResources.GetBitmap89()
+                PolarButton.Image = My.Resources.GetBitmap89()
             Else
                 RibbonSetup.MainForm.POLAR = False
-                PolarButton.Image = ImageResources.GetBitmap88()
+                PolarButton.Image = My.Resources.GetBitmap88()
             End If
         Catch ex As Exception
 
@@ -93,10 +93,10 @@ Partial Public Class MainForm
         Try
             If (RibbonSetup.MainForm.OSNAP = 0) Then
                 RibbonSetup.MainForm.OSNAP = True
-                GetToolOSNAP().Image = ImageResources.GetBitmap78()
+                GetToolOSNAP().Image = My.Resources.GetBitmap78()
             Else
                 RibbonSetup.MainForm.OSNAP = False
-                GetToolOSNAP().Image = ImageResources.GetBitmap77()
+                GetToolOSNAP().Image = My.Resources.GetBitmap77()
             End If
         Catch ex As Exception
 
@@ -108,10 +108,10 @@ Partial Public Class MainForm
         Try
             If (RibbonSetup.MainForm.OTRACK = 0) Then
                 RibbonSetup.MainForm.OTRACK = True
-                OtrackButton.Image = ImageResources.GetBitmap80()
+                OtrackButton.Image = My.Resources.GetBitmap80()
             Else
                 RibbonSetup.MainForm.OTRACK = False
-                OtrackButton.Image = ImageResources.GetBitmap79()
+                OtrackButton.Image = My.Resources.GetBitmap79()
             End If
         Catch ex As Exception
 
@@ -121,10 +121,10 @@ Partial Public Class MainForm
         Try
             If (RibbonSetup.MainForm.DYN = 0) Then
                 RibbonSetup.MainForm.DYN = True
-                DynButton.Image = ImageResources.GetBitmap27()
+                DynButton.Image = My.Resources.GetBitmap27()
             Else
                 RibbonSetup.MainForm.DYN = False
-                DynButton.Image = ImageResources.GetBitmap26()
+                DynButton.Image = My.Resources.GetBitmap26()
             End If
         Catch ex As Exception
 

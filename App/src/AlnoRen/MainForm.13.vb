@@ -529,9 +529,9 @@ Partial Public Class MainForm
         End If
         ' A height of exactly 124 selects the first icon. Any other height selects the second.
         If MainTabControl.Height = 124 Then
-            e.Graphics.DrawImage(ImageResources.GetBitmap94(), New System.Drawing.Rectangle(GetLabelRibbonResize().Width - 24, 3, 12, 12))
+            e.Graphics.DrawImage(My.Resources.GetBitmap94(), New System.Drawing.Rectangle(GetLabelRibbonResize().Width - 24, 3, 12, 12))
         Else
-            e.Graphics.DrawImage(ImageResources.GetBitmap95(), New System.Drawing.Rectangle(GetLabelRibbonResize().Width - 24, 3, 12, 12))
+            e.Graphics.DrawImage(My.Resources.GetBitmap95(), New System.Drawing.Rectangle(GetLabelRibbonResize().Width - 24, 3, 12, 12))
         End If
     End Sub
 

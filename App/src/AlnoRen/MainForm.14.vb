@@ -175,7 +175,7 @@ Partial Public Class MainForm
                             ' With no layer, only the drop arrow is drawn. The early exit repeats
                             ' the closing steps at the end of the method.
                             If layer1 Is Nothing Then
-                                G.DrawImage(ImageResources.GetBitmap71(), New Point(ButtonStrip.Width - 20, 8))
+                                G.DrawImage(My.Resources.GetBitmap71(), New Point(ButtonStrip.Width - 20, 8))
                                 ButtonStrip.Image = NewImage
                                 NewImage = Nothing
                                 G.Dispose()
@@ -188,9 +188,9 @@ Partial Public Class MainForm
                             ' The visible, frozen and locked icons sit 20 px apart at x 3, 23 and
                             ' 43. The swatch is at 66, and the name starts at 90, clipped to 90
                             ' px.
-                            G.DrawImage(IIf(layer1.IsVisible = True, ImageResources.GetBitmap6(), ImageResources.GetBitmap7()), New Point(3, 2))
-                            G.DrawImage(IIf(layer1.isFrozen = True, ImageResources.GetBitmap35(), ImageResources.GetBitmap34()), New Point(23, 2))
-                            G.DrawImage(IIf(layer1.IsLocked = True, ImageResources.GetBitmap57(), ImageResources.GetBitmap56()), New Point(43, 2))
+                            G.DrawImage(IIf(layer1.IsVisible = True, My.Resources.GetBitmap6(), My.Resources.GetBitmap7()), New Point(3, 2))
+                            G.DrawImage(IIf(layer1.isFrozen = True, My.Resources.GetBitmap35(), My.Resources.GetBitmap34()), New Point(23, 2))
+                            G.DrawImage(IIf(layer1.IsLocked = True, My.Resources.GetBitmap57(), My.Resources.GetBitmap56()), New Point(43, 2))
                             G.DrawRectangle(Pens.Gray, New Rectangle(66, 4, 12, 12))
                             ' Alpha is dropped so the swatch is always opaque.
                             Dim katmanrengi As New SolidBrush(Color.FromArgb(layer1.color.R, layer1.color.G, layer1.color.B))
@@ -382,7 +382,7 @@ Partial Public Class MainForm
                 End If
                 ' The drop arrow sits 20 px from the right edge. Assigning the bitmap replaces the
                 ' button's previous image.
-                G.DrawImage(ImageResources.GetBitmap71(), New Point(ButtonStrip.Width - 20, 8))
+                G.DrawImage(My.Resources.GetBitmap71(), New Point(ButtonStrip.Width - 20, 8))
                 ButtonStrip.Image = NewImage
                 NewImage = Nothing
                 G.Dispose()

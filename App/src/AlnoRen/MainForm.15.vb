@@ -157,10 +157,10 @@ Partial Public Class MainForm
             ' refreshed so the change shows at once.
             If Not RibbonSetup.ActiveDrawing.ShowLineWeight Then
                 RibbonSetup.ActiveDrawing.ShowLineWeight = True
-                GetToolLwtButton().Image = ImageResources.GetBitmap59()
+                GetToolLwtButton().Image = My.Resources.GetBitmap59()
             Else
                 RibbonSetup.ActiveDrawing.ShowLineWeight = False
-                GetToolLwtButton().Image = ImageResources.GetBitmap58()
+                GetToolLwtButton().Image = My.Resources.GetBitmap58()
             End If
             RibbonSetup.ActiveDrawing.CursorChange()
             RibbonSetup.ActiveDrawing.glControlPaint()
@@ -436,7 +436,7 @@ Partial Public Class MainForm
             e.Graphics.FillRectangle(Brushes.LightBlue, e.Bounds)
             e.Graphics.DrawRectangle(Pens.Black, New Rectangle(e.Bounds.X, e.Bounds.Y, e.Bounds.Width - 1, e.Bounds.Height - 1))
         End If
-        e.Graphics.DrawImage(ImageResources.GetBitmap43(), 2, e.Bounds.Top + 3)
+        e.Graphics.DrawImage(My.Resources.GetBitmap43(), 2, e.Bounds.Top + 3)
         e.Graphics.DrawString(fileName, GetRecentFilesListBox().Font, Brushes.Black, 35, e.Bounds.Top + 10)
     End Sub
 

@@ -221,7 +221,7 @@ Partial Public Class MainForm
         CadCommandHelper.SetCommandLineText(StringTable.CommandName(), Keys.None, GeometryHelpers.GetStr(StringTable.CommandTextKey()) & StringTable.CommandTextSuffix())
         Me.MainMenuStrip = GetMainMenuStrip()
         GetMainMenuStrip().Visible = False
-        Me.Icon = ImageResources.GetIcon33()
+        Me.Icon = My.Resources.GetIcon33()
         Me.MainTabControl.Height = 124
         MainTabControl.SelectedTab = MainTabControl.TabPages(1)
         Me._formReady = True
@@ -368,44 +368,44 @@ Partial Public Class MainForm
 
         If RibbonSetup.MainForm IsNot Nothing Then
             If RibbonSetup.MainForm.OSNAP Then
-                GetToolOSNAP().Image = ImageResources.GetBitmap78()
+                GetToolOSNAP().Image = My.Resources.GetBitmap78()
             Else
-                GetToolOSNAP().Image = ImageResources.GetBitmap77()
+                GetToolOSNAP().Image = My.Resources.GetBitmap77()
             End If
             If RibbonSetup.MainForm.GRID Then
-                GridButton.Image = ImageResources.GetBitmap38()
+                GridButton.Image = My.Resources.GetBitmap38()
             Else
-                GridButton.Image = ImageResources.GetBitmap37()
+                GridButton.Image = My.Resources.GetBitmap37()
             End If
             If RibbonSetup.MainForm.SNAP Then
-                SnapButton.Image = ImageResources.GetBitmap109()
+                SnapButton.Image = My.Resources.GetBitmap109()
             Else
-                SnapButton.Image = ImageResources.GetBitmap108()
+                SnapButton.Image = My.Resources.GetBitmap108()
             End If
             If RibbonSetup.MainForm.ORTHO Then
-                OrthoButton.Image = ImageResources.GetBitmap76()
+                OrthoButton.Image = My.Resources.GetBitmap76()
             Else
-                OrthoButton.Image = ImageResources.GetBitmap75()
+                OrthoButton.Image = My.Resources.GetBitmap75()
             End If
             If RibbonSetup.MainForm.POLAR Then
-                PolarButton.Image = ImageResources.GetBitmap89()
+                PolarButton.Image = My.Resources.GetBitmap89()
             Else
-                PolarButton.Image = ImageResources.GetBitmap88()
+                PolarButton.Image = My.Resources.GetBitmap88()
             End If
             If RibbonSetup.MainForm.OTRACK Then
-                OtrackButton.Image = ImageResources.GetBitmap80()
+                OtrackButton.Image = My.Resources.GetBitmap80()
             Else
-                OtrackButton.Image = ImageResources.GetBitmap79()
+                OtrackButton.Image = My.Resources.GetBitmap79()
             End If
             If RibbonSetup.MainForm.DYN Then
-                DynButton.Image = ImageResources.GetBitmap27()
+                DynButton.Image = My.Resources.GetBitmap27()
             Else
-                DynButton.Image = ImageResources.GetBitmap26()
+                DynButton.Image = My.Resources.GetBitmap26()
             End If
             If RibbonSetup.MainForm.ShowLineWeight Then
-                GetToolLwtButton().Image = ImageResources.GetBitmap59()
+                GetToolLwtButton().Image = My.Resources.GetBitmap59()
             Else
-                GetToolLwtButton().Image = ImageResources.GetBitmap58()
+                GetToolLwtButton().Image = My.Resources.GetBitmap58()
             End If
             SaveSetting(StringTable.GetString953(), StringTable.CachedString1471(), StringTable.OsnapSettingName(), RibbonSetup.MainForm.OSNAP)
             SaveSetting(StringTable.GetString953(), StringTable.CachedString1471(), StringTable.GridSettingName(), RibbonSetup.MainForm.GRID)

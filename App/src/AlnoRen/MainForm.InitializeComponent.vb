@@ -14,7 +14,7 @@ Partial Public Class MainForm
         Me.ToolStripSeparator24 = New System.Windows.Forms.ToolStripSeparator() With {.Name = "ToolStripSeparator24"}
         Me.ToolStripMenuItem34 = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "ToolStripMenuItem34", .Text = "Recent Files"}
         Me.ContextAddVertex = New System.Windows.Forms.ContextMenuStrip() With {.Name = "ContextAddVertex"}
-        Me.ToolOSNAP = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolOSNAP", .Text = "OSNAP", .Image = ImageResources.GetBitmap77()}
+        Me.ToolOSNAP = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolOSNAP", .Text = "OSNAP", .Image = My.Resources.GetBitmap77()}
         Me.SnapOverrideToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "SnapOverrideToolStripMenuItem", .Text = "Snap Overrides"}
         Me.SnapOverTemporaryTrackPoint = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "SnapOverTemporaryTrackPoint", .Text = "Temporary Track Point"}
         Me.SnapOverFrom = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "SnapOverFrom", .Text = "From"}
@@ -225,12 +225,12 @@ Partial Public Class MainForm
         Me.SettingsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "SettingsToolStripMenuItem", .Text = "Object Snap Settings...", .Tag = StringTable.LoadString1895()}
         Me.StatusStrip1 = New System.Windows.Forms.ToolStrip() With {.Name = "StatusStrip1", .Text = "StatusStrip", .Dock = DockStyle.Bottom, .GripStyle = ToolStripGripStyle.Hidden}
         Me.ToolStripKoordinat = New System.Windows.Forms.ToolStripLabel() With {.Name = "ToolStripKoordinat", .Text = "0.0000, 0.0000, 0.0000", .AutoSize = False, .Width = 220, .TextAlign = ContentAlignment.MiddleLeft}
-        Me.ToolSnap = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolSnap", .Text = "SNAP", .Image = ImageResources.GetBitmap108()}
-        Me.ToolGRID = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolGRID", .Text = "GRID", .Image = ImageResources.GetBitmap37()}
-        Me.ToolORTHO = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolORTHO", .Text = "ORTHO", .Image = ImageResources.GetBitmap75()}
-        Me.ToolPOLAR = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolPOLAR", .Text = "POLAR", .Image = ImageResources.GetBitmap88()}
-        Me.ToolOTRACK = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolOTRACK", .Text = "OTRACK", .Image = ImageResources.GetBitmap79()}
-        Me.ToolDYN = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolDYN", .Text = "DYN", .Image = ImageResources.GetBitmap26()}
+        Me.ToolSnap = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolSnap", .Text = "SNAP", .Image = My.Resources.GetBitmap108()}
+        Me.ToolGRID = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolGRID", .Text = "GRID", .Image = My.Resources.GetBitmap37()}
+        Me.ToolORTHO = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolORTHO", .Text = "ORTHO", .Image = My.Resources.GetBitmap75()}
+        Me.ToolPOLAR = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolPOLAR", .Text = "POLAR", .Image = My.Resources.GetBitmap88()}
+        Me.ToolOTRACK = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolOTRACK", .Text = "OTRACK", .Image = My.Resources.GetBitmap79()}
+        Me.ToolDYN = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolDYN", .Text = "DYN", .Image = My.Resources.GetBitmap26()}
         Me.TabInsert = New System.Windows.Forms.TabPage() With {.Name = StringTable.CachedString1586(), .Text = "Insert"}
         Me.TabFile = New System.Windows.Forms.TabPage() With {.Name = "TabFile", .Text = "File"}
         Me.ContextMainFile = New System.Windows.Forms.ContextMenuStrip() With {.Name = "ContextMainFile"}
@@ -341,7 +341,7 @@ Partial Public Class MainForm
         Me.StartLabelRecentProject = New System.Windows.Forms.Label() With {.Name = "StartLabelRecentProject", .Text = "Recent Projects", .Location = New Point(230, 30), .AutoSize = True}
         Me.StartLabelNews = New System.Windows.Forms.Label() With {.Name = "StartLabelNews", .Text = "News", .Location = New Point(590, 30), .AutoSize = True}
         Me.TabPageStarting = New System.Windows.Forms.TabPage() With {.Name = "TabPageStarting", .Text = "Start"}
-        Me.ToolLWT = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLWT", .Text = "LWT", .Image = ImageResources.GetBitmap58()}
+        Me.ToolLWT = New System.Windows.Forms.ToolStripButton() With {.Name = "ToolLWT", .Text = "LWT", .Image = My.Resources.GetBitmap58()}
         Me.ToolStripColor = New System.Windows.Forms.ToolStripLabel() With {.Name = "ToolStripColor"}
         Me.ToolStripLineWeight = New System.Windows.Forms.ToolStripLabel() With {.Name = "ToolStripLineWeight"}
         Me.ToolStripLineTypes = New System.Windows.Forms.ToolStripLabel() With {.Name = "ToolStripLineTypes"}

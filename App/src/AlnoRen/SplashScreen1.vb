@@ -84,7 +84,7 @@ Public Class SplashScreen1
         LabelVersion.Text = "v" & My.Application.Info.Version.ToString
         LabelCopyright.Text = My.Application.Info.Copyright.ToString
 
-        Me.Icon = App.ImageResources.GetIcon33()
+        Me.Icon = My.Resources.GetIcon33()
         Dim langstr As String = GetSetting("AlnoRen PC", "Settings", "Language", "en-US")
 
         If langstr = "" Then

@@ -172,7 +172,7 @@ Namespace App
                 ' below stay as they are.
                 If RibbonSetup.MainForm.pan Then
                     RibbonSetup.MainForm.ActiveGlControl.Cursor = RibbonSetup.CurrentCursor
-                    frmMain.gcAlan.Image = ImageResources.GetBitmap81()
+                    frmMain.gcAlan.Image = My.Resources.GetBitmap81()
                     RibbonSetup.MainForm.CursorChange()
                     RibbonSetup.MainForm.pan = False
                     RibbonSetup.MainForm.SecimGrips.Clear()

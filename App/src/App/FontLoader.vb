@@ -13,7 +13,7 @@ Namespace App
             GeometryHelpers.DegerAta(Nothing, myDocumetPage, Nothing, Nothing)
 
 
-            FontReader = New MemoryStream(ImageResources.GetBytes111())
+            FontReader = New MemoryStream(My.Resources.GetBytes111())
             ParseFontStream(FontReader, StringTable.GetStandardFontName())
             FontReader.Close()
 

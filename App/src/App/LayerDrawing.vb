@@ -233,21 +233,21 @@ Module LayerDrawing
             e.Graphics.FillRectangle(lcbr, crecL)
             e.Graphics.DrawRectangle(Drawing.Pens.Black, crecL)
             If curlayer.IsVisible Then
-                e.Graphics.DrawImage(ImageResources.GetBitmap6(), 6, e.Bounds.Top)
+                e.Graphics.DrawImage(My.Resources.GetBitmap6(), 6, e.Bounds.Top)
             Else
-                e.Graphics.DrawImage(ImageResources.GetBitmap7(), 6, e.Bounds.Top)
+                e.Graphics.DrawImage(My.Resources.GetBitmap7(), 6, e.Bounds.Top)
             End If
 
             If curlayer.isFrozen Then
-                e.Graphics.DrawImage(ImageResources.GetBitmap35(), 26, e.Bounds.Top)
+                e.Graphics.DrawImage(My.Resources.GetBitmap35(), 26, e.Bounds.Top)
             Else
-                e.Graphics.DrawImage(ImageResources.GetBitmap34(), 26, e.Bounds.Top)
+                e.Graphics.DrawImage(My.Resources.GetBitmap34(), 26, e.Bounds.Top)
             End If
 
             If curlayer.IsLocked Then
-                e.Graphics.DrawImage(ImageResources.GetBitmap57(), 46, e.Bounds.Top)
+                e.Graphics.DrawImage(My.Resources.GetBitmap57(), 46, e.Bounds.Top)
             Else
-                e.Graphics.DrawImage(ImageResources.GetBitmap56(), 46, e.Bounds.Top)
+                e.Graphics.DrawImage(My.Resources.GetBitmap56(), 46, e.Bounds.Top)
             End If
 
             myfont = New Drawing.Font(fontFam, fontsize, Drawing.FontStyle.Regular)

@@ -178,13 +178,13 @@ Module RibbonSetup
         End If
     End Sub
     Public Sub LayoutMainPanels()
-        MainWindow.Ribbon.PanelDrawing.initialSize(MainWindow.Ribbon.ToolStripDrawing, 0, 97, StringTable.CachedString1563(), GeometryHelpers.GetStr(StringTable.CachedString1564()), ImageResources.GetBitmap55())
-        MainWindow.Ribbon.PanelModify.initialSize(MainWindow.Ribbon.ToolStripModify, 0, 97, StringTable.CachedString1565(), GeometryHelpers.GetStr(StringTable.CachedString1566()), ImageResources.GetBitmap67())
-        MainWindow.Ribbon.PanelLayer.initialSize(MainWindow.Ribbon.ToolStripLayer, 0, 97, StringTable.GetString813(), GeometryHelpers.GetStr(StringTable.CachedString1567()), ImageResources.GetBitmap49())
-        MainWindow.Ribbon.PanelProperties.initialSize(MainWindow.Ribbon.ToolStripProperties, 0, 97, StringTable.CachedString1568(), GeometryHelpers.GetStr(StringTable.CachedString1569()), ImageResources.GetBitmap14())
-        MainWindow.Ribbon.PanelAnnotation.initialSize(MainWindow.Ribbon.ToolStripAnnotation, 0, 97, StringTable.CachedString1570(), GeometryHelpers.GetStr(StringTable.CachedString1571()), ImageResources.GetBitmap116())
-        MainWindow.Ribbon.PanelInsert.initialSize(MainWindow.Ribbon.ToolStripInsert, 0, 97, StringTable.GetString818(), GeometryHelpers.GetStr(StringTable.CachedString1572()), ImageResources.GetBitmap4())
-        MainWindow.Ribbon.PanelClipboard.initialSize(MainWindow.Ribbon.ToolStripClipboard, 0, 97, StringTable.CachedString1573(), GeometryHelpers.GetStr(StringTable.CachedString1574()), ImageResources.GetBitmap16())
+        MainWindow.Ribbon.PanelDrawing.initialSize(MainWindow.Ribbon.ToolStripDrawing, 0, 97, StringTable.CachedString1563(), GeometryHelpers.GetStr(StringTable.CachedString1564()), My.Resources.GetBitmap55())
+        MainWindow.Ribbon.PanelModify.initialSize(MainWindow.Ribbon.ToolStripModify, 0, 97, StringTable.CachedString1565(), GeometryHelpers.GetStr(StringTable.CachedString1566()), My.Resources.GetBitmap67())
+        MainWindow.Ribbon.PanelLayer.initialSize(MainWindow.Ribbon.ToolStripLayer, 0, 97, StringTable.GetString813(), GeometryHelpers.GetStr(StringTable.CachedString1567()), My.Resources.GetBitmap49())
+        MainWindow.Ribbon.PanelProperties.initialSize(MainWindow.Ribbon.ToolStripProperties, 0, 97, StringTable.CachedString1568(), GeometryHelpers.GetStr(StringTable.CachedString1569()), My.Resources.GetBitmap14())
+        MainWindow.Ribbon.PanelAnnotation.initialSize(MainWindow.Ribbon.ToolStripAnnotation, 0, 97, StringTable.CachedString1570(), GeometryHelpers.GetStr(StringTable.CachedString1571()), My.Resources.GetBitmap116())
+        MainWindow.Ribbon.PanelInsert.initialSize(MainWindow.Ribbon.ToolStripInsert, 0, 97, StringTable.GetString818(), GeometryHelpers.GetStr(StringTable.CachedString1572()), My.Resources.GetBitmap4())
+        MainWindow.Ribbon.PanelClipboard.initialSize(MainWindow.Ribbon.ToolStripClipboard, 0, 97, StringTable.CachedString1573(), GeometryHelpers.GetStr(StringTable.CachedString1574()), My.Resources.GetBitmap16())
         ' A saved main-tab layout must hold exactly this many entries. The default list below
         ' places eight panels.
         Dim defPageIndex = 8
@@ -315,11 +315,11 @@ Module RibbonSetup
         MainWindow.Ribbon.ToolStripClipboard.BackgroundImage = CreateGradientImage(MainWindow.Ribbon.ToolStripClipboard.Width, MainWindow.Ribbon.ToolStripClipboard.Height)
     End Sub
     Public Sub LayoutInsertPanels()
-        MainWindow.Ribbon.PanelInsertInsert.initialSize(MainWindow.Ribbon.ToolStripInsertBlock, 0, 97, StringTable.CachedString1578(), StringTable.CachedString1579(), ImageResources.GetBitmap55())
-        MainWindow.Ribbon.PanelInsertReference.initialSize(MainWindow.Ribbon.ToolStripInsertReference, 0, 97, StringTable.CachedString1580(), StringTable.CachedString1580(), ImageResources.GetBitmap44())
-        MainWindow.Ribbon.PanelInsertBlockDef.initialSize(MainWindow.Ribbon.ToolStripInsertBlockDef, 0, 97, StringTable.CachedString1581(), StringTable.CachedString1582(), ImageResources.GetBitmap55())
-        MainWindow.Ribbon.PanelInsertDesignCenter.initialSize(MainWindow.Ribbon.ToolStripInsertDesignCenter, 0, 97, StringTable.CachedString1583(), StringTable.CachedString1584(), ImageResources.GetBitmap55())
-        MainWindow.Ribbon.PanelInsertPlugin.initialSize(MainWindow.Ribbon.ToolStripInsertPlugin, 0, 97, StringTable.CachedString1585(), StringTable.CachedString1584(), ImageResources.GetBitmap55())
+        MainWindow.Ribbon.PanelInsertInsert.initialSize(MainWindow.Ribbon.ToolStripInsertBlock, 0, 97, StringTable.CachedString1578(), StringTable.CachedString1579(), My.Resources.GetBitmap55())
+        MainWindow.Ribbon.PanelInsertReference.initialSize(MainWindow.Ribbon.ToolStripInsertReference, 0, 97, StringTable.CachedString1580(), StringTable.CachedString1580(), My.Resources.GetBitmap44())
+        MainWindow.Ribbon.PanelInsertBlockDef.initialSize(MainWindow.Ribbon.ToolStripInsertBlockDef, 0, 97, StringTable.CachedString1581(), StringTable.CachedString1582(), My.Resources.GetBitmap55())
+        MainWindow.Ribbon.PanelInsertDesignCenter.initialSize(MainWindow.Ribbon.ToolStripInsertDesignCenter, 0, 97, StringTable.CachedString1583(), StringTable.CachedString1584(), My.Resources.GetBitmap55())
+        MainWindow.Ribbon.PanelInsertPlugin.initialSize(MainWindow.Ribbon.ToolStripInsertPlugin, 0, 97, StringTable.CachedString1585(), StringTable.CachedString1584(), My.Resources.GetBitmap55())
         ' A saved layout for this tab is restored only when it holds exactly five entries, one per
         ' panel below.
         Dim defPageIndex = 5
@@ -385,8 +385,8 @@ Module RibbonSetup
         GeometryHelpers.panellerResize(CType(MainWindow.Ribbon.PageTabs, TabControl).SelectedTab)
     End Sub
     Public Sub LayoutViewPanels()
-        MainWindow.Ribbon.PanelViewPalettes.initialSize(MainWindow.Ribbon.ToolStripViewPalettes, 0, 97, StringTable.CachedString1587(), StringTable.CachedString1587(), ImageResources.GetBitmap55())
-        MainWindow.Ribbon.PanelForms.initialSize(MainWindow.Ribbon.toolStrip2, 0, 97, StringTable.CachedString1589(), StringTable.CachedString1589(), ImageResources.GetBitmap55())
+        MainWindow.Ribbon.PanelViewPalettes.initialSize(MainWindow.Ribbon.ToolStripViewPalettes, 0, 97, StringTable.CachedString1587(), StringTable.CachedString1587(), My.Resources.GetBitmap55())
+        MainWindow.Ribbon.PanelForms.initialSize(MainWindow.Ribbon.toolStrip2, 0, 97, StringTable.CachedString1589(), StringTable.CachedString1589(), My.Resources.GetBitmap55())
         ' Only a saved value with exactly two entries, one per panel below, is restored. Otherwise
         ' the two default panels are placed.
         Dim defPageIndex = 2
@@ -432,7 +432,7 @@ Module RibbonSetup
         GeometryHelpers.panellerResize(CType(MainWindow.Ribbon.PageTabs, TabControl).SelectedTab)
     End Sub
     Public Sub LayoutFormatPanels()
-        MainWindow.Ribbon.PanelFormatFormat.initialSize(MainWindow.Ribbon.ToolStripFormatFormat, 0, 97, StringTable.CachedString1590(), StringTable.CachedString1590(), ImageResources.GetBitmap55())
+        MainWindow.Ribbon.PanelFormatFormat.initialSize(MainWindow.Ribbon.ToolStripFormatFormat, 0, 97, StringTable.CachedString1590(), StringTable.CachedString1590(), My.Resources.GetBitmap55())
 
         ' A saved layout is restored only when it holds exactly one entry, matching the single
         ' Format panel.
@@ -476,8 +476,8 @@ Module RibbonSetup
         GeometryHelpers.panellerResize(CType(MainWindow.Ribbon.PageTabs, TabControl).SelectedTab)
     End Sub
     Public Sub LayoutOutputPanels()
-        MainWindow.Ribbon.PanelOutputPrint.initialSize(MainWindow.Ribbon.ToolStripOutputPrint, 0, 97, StringTable.CachedString1592(), StringTable.CachedString1592(), ImageResources.GetBitmap55())
-        MainWindow.Ribbon.PanelOutputExport.initialSize(MainWindow.Ribbon.ToolStripOutputExport, 0, 97, StringTable.CachedString1593(), StringTable.CachedString1593(), ImageResources.GetBitmap55())
+        MainWindow.Ribbon.PanelOutputPrint.initialSize(MainWindow.Ribbon.ToolStripOutputPrint, 0, 97, StringTable.CachedString1592(), StringTable.CachedString1592(), My.Resources.GetBitmap55())
+        MainWindow.Ribbon.PanelOutputExport.initialSize(MainWindow.Ribbon.ToolStripOutputExport, 0, 97, StringTable.CachedString1593(), StringTable.CachedString1593(), My.Resources.GetBitmap55())
 
         ' A saved layout is restored only when it holds exactly two entries, one per output panel.
         Dim defPageIndex = 2

@@ -1,6 +1,5 @@
 Namespace My.Resources
-    <Global.Microsoft.VisualBasic.HideModuleName()>
-    Friend Module Resources
+    Partial Friend Module Resources
         Friend ReadOnly Property registryAlnoRen As String = "AlnoRen"
         Friend ReadOnly Property registrySecimKaresiYonSoldan As String = "SelectionWindow"
         Friend ReadOnly Property registrySoldan As String = "LeftToRight"

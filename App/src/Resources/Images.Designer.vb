@@ -1,13 +1,13 @@
 Imports App.Resources
 
-Namespace App
+Namespace My.Resources
 '''<summary>
 '''  A strongly-typed resource class, for looking up localized strings, etc.
 '''</summary>
 <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"), _
  Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
  Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
-Friend Module ImageResources
+Partial Friend Module Resources
 
     ''' <summary>
     ''' This field is Nothing until Manager is first read.
@@ -34,7 +34,7 @@ Friend Module ImageResources
                 ' throws MissingManifestResourceException instead of returning Nothing. Passing
                 ' this module's own assembly means the pictures are read from the binary that
                 ' holds this code, plus any satellite assemblies it has for other cultures.
-                resourceMan = New Global.System.Resources.ResourceManager("AlnoRen.Resources", GetType(ImageResources).Assembly)
+                resourceMan = New Global.System.Resources.ResourceManager("AlnoRen.Resources", GetType(Resources).Assembly)
             End If
             Return resourceMan
         End Get
