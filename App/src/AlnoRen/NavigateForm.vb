@@ -19,7 +19,7 @@ Public Class NavigateForm
 
     Private Sub ToolStripPan_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripPan.Click
         'Activate Pan
-        My.Forms.VpCamera.pancontrol()
+        My.Forms.MainForm.pancontrol()
     End Sub
 
     Private Sub ToolStripZoomWin_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripZoomWin.Click

@@ -473,7 +473,7 @@ Partial Module CanvasDrawing
                 ' Outside polar mode, the command-line text before its first "[" is echoed near w,
                 ' offset 30 right and 50 down at screen scale.
                 Dim commandlineLoc As Vector = w + New Vector(30 / RibbonSetup.MainForm.activePage.activeViewPort.ScaleFactor.X, -50 / RibbonSetup.MainForm.activePage.activeViewPort.ScaleFactor.X, 0)
-                DrawTextBox(My.Forms.B.CommandLine.Text.Split("["c)(0), commandlineLoc, 18, 1)
+                DrawTextBox(My.Forms.MainForm.CommandLine.Text.Split("["c)(0), commandlineLoc, 18, 1)
             End If
 
         Else

@@ -39,10 +39,10 @@ Partial Friend Module DrawingCommands
         Dim eklendimi As Boolean = False
         ' Drawing mode falls back to 0 only when current planning items exist and statistics for
         ' the first item are shown.
-        If My.Forms.B.planlamaobj.tumCurrentNesneler IsNot Nothing AndAlso My.Forms.B.planlamaobj.tumCurrentNesneler.currentPlanlamaName > 0 AndAlso My.Forms.B.planlamaobj.tumCurrentNesneler(0).istatistik_gorunsun(StringTable.CachedString572()) Then
+        If My.Forms.MainForm.planlamaobj.tumCurrentNesneler IsNot Nothing AndAlso My.Forms.MainForm.planlamaobj.tumCurrentNesneler.currentPlanlamaName > 0 AndAlso My.Forms.MainForm.planlamaobj.tumCurrentNesneler(0).istatistik_gorunsun(StringTable.CachedString572()) Then
             eklendimi = True
         End If
-        My.Forms.B.planlamaobj.inheritFromLayerPlan(pl)
+        My.Forms.MainForm.planlamaobj.inheritFromLayerPlan(pl)
         pl.direk_etiket_ekle(pl)
         pl.ShowLabel = False 'gorunsun diye. flag kapali iken etiket eklediginde objenin etigeti gorunmuyor burdan ShowLabel=True yaparak cozum bulunuyor
         DirectCast(pl, ObjLib.Entity).TypeAlt = ActiveDrawing.DrawingMode_alt
@@ -78,14 +78,14 @@ Partial Friend Module DrawingCommands
 
             Dim pl As New ObjLib.PolyLineObj(ObjectType.PolyLine, ObjLib.GeometryHelpers.GetGlID, Points, drawToModelSpace, layer, Origcolor, Orighiddenstate, Orig_LineType, OrigWidth)
             Dim e3 = pl
-            My.Forms.B.planlamaobj.inheritFromLayerPlan(pl)
+            My.Forms.MainForm.planlamaobj.inheritFromLayerPlan(pl)
             Select Case ActiveDrawing.DrawingMode_alt
                 ' For these sub modes, the polyline takes the preview alpha and gets the two
                 ' planning attributes once.
                 Case 767, 768, 770, 771
                     pl._alpha = RubberBandPreview.PolylinePreview._alpha
 
-                    If My.Forms.B.planlamaobj IsNot Nothing AndAlso Not DirectCast(pl, ObjLib.Entity).Attributes.ContainsKey(StringTable.GetString1032()) Then
+                    If My.Forms.MainForm.planlamaobj IsNot Nothing AndAlso Not DirectCast(pl, ObjLib.Entity).Attributes.ContainsKey(StringTable.GetString1032()) Then
                         Dim d As New ObjLib.AttributeStructureShort
                         d.Name = StringTable.GetString1032()
                         d.DefaultValue = StringTable.GetString1033()
@@ -98,7 +98,7 @@ Partial Friend Module DrawingCommands
                         ' layer plan.
                         DirectCast(pl, ObjLib.Entity).TypeAlt = ActiveDrawing.DrawingMode_alt
                         pl.regen()
-                        My.Forms.B.planlamaobj.add_gidici_polyline_to_layerPlan(pl)
+                        My.Forms.MainForm.planlamaobj.add_gidici_polyline_to_layerPlan(pl)
                     End If
             End Select
 
@@ -111,9 +111,9 @@ Partial Friend Module DrawingCommands
             ' eskiPompaNesneEtiketlerinideKullymy and the final AddEntity.
             Dim pas As PolyLineObj = pl
 
-            If My.Forms.B.planlamaobj.ComboSebekeTuru <> "" Then
+            If My.Forms.MainForm.planlamaobj.ComboSebekeTuru <> "" Then
 
-                Dim eklentiAm As String = My.Forms.B.planlamaobj.layer_history.getLayerPart
+                Dim eklentiAm As String = My.Forms.MainForm.planlamaobj.layer_history.getLayerPart
 
                 ' The derived copy takes its vertices from the live CadPolylinePoints, skipping
                 ' the first one. With 5 collected points, Points becomes 4 elements holding points
@@ -142,22 +142,22 @@ Partial Friend Module DrawingCommands
                 ' switched to the derived-copy values before the second polyline inherits, then
                 ' restored afterwards.
                 Dim liste As New List(Of String)
-                For Each crm As String In My.Forms.B.planlamaobj.tumCurrentNesneler
+                For Each crm As String In My.Forms.MainForm.planlamaobj.tumCurrentNesneler
                     liste.Add(crm)
                 Next
 
-                My.Forms.B.planlamaobj.tumCurrentNesneler.temizleCurrentNesneler()
-                For Each crm As String In My.Forms.B.planlamaobj.gidici_yeni_nesne
-                    My.Forms.B.planlamaobj.tumCurrentNesneler.eklentiCurrentNesne(crm)
+                My.Forms.MainForm.planlamaobj.tumCurrentNesneler.temizleCurrentNesneler()
+                For Each crm As String In My.Forms.MainForm.planlamaobj.gidici_yeni_nesne
+                    My.Forms.MainForm.planlamaobj.tumCurrentNesneler.eklentiCurrentNesne(crm)
                 Next
 
-                Dim itp As iletken_history_type = My.Forms.B.planlamaobj.layer_history
-                itp.ComboIletkenTertibi = My.Forms.B.planlamaobj.ComboSebekeTuru
+                Dim itp As iletken_history_type = My.Forms.MainForm.planlamaobj.layer_history
+                itp.ComboIletkenTertibi = My.Forms.MainForm.planlamaobj.ComboSebekeTuru
                 itp.ComboIletkenTertibi = itp.AG2
                 itp.ComboSebekeTuru = StringTable.GetString1012()
 
-                My.Forms.B.planlamaobj.layer_history = itp
-                My.Forms.B.planlamaobj.inheritFromLayerPlan(pl)
+                My.Forms.MainForm.planlamaobj.layer_history = itp
+                My.Forms.MainForm.planlamaobj.inheritFromLayerPlan(pl)
                 pl.direk_etiket_ekle(pl)
                 DirectCast(pl, ObjLib.Entity).TypeAlt = ActiveDrawing.DrawingMode_alt
 
@@ -170,12 +170,12 @@ Partial Friend Module DrawingCommands
                 End If
 
                 AddEntity(pl)
-                My.Forms.B.planlamaobj.eskiPompaNesneEtiketlerinideKullymy(pas)
+                My.Forms.MainForm.planlamaobj.eskiPompaNesneEtiketlerinideKullymy(pas)
                 ' This clears the derived list and puts back the items saved in liste.
-                My.Forms.B.planlamaobj.tumCurrentNesneler.temizleCurrentNesneler()
+                My.Forms.MainForm.planlamaobj.tumCurrentNesneler.temizleCurrentNesneler()
 
                 For Each crm As String In liste
-                    My.Forms.B.planlamaobj.tumCurrentNesneler.eklentiCurrentNesne(crm)
+                    My.Forms.MainForm.planlamaobj.tumCurrentNesneler.eklentiCurrentNesne(crm)
                 Next
                 liste = Nothing
 
@@ -184,7 +184,7 @@ Partial Friend Module DrawingCommands
                 ActiveDrawing.activePage.ActiveLayerIndex = layer
                 itp.ComboIletkenTertibi = eklentiAm
                 itp.ComboSebekeTuru = StringTable.GetString1013()
-                My.Forms.B.planlamaobj.layer_history = itp
+                My.Forms.MainForm.planlamaobj.layer_history = itp
             End If
 
             ActiveDrawing.DrawingMode = 3
@@ -194,9 +194,9 @@ Partial Friend Module DrawingCommands
                 ActiveDrawing.DrawingMode = 0
             End If
             ' Block attributes are synced before the energised flag is set on the first polyline.
-            SyncBlockAttributes(My.Forms.B.planlamaobj.eklenen_blok_ekleri_yeni, My.Forms.B.planlamaobj.canli_blok_ekleri_yeni)
-            If My.Forms.B.Edsobj IsNot Nothing AndAlso My.Forms.B.planlamaobj IsNot Nothing AndAlso My.Forms.B.planlamaobj.edsHatBagliModu Then
-                If My.Forms.B.planlamaobj.eklenen_blok_ekleri_yeni IsNot Nothing And My.Forms.B.planlamaobj.canli_blok_ekleri_yeni IsNot Nothing Then
+            SyncBlockAttributes(My.Forms.MainForm.planlamaobj.eklenen_blok_ekleri_yeni, My.Forms.MainForm.planlamaobj.canli_blok_ekleri_yeni)
+            If My.Forms.MainForm.Edsobj IsNot Nothing AndAlso My.Forms.MainForm.planlamaobj IsNot Nothing AndAlso My.Forms.MainForm.planlamaobj.edsHatBagliModu Then
+                If My.Forms.MainForm.planlamaobj.eklenen_blok_ekleri_yeni IsNot Nothing And My.Forms.MainForm.planlamaobj.canli_blok_ekleri_yeni IsNot Nothing Then
                     Dim atr As AttributeStructureShort = DirectCast(e3, ObjLib.Entity).Attributes(StringTable.GetString1042())
                     Dim bilg As ObjLib.EdsHatBagliBilgi = atr.DefaultValue
                     bilg.Enerjili = True
@@ -208,15 +208,15 @@ Partial Friend Module DrawingCommands
 
             ' The live block becomes the added block, and the required layer is redrawn with its
             ' history selection cleared.
-            If My.Forms.B.planlamaobj.canli_blok_ekleri_yeni IsNot Nothing Then
-                Dim ref As ObjLib.BlockInsert = My.Forms.B.planlamaobj.canli_blok_ekleri_yeni
-                My.Forms.B.planlamaobj.eklenen_blok_ekleri_yeni = ref
+            If My.Forms.MainForm.planlamaobj.canli_blok_ekleri_yeni IsNot Nothing Then
+                Dim ref As ObjLib.BlockInsert = My.Forms.MainForm.planlamaobj.canli_blok_ekleri_yeni
+                My.Forms.MainForm.planlamaobj.eklenen_blok_ekleri_yeni = ref
 
-                If My.Forms.B.planlamaobj.requiredLayer IsNot Nothing Then
+                If My.Forms.MainForm.planlamaobj.requiredLayer IsNot Nothing Then
 
-                    My.Forms.B.planlamaobj.requiredLayer.historyseciliDurumu(False)
-                    My.Forms.B.planlamaobj.requiredLayerYenile(My.Forms.B.planlamaobj.requiredLayer)
-                    My.Forms.B.planlamaobj.requiredLayer.regenRedraw()
+                    My.Forms.MainForm.planlamaobj.requiredLayer.historyseciliDurumu(False)
+                    My.Forms.MainForm.planlamaobj.requiredLayerYenile(My.Forms.MainForm.planlamaobj.requiredLayer)
+                    My.Forms.MainForm.planlamaobj.requiredLayer.regenRedraw()
                 End If
             End If
 

@@ -182,7 +182,7 @@ Partial Module DrawingCommands
 
 
             Case ObjLib.DrawingMode.tekstcizgilerial
-                Dim tesisatyetkili As Object = CallByName(My.Forms.InstallationForm.TesisatObj, StringTable.GetString1125(), CallType.Get)
+                Dim tesisatyetkili As Object = CallByName(My.Forms.MainForm.TesisatObj, StringTable.GetString1125(), CallType.Get)
                 ' The ±1e11 starting values are always replaced by the two picked points.
                 Dim xmin = 10 ^ 11, xmax = -10 ^ 11, ymin = 10 ^ 11, ymax = -10 ^ 11
                 Dim v1, v2 As ObjLib.Vector

@@ -69,7 +69,7 @@ Partial Module EntityCommands
             If block.Attributes IsNot Nothing Then
                 ' With Option Compare Text, this = comparison ignores case.
                 If block.Attributes.Item(StringTable.CachedString575()).DefaultValue = StringTable.GetString783() Then
-                    My.Forms.B.planlamaobj.parselsec = block
+                    My.Forms.MainForm.planlamaobj.parselsec = block
                 End If
 
             End If
@@ -77,37 +77,37 @@ Partial Module EntityCommands
         End If
 
         If entity.Type = 9 Then
-            If My.Forms.B.Edsobj IsNot Nothing Then
+            If My.Forms.MainForm.Edsobj IsNot Nothing Then
                 Dim edsBlock As ObjLib.BlockInsert = CType(entity, ObjLib.BlockInsert)
                 If edsBlock.Attributes IsNot Nothing AndAlso edsBlock.Attributes.ContainsKey(StringTable.StringAt2649()) = True Then
 
 
-                    If My.Forms.B.Edsobj.ActiveLayer IsNot Nothing AndAlso My.Forms.B.Edsobj.ActiveLayer._Visible Then
-                        My.Forms.B.Edsobj.ActiveLayer.secim_fonk_e(edsBlock)
+                    If My.Forms.MainForm.Edsobj.ActiveLayer IsNot Nothing AndAlso My.Forms.MainForm.Edsobj.ActiveLayer._Visible Then
+                        My.Forms.MainForm.Edsobj.ActiveLayer.secim_fonk_e(edsBlock)
                     End If
                 End If
             End If
         End If
 
         ' The band and obstacle branches below run only while the planning tool is present.
-        If My.Forms.B.planlamaobj IsNot Nothing Then
+        If My.Forms.MainForm.planlamaobj IsNot Nothing Then
             If entity.Type = 9 Then
                 Dim planBlock As ObjLib.BlockInsert = CType(entity, ObjLib.BlockInsert)
                 If planBlock.TypeAlt = 761 Then
-                    If My.Forms.B.planlamaobj.ActiveLayer IsNot Nothing AndAlso My.Forms.B.planlamaobj.ActiveLayer._Visible Then
-                        My.Forms.B.planlamaobj.ActiveLayer.secim_fonk_e(planBlock)
+                    If My.Forms.MainForm.planlamaobj.ActiveLayer IsNot Nothing AndAlso My.Forms.MainForm.planlamaobj.ActiveLayer._Visible Then
+                        My.Forms.MainForm.planlamaobj.ActiveLayer.secim_fonk_e(planBlock)
 
                     End If
                 End If
                 ' String.Contains is ordinal and case-sensitive; Option Compare Text does not
                 ' change it.
                 If planBlock.blok1.Name.Contains(StringTable.StringAt2632()) Then
-                    If My.Forms.B.planlamaobj.adsvarfunction IsNot Nothing AndAlso My.Forms.B.planlamaobj.adsvarfunction._Visible Then
-                        My.Forms.B.planlamaobj.adsvarfunction.secim_fonk_e(planBlock)
-                        My.Forms.B.planlamaobj.adsvarfunction.res1.SelectionColor = System.Drawing.Color.Red
-                        My.Forms.B.planlamaobj.adsvarfunction.res1.Color = Color.White
-                        My.Forms.B.planlamaobj.adsvarfunction.res1.TextFunction = StringTable.DefaultTextFunction()
-                        CallByName(My.Forms.B.planlamaobj.adsvarfunction, StringTable.GetString1139(), CallType.Get).KeepGeometry = True
+                    If My.Forms.MainForm.planlamaobj.adsvarfunction IsNot Nothing AndAlso My.Forms.MainForm.planlamaobj.adsvarfunction._Visible Then
+                        My.Forms.MainForm.planlamaobj.adsvarfunction.secim_fonk_e(planBlock)
+                        My.Forms.MainForm.planlamaobj.adsvarfunction.res1.SelectionColor = System.Drawing.Color.Red
+                        My.Forms.MainForm.planlamaobj.adsvarfunction.res1.Color = Color.White
+                        My.Forms.MainForm.planlamaobj.adsvarfunction.res1.TextFunction = StringTable.DefaultTextFunction()
+                        CallByName(My.Forms.MainForm.planlamaobj.adsvarfunction, StringTable.GetString1139(), CallType.Get).KeepGeometry = True
                     End If
                 End If
 
@@ -126,19 +126,19 @@ Partial Module EntityCommands
             If entity.Type = 3 Then
                 Select Case entity.TypeAlt
                     Case 756
-                        If My.Forms.B.planlamaobj IsNot Nothing Then
-                            If My.Forms.B.planlamaobj.ActiveLayer IsNot Nothing Then
-                                If My.Forms.B.planlamaobj.ActiveLayer._Visible Then
+                        If My.Forms.MainForm.planlamaobj IsNot Nothing Then
+                            If My.Forms.MainForm.planlamaobj.ActiveLayer IsNot Nothing Then
+                                If My.Forms.MainForm.planlamaobj.ActiveLayer._Visible Then
                                     Dim pol As ObjLib.PolyLineObj = CType(entity, ObjLib.PolyLineObj)
-                                    My.Forms.B.planlamaobj.ActiveLayer.selected1 = pol
-                                    My.Forms.B.planlamaobj.ActiveLayer.secim_fonk_e()
+                                    My.Forms.MainForm.planlamaobj.ActiveLayer.selected1 = pol
+                                    My.Forms.MainForm.planlamaobj.ActiveLayer.secim_fonk_e()
                                 End If
                             End If
                         End If
-                        If My.Forms.B.Edsobj IsNot Nothing Then
+                        If My.Forms.MainForm.Edsobj IsNot Nothing Then
                             If ObjLib.GeometryHelpers.iletken_J_renk_goster Then
                                 Dim pol As ObjLib.PolyLineObj = CType(entity, ObjLib.PolyLineObj)
-                                CallByName(My.Forms.B.Edsobj, StringTable.StringAt2652(), CallType.Method, pol)
+                                CallByName(My.Forms.MainForm.Edsobj, StringTable.StringAt2652(), CallType.Method, pol)
                             End If
                         End If
 

@@ -18,15 +18,15 @@ Partial Module EntityCommands
         If RibbonSetup.MainForm.ZOOM_OUT Or RibbonSetup.MainForm.ZOOM_IN Then Return False
 
         Dim tt As Integer = 0
-        If My.Forms.BarkodPlanlama.planlamaobj IsNot Nothing Then
-            If My.Forms.BarkodPlanlama.planlamaobj.obje_ IsNot Nothing Then
+        If My.Forms.MainForm.planlamaobj IsNot Nothing Then
+            If My.Forms.MainForm.planlamaobj.obje_ IsNot Nothing Then
 
-                If My.Forms.BarkodPlanlama.planlamaobj.obje_.CorlumanClick Then
+                If My.Forms.MainForm.planlamaobj.obje_.CorlumanClick Then
 
                     ' With CorlumanClick set, every selection starts by dropping the panel's
                     ' lists. Only the window path builds BlockInserts again.
-                    My.Forms.BarkodPlanlama.planlamaobj.obje_.KalemClear = Nothing
-                    My.Forms.BarkodPlanlama.planlamaobj.obje_.BlockInserts = Nothing
+                    My.Forms.MainForm.planlamaobj.obje_.KalemClear = Nothing
+                    My.Forms.MainForm.planlamaobj.obje_.BlockInserts = Nothing
                 End If
             End If
 
@@ -50,8 +50,8 @@ Partial Module EntityCommands
         GeometryHelpers.ActiveVertex = 1
 
         ' Cleared here so that it holds an entity only when a click selects one.
-        If My.Forms.BarkodPlanlama.planlamaobj IsNot Nothing Then
-            My.Forms.BarkodPlanlama.planlamaobj.CorlumanSecKareYazi = Nothing
+        If My.Forms.MainForm.planlamaobj IsNot Nothing Then
+            My.Forms.MainForm.planlamaobj.CorlumanSecKareYazi = Nothing
         End If
 
         If bWindow Then
@@ -118,7 +118,7 @@ Partial Module EntityCommands
                             Dim polyLineEditSelectedEntity As PolyLineObj
 
                             polyLineEditSelectedEntity = CType(tempEnt, PolyLineObj)
-                            My.Forms.BarkodPlanlama.planlamaobj.SelectPolyline(polyLineEditSelectedEntity)
+                            My.Forms.MainForm.planlamaobj.SelectPolyline(polyLineEditSelectedEntity)
 
                             Return True
                         End If
@@ -296,8 +296,8 @@ Partial Module EntityCommands
                         Return True
                     End If
 
-                    If My.Forms.BarkodPlanlama.planlamaobj IsNot Nothing Then
-                        My.Forms.BarkodPlanlama.planlamaobj.CorlumanSecKareYazi = tempEnt
+                    If My.Forms.MainForm.planlamaobj IsNot Nothing Then
+                        My.Forms.MainForm.planlamaobj.CorlumanSecKareYazi = tempEnt
                     End If
 
                     If tempEnt.Type = 10 And tempEnt.Selected And RibbonSetup.MainForm.DrawingMode = 0 Then
@@ -552,12 +552,12 @@ ENDSECIM:
         End If
         ' tt is reused from here as the next free slot of the property array.
         tt = 0
-        If My.Forms.BarkodPlanlama.planlamaobj IsNot Nothing Then
-            If My.Forms.BarkodPlanlama.planlamaobj.obje_ IsNot Nothing Then
+        If My.Forms.MainForm.planlamaobj IsNot Nothing Then
+            If My.Forms.MainForm.planlamaobj.obje_ IsNot Nothing Then
                 ' The list is rebuilt on every window selection. It holds only this window's block
                 ' inserts whose block name contains "Sasde". An error while reading a name skips
                 ' just that entity.
-                My.Forms.BarkodPlanlama.planlamaobj.obje_.BlockInserts = New System.Collections.Generic.List(Of BlockInsert)
+                My.Forms.MainForm.planlamaobj.obje_.BlockInserts = New System.Collections.Generic.List(Of BlockInsert)
             End If
         End If
 
@@ -578,12 +578,12 @@ ENDSECIM:
                     If CType(selectedEnt, BlockInsert).blok1.Name.Contains("Sasde") Then
 
 
-                        If My.Forms.BarkodPlanlama.planlamaobj IsNot Nothing Then
-                            If My.Forms.BarkodPlanlama.planlamaobj.obje_ IsNot Nothing Then
+                        If My.Forms.MainForm.planlamaobj IsNot Nothing Then
+                            If My.Forms.MainForm.planlamaobj.obje_ IsNot Nothing Then
 
-                                If My.Forms.BarkodPlanlama.planlamaobj.obje_.BlockInserts IsNot Nothing Then
-                                    If My.Forms.BarkodPlanlama.planlamaobj.obje_.BlockInserts.Contains(selectedEnt) = False Then
-                                        My.Forms.BarkodPlanlama.planlamaobj.obje_.BlockInserts.Add(selectedEnt)
+                                If My.Forms.MainForm.planlamaobj.obje_.BlockInserts IsNot Nothing Then
+                                    If My.Forms.MainForm.planlamaobj.obje_.BlockInserts.Contains(selectedEnt) = False Then
+                                        My.Forms.MainForm.planlamaobj.obje_.BlockInserts.Add(selectedEnt)
 
                                     End If
 
@@ -677,18 +677,18 @@ ENDSECIM:
 
         End If
 
-        If My.Forms.BarkodPlanlama.planlamaobj IsNot Nothing Then
-            If My.Forms.BarkodPlanlama.planlamaobj.obje_ IsNot Nothing Then
-                Dim BlockObjects As System.Collections.Generic.List(Of BlockInsert) = My.Forms.BarkodPlanlama.planlamaobj.obje_.BlockInserts
+        If My.Forms.MainForm.planlamaobj IsNot Nothing Then
+            If My.Forms.MainForm.planlamaobj.obje_ IsNot Nothing Then
+                Dim BlockObjects As System.Collections.Generic.List(Of BlockInsert) = My.Forms.MainForm.planlamaobj.obje_.BlockInserts
 
-                My.Forms.BarkodPlanlama.planlamaobj.obje_.Text = BlockObjects.Count & My.Resources.adetteNesneSecildi
-                My.Forms.BarkodPlanlama.planlamaobj.obje_.SayiLbl.ForeColor = Color.Red
-                My.Forms.BarkodPlanlama.planlamaobj.obje_.SayiLbl.BackColor = Color.White
-                My.Forms.BarkodPlanlama.planlamaobj.obje_.SayiLbl.Text = StringTable.SelectionLabelText()
-                My.Forms.BarkodPlanlama.planlamaobj.obje_.Kalem.Visible = False
-                My.Forms.BarkodPlanlama.planlamaobj.obje_.Kalem.SelectedIndex = -1
+                My.Forms.MainForm.planlamaobj.obje_.Text = BlockObjects.Count & My.Resources.adetteNesneSecildi
+                My.Forms.MainForm.planlamaobj.obje_.SayiLbl.ForeColor = Color.Red
+                My.Forms.MainForm.planlamaobj.obje_.SayiLbl.BackColor = Color.White
+                My.Forms.MainForm.planlamaobj.obje_.SayiLbl.Text = StringTable.SelectionLabelText()
+                My.Forms.MainForm.planlamaobj.obje_.Kalem.Visible = False
+                My.Forms.MainForm.planlamaobj.obje_.Kalem.SelectedIndex = -1
 
-                My.Forms.BarkodPlanlama.planlamaobj.obje_.KalemRenk.SelectedIndex = -1
+                My.Forms.MainForm.planlamaobj.obje_.KalemRenk.SelectedIndex = -1
 
             End If
         End If

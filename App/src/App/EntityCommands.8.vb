@@ -22,7 +22,7 @@ Partial Module EntityCommands
         If RibbonSetup.MainForm.DrawingMode = 0 And RibbonSetup.MainForm.PosOk.X <> -1000000 Then
             PickAtPoint(w, x)
         End If
-        If My.Forms.B.TesisatObj IsNot Nothing Then
+        If My.Forms.MainForm.TesisatObj IsNot Nothing Then
             If RibbonSetup.MainForm.TesisatDrawing = True Then
                 If RibbonSetup.MainForm.DrawingMode = 9 Or RibbonSetup.MainForm.DrawingMode = 3 Then y = 32 : z = 32 'Tesisat Dolgusu
             End If
@@ -57,7 +57,7 @@ Partial Module EntityCommands
                     RibbonSetup.MainForm.newMousePt = RibbonSetup.MainForm.OsnapCoord
                     ad = RibbonSetup.MainForm.OsnapCoord
                     If RibbonSetup.MainForm.DrawingMode <> 0 Then
-                        My.Forms.B.G.Enabled = True
+                        My.Forms.MainForm.G.Enabled = True
                     End If
                     Select Case RibbonSetup.MainForm.DrawingMode_alt
                         Case 756, 765
@@ -78,7 +78,7 @@ Partial Module EntityCommands
                     RibbonSetup.MainForm.newMousePt = RibbonSetup.MainForm.OsnapCoord
                     ad = RibbonSetup.MainForm.OsnapCoord
                     If RibbonSetup.MainForm.DrawingMode <> 0 Then
-                        My.Forms.B.G.Enabled = True
+                        My.Forms.MainForm.G.Enabled = True
                     End If
                     Select Case RibbonSetup.MainForm.DrawingMode_alt
                         Case 756, 765
@@ -281,7 +281,7 @@ devam14:
         End If
 
         If HitHandles.Count > 0 AndAlso RibbonSetup.MainForm.TesisatDrawing = True Then
-            If My.Forms.B.TesisatObj IsNot Nothing Then
+            If My.Forms.MainForm.TesisatObj IsNot Nothing Then
                 CanvasDrawing.DrawCursorOverlay(RibbonSetup.MainForm.newMousePt)
             End If
         End If

@@ -130,7 +130,7 @@ Partial Module GripMover
                         Case 48
 
                             ' Pole moves need the profile data; without it the grip is skipped.
-                            If My.Forms.ProfileForm.ENHObj Is Nothing Then Continue For
+                            If My.Forms.MainForm.ENHObj Is Nothing Then Continue For
 
                             For lineIndex As Integer = 0 To RibbonSetup.MainForm.activePage.SecilenCizgiler.Count - 1
                                 entHandle = GCHandle.FromIntPtr(RibbonSetup.MainForm.activePage.SecilenCizgiler(lineIndex))

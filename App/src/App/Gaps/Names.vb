@@ -26,32 +26,7 @@ Namespace My
                     Return MainForm
                 End Get
             End Property
-            Public ReadOnly Property B As Global.AlnoRen.MainForm
-                Get
-                    Return MainForm
-                End Get
-            End Property
-            Public ReadOnly Property BarkodPlanlama As Global.AlnoRen.MainForm
-                Get
-                    Return MainForm
-                End Get
-            End Property
-            Public ReadOnly Property ProfileForm As Global.AlnoRen.MainForm
-                Get
-                    Return MainForm
-                End Get
-            End Property
-            Public ReadOnly Property InstallationForm As Global.AlnoRen.MainForm
-                Get
-                    Return MainForm
-                End Get
-            End Property
             Public ReadOnly Property EditorForm As Global.AlnoRen.MainForm
-                Get
-                    Return MainForm
-                End Get
-            End Property
-            Public ReadOnly Property VpCamera As Global.AlnoRen.MainForm
                 Get
                     Return MainForm
                 End Get
