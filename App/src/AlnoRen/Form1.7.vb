@@ -14,14 +14,14 @@ Partial Public Class Form1
         ' pt is the top-left paper corner in scaled drawing units. For example, a centre X of 500
         ' at scale 2 with a paper width of 210 gives 1000 - 1050 = -50, minus offsetPt.X. Y adds
         ' the half height instead, because Y is drawn negated.
-        pt.X = mainform1.ActivePrintPrev.PrintCenter.X * scale1 - printerpaperWidth * 10 / 2 - offsetPt.X
-        pt.Y = mainform1.ActivePrintPrev.PrintCenter.Y * scale1 + PrinterpageHeight * 10 / 2 - offsetPt.Y
+        pt.X = MainForm.ActivePrintPrev.PrintCenter.X * scale1 - printerpaperWidth * 10 / 2 - offsetPt.X
+        pt.Y = MainForm.ActivePrintPrev.PrintCenter.Y * scale1 + PrinterpageHeight * 10 / 2 - offsetPt.Y
 
 
         ' PrintArea 2 filters by the printer window. PrintArea 1 filters by the visible screen
         ' rectangle.
         Dim recpaint As RectangleF = RibbonSetup.MainForm.activePage.activeViewPort.ScreenRect
-        If PrintArea = 2 Then recpaint = mainform1.ActivePrintPrev.PrinterWindowRect
+        If PrintArea = 2 Then recpaint = MainForm.ActivePrintPrev.PrinterWindowRect
 
         ' The line weight factor is the millimetre/metre factor, unless ScaleLineWeight is set;
         ' then the plot scale replaces it. At scale1 = 2, a 0.25 weight becomes a pen width of
@@ -242,8 +242,8 @@ Partial Public Class Form1
 ' filled last so they cover anything drawn across the window edge. This runs only for
 ' PrintAreaMethod 2, and it also runs when block editing skipped the layers.
 skip1:
-        If mainform1.ActivePrintPrev.PrintAreaMethod = 2 Then
-            Dim rectPrint As RectangleF = mainform1.ActivePrintPrev.PrinterWindowRect
+        If MainForm.ActivePrintPrev.PrintAreaMethod = 2 Then
+            Dim rectPrint As RectangleF = MainForm.ActivePrintPrev.PrinterWindowRect
             Dim fillBrush As New SolidBrush(Color.White)
             Dim x1 As Double = (rectPrint.X - 100000) * scale1 - pt.X
             Dim y1 As Double = (rectPrint.Y - 100000) * scale1 - pt.Y
@@ -290,7 +290,7 @@ skip1:
             Gr.FillPolygon(fillBrush, pointsFill)
             fillBrush.Dispose()
 
-        End If 'If mainform1.ActivePrintPrev.PrintAreaMethod = 2 Then
+        End If 'If MainForm.ActivePrintPrev.PrintAreaMethod = 2 Then
 
     End Sub
     ''' <summary>
@@ -316,22 +316,22 @@ skip1:
         Select Case CoordStyle
             Case 0
                 RibbonSetup.MainForm.activePage.activeViewPort.KoordinatStyle = ObjLib.CoordType.Cartesian
-                mainform1.Cartesion1ToolStripMenuItem.Checked = True
-                mainform1.PolarToolStripMenuItem.Checked = False
-                mainform1.CylindricalToolStripMenuItem.Checked = False
-                mainform1.SphericalToolStripMenuItem.Checked = False
+                MainForm.Cartesion1ToolStripMenuItem.Checked = True
+                MainForm.PolarToolStripMenuItem.Checked = False
+                MainForm.CylindricalToolStripMenuItem.Checked = False
+                MainForm.SphericalToolStripMenuItem.Checked = False
             Case 1
                 RibbonSetup.MainForm.activePage.activeViewPort.KoordinatStyle = ObjLib.CoordType.Polar
-                mainform1.Cartesion1ToolStripMenuItem.Checked = False
-                mainform1.PolarToolStripMenuItem.Checked = True
-                mainform1.CylindricalToolStripMenuItem.Checked = False
-                mainform1.SphericalToolStripMenuItem.Checked = False
+                MainForm.Cartesion1ToolStripMenuItem.Checked = False
+                MainForm.PolarToolStripMenuItem.Checked = True
+                MainForm.CylindricalToolStripMenuItem.Checked = False
+                MainForm.SphericalToolStripMenuItem.Checked = False
             Case 2
                 RibbonSetup.MainForm.activePage.activeViewPort.KoordinatStyle = ObjLib.CoordType.Circular
-                mainform1.Cartesion1ToolStripMenuItem.Checked = False
-                mainform1.PolarToolStripMenuItem.Checked = False
-                mainform1.CylindricalToolStripMenuItem.Checked = True
-                mainform1.SphericalToolStripMenuItem.Checked = False
+                MainForm.Cartesion1ToolStripMenuItem.Checked = False
+                MainForm.PolarToolStripMenuItem.Checked = False
+                MainForm.CylindricalToolStripMenuItem.Checked = True
+                MainForm.SphericalToolStripMenuItem.Checked = False
         End Select
     End Sub
 

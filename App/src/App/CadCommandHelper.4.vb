@@ -61,7 +61,7 @@ Partial Module CadCommandHelper
             Case 98430
                 ' Both member names come from the string table and are bound late, so a mismatch
                 ' shows only at run time.
-                CallByName(CallByName(Form1.ENHObj, StringTable.CachedString538(), CallType.Get), StringTable.CachedString539(), CallType.Method, MainForm.newMousePt)
+                CallByName(CallByName(AlnoRen.MainForm.ENHObj, StringTable.CachedString538(), CallType.Get), StringTable.CachedString539(), CallType.Method, MainForm.newMousePt)
                 Return 1
             Case 98432
                 ' Picked points start at index 1 and slot 0 is unused, so Count > 2 means both
@@ -89,7 +89,7 @@ Partial Module CadCommandHelper
                     ' 9, height 3. CInt throws an OverflowException for bounds outside the Integer
                     ' range.
                     Dim selectionRect As System.Drawing.RectangleF = New System.Drawing.Rectangle(CInt(minX), CInt(minY), CInt(maxX - minX), CInt(maxY - minY))
-                    CallByName(Form1.planlamaobj, StringTable.CachedString511(), CallType.Method, selectionRect)
+                    CallByName(AlnoRen.MainForm.planlamaobj, StringTable.CachedString511(), CallType.Method, selectionRect)
                     ' The refresh order used throughout is: drawing list, then repaint, then
                     ' background save.
                     ReDim MainForm.CadPolylinePoints(0)
@@ -101,8 +101,8 @@ Partial Module CadCommandHelper
             Case 50004
                 ' Without Edsobj the confirm returns 0 and the mode is kept. After the call, mode
                 ' and sub-mode both go to 0, so each of these commands takes a single click.
-                If Form1.Edsobj Is Nothing Then Return 0
-                CallByName(Form1.Edsobj, StringTable.CachedString507(), CallType.Method, MainForm.newMousePt)
+                If AlnoRen.MainForm.Edsobj Is Nothing Then Return 0
+                CallByName(AlnoRen.MainForm.Edsobj, StringTable.CachedString507(), CallType.Method, MainForm.newMousePt)
                 MainForm.CizimListUpdate(0)
                 MainForm.glControlPaint()
                 MainForm.savebackgroundimage()
@@ -110,8 +110,8 @@ Partial Module CadCommandHelper
                 MainForm.DrawingMode_alt = 0
                 Return 1
             Case 50003
-                If Form1.Edsobj Is Nothing Then Return 0
-                CallByName(Form1.Edsobj, StringTable.CachedString508(), CallType.Method, MainForm.newMousePt)
+                If AlnoRen.MainForm.Edsobj Is Nothing Then Return 0
+                CallByName(AlnoRen.MainForm.Edsobj, StringTable.CachedString508(), CallType.Method, MainForm.newMousePt)
                 MainForm.CizimListUpdate(0)
                 MainForm.glControlPaint()
                 MainForm.savebackgroundimage()
@@ -119,8 +119,8 @@ Partial Module CadCommandHelper
                 MainForm.DrawingMode_alt = 0
                 Return 1
             Case 50000
-                If Form1.Edsobj Is Nothing Then Return 0
-                CallByName(Form1.Edsobj, StringTable.CachedString509(), CallType.Method, MainForm.newMousePt)
+                If AlnoRen.MainForm.Edsobj Is Nothing Then Return 0
+                CallByName(AlnoRen.MainForm.Edsobj, StringTable.CachedString509(), CallType.Method, MainForm.newMousePt)
                 MainForm.CizimListUpdate(0)
                 MainForm.glControlPaint()
                 MainForm.savebackgroundimage()
@@ -140,20 +140,20 @@ Partial Module CadCommandHelper
             Case 20003
                 ' A missing RotaObj still returns 1, so the confirm counts as handled with nothing
                 ' placed. The Edsobj modes return 0 instead.
-                If Form1.RotaObj Is Nothing Then Return 1
+                If AlnoRen.MainForm.RotaObj Is Nothing Then Return 1
                 ' In each coordinate's text, occurrences of the joining string are replaced before
                 ' X and Y are joined by it.
                 Dim _label As String = MainForm.activePage.activeViewPort.coordlatlon.X.ToString.Replace(StringTable.CachedString425(), StringTable.CachedString426()) & StringTable.CachedString425() & MainForm.activePage.activeViewPort.coordlatlon.Y.ToString.Replace(StringTable.CachedString425(), StringTable.CachedString426())
-                CallByName(CallByName(CallByName(Form1.RotaObj, StringTable.CachedString512(), CallType.Get), StringTable.CachedString513(), CallType.Get), StringTable.LabelPropertyName(), CallType.Let, _label)
+                CallByName(CallByName(CallByName(AlnoRen.MainForm.RotaObj, StringTable.CachedString512(), CallType.Get), StringTable.CachedString513(), CallType.Get), StringTable.LabelPropertyName(), CallType.Let, _label)
                 Dim RotaLayer = MainForm.activePage.ActiveLineType
                 Dim rotaLyr As Layers = MainForm.activePage.LayerCollection(StringTable.RouteLayerName())
                 Dim GlId = GetGlID()
                 Dim pntent As New PointEnt(MainForm.newMousePt, 0, GlId, rotaLyr, New AciColor(0.0F, 0.0F, 1.0F), -1)
-                Dim rotaObject As Object = Form1.RotaObj
+                Dim rotaObject As Object = AlnoRen.MainForm.RotaObj
                 ' The counter is incremented before it is read, so after a count of 0 the point is
                 ' labelled 1. The + is late-bound and works on whatever type the property returns.
                 CallByName(rotaObject, StringTable.CachedString514(), CallType.Let, CallByName(rotaObject, StringTable.CachedString514(), CallType.Get) + 1)
-                pntent.label = CallByName(Form1.RotaObj, StringTable.CachedString514(), CallType.Get)
+                pntent.label = CallByName(AlnoRen.MainForm.RotaObj, StringTable.CachedString514(), CallType.Get)
                 pntent.BBoxupdate()
                 pntent.regen()
                 pntent = Nothing
@@ -162,16 +162,16 @@ Partial Module CadCommandHelper
                 MainForm.savebackgroundimage()
                 Return 1
             Case 20004
-                If Form1.RotaObj Is Nothing Then Return 1
+                If AlnoRen.MainForm.RotaObj Is Nothing Then Return 1
                 Dim _label As String = MainForm.activePage.activeViewPort.coordlatlon.X.ToString.Replace(StringTable.CachedString425(), StringTable.CachedString426()) & StringTable.CachedString425() & MainForm.activePage.activeViewPort.coordlatlon.Y.ToString.Replace(StringTable.CachedString425(), StringTable.CachedString426())
-                CallByName(CallByName(CallByName(Form1.RotaObj, StringTable.CachedString512(), CallType.Get), StringTable.CachedString515(), CallType.Get), StringTable.LabelPropertyName(), CallType.Let, _label)
+                CallByName(CallByName(CallByName(AlnoRen.MainForm.RotaObj, StringTable.CachedString512(), CallType.Get), StringTable.CachedString515(), CallType.Get), StringTable.LabelPropertyName(), CallType.Let, _label)
                 Dim RotaLayer = MainForm.activePage.ActiveLineType
                 Dim rotaLyr As Layers = MainForm.activePage.LayerCollection(StringTable.RouteLayerName())
                 Dim GlId = GetGlID()
                 Dim pntent As New PointEnt(MainForm.newMousePt, 0, GlId, rotaLyr, New AciColor(0.0F, 0.0F, 1.0F), -1)
-                Dim rotaObject As Object = Form1.RotaObj
+                Dim rotaObject As Object = AlnoRen.MainForm.RotaObj
                 CallByName(rotaObject, StringTable.CachedString514(), CallType.Let, CallByName(rotaObject, StringTable.CachedString514(), CallType.Get) + 1)
-                pntent.label = CallByName(Form1.RotaObj, StringTable.CachedString514(), CallType.Get)
+                pntent.label = CallByName(AlnoRen.MainForm.RotaObj, StringTable.CachedString514(), CallType.Get)
                 pntent.BBoxupdate()
                 pntent.regen()
                 pntent = Nothing
@@ -180,18 +180,18 @@ Partial Module CadCommandHelper
                 MainForm.savebackgroundimage()
                 Return 1
             Case 20001
-                If Form1.RotaObj Is Nothing Then Return 1
+                If AlnoRen.MainForm.RotaObj Is Nothing Then Return 1
                 Dim _label As String = MainForm.activePage.activeViewPort.coordlatlon.X.ToString.Replace(StringTable.CachedString425(), StringTable.CachedString426()) & StringTable.CachedString425() & MainForm.activePage.activeViewPort.coordlatlon.Y.ToString.Replace(StringTable.CachedString425(), StringTable.CachedString426()) & Environment.NewLine
                 ' Modes 20003 and 20004 set a label property; this mode instead passes the label,
                 ' with a trailing newline, to a method.
-                CallByName(CallByName(CallByName(Form1.RotaObj, StringTable.CachedString512(), CallType.Get), StringTable.CachedString516(), CallType.Get), StringTable.CachedString517(), CallType.Method, _label)
+                CallByName(CallByName(CallByName(AlnoRen.MainForm.RotaObj, StringTable.CachedString512(), CallType.Get), StringTable.CachedString516(), CallType.Get), StringTable.CachedString517(), CallType.Method, _label)
                 Dim RotaLayer = MainForm.activePage.ActiveLineType
                 Dim rotaLyr As Layers = MainForm.activePage.LayerCollection(StringTable.RouteLayerName())
                 Dim GlId = GetGlID()
                 Dim pntent As New PointEnt(MainForm.newMousePt, 0, GlId, rotaLyr, New AciColor(0.0F, 0.0F, 1.0F), -1)
-                Dim rotaObject As Object = Form1.RotaObj
+                Dim rotaObject As Object = AlnoRen.MainForm.RotaObj
                 CallByName(rotaObject, StringTable.CachedString514(), CallType.Let, CallByName(rotaObject, StringTable.CachedString514(), CallType.Get) + 1)
-                pntent.label = CallByName(Form1.RotaObj, StringTable.CachedString514(), CallType.Get)
+                pntent.label = CallByName(AlnoRen.MainForm.RotaObj, StringTable.CachedString514(), CallType.Get)
                 pntent.BBoxupdate()
                 pntent.regen()
                 pntent = Nothing
@@ -281,7 +281,7 @@ Partial Module CadCommandHelper
                     Case 1
                         SetCommandLineText(StringTable.CommandLineTag(), Nothing, GetStr(StringTable.CachedString519()) & StringTable.PromptTerminator())
                         EmptySetting = StringTable.CachedString520()
-                        HighlightCommands(Form1.CommandLine.Text)
+                        HighlightCommands(AlnoRen.MainForm.CommandLine.Text)
                     Case Is > 1
                         Select Case EmptySetting
                             Case StringTable.CachedString520()
@@ -505,10 +505,10 @@ Partial Module CadCommandHelper
                                     ' least two tabs left, or the indexer throws. Exit For follows
                                     ' Remove at once, so the enumeration never continues over the
                                     ' collection it just changed.
-                                    For Each TPage As Windows.Forms.TabPage In Form1.Vs2010TabControl1.TabPages
+                                    For Each TPage As Windows.Forms.TabPage In AlnoRen.MainForm.Vs2010TabControl1.TabPages
                                         If TPage.Name = StringTable.CachedString438() Then
-                                            Form1.Vs2010TabControl1.TabPages.Remove(TPage)
-                                            Form1.Vs2010TabControl1.SelectedTab = Form1.Vs2010TabControl1.TabPages(1)
+                                            AlnoRen.MainForm.Vs2010TabControl1.TabPages.Remove(TPage)
+                                            AlnoRen.MainForm.Vs2010TabControl1.SelectedTab = AlnoRen.MainForm.Vs2010TabControl1.TabPages(1)
                                             TPage = Nothing
                                             Exit For
                                         End If
@@ -534,10 +534,10 @@ Partial Module CadCommandHelper
                                 MainForm.DrawingMode = 0
                                 ReDim MainForm.CadPolylinePoints(0)
                                 ReDim MainForm.CadPolylinePoints(0)
-                                For Each TPage As Windows.Forms.TabPage In Form1.Vs2010TabControl1.TabPages
+                                For Each TPage As Windows.Forms.TabPage In AlnoRen.MainForm.Vs2010TabControl1.TabPages
                                     If TPage.Name = StringTable.CachedString438() Then
-                                        Form1.Vs2010TabControl1.TabPages.Remove(TPage)
-                                        Form1.Vs2010TabControl1.SelectedTab = Form1.Vs2010TabControl1.TabPages(1)
+                                        AlnoRen.MainForm.Vs2010TabControl1.TabPages.Remove(TPage)
+                                        AlnoRen.MainForm.Vs2010TabControl1.SelectedTab = AlnoRen.MainForm.Vs2010TabControl1.TabPages(1)
                                         TPage = Nothing
                                         Exit For
                                     End If
@@ -674,10 +674,10 @@ Partial Module CadCommandHelper
                                 MainForm.DrawingMode = 0
                                 ReDim MainForm.CadPolylinePoints(0)
                                 ReDim MainForm.CadPolylinePoints(0)
-                                For Each TPage As Windows.Forms.TabPage In Form1.Vs2010TabControl1.TabPages
+                                For Each TPage As Windows.Forms.TabPage In AlnoRen.MainForm.Vs2010TabControl1.TabPages
                                     If TPage.Name = StringTable.CachedString440() Then
-                                        Form1.Vs2010TabControl1.TabPages.Remove(TPage)
-                                        Form1.Vs2010TabControl1.SelectedTab = Form1.Vs2010TabControl1.TabPages(1)
+                                        AlnoRen.MainForm.Vs2010TabControl1.TabPages.Remove(TPage)
+                                        AlnoRen.MainForm.Vs2010TabControl1.SelectedTab = AlnoRen.MainForm.Vs2010TabControl1.TabPages(1)
                                         TPage = Nothing
                                         Exit For
                                     End If
@@ -700,10 +700,10 @@ Partial Module CadCommandHelper
                             MainForm.DrawingMode = 0
                             ReDim MainForm.CadPolylinePoints(0)
                             ReDim MainForm.CadPolylinePoints(0)
-                            For Each TPage As Windows.Forms.TabPage In Form1.Vs2010TabControl1.TabPages
+                            For Each TPage As Windows.Forms.TabPage In AlnoRen.MainForm.Vs2010TabControl1.TabPages
                                 If TPage.Name = StringTable.CachedString440() Then
-                                    Form1.Vs2010TabControl1.TabPages.Remove(TPage)
-                                    Form1.Vs2010TabControl1.SelectedTab = Form1.Vs2010TabControl1.TabPages(1)
+                                    AlnoRen.MainForm.Vs2010TabControl1.TabPages.Remove(TPage)
+                                    AlnoRen.MainForm.Vs2010TabControl1.SelectedTab = AlnoRen.MainForm.Vs2010TabControl1.TabPages(1)
                                     TPage = Nothing
                                     Exit For
                                 End If
@@ -835,7 +835,7 @@ Partial Module CadCommandHelper
                         ' created on first use. The tab is then selected whether it is new or
                         ' existing.
                         Dim DizVar As Boolean = False
-                        For Each TPage As Windows.Forms.TabPage In Form1.Vs2010TabControl1.TabPages
+                        For Each TPage As Windows.Forms.TabPage In AlnoRen.MainForm.Vs2010TabControl1.TabPages
                             If TPage.Name = StringTable.CachedString565() Then
                                 DizVar = True
                                 Exit For
@@ -847,15 +847,15 @@ Partial Module CadCommandHelper
                             End If
                             ObjLib.GeometryHelpers.Arrayform.ArrayPreview_glno = ErrorCodeTimeout
                             ObjLib.GeometryHelpers.Arrayform.SecimList_glno = ErrorCodeCancelled
-                            ObjLib.GeometryHelpers.Arrayform.ArrayTabEkle(Form1.Vs2010TabControl1)
+                            ObjLib.GeometryHelpers.Arrayform.ArrayTabEkle(AlnoRen.MainForm.Vs2010TabControl1)
                             SetCommandLineText(StringTable.CommandLineTag(), Nothing, GetStr(StringTable.CommandDonePrompt()) & StringTable.PromptTerminator())
                             ObjLib.GeometryHelpers.Arrayform.secimListYap()
                             ObjLib.GeometryHelpers.Arrayform.ArrayPreview()
                         End If
 
-                        For Each TPage As Windows.Forms.TabPage In Form1.Vs2010TabControl1.TabPages
+                        For Each TPage As Windows.Forms.TabPage In AlnoRen.MainForm.Vs2010TabControl1.TabPages
                             If TPage.Name = StringTable.CachedString565() Then
-                                Form1.Vs2010TabControl1.SelectedTab = TPage
+                                AlnoRen.MainForm.Vs2010TabControl1.SelectedTab = TPage
                                 Exit For
                             End If
                         Next

@@ -14,7 +14,7 @@ Namespace App
 
 
 
-            If CallByName(CallByName(CallByName(AcAydinlatma.planlamaobj, StringTable.CachedString576(), CallType.Get), StringTable.GetString1003(), CallType.Get), StringTable.CachedString501(), CallType.Get, StringTable.CachedString646()) Then
+            If CallByName(CallByName(CallByName(AlnoRen.MainForm.planlamaobj, StringTable.CachedString576(), CallType.Get), StringTable.GetString1003(), CallType.Get), StringTable.CachedString501(), CallType.Get, StringTable.CachedString646()) Then
                 AddDrawingPolylineSet(bknot, lyr, clr, clrtype, ltp, Lwg)
                 Exit Sub
             End If
@@ -38,7 +38,7 @@ Namespace App
             Dim drwlayername As String = Nothing
             ' AndAlso short-circuits the checks in order: the collection must exist before its
             ' count is read, and the count must be above zero before element 0 is read.
-            If Not CallByName(AcAydinlatma.planlamaobj, StringTable.CachedString570(), CallType.Get) Is Nothing AndAlso CallByName(CallByName(AcAydinlatma.planlamaobj, StringTable.CachedString570(), CallType.Get), StringTable.CachedString571(), CallType.Get) > 0 AndAlso CallByName(CallByName(AcAydinlatma.planlamaobj, StringTable.CachedString570(), CallType.Get, 0), StringTable.CachedString501(), CallType.Get, StringTable.CachedString572()) Then
+            If Not CallByName(AlnoRen.MainForm.planlamaobj, StringTable.CachedString570(), CallType.Get) Is Nothing AndAlso CallByName(CallByName(AlnoRen.MainForm.planlamaobj, StringTable.CachedString570(), CallType.Get), StringTable.CachedString571(), CallType.Get) > 0 AndAlso CallByName(CallByName(AlnoRen.MainForm.planlamaobj, StringTable.CachedString570(), CallType.Get, 0), StringTable.CachedString501(), CallType.Get, StringTable.CachedString572()) Then
                 DrawingLayerChanged = True
                 CreatePolyline(StringTable.DefaultName(), DrawingLayerChanged, bknot, lyr, clr, clrtype, ltp, Lwg, array)
                 Exit Sub
@@ -47,10 +47,10 @@ Namespace App
 
             If DrawingLayerChanged = False Then
                 Dim lyrnamectrl As String
-                If CallByName(AcAydinlatma.planlamaobj, StringTable.GetString1004(), CallType.Get) Is Nothing And RibbonSetup.MainForm.DrawingMode_alt = 781 Then
+                If CallByName(AlnoRen.MainForm.planlamaobj, StringTable.GetString1004(), CallType.Get) Is Nothing And RibbonSetup.MainForm.DrawingMode_alt = 781 Then
 
 
-                    Dim dosemeTuru As String = DirectCast(CallByName(AcAydinlatma.planlamaobj, StringTable.CachedString576(), CallType.Get), iletken_history_type).DosemeSekli
+                    Dim dosemeTuru As String = DirectCast(CallByName(AlnoRen.MainForm.planlamaobj, StringTable.CachedString576(), CallType.Get), iletken_history_type).DosemeSekli
                     drwlayername = RibbonSetup.MainForm.activePage.ActiveLayerIndex.Name
 
                     Dim drwlayer As Layers = RibbonSetup.MainForm.activePage.ActiveLayerIndex
@@ -75,17 +75,17 @@ Namespace App
                     ' from the copy. Each item is converted to String as it is copied.
                     Dim lst_endpt As New List(Of String)()
                     Dim s As String
-                    For Each s In CallByName(AcAydinlatma.planlamaobj, StringTable.CachedString570(), CallType.Get)
+                    For Each s In CallByName(AlnoRen.MainForm.planlamaobj, StringTable.CachedString570(), CallType.Get)
                         lst_endpt.Add(s)
                     Next
-                    CallByName(CallByName(AcAydinlatma.planlamaobj, StringTable.CachedString570(), CallType.Get), StringTable.CachedString644(), CallType.Method)
+                    CallByName(CallByName(AlnoRen.MainForm.planlamaobj, StringTable.CachedString570(), CallType.Get), StringTable.CachedString644(), CallType.Method)
 
-                    BlockInsertForm.BlockName = CallByName(AcAydinlatma.planlamaobj, StringTable.GetString1005(), CallType.Get)
+                    BlockInsertForm.BlockName = CallByName(AlnoRen.MainForm.planlamaobj, StringTable.GetString1005(), CallType.Get)
 
                     InsertBlock()
 
 
-                    CallByName(AcAydinlatma.planlamaobj, StringTable.CachedString570(), CallType.Let, lst_endpt)
+                    CallByName(AlnoRen.MainForm.planlamaobj, StringTable.CachedString570(), CallType.Let, lst_endpt)
                     lst_endpt = Nothing
                     ' Only Location is put back on the points. The polyline drawn below uses the
                     ' array built earlier, which kept bulge and widths.
@@ -137,8 +137,8 @@ Namespace App
                 End If
 
 
-                If CallByName(AcAydinlatma.planlamaobj, StringTable.GetString1004(), CallType.Get) IsNot Nothing Then
-                    Dim str_boru As String = CallByName(CallByName(CallByName(AcAydinlatma.planlamaobj, StringTable.GetString1004(), CallType.Get), StringTable.GetString1010(), CallType.Get, StringTable.CachedString575()), StringTable.GetString1011(), CallType.Get)
+                If CallByName(AlnoRen.MainForm.planlamaobj, StringTable.GetString1004(), CallType.Get) IsNot Nothing Then
+                    Dim str_boru As String = CallByName(CallByName(CallByName(AlnoRen.MainForm.planlamaobj, StringTable.GetString1004(), CallType.Get), StringTable.GetString1010(), CallType.Get, StringTable.CachedString575()), StringTable.GetString1011(), CallType.Get)
                     Dim _Ents = EnhTipProje.MB2
 
                     Dim kepr As String = StringTable.DefaultName()
@@ -167,7 +167,7 @@ Namespace App
                     Dim borutertibi As String
                     Dim Dosemesekli As String
                     Dim TesisDurumu As HesaplaTipi
-                    With DirectCast(CallByName(AcAydinlatma.planlamaobj, StringTable.CachedString576(), CallType.Get), iletken_history_type)
+                    With DirectCast(CallByName(AlnoRen.MainForm.planlamaobj, StringTable.CachedString576(), CallType.Get), iletken_history_type)
                         sebekeTuru = .ComboSebekeTuru
                         borutertibi = .ComboIletkenTertibi
                         Dosemesekli = .DosemeSekli
@@ -199,7 +199,7 @@ Namespace App
                         End If
 
                     ElseIf kepr = StringTable.GetString783() Then
-                        Dim MRKBlok2 As BlockInsert = DirectCast(CallByName(AcAydinlatma.planlamaobj, StringTable.GetString1022(), CallType.Get), BlockInsert)
+                        Dim MRKBlok2 As BlockInsert = DirectCast(CallByName(AlnoRen.MainForm.planlamaobj, StringTable.GetString1022(), CallType.Get), BlockInsert)
                         If Not MRKBlok2 Is Nothing Then
 
                             If CStr(MRKBlok2.Attributes(StringTable.CachedString575()).DefaultValue) = StringTable.GetString1023() Then
@@ -256,7 +256,7 @@ Namespace App
                     End If
                     ' The target layer name comes from the network type, floor style and
                     ' installation state.
-                    drwlayername = CallByName(AcAydinlatma.planlamaobj, StringTable.GetString1027(), CallType.Get, sebekeTuru, Dosemesekli, TesisDurumu)
+                    drwlayername = CallByName(AlnoRen.MainForm.planlamaobj, StringTable.GetString1027(), CallType.Get, sebekeTuru, Dosemesekli, TesisDurumu)
                 Else
                     drwlayername = RibbonSetup.MainForm.activePage.ActiveLayerIndex.Name
 

@@ -28,7 +28,7 @@ Partial Friend Module DrawingCommands
         ' Inside block editing the entity gets handle 0 instead of a new GL id.
         If RibbonSetup.MainForm.BlockEditBaslandi = True Then mHand = 0
 
-        Dim sectionScale = If(ScalHsl.ENHObj IsNot Nothing, ScalHsl.ENHObj.GenelAlan_Olcek, Nothing)
+        Dim sectionScale = If(AlnoRen.MainForm.ENHObj IsNot Nothing, AlnoRen.MainForm.ENHObj.GenelAlan_Olcek, Nothing)
         Dim mHeight As Double = 12 * sectionScale
         Dim blPt As Vector = RibbonSetup.MainForm.RawCoord
         Dim trPt As Vector = RibbonSetup.MainForm.RawCoord + New Vector(0.0, 100.0, 0.0)
@@ -37,7 +37,7 @@ Partial Friend Module DrawingCommands
             Case 48
                 Dim mOrigin As Double = 0.0
 
-                If ScalHsl.ENHObj IsNot Nothing Then
+                If AlnoRen.MainForm.ENHObj IsNot Nothing Then
                     Dim mObjKoordinatlar() As KotPtStructure = RibbonSetup.MainForm.SecilenENHProfilObj.KotlandirmaKoordinatlari
                     Dim mObjDirekler As List(Of Direk) = RibbonSetup.MainForm.SecilenENHProfilObj.DirekListesi
                     Dim mySegmentPts(1) As Vector
@@ -140,8 +140,8 @@ bpOK2:
                             Exit Sub
                         End If
 
-                        Dim Direk1 As Object = ScalHsl.ENHObj.Direk_Ekle(mHand, mLayer, mColor, mWeight)
-                        Dim mMainPLn As Object = ScalHsl.ENHObj.PolylineElemanizi_Ekle(mHand, blPt, trPt, Direk1, mLayer, mColor, CType(-1, LineWeight), mTip)
+                        Dim Direk1 As Object = AlnoRen.MainForm.ENHObj.Direk_Ekle(mHand, mLayer, mColor, mWeight)
+                        Dim mMainPLn As Object = AlnoRen.MainForm.ENHObj.PolylineElemanizi_Ekle(mHand, blPt, trPt, Direk1, mLayer, mColor, CType(-1, LineWeight), mTip)
 
                         '****** MODULE 48 *********PROFIL ÜZERINDE DIREKI IRTIFA TASIMA*************
                         Dim direkObj = CType(mMainPLn, Direk)
@@ -159,9 +159,9 @@ bpOK2:
                                 Exit For
                             End If
                         Next
-                        direkObj.TipProje = ScalHsl.ENHObj.Project
+                        direkObj.TipProje = AlnoRen.MainForm.ENHObj.Project
                         direkObj.TypeAlt = MainEntGuids.direk
-                        direkObj.Direktasiyicitip = ScalHsl.ENHObj.Direktasima_NoDirek
+                        direkObj.Direktasiyicitip = AlnoRen.MainForm.ENHObj.Direktasima_NoDirek
                         direkObj.TraversTertipTipi = direkObj.TipProje.traversTertibi
                         direkObj.TemelZeminTip = enhZeminTip.DiG_ZeminTipi
                         ' The pole is added before its box and geometry are rebuilt.
@@ -199,7 +199,7 @@ ende:
         ' Reads slot 1, so CadPolylinePoints must hold at least two entries; the reset below
         ' leaves only slot 0.
         Dim P1 As Vector = RibbonSetup.MainForm.CadPolylinePoints(1).Location
-        Dim L1 As Object = ScalHsl.ENHObj.CizgiElemanizi_Ekle(mHand, P1, mLayer, mColor, mTip, mWeight)
+        Dim L1 As Object = AlnoRen.MainForm.ENHObj.CizgiElemanizi_Ekle(mHand, P1, mLayer, mColor, mTip, mWeight)
         RibbonSetup.MainForm.CizimListUpdate(0)
 
         RibbonSetup.MainForm.glControlPaint()
@@ -219,7 +219,7 @@ ende:
         Dim mHand As Integer = GeometryHelpers.GetGlID
         If RibbonSetup.MainForm.BlockEditBaslandi = True Then mHand = 0
         Dim plocation As Vector = RibbonSetup.MainForm.newMousePt
-        Dim Point1 As Object = ScalHsl.ENHObj.NoktaElemanizi_Ekle(mHand, plocation, mLayer, mColor, mTip, mWeight)
+        Dim Point1 As Object = AlnoRen.MainForm.ENHObj.NoktaElemanizi_Ekle(mHand, plocation, mLayer, mColor, mTip, mWeight)
         RibbonSetup.MainForm.CizimListUpdate(0)
 
         RibbonSetup.MainForm.glControlPaint()

@@ -10,7 +10,7 @@ Namespace App
             Dim FontReader As MemoryStream
 
             GeometryHelpers.FontCollections.Clear()
-            GeometryHelpers.DegerAta(Nothing, myDocumetPage, Nothing, Nothing)
+            GeometryHelpers.DegerAta(Nothing, My.Forms.MainForm, Nothing, Nothing)
 
 
             FontReader = New MemoryStream(My.Resources.GetBytes111())

@@ -201,9 +201,9 @@ Partial Module GripMover
                                 ' AutoConnect reconnection runs only for TypeAlt 756 and only
                                 ' while the planning object exists. Cable lines skip this whole
                                 ' branch.
-                                If PL.TypeAlt = 756 AndAlso dunyadegiskeni.planlamaobj IsNot Nothing Then
-                                    dunyadegiskeni.planlamaobj.UpdatePolyline(CizimTemp)
-                                    If dunyadegiskeni.planlamaobj IsNot Nothing AndAlso dunyadegiskeni.planlamaobj.AutoConnect AndAlso PL.TypeAlt = 756 Then
+                                If PL.TypeAlt = 756 AndAlso AlnoRen.MainForm.planlamaobj IsNot Nothing Then
+                                    AlnoRen.MainForm.planlamaobj.UpdatePolyline(CizimTemp)
+                                    If AlnoRen.MainForm.planlamaobj IsNot Nothing AndAlso AlnoRen.MainForm.planlamaobj.AutoConnect AndAlso PL.TypeAlt = 756 Then
                                         Dim newLast As ObjLib.Vector = PL.Points(PL.Points.Count - 1).Location
                                         Dim newLastPt As New PointF(CSng(newLast.X), CSng(newLast.Y))
                                         Dim newFirst As ObjLib.Vector = PL.Points(0).Location
@@ -428,8 +428,8 @@ Partial Module GripMover
                             ' The planning object is updated here for every TypeAlt 756 line,
                             ' cables included. The AutoConnect branch above updates it only for
                             ' non-cable lines.
-                            If PL.TypeAlt = 756 AndAlso dunyadegiskeni.planlamaobj IsNot Nothing Then
-                                dunyadegiskeni.planlamaobj.UpdatePolyline(PL)
+                            If PL.TypeAlt = 756 AndAlso AlnoRen.MainForm.planlamaobj IsNot Nothing Then
+                                AlnoRen.MainForm.planlamaobj.UpdatePolyline(PL)
                             End If
                             If PL.TypeAlt = 774 Then
                                 PL.direk_etiket_guncelle()
@@ -818,7 +818,7 @@ Partial Module GripMover
                             Dim blokobj As ObjLib.BlockInsert = CType(CizimTemp, ObjLib.BlockInsert)
                             ApplyGripMove(CType(CizimTemp, ObjLib.BlockInsert), deneme, p)
                         Case ObjLib.EntityType.eskienh
-                            If dunyadegiskeni.ENHObj IsNot Nothing Then
+                            If AlnoRen.MainForm.ENHObj IsNot Nothing Then
                                 ' Only the first selected Type 48 pole is handled; the loop exits
                                 ' after it whether or not it moved.
                                 For idx As Integer = 0 To RibbonSetup.MainForm.activePage.SecilenCizgiler.Count - 1

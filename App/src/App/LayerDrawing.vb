@@ -563,7 +563,7 @@ Module LayerDrawing
                 ' listed is not added again, even if it came from another index.
                 If RibbonSetup.MainForm.ColorCollection.Contains(ccFORM.outColor.R & StringTable.CachedString358() & ccFORM.outColor.G & StringTable.CachedString358() & ccFORM.outColor.B) = False Then
                     RibbonSetup.MainForm.ColorCollection.Add(ccFORM.outColor, ccFORM.outColor.R & StringTable.CachedString358() & ccFORM.outColor.G & StringTable.CachedString358() & ccFORM.outColor.B)
-                    ChacterFrm.layercombocolorupdate()
+                    AlnoRen.MainForm.layercombocolorupdate()
                 End If
             End If
             ColorChangeActive = False
@@ -578,7 +578,7 @@ Module LayerDrawing
                     Exit For
                 End If
             Next
-            ChacterFrm.Refresh()
+            AlnoRen.MainForm.Refresh()
         End If
     End Sub
     Public Sub MoveSelectedToLayer(ByVal curlayertopage As Layers)
@@ -645,7 +645,7 @@ Module LayerDrawing
     Public Sub RefreshLayerToolbar(ByVal curlayer As Layers, ByVal ent As Entity)
 
         If curlayer IsNot Nothing Then
-            ChacterFrm.ToolstripLayerLayerUpdateCurrent(ChacterFrm.ToolLayerLayerCombo, 0, curlayer, Nothing, Nothing, Nothing)
+            AlnoRen.MainForm.ToolstripLayerLayerUpdateCurrent(AlnoRen.MainForm.ToolLayerLayerCombo, 0, curlayer, Nothing, Nothing, Nothing)
             Dim F_layerColor As System.Drawing.Color = Nothing
             If ent IsNot Nothing Then
 
@@ -678,17 +678,17 @@ Module LayerDrawing
             End If
             ' Mode 1 goes with the color combo, just as modes 0, 2 and 3 go with the layer, weight
             ' and type combos.
-            ChacterFrm.ToolstripLayerLayerUpdateCurrent(ChacterFrm.ToolStripPropColor, 1, Nothing, F_layerColor, Nothing, Nothing)
+            AlnoRen.MainForm.ToolstripLayerLayerUpdateCurrent(AlnoRen.MainForm.ToolStripPropColor, 1, Nothing, F_layerColor, Nothing, Nothing)
             If ent IsNot Nothing Then
-                ChacterFrm.ToolstripLayerLayerUpdateCurrent(ChacterFrm.ToolStripPropLWeight, 2, curlayer, Nothing, ent._LineWeight, Nothing)
+                AlnoRen.MainForm.ToolstripLayerLayerUpdateCurrent(AlnoRen.MainForm.ToolStripPropLWeight, 2, curlayer, Nothing, ent._LineWeight, Nothing)
             Else
-                ChacterFrm.ToolstripLayerLayerUpdateCurrent(ChacterFrm.ToolStripPropLWeight, 2, Nothing, Nothing, RibbonSetup.MainForm.activePage.ActiveLineWeight, Nothing)
+                AlnoRen.MainForm.ToolstripLayerLayerUpdateCurrent(AlnoRen.MainForm.ToolStripPropLWeight, 2, Nothing, Nothing, RibbonSetup.MainForm.activePage.ActiveLineWeight, Nothing)
             End If
 
             If ent IsNot Nothing Then
-                ChacterFrm.ToolstripLayerLayerUpdateCurrent(ChacterFrm.ToolStripPropLType, 3, curlayer, Nothing, Nothing, ent.MyLineType)
+                AlnoRen.MainForm.ToolstripLayerLayerUpdateCurrent(AlnoRen.MainForm.ToolStripPropLType, 3, curlayer, Nothing, Nothing, ent.MyLineType)
             Else
-                ChacterFrm.ToolstripLayerLayerUpdateCurrent(ChacterFrm.ToolStripPropLType, 3, Nothing, Nothing, Nothing, RibbonSetup.MainForm.activePage.ActiveLineType)
+                AlnoRen.MainForm.ToolstripLayerLayerUpdateCurrent(AlnoRen.MainForm.ToolStripPropLType, 3, Nothing, Nothing, Nothing, RibbonSetup.MainForm.activePage.ActiveLineType)
             End If
         End If
     End Sub

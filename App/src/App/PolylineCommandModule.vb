@@ -65,7 +65,7 @@ Module PolylineCommandModule
                     CadCommandHelper.HighlightWord(dynamikdeger, Color.Black, FontStyle.Bold)
 
 
-                    RibbonSetup.MainForm.KomutCollection.Add(KomutTbx.CommandLine.Text)
+                    RibbonSetup.MainForm.KomutCollection.Add(AlnoRen.MainForm.CommandLine.Text)
 
                     RibbonSetup.EmptySetting = StringTable.BasePointMode()
                     CadCommandHelper.PrimaryInput.Caption = StringTable.GetString847()
@@ -81,7 +81,7 @@ Module PolylineCommandModule
                     ' replaced by vertex 1.
                     If RibbonSetup.PendingState Is Nothing Then RibbonSetup.PendingState = RibbonSetup.MainForm.CadPolylinePoints(1).Location
                     CadCommandHelper.SetCommandLineText(StringTable.CommandPrompt(), Keys.None, GeometryHelpers.GetStr(StringTable.GetString932()) & StringTable.PromptSuffix())
-                    CadCommandHelper.HighlightCommands(KomutTbx.CommandLine.Text)
+                    CadCommandHelper.HighlightCommands(AlnoRen.MainForm.CommandLine.Text)
                     RibbonSetup.EmptySetting = StringTable.GetString933()
                     CadCommandHelper.PrimaryInput.Caption = StringTable.GetString934()
                     CadCommandHelper.SecondaryInput.Caption = StringTable.Blank()
@@ -99,7 +99,7 @@ Module PolylineCommandModule
                     Dim dx As String = Replace(Format(RibbonSetup.MainForm.CadPolylinePoints(1).Location.X, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426())
                     Dim dy As String = Replace(Format(RibbonSetup.MainForm.CadPolylinePoints(1).Location.Y, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426())
                     Dim dz As String = Replace(Format(RibbonSetup.MainForm.CadPolylinePoints(1).Location.Z, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426())
-                    RibbonSetup.MainForm.KomutCollection.Add(KomutTbx.CommandLine.Text & StringTable.CachedString647() & dx & StringTable.CachedString658() & dy & StringTable.CachedString658() & dz)
+                    RibbonSetup.MainForm.KomutCollection.Add(AlnoRen.MainForm.CommandLine.Text & StringTable.CachedString647() & dx & StringTable.CachedString658() & dy & StringTable.CachedString658() & dz)
                     CadCommandHelper.ShowCommandTooltips()
                 Case Is > 1
                     CadCommandHelper.DispatchDrawingCommand()
@@ -107,10 +107,10 @@ Module PolylineCommandModule
                     '------Sonraki giriş pt----
                     If type = 2 Then
                         CadCommandHelper.SetCommandLineText(StringTable.CommandPrompt(), Keys.None, GeometryHelpers.GetStr(StringTable.CachedString585()) & StringTable.PromptSuffix())
-                        CadCommandHelper.HighlightCommands(KomutTbx.CommandLine.Text)
+                        CadCommandHelper.HighlightCommands(AlnoRen.MainForm.CommandLine.Text)
                     Else
                         CadCommandHelper.SetCommandLineText(StringTable.CommandPrompt(), Keys.None, GeometryHelpers.GetStr(StringTable.CachedString586()) & StringTable.PromptSuffix())
-                        CadCommandHelper.HighlightCommands(KomutTbx.CommandLine.Text)
+                        CadCommandHelper.HighlightCommands(AlnoRen.MainForm.CommandLine.Text)
                     End If
 
                     CadCommandHelper.ValueInputMethod = 1
@@ -119,7 +119,7 @@ Module PolylineCommandModule
                     Dim dx As String = Replace(Format(RibbonSetup.MainForm.CadPolylinePoints(RibbonSetup.MainForm.CadPolylinePoints.Count - 1).Location.X, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426())
                     Dim dy As String = Replace(Format(RibbonSetup.MainForm.CadPolylinePoints(RibbonSetup.MainForm.CadPolylinePoints.Count - 1).Location.Y, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426())
                     Dim dz As String = Replace(Format(RibbonSetup.MainForm.CadPolylinePoints(RibbonSetup.MainForm.CadPolylinePoints.Count - 1).Location.Z, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426())
-                    RibbonSetup.MainForm.KomutCollection.Add(KomutTbx.CommandLine.Text & StringTable.CachedString647() & dx & StringTable.CachedString658() & dy & StringTable.CachedString658() & dz)
+                    RibbonSetup.MainForm.KomutCollection.Add(AlnoRen.MainForm.CommandLine.Text & StringTable.CachedString647() & dx & StringTable.CachedString658() & dy & StringTable.CachedString658() & dz)
             End Select
         End If
     End Sub
@@ -239,7 +239,7 @@ Module PolylineCommandModule
                 If dynamikdeger = StringTable.CachedString655() Or dynamikdeger = StringTable.CachedString654() Or dynamikdeger = StringTable.GetString752() Or dynamikdeger = StringTable.GetString753() Then
                     ' Only the text before the first PromptSuffix is kept, which removes what was
                     ' echoed for the step being undone.
-                    Dim komutparceahile() As String = Split(KomutTbx.CommandLine.Text, StringTable.PromptSuffix())
+                    Dim komutparceahile() As String = Split(AlnoRen.MainForm.CommandLine.Text, StringTable.PromptSuffix())
                     CadCommandHelper.SetCommandLineText(StringTable.CommandPrompt(), Keys.None, komutparceahile(0) & StringTable.PromptSuffix())
                     ' Undo drops the last vertex but never the placeholder slot. Example: Count 4
                     ' (placeholder plus three vertices) becomes Count 3. With one vertex left, the
@@ -387,11 +387,11 @@ Module PolylineCommandModule
                 CadCommandHelper.IsWidthActive = False
 
                 CadCommandHelper.SetCommandLineText(StringTable.CommandPrompt(), Keys.None, GeometryHelpers.GetStr(StringTable.GetString935()) & StringTable.PromptSuffix())
-                CadCommandHelper.HighlightCommands(KomutTbx.CommandLine.Text)
+                CadCommandHelper.HighlightCommands(AlnoRen.MainForm.CommandLine.Text)
                 RibbonSetup.EmptySetting = StringTable.CenterPointMode()
                 CadCommandHelper.PrimaryInput.Caption = StringTable.GetString847()
                 CadCommandHelper.SecondaryInput.Caption = StringTable.GetString756()
-                RibbonSetup.MainForm.KomutCollection.Add(KomutTbx.CommandLine.Text)
+                RibbonSetup.MainForm.KomutCollection.Add(AlnoRen.MainForm.CommandLine.Text)
                 CadCommandHelper.ShowCommandTooltips()
             Case 1
                 ' This runs once, because it moves EmptySetting to CachedString630 and a second
@@ -401,12 +401,12 @@ Module PolylineCommandModule
                     RibbonSetup.EmptySetting = StringTable.CachedString630()
                     CadCommandHelper.PrimaryInput.Caption = StringTable.GetString934()
                     CadCommandHelper.SecondaryInput.Caption = StringTable.GetString937()
-                    CadCommandHelper.HighlightCommands(KomutTbx.CommandLine.Text)
+                    CadCommandHelper.HighlightCommands(AlnoRen.MainForm.CommandLine.Text)
 
                     Dim dx As String = Replace(Format(RibbonSetup.MainForm.CadPolylinePoints(1).Location.X, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426())
                     Dim dy As String = Replace(Format(RibbonSetup.MainForm.CadPolylinePoints(1).Location.Y, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426())
                     Dim dz As String = Replace(Format(RibbonSetup.MainForm.CadPolylinePoints(1).Location.Z, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426())
-                    RibbonSetup.MainForm.KomutCollection.Add(KomutTbx.CommandLine.Text & StringTable.CommandPrompt() & dx & StringTable.CachedString658() & dy & StringTable.CachedString658() & dz)
+                    RibbonSetup.MainForm.KomutCollection.Add(AlnoRen.MainForm.CommandLine.Text & StringTable.CommandPrompt() & dx & StringTable.CachedString658() & dy & StringTable.CachedString658() & dz)
 
                     CadCommandHelper.PrimaryInput.Text = StringTable.Blank()
                     CadCommandHelper.SecondaryInput.Text = StringTable.Blank()
