@@ -1,4 +1,4 @@
-''' <summary>Entity, section and block names the DXF reader (DxfMain.3) compares with the value lines it reads.</summary>
+''' <summary>Entity, section and block names the DXF reader (DxfMain.EntityBlocks) compares with the value lines it reads.</summary>
 Public NotInheritable Class DxfConst
     Public Shared ReadOnly Property [ENTITIES] As String = "ENTITIES"
     Public Shared ReadOnly Property [LayerDefaultName] As String = "0"
@@ -27,7 +27,7 @@ Public NotInheritable Class DxfConst
     Public Shared ReadOnly Property [PAPER] As String = "*Paper_Space"
 End Class
 
-''' <summary>Group codes and object names the table and object readers (DxfMain.2) compare.</summary>
+''' <summary>Group codes and object names the table and object readers (DxfMain.TablesObjects) compare.</summary>
 Public NotInheritable Class CadEnums
     Public NotInheritable Class Dxf
         Public Const LayerTableRecord As Integer = 2
@@ -69,7 +69,7 @@ Public NotInheritable Class DIL1
     Public Shared ReadOnly DIL_Msg() As String = {"", "", "Hatch read error: "}
 End Class
 
-''' <summary>Flags of an attribute definition (group 70 of ATTDEF), as DxfMain.6 tests them.</summary>
+''' <summary>Flags of an attribute definition (group 70 of ATTDEF), as DxfMain.DimensionsText tests them.</summary>
 <Flags>
 Public Enum AttributeFlag
     Invisible = 1
