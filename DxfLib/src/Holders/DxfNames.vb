@@ -1,4 +1,4 @@
-''' <summary>Names the DXF writer (DxfSave2007.6 and .9) and reader (DxfMain.CurvesDimension) use unqualified: group codes,
+''' <summary>Names the DXF writer (DxfSave2007.Entities and .DimensionsHatchInsert) and reader (DxfMain.CurvesDimension) use unqualified: group codes,
 ''' entity, subclass and section names, the decimal separators, fixed values and the late-bound document
 ''' member names.</summary>
 Public Module DxfNames

@@ -1,4 +1,4 @@
-''' <summary>Entity type names dxfsave2007.7 writes, and the ObjLib class names its dimension writer compares.</summary>
+''' <summary>Entity type names DxfSave2007.SplineTextDimension writes, and the ObjLib class names its dimension writer compares.</summary>
 Public NotInheritable Class DxftagsEntities
     Public Shared ReadOnly Property [ConsLineTag] As String = "XLINE"
     Public Shared ReadOnly Property [dimAligTag] As String = "DimentionAligned"
