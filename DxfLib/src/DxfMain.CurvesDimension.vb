@@ -856,8 +856,7 @@ Partial Public Class DxfMain
                     readRecord()
 
                 Case 100
-                    Dim def As String = _currentValue
-                    Select Case def
+                    Select Case _currentValue
                         Case strDimAligned, strDimLinear, strDimRadius, strDimDiameter, strDimAngular3Point, StrDimAngular, strDimOrdinate
                             ' Done is set without calling readRecord, so the subclass marker stays
                             ' current. Each subtype reader starts with readRecord, which steps

@@ -337,8 +337,7 @@ Partial Public Class DxfMain
             ' Atan2 gives the full angle and keeps the sign of the Y component; the rotation is in
             ' degrees, as the text's Angle.Z is drawn. For a unit direction (0,-1,0), the result is
             ' -90. It replaces the radian value taken from group 50.
-            Dim kk As Double = Math.Atan2(Diraction.Y, Diraction.X) * 180 / Math.PI
-            TextRotation.Z = kk
+            TextRotation.Z = Math.Atan2(Diraction.Y, Diraction.X) * 180 / Math.PI
         End If
         If TextStyle = DocumentContext.EmptyString Then
             TextStyle = DocumentContext.StandartString
@@ -429,8 +428,7 @@ Partial Public Class DxfMain
     Public Sub ReadEntity_Attribute(ByVal Ent1 As Line, ByVal BlockAktif As Boolean)
         Dim TempAttStruct As New AttributeStructure
         ' The default style comes from ActiveDoc1, not from Database.
-        Dim TempTextStyle = CType(DocumentContext.ActiveDoc1.CollectionTextStyles.Find(DocumentContext.StandartString), TextStylesInfo)
-        TempAttStruct.TextStyle = TempTextStyle
+        TempAttStruct.TextStyle = CType(DocumentContext.ActiveDoc1.CollectionTextStyles.Find(DocumentContext.StandartString), TextStylesInfo)
         TempAttStruct.TextJustification = 0
         Dim FieldLength As Integer
         Dim VerticalJustification As Integer

@@ -484,9 +484,7 @@ Partial Public Class DxfMain
 
         ' The same separator swap applies to LtScale before parsing, and the result becomes the
         ' drawing line-type scale.
-        Dim temp As String = Replace(newHeaderVariables.LtScale, ObjLib.DocumentContext.globalCultureDecSep, ObjLib.DocumentContext.globalCultureDecSep2)
-        Dim tempdecimal As Double = Double.Parse(temp)
-        DrawingProp.DrawingUnits_LTscale = tempdecimal
+        DrawingProp.DrawingUnits_LTscale = Double.Parse(Replace(newHeaderVariables.LtScale, ObjLib.DocumentContext.globalCultureDecSep, ObjLib.DocumentContext.globalCultureDecSep2))
 
         result_int = newHeaderVariables.Measurement
 

@@ -27,9 +27,8 @@ Partial Public Class DxfSave2007
     ByRef ToplamEnt As Integer)
         Context = myMainForm1
         _document = MyActivedoc1
-        Dim DosyaYolu As String = FileName
         ' FileMode.Create overwrites any existing file at this path.
-        Dim Stream As New StreamWriter(File.Open(DosyaYolu, FileMode.Create))
+        Dim Stream As New StreamWriter(File.Open(FileName, FileMode.Create))
         Try
 
 
