@@ -141,8 +141,7 @@ Public Class MySaveDialogControl
                     fraction = CStr(Val(UserScale(0)) / Val(UserScale(1)))
 
                 Case Else
-                    Dim s As String = ObjLib.Class1.GetStr(StringTable.GetString6())
-                    MsgBox(s)
+                    MsgBox(ObjLib.Class1.GetStr(StringTable.GetString6()))
                     Return False
             End Select
 

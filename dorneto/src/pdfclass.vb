@@ -1030,12 +1030,10 @@ segmentlerBitti:
                 Dim PtEnd = segmentptsort.Item(i + 1)
                 Dim MiddlePT As Vector
                 MiddlePT = (PtStart + PtEnd) / 2
-                Dim dere As Boolean = TestPtinPolygon(myBoundingBox, MiddlePT)
-                If dere Then
+                If TestPtinPolygon(myBoundingBox, MiddlePT) Then
                     Dim Karala As Boolean = False
                     For i6 As Integer = 1 To Mainregion1.ChildRegions.Count
-                        Dim dere2 As Boolean = TestPtinPolygon(CType(Mainregion1.ChildRegions.Item(i6), reginfo).SegmentPtler, MiddlePT)
-                        If dere2 Then
+                        If TestPtinPolygon(CType(Mainregion1.ChildRegions.Item(i6), reginfo).SegmentPtler, MiddlePT) Then
                             Karala = True
                             Exit For
                         End If
@@ -1090,8 +1088,7 @@ segmentlerBitti:
                     p1 = Pt
                     Dim MiddlePT As Vector
                     MiddlePT = (p1 + p2) / 2
-                    Dim dere5 As Boolean = TestPtinPolygon(SegmentPtler, MiddlePT)
-                    If dere5 Then
+                    If TestPtinPolygon(SegmentPtler, MiddlePT) Then
                         Dim noot1 As New System.Drawing.PointF((p1.X * scale1.X - panpt.X), p1.Y * scale1.Y - panpt.Y)
                         Dim noot2 As New System.Drawing.PointF((p2.X * scale1.X - panpt.X), p2.Y * scale1.Y - panpt.Y)
                         gfx.DrawLine(pen1, noot1.X, noot1.Y * -1, noot2.X, noot2.Y * -1)
@@ -1106,8 +1103,7 @@ segmentlerBitti:
                     p2 = Pt
                     Dim MiddlePT As Vector
                     MiddlePT = (p1 + p2) / 2
-                    Dim dere5 As Boolean = TestPtinPolygon(SegmentPtler, MiddlePT)
-                    If dere5 Then
+                    If TestPtinPolygon(SegmentPtler, MiddlePT) Then
                         Dim noot1 As New System.Drawing.PointF((p1.X * scale1.X - panpt.X), p1.Y * scale1.Y - panpt.Y)
                         Dim noot2 As New System.Drawing.PointF((p2.X * scale1.X - panpt.X), p2.Y * scale1.Y - panpt.Y)
                         gfx.DrawLine(pen1, noot1.X, noot1.Y * -1, noot2.X, noot2.Y * -1)
@@ -1141,8 +1137,7 @@ segmentlerBitti:
                 p2 = Pt
                 Dim MiddlePT As Vector
                 MiddlePT = (p1 + p2) / 2
-                Dim dere5 As Boolean = TestPtinPolygon(SegmentPtler, MiddlePT)
-                If dere5 Then
+                If TestPtinPolygon(SegmentPtler, MiddlePT) Then
                     Dim noot1 As New System.Drawing.PointF((p1.X * scale1.X - panpt.X), p1.Y * scale1.Y - panpt.Y)
                     Dim noot2 As New System.Drawing.PointF((p2.X * scale1.X - panpt.X), p2.Y * scale1.Y - panpt.Y)
                     gfx.DrawLine(pen1, noot1.X, noot1.Y * -1, noot2.X, noot2.Y * -1)
@@ -1156,8 +1151,7 @@ segmentlerBitti:
                 p1 = Pt
                 Dim MiddlePT As Vector
                 MiddlePT = (p1 + p2) / 2
-                Dim dere5 As Boolean = TestPtinPolygon(SegmentPtler, MiddlePT)
-                If dere5 Then
+                If TestPtinPolygon(SegmentPtler, MiddlePT) Then
                     Dim noot1 As New System.Drawing.PointF((p1.X * scale1.X - panpt.X), p1.Y * scale1.Y - panpt.Y)
                     Dim noot2 As New System.Drawing.PointF((p2.X * scale1.X - panpt.X), p2.Y * scale1.Y - panpt.Y)
                     gfx.DrawLine(pen1, noot1.X, noot1.Y * -1, noot2.X, noot2.Y * -1)
