@@ -50,7 +50,7 @@ Partial Public Class DxfMain
                     End If
                     readRecord()
                 Case 48
-                    CurrentEntity._LineTypeScale = CDbl(ParseDouble(_currentValue))
+                    CurrentEntity._LineTypeScale = ParseDouble(_currentValue)
                     If CurrentEntity._LineTypeScale <= 0 Then CurrentEntity._LineTypeScale = 1
                     If CurrentEntity._LineTypeScale < 0.01 Then
                         CurrentEntity._LineTypeScale *= 100

@@ -162,7 +162,7 @@ Partial Public Class DxfSave2007
 
         ' A TypeAlt of exactly 1 selects the alternate ordinate type. Any other value writes the
         ' standard type.
-        If DirectCast(DIMOrdinate, ObjLib.Entity).TypeAlt = 1 Then
+        If DIMOrdinate.TypeAlt = 1 Then
             file.WriteLine(DxfOrdinateTypeAlt)
         Else
             file.WriteLine(DxfOrdinateType)

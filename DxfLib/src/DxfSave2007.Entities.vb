@@ -246,13 +246,13 @@ Partial Public Class DxfSave2007
         file.WriteLine(SecondXCode)
         ' The major axis endpoint is written as half of m_MajorAxisPt. For example, (10,0,0) is
         ' written as (5,0,0).
-        file.WriteLine(Replace(CDbl(temp1.m_MajorAxisPt.X * CDbl(0.5.ToString)), LocalDecimalSeparator, DxfDecimalSeparator))
+        file.WriteLine(Replace(temp1.m_MajorAxisPt.X * CDbl(0.5.ToString), LocalDecimalSeparator, DxfDecimalSeparator))
 
         file.WriteLine(SecondYCode)
-        file.WriteLine(Replace(CDbl(temp1.m_MajorAxisPt.Y * CDbl(0.5.ToString)), LocalDecimalSeparator, DxfDecimalSeparator))
+        file.WriteLine(Replace(temp1.m_MajorAxisPt.Y * CDbl(0.5.ToString), LocalDecimalSeparator, DxfDecimalSeparator))
 
         file.WriteLine(SecondZCode)
-        file.WriteLine(Replace(CDbl(temp1.m_MajorAxisPt.Z * CDbl(0.5.ToString)), LocalDecimalSeparator, DxfDecimalSeparator))
+        file.WriteLine(Replace(temp1.m_MajorAxisPt.Z * CDbl(0.5.ToString), LocalDecimalSeparator, DxfDecimalSeparator))
 
         file.WriteLine(ExtrusionXCode)
         file.WriteLine(ZeroValue)
@@ -265,7 +265,7 @@ Partial Public Class DxfSave2007
 
         file.WriteLine(c40)
         ' Code 40 receives Ratio doubled. For example, 0.25 is written as 0.5.
-        file.WriteLine(Replace(CDbl(temp1.Ratio * CDbl(2.ToString)), LocalDecimalSeparator, DxfDecimalSeparator))
+        file.WriteLine(Replace(temp1.Ratio * CDbl(2.ToString), LocalDecimalSeparator, DxfDecimalSeparator))
 
         file.WriteLine(c41)
         ' Unlike the arc angles, these parameters are written as stored, with no degree

@@ -130,16 +130,16 @@ Partial Public Class DxfSave2007
         'A subclass
         file.WriteLine(DxftagsLayers.Mtext2007Al)
         file.WriteLine(DxftagsLayers.gammaCodeX)
-        file.WriteLine(Replace((DirectCast(dim1, TextObj).Origin.X + offset.X).ToString, DxfTags.locale, DxfTags.localeC3D, 1, -1, CompareMethod.Binary))
+        file.WriteLine(Replace((dim1.Origin.X + offset.X).ToString, DxfTags.locale, DxfTags.localeC3D, 1, -1, CompareMethod.Binary))
         'x inserpos
 
         file.WriteLine(DxftagsLayers.gammaCodeY)
-        file.WriteLine(Replace((DirectCast(dim1, TextObj).Origin.Y + offset.Y).ToString, DxfTags.locale, DxfTags.localeC3D, 1, -1, CompareMethod.Binary))
+        file.WriteLine(Replace((dim1.Origin.Y + offset.Y).ToString, DxfTags.locale, DxfTags.localeC3D, 1, -1, CompareMethod.Binary))
         'y inserpos
         file.WriteLine(DxfTags.acsNormalx1)
         file.WriteLine(DxfTags.Ni)
         file.WriteLine(DxftagsLayers.golden)
-        file.WriteLine(Replace(DirectCast(dim1, TextObj).Height.ToString, DxfTags.locale, DxfTags.localeC3D, 1, -1, CompareMethod.Binary))
+        file.WriteLine(Replace(dim1.Height.ToString, DxfTags.locale, DxfTags.localeC3D, 1, -1, CompareMethod.Binary))
         'text height
         file.WriteLine(DxfTags.Alphabelta)
         file.WriteLine(Replace(dim1.MLineWidth.ToString, DxfTags.locale, DxfTags.localeC3D, 1, -1, CompareMethod.Binary))
@@ -147,7 +147,7 @@ Partial Public Class DxfSave2007
         file.WriteLine(DxfTags.golden8)
         file.WriteLine(DxfTags.Ni)
         file.WriteLine(DxftagsLayers.gammaCodeSt)
-        file.WriteLine(Replace(DirectCast(dim1, TextObj).Rotation.ToString, DxfTags.locale, DxfTags.localeC3D, 1, -1, CompareMethod.Binary))
+        file.WriteLine(Replace(dim1.Rotation.ToString, DxfTags.locale, DxfTags.localeC3D, 1, -1, CompareMethod.Binary))
         'text angle degree
         file.WriteLine(DxfTags.golden9)
         ' The attachment point enum is written as its integer value.
@@ -156,10 +156,10 @@ Partial Public Class DxfSave2007
         file.WriteLine(DxftagsLayers.Dg1)
         file.WriteLine(DxfTags.golden2)
         file.WriteLine(DxftagsLayers.golden1)
-        file.WriteLine(DirectCast(dim1, TextObj).TextStyle.Name) 'text style
+        file.WriteLine(dim1.TextStyle.Name) 'text style
         file.WriteLine(DxftagsLayers.textSt)
         ' Every DxfTags.Dl in the text becomes DxfTags.crlf before the text is written.
-        Tempor = Replace(DirectCast(dim1, TextObj).textStr, DxfTags.Dl, DxfTags.crlf, 1, -1, CompareMethod.Binary)
+        Tempor = Replace(dim1.textStr, DxfTags.Dl, DxfTags.crlf, 1, -1, CompareMethod.Binary)
         Tempor = Replace(Tempor, DxfTags.Dl, DxfTags.crlf, 1, -1, CompareMethod.Binary)
 
         file.WriteLine(Tempor) 'text
