@@ -221,7 +221,7 @@ Partial Public Class DxfMain
         ' Inside a block the id becomes 0, since Nothing is 0 for an Integer. GetGlID has already
         ' been called either way.
         If BlockAktif = True Then tmp = Nothing
-        Dim linearObj As New PolyLineObj(3, tmp, pline, blClose, Ent1._Layer, tmpColor, False, Ent1.MyLineType, Ent1._LineWeight)
+        Dim linearObj As New PolyLineObj(ObjectType.Nesne_PolyLine, tmp, pline, blClose, Ent1._Layer, tmpColor, False, Ent1.MyLineType, Ent1._LineWeight)
         linearObj._LineTypeScale = Ent1._LineTypeScale
         linearObj.regen()
         If BlockAktif = True Then
@@ -391,7 +391,7 @@ Partial Public Class DxfMain
         Dim tmpColor As ObjLib.AciColor
         tmpColor = Ent1._Color
         If BlockAktif = True Then tmp = Nothing
-        Dim splineObj As New PolyLineObj(3, tmp, pline, blClose, Ent1._Layer, tmpColor,
+        Dim splineObj As New PolyLineObj(ObjectType.Nesne_PolyLine, tmp, pline, blClose, Ent1._Layer, tmpColor,
         False, Ent1.MyLineType, Ent1._LineWeight)
         splineObj._LineTypeScale = Ent1._LineTypeScale
         splineObj.regen()
@@ -515,7 +515,7 @@ Partial Public Class DxfMain
         Else
             FinalPoint = ptConctrolPt
         End If
-        splineObj = New Spline(14, tmp, FinalPoint, blClose,
+        splineObj = New Spline(ObjectType.Nesne_Spline, tmp, FinalPoint, blClose,
         Ent1._Layer, tmpColor, False, Ent1.MyLineType, Ent1._LineWeight)
         splineObj._LineTypeScale = Ent1._LineTypeScale
         splineObj.TypeAlt = splineType
@@ -738,7 +738,7 @@ Partial Public Class DxfMain
         Dim tmpColor As ObjLib.AciColor
         tmpColor = Ent1._Color
         If BlockAktif = True Then tmp = Nothing
-        Dim ArcObj As New Arc(44, tmp, pt, dblRadius, dblStartAngle, dblEndAngle,
+        Dim ArcObj As New Arc(ObjectType.Nesne_Arc, tmp, pt, dblRadius, dblStartAngle, dblEndAngle,
         Ent1._Layer, tmpColor, Ent1.MyLineType, Ent1._LineWeight)
         ArcObj._LineTypeScale = Ent1._LineTypeScale
 
@@ -987,7 +987,7 @@ Partial Public Class DxfMain
                         vert(0).Location = TmpDimension.firstreferencepoint
                         vert(1).Location = TmpDimension.secondreferencepoint
                         vert(2).Location = TmpDimension.secondreferencepoint
-                        Dim [dim] As New Leader(18, tmp, vert, strNull, Ent1._Layer,
+                        Dim [dim] As New Leader(EntityType.Leader, tmp, vert, strNull, Ent1._Layer,
                                               tmpColor, False, Ent1.MyLineType, Ent1._LineWeight)
                         ' dimAttachmentPoint holds the whole group 70 value. Above 38 gives
                         ' TypeAlt 1, 0 gives TypeAlt 0, and anything else gives TypeAlt 2. For

@@ -549,7 +549,7 @@ exit_label:
         _4points(3).Location = New Vector(CornerPt3.X, CornerPt3.Y, CornerPt3.Z)
 
         Dim _Solid As PolyLineObj
-        _Solid = New PolyLineObj(3, glid, _4points, trench, Ent1._Layer, _color, False, Ent1.MyLineType, Ent1._LineWeight)
+        _Solid = New PolyLineObj(ObjectType.Nesne_PolyLine, glid, _4points, trench, Ent1._Layer, _color, False, Ent1.MyLineType, Ent1._LineWeight)
         _Solid._LineTypeScale = Ent1._LineTypeScale
         _Solid._Filled = True
         _Solid.regen()

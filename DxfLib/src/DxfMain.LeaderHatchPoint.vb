@@ -84,7 +84,7 @@ Partial Public Class DxfMain
             GID = 0
         End If
         Stylename = txtStyle.TextStyle
-        Dim leader1 As New Leader(18, GID, Points2, Stylename, Ent1._Layer, BoyaR, False, Ent1.MyLineType, Ent1._LineWeight)
+        Dim leader1 As New Leader(EntityType.Leader, GID, Points2, Stylename, Ent1._Layer, BoyaR, False, Ent1.MyLineType, Ent1._LineWeight)
         leader1._LineTypeScale = Ent1._LineTypeScale
 
         leader1.regen()
@@ -227,7 +227,7 @@ Partial Public Class DxfMain
                 Pts1 = Nothing
             Next
             Dim ssd1 As PolylineVertex() = New PolylineVertex(0) {}
-            Dim Hatc2 As Hatch = New Hatch(10, GID, New Vector(0, 0, 0), ssd1, Ent1._Layer, BoyaR _
+            Dim Hatc2 As Hatch = New Hatch(ObjectType.Hatch, GID, New Vector(0, 0, 0), ssd1, Ent1._Layer, BoyaR _
                                             , Ent1.MyLineType, CurrentHatch._PatternName, _
                                             CurrentHatch.HatchAngle, CurrentHatch.HatchScale, Ent1._LineWeight)
             ' The hatch is built at (0,0) and then given the computed origin and the shifted
