@@ -8,7 +8,7 @@ Partial Public Class DxfMain
 
         Dim CurrentEntity As New ObjLib.Line 'For first..... 
 
-        CurrentEntity._Color = New AciColor(256)
+        CurrentEntity._Color = New AciColor(ACI_Internals.ByLayer)
 
         CurrentEntity._LineWeight = LineWeight.Default
 
@@ -60,8 +60,8 @@ Partial Public Class DxfMain
                 Case 62
                     Dim _colorsayi As Integer = Val(_currentValue)
                     If Not BlockAktif = True Then
-                        If _colorsayi = 0 Then
-                            _colorsayi = 256
+                        If _colorsayi = ACI_Internals.ByBlock Then
+                            _colorsayi = ACI_Internals.ByLayer
                         End If
                     End If
                     CurrentEntity._Color = New AciColor(_colorsayi)
