@@ -1,5 +1,5 @@
 ''' <summary>
-''' The form whose InitializeComponent sits in DimentionOption.Designer.vb (coordinate and point drawing options: plane
+''' The form whose InitializeComponent sits in CoordinateDrawingOption.Designer.vb (coordinate and point drawing options: plane
 ''' of the 2D drawing, coordinate list, layers and colours of marks, tags and tables). Nothing opens it; its designer
 ''' runs InitializeComponent on Load. These are the controls that designer creates.
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Texts and names the dimension-style dialog (DimentionOption.3) uses: colour list labels, the arrow block name
+''' Texts and names the dimension-style dialog (DimentionOption.Lists) uses: colour list labels, the arrow block name
 ''' prefixes that DimentionModule.CreateDimArrows gives each style's arrows, the two built-in style names, the preview's
 ''' number format and the layer the preview draws on.
 ''' </summary>
@@ -16,7 +16,7 @@ Public NotInheritable Class LanguageStrings
     Public Const ByLayerSpecialTerm As String = "0"
 End Class
 
-''' <summary>Texts and names of DimentionOption.5: arrowhead labels, arrow block name prefixes, decimal separators, new style names.</summary>
+''' <summary>Texts and names of DimentionOption.ArrowsUnits: arrowhead labels, arrow block name prefixes, decimal separators, new style names.</summary>
 Public NotInheritable Class OkunaDegerler
     Public NotInheritable Class okunanDegerler
         Public Const DotFilled As String = "Closed filled", DotOpen As String = "Closed blank", DotOpen30 As String = "Open 30"
