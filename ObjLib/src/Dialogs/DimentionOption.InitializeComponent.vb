@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The dimension-style dialog's InitializeComponent (called by DimentionOption.vb's constructor). It creates the
-''' controls that DimentionOption.vb and DimentionOption.2.Designer.vb declare, on six tabs beside a GL preview. The other
+''' controls that DimentionOption.vb and DimentionOption.Designer.vb declare, on six tabs beside a GL preview. The other
 ''' DimentionOption files name the same controls under other names: those names are set to the same control objects at
 ''' the end, and the few they name that stand for nothing the dialog shows are made but not placed.
 ''' </summary>
