@@ -118,7 +118,7 @@ Public Class Circle
 
     Public Sub New()
     End Sub
-    ''' <summary>Centre and radius as the intersection code (Class1.2) asks them late-bound.</summary>
+    ''' <summary>Centre and radius as the intersection code (Class1) asks them late-bound.</summary>
     Public Function getCenter() As Vector
         Return Center
     End Function
