@@ -1,13 +1,9 @@
 Imports Tao.OpenGl
 
-''' <summary>Members of SayfaStructure (GenelTanimlamlar.vb) that the App uses.</summary>
-Partial Public Class SayfaStructure
-    ''' <summary>Screen width in pixels of the active line weight (Class1.GetLayerLineKalinlik); 0 until set.</summary>
-    Public ActiveLineWeightKalinlik As Double
-End Class
-
 ''' <summary>Members of ViewPortStructure (GenelTanimlamlar.vb) that the App uses.</summary>
 Partial Public Class ViewPortStructure
+    ''' <summary>Reached late-bound by the App (MainForm.OnOpenFilesClick).</summary>
+    Public Zbhstartoffset As Double
     ''' <summary>The drawing area the viewport shows, in drawing units (Form1.ScreenRectHesapla).</summary>
     Public ScreenRect As RectangleF
     ''' <summary>The offset taken off a loaded drawing's coordinates (ZoomHelper); shown added back to the cursor position.</summary>

@@ -3,6 +3,8 @@ Imports System.Runtime.InteropServices
 ''' <summary>Members of the page (GenelTanimlamlar.vb) under the names ObjLib, DxfLib and the plug-ins reach it by, late-bound
 ''' through the document (Class1.ActiveDoc1.Layers, .ModelSpace, .LayerManager.Layers, .ActiveView).</summary>
 Partial Public Class SayfaStructure
+    ''' <summary>Screen width in pixels of the active line weight (Class1.GetLayerLineKalinlik); 0 until set.</summary>
+    Public ActiveLineWeightKalinlik As Double
     ''' <summary>The page's view transform mode (NewDocAfterOpen); 0 until set.</summary>
     Public transmode As Integer
 
@@ -63,18 +65,5 @@ Partial Public Class SayfaStructure
             p2 = New Vector(Math.Max(p2.X, e.BOundingBox.Right), Math.Max(p2.Y, e.BOundingBox.Bottom), 0)
         Next
         Dim top As Double = p2.Y : p2.Y = p1.Y : p1.Y = top
-    End Sub
-End Class
-
-''' <summary>Members of the viewport the App reaches late-bound (MainForm.OnOpenFilesClick).</summary>
-Partial Public Class ViewPortStructure
-    Public Zbhstartoffset As Double
-End Class
-
-''' <summary>Block members the document's callers reach late-bound (DimentionModule.RegenDimArrows).</summary>
-Partial Public Class Block
-    ''' <summary>Rebuilds the block's display list.</summary>
-    Public Sub regen()
-        Draw()
     End Sub
 End Class

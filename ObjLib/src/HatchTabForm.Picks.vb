@@ -1,11 +1,3 @@
-''' <summary>Members of Hatch (Hatch.vb) that the App uses.</summary>
-Partial Public Class Hatch
-    ''' <summary>Opacity the hatch is drawn with, 0 to 1.</summary>
-    Public _alpha As Double = 1
-    ''' <summary>The hatch was made with the picture option of the main window (Form1.HatchImage) on.</summary>
-    Public HatchImage As Boolean
-End Class
-
 ''' <summary>Members of HatchTabForm (HatchTabForm.vb) that the App uses.</summary>
 Partial Public Class HatchTabForm
     ''' <summary>The regions and segments picked so far for the draft hatch (TaslakHatch), kept across picks; keyed Collections as Hatch.Regions and Hatch.Segments.</summary>
