@@ -18,4 +18,13 @@ Partial Public Class Arc
             _EndAngle = value
         End Set
     End Property
+    ''' <summary>The radius, under the name the PDF export and the App's hatch boundary code use.</summary>
+    <System.ComponentModel.Browsable(False)> Public Property radius As Double
+        Get
+            Return _Radius
+        End Get
+        Set(value As Double)
+            _Radius = value
+        End Set
+    End Property
 End Class

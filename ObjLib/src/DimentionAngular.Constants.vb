@@ -1,0 +1,3 @@
+Partial Public Class DimentionAngular
+    Friend Const Tanimsiz As String = Class1.Farkli
+End Class
