@@ -1155,7 +1155,7 @@ ayni1:  Dim kullanildi As Boolean
                         Next
 
                     ElseIf segtip1 = EntityType.Circle OrElse segtip1 = EntityType.Arc Then
-                        Seg_eleman_ekle(CType(seg, SegmentlerStr), Noktalar)
+                        Seg_eleman_ekle(seg, Noktalar)
 
                     End If
 
@@ -1177,7 +1177,7 @@ ayni1:  Dim kullanildi As Boolean
                             Next
 
                         ElseIf segtip1 = EntityType.Circle OrElse segtip1 = EntityType.Arc Then
-                            Seg_eleman_ekle(CType(seg, SegmentlerStr), Noktalar)
+                            Seg_eleman_ekle(seg, Noktalar)
 
                         End If
 

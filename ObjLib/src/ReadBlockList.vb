@@ -2346,7 +2346,7 @@ Public Module ReadBlockList
         If Double.TryParse(str, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, v) Then
             Return v
         Else
-            Return CInt(0)
+            Return 0
         End If
     End Function
 
@@ -2360,7 +2360,7 @@ Public Module ReadBlockList
         If Long.TryParse(sstr, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, sValue) Then
             Return sValue.ToString(adp.[If]())
         Else
-            Return CInt(0)
+            Return 0
         End If
 
     End Function

@@ -11,8 +11,8 @@ Partial Public Class SaveFileClass1
         Dim i, k, l As Integer
         Dim byteDizi() As Byte
         i = ActiveDoc.ActivePages.Count
-        FilePut(Fileno, CType(4, Integer))
-        FilePut(Fileno, CInt(i))
+        FilePut(Fileno, 4)
+        FilePut(Fileno, i)
         For Each P As SayfaStructure In ActiveDoc.ActivePages.Values
             ' The appended vbCrLf makes every name at least 2 bytes long. The length field below
             ' is therefore at least 1 and can never be the 0 that ends the list, even for an empty
@@ -22,11 +22,11 @@ Partial Public Class SaveFileClass1
             ' with Dim byteDizi(dl). For example, "A1" plus CrLf is 4 bytes, so 3 is stored and
             ' the reader allocates 0 to 3, which is 4 bytes.
             k = byteDizi.Count - 1
-            FilePut(Fileno, CType(k, Integer))
+            FilePut(Fileno, k)
             FilePut(Fileno, byteDizi)
             ' Constant 1 between the name and the id. open_pages reads it into dl and discards it;
             ' being nonzero, it keeps the While test true.
-            FilePut(Fileno, CType(1, Integer))
+            FilePut(Fileno, 1)
             FilePut(Fileno, P.id)
             FilePut(Fileno, P.ViewPort(0).PanPt)
             FilePut(Fileno, P.ViewPort(0).ScaleFactor)
@@ -35,16 +35,16 @@ Partial Public Class SaveFileClass1
             ' type. open_pages reads it back through an Integer in the same way.
             l = 0
             l = P.ViewPort(0).View
-            FilePut(Fileno, CType(l, Integer))
+            FilePut(Fileno, l)
             FilePut(Fileno, P.ViewPort(0).BORDER)
             FilePut(Fileno, P.ViewPort(0).Wireframe)
             FilePut(Fileno, P.ViewPort(0).GMapPan)
         Next
 
         ' Zero length marker that ends the loop in open_pages.
-        FilePut(Fileno, CType(0, Integer))
+        FilePut(Fileno, 0)
         ' Trailing 4, read into k when open_pages meets the zero marker.
-        FilePut(Fileno, CType(4, Integer))
+        FilePut(Fileno, 4)
     End Sub
     ''' <summary>
     ''' Reads the records written by save_pages until it meets a zero name length. Each sheet gets a

@@ -121,7 +121,7 @@ Public Class YeniFontimportClass
         End If
         gPath = Nothing
 
-        FontCollections.Add(CType(mf, Object), mf.FontName, Nothing, Nothing)
+        FontCollections.Add(mf, mf.FontName, Nothing, Nothing)
         mf = Nothing
 
 
