@@ -465,8 +465,7 @@ Public Class DimentionDiameter : Inherits Entity
 
         'Point on other side################################
         Dim dir = (ptoondorp - p3).norm
-        Dim ptonotherside = ptoondorp + dir * dist
-        Return ptonotherside
+        Return ptoondorp + dir * dist
     End Function
     Public Overrides Sub LineWeightUpdate()
         CadTools.Helpers.SetLineWeight(Me, Me._Layer, Me._LineWeight)

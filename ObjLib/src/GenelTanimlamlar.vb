@@ -324,8 +324,7 @@ Public Class CizgiTipi
             ' InvalidCastException.
             For Each i As CizgiTipiSegType In Me.segments
 
-                Dim ab As CizgiTipiSegType = CType(i, CizgiTipiSegType)
-                LineTypei2.segments.Add(ab)
+                LineTypei2.segments.Add(i)
             Next
         End If
         Return LineTypei2

@@ -38,8 +38,7 @@ Public Class LightSpot : Inherits Light
     End Sub
 
     Public Overrides Function GetPosition() As Vector
-        Dim Sampled As Vector = Me.Position
-        Return Sampled
+        Return Me.Position
     End Function
     Public Overrides Sub GetPositionEmbree(ByRef x As Single, ByRef y As Single, ByRef z As Single)
         x = CSng(Me.Position.X)

@@ -35,9 +35,7 @@ Public Class MaterialForm
 
         ' The lookup goes by the shown name, so two materials sharing a name cannot be told
         ' apart here. Only mouse clicks reach this handler.
-        Dim ob = Class1.SurfacesMats(ListBox1.Text)
-
-        PropertyGrid1.SelectedObject = ob
+        PropertyGrid1.SelectedObject = Class1.SurfacesMats(ListBox1.Text)
         PropertyGrid1.Refresh()
 
     End Sub

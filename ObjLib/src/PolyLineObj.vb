@@ -354,8 +354,7 @@ Public Class PolyLineObj
     Public Property Area() As Object
         Get
             a_ = CalcAreaNowell()
-            Dim buAlan As Object = a_.ToString(aCR, CultureInfo.CreateSpecificCulture(wZ))
-            Return buAlan
+            Return a_.ToString(aCR, CultureInfo.CreateSpecificCulture(wZ))
         End Get
         Set(ByVal Val As Object)
             a_ = Val

@@ -936,8 +936,7 @@ Public Module ReadBlockList
             ' IDs come from MyLayerDrawingObjCount, which every drawn entry also increments, so
             ' IDs are unique but not consecutive. Example: the first block gets 1; if it holds
             ' three drawn entries, the next block gets 5.
-            Dim blockid As Integer = MyLayerDrawingObjCount
-            currentBlok.ID = blockid
+            currentBlok.ID = MyLayerDrawingObjCount
             MyBlokCollection.Add(currentBlok, currentBlok.Name)
         End If
 
@@ -2226,8 +2225,7 @@ Public Module ReadBlockList
                 ' group code 0, so the loop ends when that pair's value is adp.Ie().
                 While ReadingLineValue <> adp.Ie_2()
                     '   * Read Objects Parameters
-                    Dim Attribute As AttributeStructureShort = ReadAttribute()
-                    objectAttributes.Add(Attribute)
+                    objectAttributes.Add(ReadAttribute())
 
                 End While
 

@@ -133,8 +133,7 @@ Partial Public Class SaveFileClass1
         Try
 
             If FontCollections.Contains(fontName) Then
-                Dim i = FontCollections.Item(fontName)
-                Return CType(i, FontConnectionInfo)
+                Return CType(FontCollections.Item(fontName), FontConnectionInfo)
             End If
 
             Dim yol As String = Application.StartupPath
