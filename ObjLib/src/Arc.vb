@@ -266,7 +266,7 @@ Public Class Arc
             ' regen works out c0 again when the arc is filled, so the colour set here can be
             ' replaced right away.
             Select Case _Fillcolor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     c0.X = _Layer.color.gl_r
                     c0.Y = _Layer.color.gl_g
                     c0.Z = _Layer.color.gl_b
@@ -349,7 +349,7 @@ Public Class Arc
             ' layer colour, skipping the inherit indexes 0 and 256.
             If _Color.Index <> 0 And _Color.Index <> 256 Then
                 Select Case _Fillcolor.Index
-                    Case 0, 256
+                    Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                         c0.X = _Color.gl_r
                         c0.Y = _Color.gl_g
                         c0.Z = _Color.gl_b
@@ -360,7 +360,7 @@ Public Class Arc
                 End Select
             Else
                 Select Case _Fillcolor.Index
-                    Case 0, 256
+                    Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                         If _Color.UseTrueColor = False Then
                             c0.X = _Layer.color.gl_r
                             c0.Y = _Layer.color.gl_g

@@ -793,7 +793,7 @@ Public Class BlockInsert
                             Select Case C1._Color.Index
                                 ' At this depth ByBlock (0) and ByLayer (256) both take the
                                 ' child's layer color.
-                                Case 0, 256
+                                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                                     color1 = Drawing.Color.FromArgb(C1._Layer.color.R, C1._Layer.color.G, C1._Layer.color.B)
                                 Case Else
                                     color1 = Drawing.Color.FromArgb(C1._Color.R, C1._Color.G, C1._Color.B)

@@ -315,7 +315,7 @@ Public Class DimentionAligned : Inherits Entity
         If ColorDrawing = False Then
             ' Colour indexes 0 and 256 both take the layer colour.
             Select Case MyDimStyle.ExtLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     Gl.glColor3f(CSng(_Layer.color.gl_r), CSng(_Layer.color.gl_g), CSng(_Layer.color.gl_b))
                 Case Else
                     Gl.glColor3f(CSng(MyDimStyle.ExtLineColor.gl_r), CSng(MyDimStyle.ExtLineColor.gl_g), CSng(MyDimStyle.ExtLineColor.gl_b))
@@ -352,7 +352,7 @@ Public Class DimentionAligned : Inherits Entity
 
         If ColorDrawing = False Then
             Select Case MyDimStyle.DimLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     Gl.glColor3f(CSng(_Layer.color.gl_r), CSng(_Layer.color.gl_g), CSng(_Layer.color.gl_b))
                 Case Else
                     Gl.glColor3f(CSng(MyDimStyle.DimLineColor.gl_r), CSng(MyDimStyle.DimLineColor.gl_g), CSng(MyDimStyle.DimLineColor.gl_b))
@@ -624,7 +624,7 @@ Public Class DimentionAligned : Inherits Entity
             color1 = Drawing.Color.Black
         Else
             Select Case MyDimStyle.ExtLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     color1 = color1.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     color1 = color1.FromArgb(MyDimStyle.ExtLineColor.R, MyDimStyle.ExtLineColor.G, MyDimStyle.ExtLineColor.B)
@@ -675,7 +675,7 @@ Public Class DimentionAligned : Inherits Entity
             color1 = Drawing.Color.Black
         Else
             Select Case MyDimStyle.DimLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     color1 = color1.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     color1 = color1.FromArgb(MyDimStyle.DimLineColor.R, MyDimStyle.DimLineColor.G, MyDimStyle.DimLineColor.B)
@@ -712,7 +712,7 @@ Public Class DimentionAligned : Inherits Entity
             color1 = Drawing.Color.Black
         Else
             Select Case MyDimStyle.DimLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     color1 = color1.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     color1 = color1.FromArgb(MyDimStyle.DimLineColor.R, MyDimStyle.DimLineColor.G, MyDimStyle.DimLineColor.B)
@@ -747,7 +747,7 @@ Public Class DimentionAligned : Inherits Entity
             color1 = Drawing.Color.Black
         Else
             Select Case MyDimStyle.TextColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     color1 = color1.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     color1 = color1.FromArgb(MyDimStyle.TextColor.R, MyDimStyle.TextColor.G, MyDimStyle.TextColor.B)

@@ -605,7 +605,7 @@ Public Class DimentionAngular
             renk = Drawing.Color.Black
         Else
             Select Case MyDimStyle.ExtLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     renk = Drawing.Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     renk = Drawing.Color.FromArgb(MyDimStyle.ExtLineColor.R, MyDimStyle.ExtLineColor.G, MyDimStyle.ExtLineColor.B)
@@ -617,7 +617,7 @@ Public Class DimentionAngular
         ' Lineweight -2 and -1 take the layer's lineweight. This width is reused for the dimension
         ' line and text pens.
         Select Case MyDimStyle.ExtLineLineweight
-            Case -2, -1
+            Case LineWeight.ByBlock, LineWeight.ByLayer
                 pwdth = GetPenWidthPrint(_Layer._LineWeight, pen1)
             Case Else
                 pwdth = GetPenWidthPrint(MyDimStyle.ExtLineLineweight, pen1)
@@ -687,7 +687,7 @@ Public Class DimentionAngular
             renk = Drawing.Color.Black
         Else
             Select Case MyDimStyle.DimLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     renk = Drawing.Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     renk = Drawing.Color.FromArgb(MyDimStyle.DimLineColor.R, MyDimStyle.DimLineColor.G, MyDimStyle.DimLineColor.B)
@@ -724,7 +724,7 @@ Public Class DimentionAngular
             renk = Drawing.Color.Black
         Else
             Select Case MyDimStyle.TextColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     renk = Drawing.Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     renk = Drawing.Color.FromArgb(MyDimStyle.TextColor.R, MyDimStyle.TextColor.G, MyDimStyle.TextColor.B)

@@ -249,7 +249,7 @@ Public Class DimentionDiameter : Inherits Entity
             If Selected = False Then
                 Select Case MyDimStyle.ExtLineColor.Index
                     ' ACI indexes 0 and 256 (by block, by layer) both take the layer colour.
-                    Case 0, 256
+                    Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                         Gl.glColor3f(Me._Layer.color.gl_r, _Layer.color.gl_g, _Layer.color.gl_b)
                     Case Else
                         Gl.glColor3f(MyDimStyle.ExtLineColor.gl_r, MyDimStyle.ExtLineColor.gl_g, MyDimStyle.ExtLineColor.gl_b)
@@ -258,7 +258,7 @@ Public Class DimentionDiameter : Inherits Entity
             If ActiveDoc1.ShowLineWeight = True Then
                 Select Case MyDimStyle.ExtLineLineweight
                     ' Lineweights -1 and -2 defer to the layer thickness.
-                    Case -1, -2
+                    Case LineWeight.ByLayer, LineWeight.ByBlock
                         Gl.glLineWidth(_Layer.Kalinlik)
                     Case Else
                         Gl.glLineWidth(MyDimStyle._ExtLineKalinlik)
@@ -482,7 +482,7 @@ Public Class DimentionDiameter : Inherits Entity
             col = System.Drawing.Color.Black
         Else
             Select Case MyDimStyle.ExtLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     col = System.Drawing.Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     col = System.Drawing.Color.FromArgb(MyDimStyle.ExtLineColor.R, MyDimStyle.ExtLineColor.G, MyDimStyle.ExtLineColor.B)
@@ -493,7 +493,7 @@ Public Class DimentionDiameter : Inherits Entity
         ' The width is chosen once from the extension-line lineweight and reused for the dimension
         ' lines and the text.
         Select Case MyDimStyle.ExtLineLineweight
-            Case -1, -2
+            Case LineWeight.ByLayer, LineWeight.ByBlock
                 pw = GetPenWidthPrint(_Layer._LineWeight, pen1)
             Case Else
                 pw = GetPenWidthPrint(MyDimStyle.ExtLineLineweight, pen1)
@@ -514,7 +514,7 @@ Public Class DimentionDiameter : Inherits Entity
             col = System.Drawing.Color.Black
         Else
             Select Case MyDimStyle.DimLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     col = System.Drawing.Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     col = System.Drawing.Color.FromArgb(MyDimStyle.DimLineColor.R, MyDimStyle.DimLineColor.G, MyDimStyle.DimLineColor.B)
@@ -545,7 +545,7 @@ Public Class DimentionDiameter : Inherits Entity
             col = System.Drawing.Color.Black
         Else
             Select Case MyDimStyle.TextColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     col = System.Drawing.Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     col = System.Drawing.Color.FromArgb(MyDimStyle.TextColor.R, MyDimStyle.TextColor.G, MyDimStyle.TextColor.B)

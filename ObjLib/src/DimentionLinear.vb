@@ -392,14 +392,14 @@ Public Class DimentionLinear
         ' thickness. In ColorDrawing mode nothing is set, so the caller's colour is kept.
         If Class1.ColorDrawing = False Then
             Select Case MyDimStyle.ExtLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     Gl.glColor3f(_Layer.color.gl_r, _Layer.color.gl_g, _Layer.color.gl_b)
                 Case Else
                     Gl.glColor3f(MyDimStyle.ExtLineColor.gl_r, MyDimStyle.ExtLineColor.gl_g, MyDimStyle.ExtLineColor.gl_b)
             End Select
             If Class1.ActiveDoc1.LineweightOnOff = True Then
                 Select Case MyDimStyle.ExtLineLineweight
-                    Case -2, -1
+                    Case LineWeight.ByBlock, LineWeight.ByLayer
                         Gl.glLineWidth(_Layer.Kalinlik)
                     Case Else
                         Gl.glLineWidth(MyDimStyle._ExtLineKalinlik)
@@ -425,14 +425,14 @@ Public Class DimentionLinear
 
         If Class1.ColorDrawing = False Then
             Select Case MyDimStyle.DimLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     Gl.glColor3f(_Layer.color.gl_r, _Layer.color.gl_g, _Layer.color.gl_b)
                 Case Else
                     Gl.glColor3f(MyDimStyle.DimLineColor.gl_r, MyDimStyle.DimLineColor.gl_g, MyDimStyle.DimLineColor.gl_b)
             End Select
             If Class1.ActiveDoc1.LineweightOnOff = True Then
                 Select Case MyDimStyle.DimLineLineweight
-                    Case -2, -1
+                    Case LineWeight.ByBlock, LineWeight.ByLayer
                         Gl.glLineWidth(_Layer.Kalinlik)
                     Case Else
                         Gl.glLineWidth(MyDimStyle._DimLineKalinlik)
@@ -743,7 +743,7 @@ Public Class DimentionLinear
             pColor = Color.Black
         Else
             Select Case MyDimStyle.ExtLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     pColor = Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     pColor = Color.FromArgb(MyDimStyle.ExtLineColor.R, MyDimStyle.ExtLineColor.G, MyDimStyle.ExtLineColor.B)
@@ -754,7 +754,7 @@ Public Class DimentionLinear
             End If
         End If
         Select Case MyDimStyle.ExtLineLineweight
-            Case -2, -1
+            Case LineWeight.ByBlock, LineWeight.ByLayer
                 Kalinlik = GetPenWidthPrint(_Layer._LineWeight, pen1)
             Case Else
                 Kalinlik = GetPenWidthPrint(MyDimStyle.ExtLineLineweight, pen1)
@@ -789,7 +789,7 @@ Public Class DimentionLinear
             pColor = Color.Black
         Else
             Select Case MyDimStyle.DimLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     pColor = Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     pColor = Color.FromArgb(MyDimStyle.DimLineColor.R, MyDimStyle.DimLineColor.G, MyDimStyle.DimLineColor.B)
@@ -801,7 +801,7 @@ Public Class DimentionLinear
         End If
 
         Select Case MyDimStyle.DimLineLineweight
-            Case -2, -1
+            Case LineWeight.ByBlock, LineWeight.ByLayer
                 Kalinlik = GetPenWidthPrint(_Layer._LineWeight, pen1)
             Case Else
                 Kalinlik = GetPenWidthPrint(MyDimStyle.DimLineLineweight, pen1)
@@ -824,7 +824,7 @@ Public Class DimentionLinear
             pColor = Color.Black
         Else
             Select Case MyDimStyle.DimLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     pColor = Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     pColor = Color.FromArgb(MyDimStyle.DimLineColor.R, MyDimStyle.DimLineColor.G, MyDimStyle.DimLineColor.B)
@@ -863,7 +863,7 @@ Public Class DimentionLinear
             pColor = Color.Black
         Else
             Select Case MyDimStyle.TextColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     pColor = Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     pColor = Color.FromArgb(MyDimStyle.TextColor.R, MyDimStyle.TextColor.G, MyDimStyle.TextColor.B)

@@ -18,7 +18,7 @@ Public Class DimentionModule
       tmp = Nothing
       tmp.name = Layers.Standard
       tmp.DimLineColor = New AciColor(CizgiRengi.Bylayer)
-      tmp.DimLineLineweight = -1
+      tmp.DimLineLineweight = LineWeight.ByLayer
       tmp.BaseLineSpacing = 0.38
       tmp.ExtLineColor = New AciColor(CizgiRengi.Bylayer)
       tmp.ExtLineLineweight = LineWeight.ByLayer
@@ -76,7 +76,7 @@ Public Class DimentionModule
       tmp.name = Layers.HighLevel
 
       tmp.DimLineColor = New AciColor(CizgiRengi.Bylayer)
-      tmp.DimLineLineweight = -1
+      tmp.DimLineLineweight = LineWeight.ByLayer
       tmp.BaseLineSpacing = 3.75
       tmp.ExtLineColor = New AciColor(CizgiRengi.Bylayer)
       tmp.ExtLineLineweight = LineWeight.ByLayer

@@ -273,7 +273,7 @@ Partial Public Class DimentionOption
             ' Names are a fixed prefix plus the counter, e.g. id 7 gives prefix & "7".
             apple.name = OkunaDegerler.okunanDegerler.Dimstilname & apple.id.ToString
             apple.DimLineColor = New AciColor(256)
-            apple.DimLineLineweight = -1
+            apple.DimLineLineweight = LineWeight.ByLayer
             apple.BaseLineSpacing = 0.07874 * 4.8342
             apple.ExtLineColor = New AciColor(256)
             apple.ExtLineLineweight = LineWeight.ByLayer

@@ -201,11 +201,11 @@ Partial Public Class DimentionOption
             ' The list holds by-layer (-1), by-block (-2) and default (-3) first, then the weights
             ' in ascending order from item 3. A value with no case leaves the previous selection.
             Select Case DimStyle1.DimLineLineweight
-                Case -3
+                Case LineWeight.Default
                     DimLineWeightComboBox.SelectedIndex = 2
-                Case -2
+                Case LineWeight.ByBlock
                     DimLineWeightComboBox.SelectedIndex = 1
-                Case -1
+                Case LineWeight.ByLayer
                     DimLineWeightComboBox.SelectedIndex = 0
                 Case 0
                     DimLineWeightComboBox.SelectedIndex = 3
@@ -514,7 +514,7 @@ Partial Public Class DimentionOption
             tDimlin.TextObj.drawalt()
 
             Select Case DimStyle1.DimLineColor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     Gl.glColor3f(1, 1, 1)
                 Case Else
                     Gl.glColor3f(DimStyle1.DimLineColor.gl_r, DimStyle1.DimLineColor.gl_g, DimStyle1.DimLineColor.gl_b)

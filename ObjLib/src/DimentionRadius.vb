@@ -309,7 +309,7 @@ Public Class DimentionRadius
             If Selected = False Then
                 Select Case MyDimStyle.ExtLineColor.Index
                     ' Index 0 and 256 mean by-block or by-layer, so the layer colour is used.
-                    Case 0, 256
+                    Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                         Gl.glColor3f(_Layer.color.gl_r, _Layer.color.gl_g, _Layer.color.gl_b)
                     Case Else
                         Gl.glColor3f(MyDimStyle.ExtLineColor.gl_r, MyDimStyle.ExtLineColor.gl_g, MyDimStyle.ExtLineColor.gl_b)
@@ -584,7 +584,7 @@ Public Class DimentionRadius
             ColorCurrent = Color.Black
         Else
             Select Case Me.MyDimStyle.ExtLineColor.Index()
-                Case 0, 256 'bylayer,byblock
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer 'bylayer,byblock
                     ColorCurrent = Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     ColorCurrent = Color.FromArgb(Me.MyDimStyle.ExtLineColor.R, Me.MyDimStyle.ExtLineColor.G, Me.MyDimStyle.ExtLineColor.B)
@@ -617,7 +617,7 @@ Public Class DimentionRadius
             ColorCurrent = Color.Black
         Else
             Select Case Me.MyDimStyle.DimLineColor.Index()
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     ColorCurrent = Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     ColorCurrent = Color.FromArgb(Me.MyDimStyle.DimLineColor.R, Me.MyDimStyle.DimLineColor.G, Me.MyDimStyle.DimLineColor.B)
@@ -647,7 +647,7 @@ Public Class DimentionRadius
             ColorCurrent = Color.Black
         Else
             Select Case Me.MyDimStyle.TextColor.Index()
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     ColorCurrent = Color.FromArgb(_Layer.color.R, _Layer.color.G, _Layer.color.B)
                 Case Else
                     ColorCurrent = Color.FromArgb(Me.MyDimStyle.TextColor.R, Me.MyDimStyle.TextColor.G, Me.MyDimStyle.TextColor.B)

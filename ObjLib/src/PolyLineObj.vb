@@ -279,7 +279,7 @@ Public Class PolyLineObj
             ' fill colour itself. regen then repeats this choice, taking the entity colour into
             ' account, and triangulates.
             Select Case _Fillcolor.Index
-                Case 0, 256
+                Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                     Color1.X = _Layer.color.gl_r
                     Color1.Y = _Layer.color.gl_g
                     Color1.Z = _Layer.color.gl_b
@@ -302,7 +302,7 @@ Public Class PolyLineObj
             ' otherwise the layer colour.
             If _Color.Index <> 0 And _Color.Index <> 256 Then
                 Select Case _Fillcolor.Index
-                    Case 0, 256
+                    Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                         SecilenLayerColor = _Color
                     Case Else
                         SecilenLayerColor = _Fillcolor
@@ -311,7 +311,7 @@ Public Class PolyLineObj
 
             Else
                 Select Case _Fillcolor.Index
-                    Case 0, 256
+                    Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                         If _Color.UseTrueColor = False Then
                             SecilenLayerColor = _Layer.color
                         Else
@@ -589,7 +589,7 @@ Public Class PolyLineObj
             If _Color.Index <> 0 And _Color.Index <> 256 Then
 
                 Select Case _Fillcolor.Index
-                    Case 0, 256
+                    Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                         Me.Color1.X = _Color.gl_r
                         Me.Color1.Y = _Color.gl_g
                         Me.Color1.Z = _Color.gl_b
@@ -602,7 +602,7 @@ Public Class PolyLineObj
                 End Select
             Else
                 Select Case _Fillcolor.Index
-                    Case 0, 256
+                    Case CizgiRengi.Byblock, CizgiRengi.Bylayer
                         If _Color.UseTrueColor = False Then
                             Me.Color1.X = _Layer.color.gl_r
                             Me.Color1.Y = _Layer.color.gl_g
