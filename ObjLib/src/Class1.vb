@@ -2761,7 +2761,7 @@ Public Class Class1
             handl = Nothing
         End If
 
-        solidobj.Type = 12
+        solidobj.Type = EntityType.Solid
         solidobj.MyLineType = ActiveDoc1.LineTypes(1)
         solidobj.matrix = New Single(15) {}
         ' This first BBoxupdate must see the raw coordinates, because centerx is taken from it.
@@ -3570,7 +3570,7 @@ Public Class Class1
                 ' into polyline1's points only, and ptler keeps its length.
                 ReDim Preserve polyline1.Points(polyline1.Points.Count())
                 polyline1.Points(polyline1.Points.Count - 1).Location = New Vector(ptler(0).Location.X, ptler(0).Location.Y, ptler(0).Location.Z)
-                polyline1.Type = 3
+                polyline1.Type = EntityType.PolyLine
                 Dim segment1 = New SegmentlerStr
                 segment1.Obje = polyline1
                 Hatch1.Segments.Add(segment1, Xhatchkalınlık)

@@ -79,7 +79,7 @@ Public Class DimentionAligned : Inherits Entity
 
         MyBase.New()
 
-        Type = 190
+        Type = EntityType.DimentionAligned
         Me.ID = ID
         _Layer = LayerName
         _Color = colors

@@ -45,7 +45,7 @@ Public Class Images
     ''' </summary>
     Sub New(ByVal ID1 As Long, ByVal origin1 As Vector, ByVal points() As Vector, ByVal textureCoord() As Vector, ByVal LayerName As Layers, ByVal factor1 As Double, ByVal ImageName1 As String, ByVal colors As AciColor, ByVal CizgiTip As CizgiTipi, ByVal lineweight1 As LineWeight)
         Me.Points = points
-        Me.Type = 40
+        Me.Type = EntityType.Image
         Me.ID = ID1
         _Layer = LayerName
         Ratio = factor1

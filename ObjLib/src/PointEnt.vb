@@ -20,7 +20,7 @@ Public Class PointEnt
         X = Pt.X
         Y = Pt.Y
         Z = Pt.Z
-        Type = 2
+        Type = EntityType.Point
         Me.ID = ID
         _Layer = LayerName
         _Color = colors

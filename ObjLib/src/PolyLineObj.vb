@@ -475,7 +475,7 @@ Public Class PolyLineObj
                    ByVal Closed As Boolean,
                    ByVal LayerName As Layers, colors As AciColor, ByVal PolygonMode As Boolean, ByVal CizgiTip As CizgiTipi, LineWeight1 As LineWeight)
 
-        Me.Type = 3
+        Me.Type = EntityType.PolyLine
         Me.ID = ID
         _Closed = Closed
         Me.Points = Points

@@ -1043,7 +1043,7 @@ Public Module ReadBlockList
                     ._Color = resolvedusetruecolor
                     ' Type values set in this module: 1 line, 2 point, 3 polyline, 4 circle, 44
                     ' arc, 45 ellipse, 7 attribute text.
-                    .Type = 1
+                    .Type = EntityType.Line
 
                     .BBoxupdate()
                 End With
@@ -1184,7 +1184,7 @@ Public Module ReadBlockList
                     ._LineWeight = layerobj._LineWeight
                     ._Color = newobjclr
 
-                    .Type = 2
+                    .Type = EntityType.Point
                     .BBoxupdate()
 
                 End With
@@ -1312,7 +1312,7 @@ Public Module ReadBlockList
                     ._LineWeight = layerobj._LineWeight
                     ._Color = resolvedusetruecolor
 
-                    .Type = 3
+                    .Type = EntityType.PolyLine
                     .BBoxupdate()
                 End With
 
@@ -1392,7 +1392,7 @@ Public Module ReadBlockList
                     ._LineTypeScale = layerobj.LinetypeScale
                     ._LineWeight = layerobj._LineWeight
                     ._Color = resolvedusetruecolor
-                    .Type = 4
+                    .Type = EntityType.Circle
                     .BBoxupdate()
 
                 End With
@@ -1492,7 +1492,7 @@ Public Module ReadBlockList
                     ._LineWeight = layerobj._LineWeight
                     ._Color = resolvedusetruecolor
 
-                    .Type = 45
+                    .Type = EntityType.Ellipse
                     .BBoxupdate()
                 End With
 
@@ -1585,7 +1585,7 @@ Public Module ReadBlockList
                     ._LineTypeScale = layerobj.LinetypeScale
                     ._LineWeight = layerobj._LineWeight
                     ._Color = resolvedusetruecolor
-                    .Type = 44
+                    .Type = EntityType.Arc
 
                 End With
                 currentBlok.AddEntity(newArc, currentBlok.Origin)
@@ -2099,7 +2099,7 @@ Public Module ReadBlockList
                     With DefaultText
 
                         .Origin = New Vector(Attribute.InsertPt.X, Attribute.InsertPt.Y, Attribute.InsertPt.Z)
-                        .Type = 7
+                        .Type = EntityType.Text
                         ' The layer is looked up by the fixed key adp.Bt(). If that key is absent,
                         ' the indexer throws and the text is not added.
                         ._Layer = CType(MyLayerCollection(adp.Bt()), Layers)

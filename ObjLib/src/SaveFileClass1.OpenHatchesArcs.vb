@@ -198,7 +198,7 @@ Partial Public Class SaveFileClass1
             Select Case objetype
                 Case Is = 1
                     Dim myline As New Line
-                    myline.Type = 1
+                    myline.Type = EntityType.Line
                     FileGet(Fileno, myline.StartPt)
                     FileGet(Fileno, myline.EndPt)
                     segment.Obje = myline
@@ -211,7 +211,7 @@ Partial Public Class SaveFileClass1
                 Case 2
                 Case 3
                     Dim mypolyline As New PolyLineObj
-                    mypolyline.Type = 3
+                    mypolyline.Type = EntityType.PolyLine
                     Dim pointCount As Integer = ReadCount(Fileno)
                     ' At least one point is required: a count of -1 gives an empty array, and
                     ' Points(0) below then throws.
@@ -231,7 +231,7 @@ Partial Public Class SaveFileClass1
                 Case 44
                     Dim myarc As New Arc
                     ' Tag 44 matches the entity type passed to Arc in open_entities_arc.
-                    myarc.Type = 44
+                    myarc.Type = EntityType.Arc
                     FileGet(Fileno, myarc.Center)
                     FileGet(Fileno, myarc._Radius)
                     FileGet(Fileno, myarc._StartAngle)
@@ -250,7 +250,7 @@ Partial Public Class SaveFileClass1
                     myhatch.Segments.Add(segment, CStr(segment.SecimID), Nothing)
                 Case 4
                     Dim mycircle As New Circle
-                    mycircle.Type = 4
+                    mycircle.Type = EntityType.Circle
                     FileGet(Fileno, mycircle.Center)
                     FileGet(Fileno, mycircle._radius)
                     segment.Obje = mycircle

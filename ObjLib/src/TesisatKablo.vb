@@ -18,7 +18,7 @@ Public Class TesisatKablo
     Public Sub New(ByVal Type As Integer, ByVal ID As Integer, ByVal Points() As PolylineVertex, ByVal Closed As Boolean, _
         ByVal LayerName As Layers, ByVal colors As AciColor, ByVal PolygonMode As Boolean, ByVal CizgiTip As CizgiTipi, ByVal lineweight1 As Integer)
         ' Type is always 501, whatever the Type argument holds.
-        Me.Type = 501
+        Me.Type = EntityType.KabloPolyline
         Me.ID = ID
         _Closed = Closed
         Me.Points = Points

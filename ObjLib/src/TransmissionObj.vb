@@ -22,7 +22,7 @@ Public Class TransmissionObj
        ByVal LayerName As Layers, ByVal colors As AciColor, _
        ByVal PolygonMode As Boolean, ByVal CizgiTip As CizgiTipi, ByVal lineweight1 As Integer)
 
-        Me.Type = 47
+        Me.Type = EntityType.EnhHat
         Me.ID = ID
         Me._Closed = Closed
 

@@ -130,7 +130,7 @@ Public Class Circle
     ''' and is registered with its layer once its display list is compiled.
     ''' </summary>
     Public Sub New(ByVal TypeAlt As Integer, ByVal ID As Integer, ByVal Center As Vector, ByVal radius As Double, ByVal LayerName As Layers, ByVal colors As AciColor, ByVal CizgiTip As CizgiTipi, ByVal lineweight1 As LineWeight)
-        Type = 4
+        Type = EntityType.Circle
         Me.TypeAlt = TypeAlt
         Me.ID = ID
         Me.Center = Center

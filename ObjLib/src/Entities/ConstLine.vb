@@ -8,7 +8,7 @@ Public Class ConstLine
     Public Sub New()
     End Sub
     Public Sub New(ByVal StartPt As Vector, ByVal EndPt As Vector, ByVal TypeAlt As Integer, ByVal ID As Integer, ByVal LayerName As Layers, ByVal colors As AciColor, ByVal CizgiTip As CizgiTipi, ByVal lineweight1 As LineWeight)
-        Type = 42
+        Type = EntityType.ConstLine
         Me.TypeAlt = TypeAlt
         Me.ID = ID
         Me.StartPt = StartPt

@@ -126,7 +126,7 @@ Public Class Ellipse
     ''' Callers pass the drawing sub-mode as TypeAlt; the Type is always 45.
     ''' </summary>
     Public Sub New(ByVal center As Vector, ByVal startAngle As Double, ByVal endAngle As Double, ByVal MajorAxisPt As Vector, ByVal Ratio As Double, ByVal TypeAlt As Integer, ByVal ID As Integer, ByVal LayerName As Layers, ByVal colors As AciColor, ByVal CizgiTip As CizgiTipi, ByVal lineweight1 As LineWeight)
-        Type = 45
+        Type = EntityType.Ellipse
         Me.TypeAlt = TypeAlt
         Me.ID = ID
         m_center = center

@@ -30,7 +30,7 @@ Public Class Leader
     ''' is the document's current one.
     ''' </summary>
     Public Sub New(ByVal Type As Integer, ByVal ID As Integer, ByVal points() As PolylineVertex, ByVal Text As String, ByVal LayerName As Layers, ByVal colors As AciColor, ByVal PolygonMode As Boolean, ByVal CizgiTip As CizgiTipi, ByVal LineWeight1 As LineWeight)
-        Me.Type = 18
+        Me.Type = EntityType.Leader
         Me.ID = ID
         Me.points = points
         DimText = Text

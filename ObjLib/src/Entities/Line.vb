@@ -120,7 +120,7 @@ Public Class Line
     ''' display list is compiled, so Handle is set when the constructor returns.
     ''' </summary>
     Public Sub New(ByVal StartPt As Vector, ByVal EndPt As Vector, ByVal TypeAlt As Integer, ByVal ID As Integer, ByVal LayerName As Layers, ByVal colors As AciColor, ByVal CizgiTip As CizgiTipi, ByVal lineweight1 As LineWeight)
-        Type = 1
+        Type = EntityType.Line
         Me.TypeAlt = TypeAlt
         Me.ID = ID
         Me.StartPt = StartPt

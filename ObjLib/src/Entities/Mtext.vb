@@ -32,7 +32,7 @@ Public Class Mtext
     Public Sub New()
     End Sub
     Public Sub New(ByVal Origin As Vector, ByVal ID As Integer, ByVal LayerName As Layers, ByVal colors As AciColor, ByVal CizgiTip As CizgiTipi, ByVal lineweight1 As LineWeight, ByVal TextStyle1 As TextStylesInfo, ByVal fontSize1 As Double, ByVal StringText As String, ByVal angle1 As Vector, ByVal MLineWidth As Double, ByVal MlineSpacing As Double, ByVal AttachmentPoint As AttachmentPointStyle)
-        Type = 8
+        Type = EntityType.Mtext2
         Me.ID = ID
         Me.Origin = Origin
         _Layer = LayerName

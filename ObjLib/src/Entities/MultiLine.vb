@@ -70,7 +70,7 @@ Public Class MultiLine
     ''' multiline style until the caller sets mlStyle.
     ''' </summary>
     Public Sub New(ByVal Type As Integer, ByVal ID As Integer, ByVal Points() As PolylineVertex, ByVal Closed As Boolean, ByVal LayerName As Layers, ByVal colors As AciColor, ByVal PolygonMode As Boolean, ByVal CizgiTip As CizgiTipi, ByVal LineWeight1 As LineWeight)
-        Me.Type = 13
+        Me.Type = EntityType.MultiLine
         Me.ID = ID
         Me.Points = Points
         _closed = Closed

@@ -12,7 +12,7 @@ Public Class RayLine
     Public Sub New()
     End Sub
     Public Sub New(ByVal StartPt As Vector, ByVal EndPt As Vector, ByVal TypeAlt As Integer, ByVal ID As Integer, ByVal LayerName As Layers, ByVal colors As AciColor, ByVal CizgiTip As CizgiTipi, ByVal lineweight1 As LineWeight)
-        Type = 41
+        Type = EntityType.RayLine
         Me.TypeAlt = TypeAlt
         Me.ID = ID
         Me.StartPt = StartPt

@@ -29,7 +29,7 @@ Public Class Solid3d
     ''' </summary>
     Public Sub New(ByVal pt() As Double, ByVal Faces()() As Integer, ByVal Center As Vector, ByVal ID As Integer, ByVal LayerName As Layers, ByVal colors As AciColor, ByVal lineweight1 As LineWeight)
         Me.New()
-        Type = 12
+        Type = EntityType.Solid
         Me.ID = ID
         Me.pt = pt
         Me.Faces = Faces

@@ -81,7 +81,7 @@ Public Class Spline
     ''' 14), PolygonMode fills the spline.
     ''' </summary>
     Public Sub New(ByVal Type As Integer, ByVal ID As Integer, ByVal Points() As PolylineVertex, ByVal Closed As Boolean, ByVal LayerName As Layers, ByVal colors As AciColor, ByVal PolygonMode As Boolean, ByVal CizgiTip As CizgiTipi, ByVal LineWeight1 As LineWeight)
-        Me.Type = 14
+        Me.Type = EntityType.Spline
         Me.ID = ID
         Me.Points = Points
         _Closed = Closed
