@@ -121,21 +121,21 @@ Partial Public Class Form1
                 End If
                 DrawDraftTextCursor()
             End If
-            If CType(MtextPreview, ObjLib.TextObj).CubeNo <> 0 Then
+            If MtextPreview.CubeNo <> 0 Then
                 If keyData = Keys.Left Then
 
-                    CType(MtextPreview, ObjLib.TextObj).BeamPos -= 1
-                    If CType(MtextPreview, ObjLib.TextObj).BeamPos < 0 Then CType(MtextPreview, ObjLib.TextObj).BeamPos = 0
+                    MtextPreview.BeamPos -= 1
+                    If MtextPreview.BeamPos < 0 Then MtextPreview.BeamPos = 0
 
-                    CType(MtextPreview, ObjLib.TextObj).GetBeamPositionFromInt(CType(MtextPreview, ObjLib.TextObj).BeamPos, 3)
+                    MtextPreview.GetBeamPositionFromInt(MtextPreview.BeamPos, 3)
                 End If
 
                 If keyData = Keys.Right Then
 
-                    CType(MtextPreview, ObjLib.TextObj).BeamPos += 1
-                    If CType(MtextPreview, ObjLib.TextObj).BeamPos > CType(MtextPreview, ObjLib.TextObj).textStr.Length Then CType(MtextPreview, ObjLib.TextObj).BeamPos = CType(MtextPreview, ObjLib.TextObj).textStr.Length
+                    MtextPreview.BeamPos += 1
+                    If MtextPreview.BeamPos > MtextPreview.textStr.Length Then MtextPreview.BeamPos = MtextPreview.textStr.Length
 
-                    CType(MtextPreview, ObjLib.TextObj).GetBeamPositionFromInt(CType(MtextPreview, ObjLib.TextObj).BeamPos, 3)
+                    MtextPreview.GetBeamPositionFromInt(MtextPreview.BeamPos, 3)
                 End If
                 DrawActiveTextCursor()
             End If
@@ -273,15 +273,15 @@ Partial Public Class Form1
         ' sonra textin cozumu tekrar insert edilerek yenilenir
 
 
-        If CType(MtextPreview, TextObj).CubeNo <> 0 Then
+        If MtextPreview.CubeNo <> 0 Then
             ' yazının fontsize ını alalım
             Dim FSize1 As Double = 0
             ' A style font size of 0 means the style has none, so the text's own size is the base
             ' for relative sizes.
-            If CType(MtextPreview, TextObj).TextStyle.FontSize = 0 Then
-                FSize1 = CType(MtextPreview, TextObj).FontSize
+            If MtextPreview.TextStyle.FontSize = 0 Then
+                FSize1 = MtextPreview.FontSize
             Else
-                FSize1 = CType(MtextPreview, TextObj).TextStyle.FontSize
+                FSize1 = MtextPreview.TextStyle.FontSize
             End If
 
             Dim tsize = MtextPreview.UnformattedText
@@ -296,13 +296,13 @@ Partial Public Class Form1
             Dim mtlineformat1 As MTextLineStyle
 
             Dim bas, Son As Integer
-            bas = CType(MtextPreview, TextObj).BeamPos
-            Son = CType(MtextPreview, TextObj).BeamPos2
+            bas = MtextPreview.BeamPos
+            Son = MtextPreview.BeamPos2
             ' The selection can be made in either direction, so the two cursor positions are put
             ' in order.
             If bas > Son Then
-                bas = CType(MtextPreview, TextObj).BeamPos2
-                Son = CType(MtextPreview, TextObj).BeamPos
+                bas = MtextPreview.BeamPos2
+                Son = MtextPreview.BeamPos
             End If
             Dim sayi As Integer
             sayi = Son - bas
@@ -310,7 +310,7 @@ Partial Public Class Form1
             mtlineformat1.Bold = False
             mtlineformat1.Italic = False
             mtlineformat1.FontSize = 1
-            mtlineformat1.Fonts = CType(MtextPreview, TextObj).TextStyle.AlnoRenFont
+            mtlineformat1.Fonts = MtextPreview.TextStyle.AlnoRenFont
             mtlineformat1.Color = New AciColor(MtextPreview._Color.Index)
 
             Select Case type1
@@ -325,12 +325,12 @@ Partial Public Class Form1
                     ' in the same place. Middle-row changes (4-6) do not move it.
                     If MtextPreview.AttachmentPoint = 1 Or MtextPreview.AttachmentPoint = 2 Or MtextPreview.AttachmentPoint = 3 Then
                         If value1 = 7 Or value1 = 8 Or value1 = 9 Then
-                            CType(MtextPreview, TextObj).Origin += New Vector(0, -yUksekligi, 0)
+                            MtextPreview.Origin += New Vector(0, -yUksekligi, 0)
                         End If
                     End If
                     If MtextPreview.AttachmentPoint = 7 Or MtextPreview.AttachmentPoint = 8 Or MtextPreview.AttachmentPoint = 9 Then
                         If value1 = 1 Or value1 = 2 Or value1 = 3 Then
-                            CType(MtextPreview, TextObj).Origin += New Vector(0, yUksekligi, 0)
+                            MtextPreview.Origin += New Vector(0, yUksekligi, 0)
                         End If
                     End If
 
@@ -383,7 +383,7 @@ Partial Public Class Form1
                     mtlineformat1.Bold = False
                     mtlineformat1.Italic = False
                     mtlineformat1.FontSize = 1
-                    mtlineformat1.Fonts = CType(MtextPreview, TextObj).TextStyle.AlnoRenFont
+                    mtlineformat1.Fonts = MtextPreview.TextStyle.AlnoRenFont
                     mtlineformat1.Color = New AciColor(MtextPreview._Color.Index)
 
                     If templist(ii) > -1 Then
@@ -453,7 +453,7 @@ Partial Public Class Form1
                 If (Eted.Type = 7 AndAlso Eted.Selected = True) Then
                     Dim tmext As TextObj
 
-                    tmext = CType(CType(Eted, Entity), TextObj)
+                    tmext = CType(Eted, TextObj)
                     tmext.TextStyle = TStyle1
 
                     tmext.regen()
@@ -480,7 +480,7 @@ Partial Public Class Form1
                 If (Eted.Type = 19 AndAlso Eted.Selected = True) Then
                     Dim tmext As DimentionLinear
 
-                    tmext = CType(CType(Eted, Entity), DimentionLinear)
+                    tmext = CType(Eted, DimentionLinear)
                     tmext.MyDimStyle = DimStyle1
 
                     tmext.regen()
@@ -488,7 +488,7 @@ Partial Public Class Form1
                 If (Eted.Type = 190 AndAlso Eted.Selected = True) Then
                     Dim tmext As DimentionAligned
 
-                    tmext = CType(CType(Eted, Entity), DimentionAligned)
+                    tmext = CType(Eted, DimentionAligned)
                     tmext.MyDimStyle = DimStyle1
 
                     tmext.regen()
@@ -496,7 +496,7 @@ Partial Public Class Form1
                 If (Eted.Type = 193 AndAlso Eted.Selected = True) Then
                     Dim tmext As DimentionAngular
 
-                    tmext = CType(CType(Eted, Entity), DimentionAngular)
+                    tmext = CType(Eted, DimentionAngular)
                     tmext.MyDimStyle = DimStyle1
 
                     tmext.regen()
@@ -504,7 +504,7 @@ Partial Public Class Form1
                 If (Eted.Type = 192 AndAlso Eted.Selected = True) Then
                     Dim tmext As DimentionDiameter
 
-                    tmext = CType(CType(Eted, Entity), DimentionDiameter)
+                    tmext = CType(Eted, DimentionDiameter)
                     tmext.MyDimStyle = DimStyle1
 
                     tmext.regen()
@@ -512,7 +512,7 @@ Partial Public Class Form1
                 If (Eted.Type = 191 AndAlso Eted.Selected = True) Then
                     Dim tmext As DimentionRadius
 
-                    tmext = CType(CType(Eted, Entity), DimentionRadius)
+                    tmext = CType(Eted, DimentionRadius)
                     tmext.MyDimStyle = DimStyle1
 
                     tmext.regen()
