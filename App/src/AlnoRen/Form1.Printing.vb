@@ -349,7 +349,7 @@ skip1:
         If RibbonSetup.MainForm.ShowLineWeight Then
             If RibbonSetup.MainForm.activePage.ActiveLineWeight = ObjLib.LineWeight.LineWBYlayer Then
                 If Not RibbonSetup.MainForm.activePage.ActiveLayerIndex Is Nothing Then
-                    CanvasDrawing.LineTolerance = ObjLib.LineWeightForm.getWeightfromType(CType(RibbonSetup.MainForm.activePage.ActiveLayerIndex, ObjLib.Layers)._LineWeight)
+                    CanvasDrawing.LineTolerance = ObjLib.LineWeightForm.getWeightfromType(RibbonSetup.MainForm.activePage.ActiveLayerIndex._LineWeight)
                 End If
             Else
                 CanvasDrawing.LineTolerance = ObjLib.LineWeightForm.getWeightfromType(RibbonSetup.MainForm.activePage.ActiveLineWeight)

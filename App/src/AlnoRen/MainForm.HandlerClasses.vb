@@ -145,7 +145,7 @@ Partial Public Class MainForm
 
             ' Only the first form whose caption and tag match is closed. The text comparison
             ' ignores case.
-            If Par.Text = CType(TabDrawingForms, TabControl).SelectedTab.Text And Par.Tag = StringTable.CachedString1421() Then
+            If Par.Text = TabDrawingForms.SelectedTab.Text And Par.Tag = StringTable.CachedString1421() Then
                 Par.Close()
                 Exit For
 
@@ -164,7 +164,7 @@ Partial Public Class MainForm
 
             ' Every matching form except the one for the selected tab is closed. SelectedTab must
             ' not be Nothing.
-            If Par.Text <> CType(TabDrawingForms, TabControl).SelectedTab.Text And Par.Tag = StringTable.CachedString1421() Then
+            If Par.Text <> TabDrawingForms.SelectedTab.Text And Par.Tag = StringTable.CachedString1421() Then
                 Par.Close()
             End If
 
@@ -251,7 +251,7 @@ Partial Public Class MainForm
                 Next
                 ' This resizes the selected tab of Host.MainTabControl, so Host must be set. The
                 ' copy constructor does not copy it.
-                ObjLib.GeometryHelpers.panellerResize(CType(Host.MainTabControl, TabControl).SelectedTab)
+                ObjLib.GeometryHelpers.panellerResize(Host.MainTabControl.SelectedTab)
                 Return
             End If
 
