@@ -369,7 +369,7 @@ Partial Public Class Form1
             Select Case obj1.Type
 
                 ' These types emit their own geometry directly into the list being compiled.
-                Case EntityType.line, EntityType.polylines, EntityType.circle, 13, EntityType.polyline3d, 41, 42, EntityType.Arc
+                Case EntityType.line, EntityType.polylines, EntityType.circle, EntityType.MultiLine, EntityType.polyline3d, EntityType.RayLine, EntityType.ConstLine, EntityType.Arc
                     obj1.drawalt()
 
                 ' These types are drawn by calling the display list named by their ID.

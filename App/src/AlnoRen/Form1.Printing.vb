@@ -192,7 +192,7 @@ Partial Public Class Form1
                             Dim Gs As System.Drawing.Drawing2D.GraphicsState = Gr.Save
                             Gr.ResetTransform()
                             Select Case ent.Type
-                                Case 3
+                                Case ObjLib.EntityType.PolyLine
                                     Dim pline1 As ObjLib.PolyLineObj = CType(ent, ObjLib.PolyLineObj)
 
                                     ' A clip path polyline that refers to an insert prints that
@@ -379,7 +379,7 @@ skip1:
                 For Each ent1Handle As IntPtr In layer1.CollectionEntities
                     entHandle = Runtime.InteropServices.GCHandle.FromIntPtr(ent1Handle)
                     ent = CType(entHandle.Target, ObjLib.Entity)
-                    If ent.Type = 3 Then
+                    If ent.Type = ObjLib.EntityType.PolyLine Then
                         If ent.TypeAlt = ObjLib.Entity.enmSubGroupEntity.Path Then
                             Dim pline1 As ObjLib.PolyLineObj = CType(ent, ObjLib.PolyLineObj)
                             Dim dis1 As Double = (pline1.Points(pline1.Points.Count - 1).Location - pt).Lenght
@@ -410,7 +410,7 @@ skip1:
                 For Each ent1Handle As IntPtr In layer1.CollectionEntities
                     entHandle = Runtime.InteropServices.GCHandle.FromIntPtr(ent1Handle)
                     ent = CType(entHandle.Target, ObjLib.Entity)
-                    If ent.Type = 3 Then
+                    If ent.Type = ObjLib.EntityType.PolyLine Then
                         If ent.TypeAlt = ObjLib.Entity.enmSubGroupEntity.Path Then
                             Dim pline1 As ObjLib.PolyLineObj = CType(ent, ObjLib.PolyLineObj)
                             Dim endPt As ObjLib.Vector = pline1.Points(pline1.Points.Count - 1).Location

@@ -450,7 +450,7 @@ Partial Public Class Form1
                 Dim Eted As Entity = CType(ehandle0.Target, Entity)
                 ' Only selected entities of type 7 are changed. These are cast to TextObj, so any
                 ' other class with type 7 would make the cast fail.
-                If (Eted.Type = 7 AndAlso Eted.Selected = True) Then
+                If (Eted.Type = EntityType.Text AndAlso Eted.Selected = True) Then
                     Dim tmext As TextObj
 
                     tmext = CType(Eted, TextObj)
@@ -477,7 +477,7 @@ Partial Public Class Form1
                 Dim Eted As Entity = CType(ehandle0.Target, Entity)
                 ' Each selected dimension type maps to one class: 19 linear, 190 aligned, 191
                 ' radius, 192 diameter, 193 angular. Other types are left unchanged.
-                If (Eted.Type = 19 AndAlso Eted.Selected = True) Then
+                If (Eted.Type = EntityType.DimentionLinear AndAlso Eted.Selected = True) Then
                     Dim tmext As DimentionLinear
 
                     tmext = CType(Eted, DimentionLinear)
@@ -485,7 +485,7 @@ Partial Public Class Form1
 
                     tmext.regen()
                 End If
-                If (Eted.Type = 190 AndAlso Eted.Selected = True) Then
+                If (Eted.Type = EntityType.DimentionAligned AndAlso Eted.Selected = True) Then
                     Dim tmext As DimentionAligned
 
                     tmext = CType(Eted, DimentionAligned)
@@ -493,7 +493,7 @@ Partial Public Class Form1
 
                     tmext.regen()
                 End If
-                If (Eted.Type = 193 AndAlso Eted.Selected = True) Then
+                If (Eted.Type = EntityType.DimentionAngular AndAlso Eted.Selected = True) Then
                     Dim tmext As DimentionAngular
 
                     tmext = CType(Eted, DimentionAngular)
@@ -501,7 +501,7 @@ Partial Public Class Form1
 
                     tmext.regen()
                 End If
-                If (Eted.Type = 192 AndAlso Eted.Selected = True) Then
+                If (Eted.Type = EntityType.DimentionDiameter AndAlso Eted.Selected = True) Then
                     Dim tmext As DimentionDiameter
 
                     tmext = CType(Eted, DimentionDiameter)
@@ -509,7 +509,7 @@ Partial Public Class Form1
 
                     tmext.regen()
                 End If
-                If (Eted.Type = 191 AndAlso Eted.Selected = True) Then
+                If (Eted.Type = EntityType.DimentionRadius AndAlso Eted.Selected = True) Then
                     Dim tmext As DimentionRadius
 
                     tmext = CType(Eted, DimentionRadius)

@@ -33,7 +33,7 @@ Partial Public Class MainForm
                     ent = handle.Target
                     If ent IsNot Nothing Then
                         Select Case ent.Type
-                            Case 9
+                            Case EntityType.BlockInsert
                                 If ent.TypeAlt = 761 Then
                                     Dim obje As BlockInsert = ent
                                     Dim Str As String = obje.Attributes(StringTable.CachedString575()).DefaultValue

@@ -419,7 +419,7 @@ Public Class UndoRedo
                                 ' and inserts are hidden along with the polyline. A link is a
                                 ' matching mmID or Uniqid, or the same attribute value.
                                 Select Case Ent0.Type
-                                    Case 3
+                                    Case EntityType.PolyLine
                                         Select Case Ent0.TypeAlt
                                             Case 756, 761, 767, 768
                                                 Dim pol As PolyLineObj = CType(Ent0, PolyLineObj)
@@ -435,7 +435,7 @@ Public Class UndoRedo
                                                                 Dim entHandle As GCHandle = GCHandle.FromIntPtr(ic)
                                                                 Dim ent As Entity = DirectCast(entHandle.Target, Entity)
                                                                 Select Case ent.Type
-                                                                    Case 7
+                                                                    Case EntityType.Text
                                                                         Select Case ent.TypeAlt
                                                                             Case 769
                                                                                 Dim etext As TextObj = CType(ent, TextObj)
@@ -445,7 +445,7 @@ Public Class UndoRedo
                                                                                 End If
                                                                             Case Else
                                                                         End Select
-                                                                    Case 9
+                                                                    Case EntityType.BlockInsert
                                                                         Select Case ent.TypeAlt
                                                                             Case 769
                                                                                 Dim InsertBlock1 As BlockInsert = CType(ent, BlockInsert)
@@ -492,7 +492,7 @@ Public Class UndoRedo
                         Case UndoRedoEvent.GripDegisti
                             ' This uses the type saved when the edit was recorded, not Ent0.Type.
                             Select Case ei.ObjeType
-                                Case 1
+                                Case EntityType.Line
                                     Dim Line1 As Line = CType(Ent0, Line)
                                     ' Grip 1 moves the start point and grip 2 the end point. Any
                                     ' other number leaves the line unchanged.
@@ -503,7 +503,7 @@ Public Class UndoRedo
                                             Line1.EndPt -= CType(ei.DegisenObje, Vector)
                                     End Select
 
-                                Case 3, 47
+                                Case EntityType.PolyLine, EntityType.EnhHat
                                     Dim Poly1 As PolyLineObj = CType(Ent0, PolyLineObj)
                                     Dim Pt As PolylineVertex
                                     ' GripNo indexes Points directly and must be in range.
@@ -515,33 +515,33 @@ Public Class UndoRedo
                                     If Poly1.TypeAlt = 756 Then
                                         Poly1.direk_etiket_guncelle()
                                     End If
-                                Case 13
+                                Case EntityType.MultiLine
                                     Dim Poly1 As MultiLine = CType(Ent0, MultiLine)
                                     Dim Pt As PolylineVertex
                                     Pt = Poly1.Points(ei.GripNo)
                                     Pt.Location -= CType(ei.DegisenObje, Vector)
                                     Poly1.Points(ei.GripNo) = Pt
                                     Poly1.regenVertex()
-                                Case 14
+                                Case EntityType.Spline
                                     Dim Poly1 As Spline = CType(Ent0, Spline)
                                     Dim Pt As PolylineVertex
                                     Pt = Poly1.Points(ei.GripNo)
                                     Pt.Location -= CType(ei.DegisenObje, Vector)
                                     Poly1.Points(ei.GripNo) = Pt
                                     Poly1.regenVertex()
-                                Case 2
+                                Case EntityType.Point
                                     ' Grip edits on these types are undone by moving the whole
                                     ' entity by the negated delta.
                                     Ent0.MoveEnd(-CallByName(ei.DegisenObje, StringTable.MoveName1(), CallType.Get), -CallByName(ei.DegisenObje, StringTable.MoveName2(), CallType.Get), -CallByName(ei.DegisenObje, StringTable.GetString869(), CallType.Get))
                                     Ent0.BBoxupdate()
                                     Ent0.regen()
-                                Case 4
+                                Case EntityType.Circle
                                     Dim C0 As Circle = CType(Ent0, Circle)
 
                                     Ent0.MoveEnd(-CallByName(ei.DegisenObje, StringTable.MoveName1(), CallType.Get), -CallByName(ei.DegisenObje, StringTable.MoveName2(), CallType.Get), -CallByName(ei.DegisenObje, StringTable.GetString869(), CallType.Get))
                                     Ent0.BBoxupdate()
                                     Ent0.regen()
-                                Case 44
+                                Case EntityType.Arc
                                     Dim Arc1 As ArcEntity = CType(Ent0, ArcEntity)
                                     Dim pt1 As New Vector
                                     Dim pt2 As New Vector
@@ -629,7 +629,7 @@ Public Class UndoRedo
                                     Arc1.BBoxupdate()
                                     Arc1.regen()
 
-                                Case 19, 190
+                                Case EntityType.DimentionLinear, EntityType.DimentionAligned
                                     Dim LineDim As Object = Ent0
                                     ' Only grips 1 to 3 change a point, but P3 is rebuilt for any
                                     ' grip number.
@@ -666,7 +666,7 @@ Public Class UndoRedo
                                     CallByName(LineDim, StringTable.GetString824(), CallType.Method)
                                     Exit Select
 
-                                Case 191, 192
+                                Case EntityType.DimentionRadius, EntityType.DimentionDiameter
 
                                     Dim monami As Object = Ent0
                                     Select Case ei.GripNo
@@ -684,7 +684,7 @@ Public Class UndoRedo
                                     CallByName(monami, StringTable.GetString824(), CallType.Method)
 
 
-                                Case 193
+                                Case EntityType.DimentionAngular
 
                                     Dim monami As Object = Ent0
                                     Select Case ei.GripNo
@@ -700,7 +700,7 @@ Public Class UndoRedo
 
 
 
-                                Case 18
+                                Case EntityType.Leader
                                     Dim ldr As Leader = CType(Ent0, Leader)
                                     Dim pt As PolylineVertex
                                     pt = ldr.points(ei.GripNo)
@@ -872,7 +872,7 @@ Public Class UndoRedo
                         Case UndoRedoEvent.GripDegisti
 
                             Select Case ei.ObjeType
-                                Case 1  'line
+                                Case EntityType.Line  'line
                                     Dim Line1 As Line = CType(Ent0, Line)
                                     Select Case ei.GripNo
                                         Case 1
@@ -881,7 +881,7 @@ Public Class UndoRedo
                                             Line1.EndPt += CType(ei.DegisenObje, Vector)
                                     End Select
 
-                                Case 3, 47
+                                Case EntityType.PolyLine, EntityType.EnhHat
                                     Dim Poly1 As PolyLineObj = CType(Ent0, PolyLineObj)
                                     Dim Pt As PolylineVertex
                                     Pt = Poly1.Points(ei.GripNo)
@@ -892,7 +892,7 @@ Public Class UndoRedo
                                         Poly1.direk_etiket_guncelle()
                                     End If
 
-                                Case 13
+                                Case EntityType.MultiLine
                                     Dim Poly1 As MultiLine = CType(Ent0, MultiLine)
                                     Dim Pt As PolylineVertex
                                     Pt = Poly1.Points(ei.GripNo)
@@ -900,7 +900,7 @@ Public Class UndoRedo
                                     Poly1.Points(ei.GripNo) = Pt
                                     Poly1.regenVertex()
 
-                                Case 14
+                                Case EntityType.Spline
                                     Dim Poly1 As Spline = CType(Ent0, Spline)
                                     Dim Pt As PolylineVertex
                                     Pt = Poly1.Points(ei.GripNo)
@@ -908,17 +908,17 @@ Public Class UndoRedo
                                     Poly1.Points(ei.GripNo) = Pt
                                     Poly1.regenVertex()
                                     Poly1.regenVertex()
-                                Case 2
+                                Case EntityType.Point
                                     Ent0.MoveEnd(CallByName(ei.DegisenObje, StringTable.MoveName1(), CallType.Get), CallByName(ei.DegisenObje, StringTable.MoveName2(), CallType.Get), CallByName(ei.DegisenObje, StringTable.GetString869(), CallType.Get))
                                     Ent0.BBoxupdate()
                                     Ent0.regen()
-                                Case 4
+                                Case EntityType.Circle
                                     Dim C0 As Circle = CType(Ent0, Circle)
 
                                     Ent0.MoveEnd(CallByName(ei.DegisenObje, StringTable.MoveName1(), CallType.Get), CallByName(ei.DegisenObje, StringTable.MoveName2(), CallType.Get), CallByName(ei.DegisenObje, StringTable.GetString869(), CallType.Get))
                                     Ent0.BBoxupdate()
                                     Ent0.regen()
-                                Case 44
+                                Case EntityType.Arc
                                     Dim Arc1 As ArcEntity = CType(Ent0, ArcEntity)
                                     Dim pt1 As New Vector
                                     Dim pt2 As New Vector
@@ -993,7 +993,7 @@ Public Class UndoRedo
 
                                     Arc1.BBoxupdate()
                                     Arc1.regen()
-                                Case 19, 190
+                                Case EntityType.DimentionLinear, EntityType.DimentionAligned
                                     Dim LineDim As Object = Ent0
                                     Select Case ei.GripNo
                                         Case 1
@@ -1019,7 +1019,7 @@ Public Class UndoRedo
                                     CallByName(LineDim, StringTable.GetString1216(), CallType.Method)
                                     CallByName(LineDim, StringTable.GetString824(), CallType.Method)
                                     Exit Select
-                                Case 191, 192
+                                Case EntityType.DimentionRadius, EntityType.DimentionDiameter
 
                                     Dim monami As Object = Ent0
                                     Select Case ei.GripNo
@@ -1034,7 +1034,7 @@ Public Class UndoRedo
                                     CallByName(monami, StringTable.GetString824(), CallType.Method)
 
 
-                                Case 193
+                                Case EntityType.DimentionAngular
 
                                     Dim monami As Object = Ent0
                                     Select Case ei.GripNo
@@ -1046,7 +1046,7 @@ Public Class UndoRedo
                                     CallByName(monami, StringTable.GetString1216(), CallType.Method)
                                     CallByName(monami, StringTable.GetString824(), CallType.Method)
 
-                                Case 18
+                                Case EntityType.Leader
                                     Dim ldr As Leader = CType(Ent0, Leader)
                                     Dim pt As PolylineVertex
                                     pt = ldr.points(ei.GripNo)
