@@ -310,8 +310,7 @@ Partial Public Class Form1
     End Sub
     Public Sub KomutProseseGonderDiger(komut_level As String)
         RibbonSetup.EmptySetting = komut_level
-        Dim currentmode = DrawingMode
-        Select Case currentmode
+        Select Case DrawingMode
             ' Only drawing mode 1506 reacts here. EmptySetting is stored first for every mode, and
             ' polyline points reset to one blank vertex.
             Case 1506

@@ -45,8 +45,6 @@ Partial Public Class Form1
         Try
             My.Forms.MainForm.FrmPropertiesWindow.Visible = False
             My.Forms.MainForm.FrmPropertiesWindow.SuspendLayout()
-            Dim tabpgs As TabControl.TabPageCollection
-            tabpgs = My.Forms.MainForm.TabDrawingForms.TabPages
             ' The properties window is shown over the document area when fewer than 3 tabs exist,
             ' meaning at most one drawing. When closing, the limit is 4, because the closing
             ' drawing's tab is still counted.

@@ -369,8 +369,7 @@ Partial Public Class MainForm
             ' Nothing is applied unless a colour was actually picked.
             If ColorPicker.RenkSecildi Then
                 Dim aci As New ObjLib.AciColor()
-                Dim byLayerBit As Integer = ColorPicker.ByLayerBit
-                Select Case byLayerBit
+                Select Case ColorPicker.ByLayerBit
                     Case 0
                         ' Alpha marks the chosen case: 255 here, 1 for ByLayer and 2 for ByBlock.
                         ' It is passed on in activecolor at 347.

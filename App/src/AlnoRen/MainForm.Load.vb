@@ -127,20 +127,15 @@ Partial Public Class MainForm
 
             Select Case i
                 Case 1
-                    Dim text1 As String = GetSetting(StringTable.GetString953(), StringTable.CachedString1425(), StringTable.CachedString1430(), StringTable.DefaultValue())
-                    recentfilemenuitem.Tag = text1
+                    recentfilemenuitem.Tag = GetSetting(StringTable.GetString953(), StringTable.CachedString1425(), StringTable.CachedString1430(), StringTable.DefaultValue())
                 Case 2
-                    Dim text2 As String = GetSetting(StringTable.GetString953(), StringTable.CachedString1425(), StringTable.CachedString1429(), StringTable.DefaultValue())
-                    recentfilemenuitem.Tag = text2
+                    recentfilemenuitem.Tag = GetSetting(StringTable.GetString953(), StringTable.CachedString1425(), StringTable.CachedString1429(), StringTable.DefaultValue())
                 Case 3
-                    Dim text3 As String = GetSetting(StringTable.GetString953(), StringTable.CachedString1425(), StringTable.CachedString1428(), StringTable.DefaultValue())
-                    recentfilemenuitem.Tag = text3
+                    recentfilemenuitem.Tag = GetSetting(StringTable.GetString953(), StringTable.CachedString1425(), StringTable.CachedString1428(), StringTable.DefaultValue())
                 Case 4
-                    Dim text4 As String = GetSetting(StringTable.GetString953(), StringTable.CachedString1425(), StringTable.CachedString1427(), StringTable.DefaultValue())
-                    recentfilemenuitem.Tag = text4
+                    recentfilemenuitem.Tag = GetSetting(StringTable.GetString953(), StringTable.CachedString1425(), StringTable.CachedString1427(), StringTable.DefaultValue())
                 Case 5
-                    Dim text5 As String = GetSetting(StringTable.GetString953(), StringTable.CachedString1425(), StringTable.CachedString1426(), StringTable.DefaultValue())
-                    recentfilemenuitem.Tag = text5
+                    recentfilemenuitem.Tag = GetSetting(StringTable.GetString953(), StringTable.CachedString1425(), StringTable.CachedString1426(), StringTable.DefaultValue())
             End Select
 
             If recentfilemenuitem.Tag <> StringTable.DefaultValue() AndAlso System.IO.File.Exists(recentfilemenuitem.Tag) = True Then

@@ -307,9 +307,7 @@ Partial Public Class MainForm
                 ' Each selection entry is a GCHandle pointer, turned back into its Entity. The
                 ' layer list holds the same handle values, so Remove and Insert act on handles,
                 ' not on Entity objects.
-                Dim drawingitem As GCHandle = GCHandle.FromIntPtr(itm.Current)
-
-                Dim eByRef As Entity = drawingitem.Target
+                Dim eByRef As Entity = GCHandle.FromIntPtr(itm.Current).Target
 
                 Dim currentindex As Integer = eByRef._Layer.CollectionEntities.IndexOf(eByRef.Handle)
 
@@ -347,9 +345,7 @@ Partial Public Class MainForm
             itm = RibbonSetup.MainForm.activePage.SecilenCizgiler.GetEnumerator
             Do While itm.MoveNext
 
-                Dim drawingitem As GCHandle = GCHandle.FromIntPtr(itm.Current)
-
-                Dim eByRef As Entity = drawingitem.Target
+                Dim eByRef As Entity = GCHandle.FromIntPtr(itm.Current).Target
 
                 Dim currentindex As Integer = eByRef._Layer.CollectionEntities.IndexOf(eByRef.Handle)
 
@@ -379,9 +375,7 @@ Partial Public Class MainForm
             Do While itm.MoveNext
 
 
-                Dim drawingitem As GCHandle = GCHandle.FromIntPtr(itm.Current)
-
-                Dim eByRef As Entity = drawingitem.Target
+                Dim eByRef As Entity = GCHandle.FromIntPtr(itm.Current).Target
 
                 Dim currentindex As Integer = eByRef._Layer.CollectionEntities.IndexOf(eByRef.Handle)
 
@@ -422,9 +416,7 @@ Partial Public Class MainForm
             Do While itm.MoveNext
 
 
-                Dim drawingitem As GCHandle = GCHandle.FromIntPtr(itm.Current)
-
-                Dim eByRef As Entity = drawingitem.Target
+                Dim eByRef As Entity = GCHandle.FromIntPtr(itm.Current).Target
 
                 Dim currentindex As Integer = eByRef._Layer.CollectionEntities.IndexOf(eByRef.Handle)
 

@@ -277,7 +277,6 @@ Partial Public Class MainForm
                 ' This is an exact type test, so controls that only derive from CustomPanel are
                 ' left out.
                 If d.GetType Is GetType(ObjLib.CustomPanel) Then
-                    Dim c1 As CustomPanel = d
                     all.Add(d)
                 End If
             Next
@@ -307,8 +306,7 @@ Partial Public Class MainForm
             Next
 
             ' A separator and one fixed extra item always follow the panel entries.
-            Dim a3 As New System.Windows.Forms.ToolStripSeparator
-            a1.Items.Add(a3)
+            a1.Items.Add(New System.Windows.Forms.ToolStripSeparator)
             Dim aXR As New ToolStripMenuItem
             aXR.Text = StringTable.StringAt2550()
             aXR.Tag = StringTable.StringAt2550()
