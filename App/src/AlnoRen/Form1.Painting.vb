@@ -211,7 +211,7 @@ Partial Public Class Form1
         Dim pophey As New Bitmap(w, h)
 
         Gl.glPixelStorei(Gl.GL_PACK_SWAP_BYTES, 1)
-        Gl.glReadPixels(CInt(0), CInt(0), CInt(pophey.Width), CInt(pophey.Height), Gl.GL_RGB, Gl.GL_UNSIGNED_BYTE, pixels)
+        Gl.glReadPixels(0, 0, pophey.Width, pophey.Height, Gl.GL_RGB, Gl.GL_UNSIGNED_BYTE, pixels)
 
         ' Copy pixels to system bitmap
         Dim bmd As BitmapData = pophey.LockBits(New Rectangle(Nothing, pophey.Size), ImageLockMode.WriteOnly, PixelFormat.Format24bppRgb)
@@ -386,7 +386,7 @@ Partial Public Class Form1
         Gl.glPixelStorei(Gl.GL_PACK_SWAP_BYTES, 1)
         ' GDI+ stores Format24bppRgb pixels as blue, green, red bytes, so reading GL_BGR puts the
         ' channels where the printed bitmap expects them.
-        Gl.glReadPixels(CInt(0), CInt(0), CInt(pophey.Width), CInt(pophey.Height), Gl.GL_BGR, Gl.GL_UNSIGNED_BYTE, pixels)
+        Gl.glReadPixels(0, 0, pophey.Width, pophey.Height, Gl.GL_BGR, Gl.GL_UNSIGNED_BYTE, pixels)
 
         ' Copy pixels to system bitmap
         Dim bmd As BitmapData = pophey.LockBits(New Rectangle(Nothing, pophey.Size), ImageLockMode.WriteOnly, PixelFormat.Format24bppRgb)

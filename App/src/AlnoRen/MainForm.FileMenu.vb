@@ -282,7 +282,7 @@ Partial Public Class MainForm
                         ' The number starts from the text after the first "$" in the backup path.
                         ' Empty text counts as 1, so the first numbered copy tries 2. Text that is
                         ' not a number goes through Val as 0 and becomes 1.
-                        Dim bakno As String = CStr(fixedname & RibbonSetup.GlobalSettings.File_Safety_BackupExtention).Split("$")(1)
+                        Dim bakno As String = (fixedname & RibbonSetup.GlobalSettings.File_Safety_BackupExtention).Split("$")(1)
                         If bakno = "" Then bakno = "1"
                         bakno = CStr(Val(bakno) + 1)
                         ' Counts upward until no file with that number exists. With backups 2 and
