@@ -187,7 +187,7 @@ Public Class SplashScreen1
                 'check if the latest version is different to the current version
                 If oldlatestver <> acadhtversion Or ACADMIDDLEHTVERSION <> middlelatestver Then
 
-                    If MsgBox("A new version is available. Do you want to install it now?", 4) = MsgBoxResult.Yes Then
+                    If MsgBox("A new version is available. Do you want to install it now?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 
                         ShellExecute(IntPtr.Zero, "open", Application.StartupPath & "\Backup\" & COPYFILE, 1, 1, 1)
                         Return True
@@ -195,7 +195,7 @@ Public Class SplashScreen1
                 End If
             Catch ex As Exception
 
-                MsgBox(ex.Message, 262144, "Online Update Error")
+                MsgBox(ex.Message, MsgBoxStyle.MsgBoxSetForeground, "Online Update Error")
             End Try
             Return False
 
