@@ -1,12 +1,3 @@
-' Names that the App's files use for one thing that another name holds (see the README's list of joins).
-
-Namespace Global.ObjLib
-    ''' <summary>The App's name for ObjLib.Class1 (shared state and helpers): reached as GeometryHelpers.X and ObjLib.GeometryHelpers.X.</summary>
-    Public NotInheritable Class GeometryHelpers
-        Inherits Class1
-    End Class
-End Namespace
-
 Namespace My
     Partial Friend Module MyProject
         ''' <summary>Other names of the main window's and the navigator's default instances.</summary>
@@ -37,16 +28,5 @@ Namespace My
                 End Get
             End Property
         End Class
-    End Module
-End Namespace
-
-Namespace App
-    Partial Module RibbonSetup
-        ''' <summary>The drawing document that commands work on (the same field as MainForm here).</summary>
-        Public ReadOnly Property ActiveDrawing As AlnoRen.Form1
-            Get
-                Return MainForm
-            End Get
-        End Property
     End Module
 End Namespace

@@ -1,4 +1,4 @@
-' Types that only the App's files use and no file holds. The App reaches most of them as ObjLib.X (and as X
+' Types that the App's files use. The App reaches them as ObjLib.X (and as X
 ' through Imports ObjLib), so they sit in that namespace.
 
 Namespace Global.ObjLib
@@ -172,22 +172,5 @@ Namespace Global.ObjLib
 
     ''' <summary>The symbol the installation cursor draws.</summary>
     Public Class Enh_sembol
-    End Class
-End Namespace
-
-Namespace App
-    ''' <summary>An edge picked for a solid edit.</summary>
-    Public Structure SelectEdgeStr
-    End Structure
-End Namespace
-
-Namespace App
-    ''' <summary>The map layer's route, point and obstacle records that a document keeps (Form1.GuzergahCollection,
-    ''' NoktaCollection, EngelCollection); the map plug-in fills them.</summary>
-    Public Class MapGuzergah
-    End Class
-    Public Class MapNokta
-    End Class
-    Public Class MapEngel
     End Class
 End Namespace
