@@ -1,4 +1,4 @@
-' The App's other names for the main window's own controls, and the few controls the code uses that no declaration holds.
+' The App's other names for the main window's own controls, and a few more controls the code uses.
 
 Namespace AlnoRen
 Partial Public Class MainForm
@@ -384,7 +384,7 @@ Partial Public Class MainForm
         Return ToolStripViewportTop
     End Function
 
-    ' Controls that the code uses and no declaration holds (placed by InitializeComponent).
+    ' Controls that the code uses, placed by InitializeComponent.
     Friend WithEvents DrawingPanel As New Panel
     Friend WithEvents OutputBox As New RichTextBox
     Friend WithEvents MenuItem13 As New ToolStripMenuItem
