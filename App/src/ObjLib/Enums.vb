@@ -21,7 +21,7 @@ Namespace Global.ObjLib
         tekstcizgilerial = EntityTypeAlt.Insert_Flans
         BeginTrim = 1508
         Hatch = 1600
-        ' The names the dynamic-dimension code uses (CanvasDrawing.6): 12 box, 40/41/42 circle 2P/centre-diameter/3P,
+        ' The names the dynamic-dimension code uses (CanvasDrawing.DynamicDimension): 12 box, 40/41/42 circle 2P/centre-diameter/3P,
         ' 140 image, 1500 move, 1503 mirror; the names no command of this program sets get numbers no command sets.
         BasitCizgi = 1 : Polyline = 3 : Daire = 4 : Kutu = 12 : Daire2Nokta = 40 : Daire_Diameter = 41 : Daire3Nokta = 42
         Ellipse2P = 133 : Image_on = 140 : Tasi = 1500 : Ayna = 1503
