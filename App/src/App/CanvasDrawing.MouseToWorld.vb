@@ -36,7 +36,7 @@ Partial Module CanvasDrawing
                 ' point, and pan is taken off separately through PanPt.
                 EntityCommands.TransformMatrix(12) = 0 : EntityCommands.TransformMatrix(13) = 0 : EntityCommands.TransformMatrix(14) = 0
                 Dim winZ As Double = 0
-                glReadPixels(winX, CInt(winY), 1, 1, GL_DEPTH_COMPONENT, GL_FLOAT, winZ)
+                glReadPixels(winX, winY, 1, 1, GL_DEPTH_COMPONENT, GL_FLOAT, winZ)
                 Dim wX_, wY_, wZ_ As Double
                 gluUnProject(winX, winY, 0, EntityCommands.TransformMatrix, EntityCommands.InverseMatrix, EntityCommands.PickViewport, wX_, wY_, wZ_) 'wZ_ yaklasik 0 olmasi lazim
                 res.X = wX_ - viewPort.PanPt.X
@@ -49,7 +49,7 @@ Partial Module CanvasDrawing
             Case ViewPortName.ObjectFront
                 EntityCommands.TransformMatrix(12) = 0 : EntityCommands.TransformMatrix(13) = 0 : EntityCommands.TransformMatrix(14) = 0
                 Dim winZ As Double = 0
-                glReadPixels(winX, CInt(winY), 1, 1, GL_DEPTH_COMPONENT, GL_FLOAT, winZ)
+                glReadPixels(winX, winY, 1, 1, GL_DEPTH_COMPONENT, GL_FLOAT, winZ)
                 Dim wX_, wY_, wZ_ As Double
                 gluUnProject(winX, winY, 0, EntityCommands.TransformMatrix, EntityCommands.InverseMatrix, EntityCommands.PickViewport, wX_, wY_, wZ_)
 

@@ -556,7 +556,7 @@ Namespace App
                                                     If ent1.TypeAlt = 761 Then
                                                         Dim insertblk = CType(ent1, BlockInsert)
                                                         If insertblk.Attributes.ContainsKey(StringTable.GetString1154()) Then
-                                                            Dim direkNostr = CStr(insertblk.Attributes(StringTable.GetString1154()).DefaultValue)
+                                                            Dim direkNostr = insertblk.Attributes(StringTable.GetString1154()).DefaultValue
                                                             RibbonSetup.MainForm.VerilenDirekNoList.Remove(direkNostr)
                                                         End If
                                                     End If

@@ -29,7 +29,7 @@ Partial Module DrawingCommands
 
                     'TEMPLATE
                     If Not templateBlock Is Nothing Then
-                        Dim direktipi As String = CStr(templateBlock.Attributes(StringTable.CachedString575()).DefaultValue)
+                        Dim direktipi As String = templateBlock.Attributes(StringTable.CachedString575()).DefaultValue
                         ' For these five types both blocks go through the same Edsobj method and
                         ' the sub returns, skipping the target handling below.
                         If direktipi = StringTable.GetString1068() OrElse direktipi = StringTable.GetString1023() OrElse direktipi = StringTable.GetString1069() OrElse direktipi = StringTable.GetString1016() OrElse direktipi = StringTable.GetString1017() Then
@@ -141,7 +141,7 @@ Partial Module DrawingCommands
                     'ODUL
                     Dim odulblok As BlockInsert = targetBlock
                     If Not odulblok Is Nothing Then
-                        Dim direktipi As String = CStr(odulblok.Attributes(StringTable.CachedString575()).DefaultValue)
+                        Dim direktipi As String = odulblok.Attributes(StringTable.CachedString575()).DefaultValue
                         If direktipi = StringTable.GetString783() Then
                             CallByName(My.Forms.MainWindow.Edsobj, StringTable.GetString1070(), CallType.Method, odulblok)
                         Else

@@ -17,7 +17,7 @@ Partial Module DrawingCommands
             If CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString970(), CallType.Get) Is Nothing = False Then
                 For Each Line1 As ObjLib.PolyLineObj In CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString970(), CallType.Get)
                     ' Option Compare Text makes this = comparison case-insensitive.
-                    If CType(Line1.Attributes(StringTable.GetString971()).DefaultValue, String) = StringTable.GetString972() Then
+                    If Line1.Attributes(StringTable.GetString971()).DefaultValue = StringTable.GetString972() Then
                         planlama_kutusu_topraklama = True
                         Exit For
                     End If
@@ -31,7 +31,7 @@ Partial Module DrawingCommands
         Dim planlama_kutusu_tip As Integer = 0
 
         If Not planlama_kutusu Is Nothing Then
-            Dim planlama_kutusu_etiket_text = CType(planlama_kutusu.Attributes(StringTable.CachedString575()).DefaultValue, String)
+            Dim planlama_kutusu_etiket_text = planlama_kutusu.Attributes(StringTable.CachedString575()).DefaultValue
             ' Any box gives type 1. Type 2 switches to the other spacing and the other
             ' equal-spacing option.
             planlama_kutusu_tip = 1
@@ -49,8 +49,8 @@ Partial Module DrawingCommands
 
                 For Each Lined As ObjLib.PolyLineObj In CallByName(My.Forms.MainForm.planlamaobj, StringTable.GetString970(), CallType.Get)
 
-                    Dim sebeke_turu_etiket As String = CType(Lined.Attributes(StringTable.GetString1039()).DefaultValue, String)
-                    Dim doseme_sekli As String = CType(Lined.Attributes(StringTable.GetString971()).DefaultValue, String)
+                    Dim sebeke_turu_etiket As String = Lined.Attributes(StringTable.GetString1039()).DefaultValue
+                    Dim doseme_sekli As String = Lined.Attributes(StringTable.GetString971()).DefaultValue
 
 
                     Dim kullanicienum = Lined.Attributes(StringTable.GetString1048()).DefaultValue
@@ -345,7 +345,7 @@ Partial Module DrawingCommands
                                     Dim dsl = lineç.DefaultValue.ToString.Split("|")
                                     lineç.DefaultValue = StringTable.CachedString122()
                                     bis.Attributes(StringTable.GetString1053()) = lineç
-                                    Dim direk_tip_tag As String = CType(bis.Attributes(StringTable.GetString968()).DefaultValue, String)
+                                    Dim direk_tip_tag As String = bis.Attributes(StringTable.GetString968()).DefaultValue
 
 
                                     Select Case sebeke_turu_etiket
@@ -435,7 +435,7 @@ Partial Module DrawingCommands
                                     End If
 
 
-                                    Dim sebeke_turue As String = CType(bis.Attributes(StringTable.CachedString575()).DefaultValue, String)
+                                    Dim sebeke_turue As String = bis.Attributes(StringTable.CachedString575()).DefaultValue
 
                                     Dim htr = CType(bis.Attributes(StringTable.GetString1048()).DefaultValue, HesaplaTipi)
 
@@ -444,7 +444,7 @@ Partial Module DrawingCommands
                                     CallByName(CallByName(ObjLib.GeometryHelpers.ActiveMainform1, StringTable.CachedString569(), CallType.Get), StringTable.GetString1066(), CallType.Let, htr)
 
                                     If sebeke_turue = StringTable.GetString1012() Then
-                                        If CType(bis.Attributes(StringTable.GetString968()).DefaultValue, String).Contains(StringTable.GetString1067()) Then
+                                        If bis.Attributes(StringTable.GetString968()).DefaultValue.Contains(StringTable.GetString1067()) Then
 
 
                                             Dim tipt0 = CType(bis.Attributes(StringTable.GetString868()).DefaultValue, Object)
@@ -452,7 +452,7 @@ Partial Module DrawingCommands
                                             ptm.Location = bis.Origin
                                             Dim top_base12 = ptm.Location - New ObjLib.Vector(0, 1, 0) * 3 / 3
                                             Dim top_diry12 As New Vector(0, 0, 0)
-                                            Dim kesit_topla As String = CType(bis.Attributes(StringTable.GetString968()).DefaultValue, String)
+                                            Dim kesit_topla As String = bis.Attributes(StringTable.GetString968()).DefaultValue
 
 
                                             bis.direk_topraklama__sembol_ekle(top_base12, top_diry12, StringTable.GetString1057(), tipt0, New AciColor(32), kesit_topla)

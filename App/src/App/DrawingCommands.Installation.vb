@@ -202,7 +202,7 @@ Namespace App
                         Dim MRKBlok2 As BlockInsert = DirectCast(CallByName(AlnoRen.MainForm.planlamaobj, StringTable.GetString1022(), CallType.Get), BlockInsert)
                         If Not MRKBlok2 Is Nothing Then
 
-                            If CStr(MRKBlok2.Attributes(StringTable.CachedString575()).DefaultValue) = StringTable.GetString1023() Then
+                            If MRKBlok2.Attributes(StringTable.CachedString575()).DefaultValue = StringTable.GetString1023() Then
                                 If sebekeTuru = StringTable.GetString1013() Or sebekeTuru = StringTable.GetString1014() Then
                                 Else
                                     MsgBox(StringTable.GetString1019() & kepr & StringTable.GetString1020() & sebekeTuru & StringTable.GetString1024())

@@ -126,8 +126,8 @@ Partial Module DrawingCommands
         ReDim MainForm.CadPolylinePoints(0)
         MainForm.DrawingMode = 0
 
-        Dim edt1 As String = CStr(Replace(Format(a / 2, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare))
-        Dim ell As String = CStr(Replace(Format(ratio * 2, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare))
+        Dim edt1 As String = Replace(Format(a / 2, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare)
+        Dim ell As String = Replace(Format(ratio * 2, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare)
         MainForm.KomutCollection.Add(CadCommandHelper.GetCommandLineText() & StringTable.GetString1080() & edt1 & StringTable.GetString1081() & ell, Nothing)
         CadCommandHelper.SetCommandLineText(StringTable.CommandPrefix(), Keys.None, GeometryHelpers.GetStr(StringTable.CommandKey()) & StringTable.CommandSuffix())
     End Sub
@@ -371,7 +371,7 @@ Partial Module DrawingCommands
         ' Z is forced to 0 whatever Z was picked.
         AddEntity(New Circle(1, CID, New Vector(Mtr.X, Mtr.Y, 0), R, layer, AciColor, cizgitipi, LWeight))
 
-        Dim edt1 As String = CStr(Replace(Format(R, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare))
+        Dim edt1 As String = Replace(Format(R, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare)
         MainForm.KomutCollection.Add(CadCommandHelper.GetCommandLineText() & StringTable.GetString1080() & edt1)
         ' Only the X of LastDistance is written, and it holds the final radius.
         LastDistance.X = R
@@ -600,9 +600,9 @@ Partial Module DrawingCommands
         Else
             MainForm.etiket_ekle_point(Orta)
 
-            sX = CStr(Replace(Format(MainForm.CadPolylinePoints(1).Location.X, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare))
-            sY = CStr(Replace(Format(MainForm.CadPolylinePoints(1).Location.Y, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare))
-            sZ = CStr(Replace(Format(MainForm.CadPolylinePoints(1).Location.Z, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare))
+            sX = Replace(Format(MainForm.CadPolylinePoints(1).Location.X, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare)
+            sY = Replace(Format(MainForm.CadPolylinePoints(1).Location.Y, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare)
+            sZ = Replace(Format(MainForm.CadPolylinePoints(1).Location.Z, StringTable.CachedString424()), StringTable.CachedString425(), StringTable.CachedString426(), , , vbTextCompare)
 
             MainForm.KomutCollection.Add(CadCommandHelper.GetCommandLineText() & StringTable.CommandPrefix() & sX & StringTable.CachedString658() & sY & StringTable.CachedString658() & sZ)
             CadCommandHelper.ShowCommandTooltips()

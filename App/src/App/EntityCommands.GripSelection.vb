@@ -120,7 +120,7 @@ Partial Module EntityCommands
                                 ' earlier rectangle do not stay marked. Each vertex is read,
                                 ' changed and stored back through the indexer.
                                 For m = 0 To poly.Points.Count - 1
-                                    Dim pv As PolylineVertex = poly.Points(CType(m, Integer))
+                                    Dim pv As PolylineVertex = poly.Points(m)
                                     pv.Selected = False
                                     poly.Points(m) = pv
                                 Next
@@ -128,8 +128,8 @@ Partial Module EntityCommands
 
                                 For m = 0 To poly.Points.Count - 1
 
-                                    If r.Contains(CType(poly.Points(CType(m, Integer)).Location.X, Single), CType(poly.Points(CType(m, Integer)).Location.Y, Single)) Then
-                                        Dim pv As PolylineVertex = poly.Points(CType(m, Integer))
+                                    If r.Contains(CType(poly.Points(m).Location.X, Single), CType(poly.Points(m).Location.Y, Single)) Then
+                                        Dim pv As PolylineVertex = poly.Points(m)
                                         pv.Selected = True
                                         poly.Points(m) = pv
 
@@ -138,11 +138,11 @@ Partial Module EntityCommands
                                         ' Polyline, hatch, multiline and spline grips use the
                                         ' zero-based vertex index as GripNo, while line, circle
                                         ' and arc grips are numbered from 1.
-                                        sif3.GripNo = CType(m, Integer)
+                                        sif3.GripNo = m
                                         RibbonSetup.MainForm.SelectedGrips.Add(sif3)
                                         sif3 = New SecimInfo
                                         sif3.ObjeNo = ent.Handle
-                                        sif3.GripNo = CType(m, Integer)
+                                        sif3.GripNo = m
                                         RibbonSetup.MainForm.SecimGrips.Add(sif3)
                                     End If
                                 Next
@@ -157,7 +157,7 @@ Partial Module EntityCommands
                                 RibbonSetup.MainForm.SelectedGlListNo.Add(ent.Handle)
 
                                 For m = 0 To poly.Points.Count - 1
-                                    Dim pv As PolylineVertex = poly.Points(CType(m, Integer))
+                                    Dim pv As PolylineVertex = poly.Points(m)
                                     pv.Selected = False
                                     poly.Points(m) = pv
                                 Next
@@ -165,18 +165,18 @@ Partial Module EntityCommands
 
                                 For m = 0 To poly.Points.Count - 1
 
-                                    If r.Contains(CType(poly.Points(CType(m, Integer)).Location.X, Single), CType(poly.Points(CType(m, Integer)).Location.Y, Single)) Then
-                                        Dim pv As PolylineVertex = poly.Points(CType(m, Integer))
+                                    If r.Contains(CType(poly.Points(m).Location.X, Single), CType(poly.Points(m).Location.Y, Single)) Then
+                                        Dim pv As PolylineVertex = poly.Points(m)
                                         pv.Selected = True
                                         poly.Points(m) = pv
 
 
                                         Dim sif3 As New SecimInfo
                                         sif3.ObjeNo = ent.Handle
-                                        sif3.GripNo = CType(m, Integer)
+                                        sif3.GripNo = m
                                         RibbonSetup.MainForm.SelectedGrips.Add(sif3)
                                         sif3.ObjeNo = ent.Handle
-                                        sif3.GripNo = CType(m, Integer)
+                                        sif3.GripNo = m
                                         RibbonSetup.MainForm.SecimGrips.Add(sif3)
 
                                     End If
@@ -189,7 +189,7 @@ Partial Module EntityCommands
                                 RibbonSetup.MainForm.SelectedGlListNo.Add(ent.Handle)
 
                                 For m = 0 To poly.Points.Count - 1
-                                    Dim pv As PolylineVertex = poly.Points(CType(m, Integer))
+                                    Dim pv As PolylineVertex = poly.Points(m)
                                     pv.Selected = False
                                     poly.Points(m) = pv
                                 Next
@@ -197,17 +197,17 @@ Partial Module EntityCommands
 
                                 For m = 0 To poly.Points.Count - 1
 
-                                    If r.Contains(CType(poly.Points(CType(m, Integer)).Location.X, Single), CType(poly.Points(CType(m, Integer)).Location.Y, Single)) Then
-                                        Dim pv As PolylineVertex = poly.Points(CType(m, Integer))
+                                    If r.Contains(CType(poly.Points(m).Location.X, Single), CType(poly.Points(m).Location.Y, Single)) Then
+                                        Dim pv As PolylineVertex = poly.Points(m)
                                         pv.Selected = True
                                         poly.Points(m) = pv
 
                                         Dim sif3 As New SecimInfo
                                         sif3.ObjeNo = ent.Handle
-                                        sif3.GripNo = CType(m, Integer)
+                                        sif3.GripNo = m
                                         RibbonSetup.MainForm.SelectedGrips.Add(sif3)
                                         sif3.ObjeNo = ent.Handle
-                                        sif3.GripNo = CType(m, Integer)
+                                        sif3.GripNo = m
                                         RibbonSetup.MainForm.SecimGrips.Add(sif3)
 
                                     End If

@@ -263,9 +263,9 @@ Partial Module EntityCommands
                 ' 1000001 = &HF4241, so red 65, green 66, blue 15. Past a count of 15777215 the
                 ' sum needs more than 24 bits, the top bits are dropped and colours repeat.
                 Dim makeTopKatsayi As Integer = (1000000 + FaceCount)
-                Dim red As Byte = CInt(makeTopKatsayi And &HFF)
-                Dim green As Byte = CInt((makeTopKatsayi And &HFF00) >> 8)
-                Dim blue As Byte = CInt((makeTopKatsayi And &HFF0000) >> 16)
+                Dim red As Byte = makeTopKatsayi And &HFF
+                Dim green As Byte = (makeTopKatsayi And &HFF00) >> 8
+                Dim blue As Byte = (makeTopKatsayi And &HFF0000) >> 16
 
                 GeometryHelpers.colordrawingcolor.X = red / 255
                 GeometryHelpers.colordrawingcolor.Y = green / 255
@@ -319,9 +319,9 @@ Partial Module EntityCommands
             CanvasDrawing.LayerCollection.Add(SingleObject.Handle.ToString & StringTable.CachedString646() & i, PointCount.ToString)
 
             Dim makeTopKatsayi As Integer = (1000000 + PointCount)
-            Dim red As Byte = CInt(makeTopKatsayi And &HFF)
-            Dim green As Byte = CInt((makeTopKatsayi And &HFF00) >> 8)
-            Dim blue As Byte = CInt((makeTopKatsayi And &HFF0000) >> 16)
+            Dim red As Byte = makeTopKatsayi And &HFF
+            Dim green As Byte = (makeTopKatsayi And &HFF00) >> 8
+            Dim blue As Byte = (makeTopKatsayi And &HFF0000) >> 16
             Gl.glColor3f(red / 255, green / 255, blue / 255)
 
             ix1 = ActiveSolid.tri(i) * 3

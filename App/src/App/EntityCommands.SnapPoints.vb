@@ -311,7 +311,7 @@ Partial Module EntityCommands
                                 ' at 0, 2.5, 5, 7.5 and 10, five points in total. A zero-length
                                 ' edge gives only edgeStart.
                                 For stepIndex As Object = 0 To edgeLength Step CallByName(My.Forms.MainWindow.TesisatObj, StringTable.StringAt2623(), CallType.Get)
-                                    Dim stepPoint As Vector = edgeStart + CType(edgeDirection * stepIndex, Vector)
+                                    Dim stepPoint As Vector = edgeStart + edgeDirection * stepIndex
                                     MatrixHistory.Add({stepPoint.X, stepPoint.Y, 0, 0})
                                 Next
                             End If

@@ -316,7 +316,7 @@ Partial Module GripMover
                                                     blk.regen()
                                                 Else
                                                     Dim attr As ObjLib.AttributeStructureShort = blk.Attributes(StringTable.GetString1071())
-                                                    Dim oldValue As String = CStr(attr.DefaultValue)
+                                                    Dim oldValue As String = attr.DefaultValue
                                                     attr.DefaultValue = 0
                                                     blk.Attributes(StringTable.GetString1071()) = attr
                                                     blk.regen()
@@ -353,7 +353,7 @@ Partial Module GripMover
                                                     blk2.regen()
                                                 Else
                                                     Dim attr As ObjLib.AttributeStructureShort = blk2.Attributes(StringTable.GetString1071())
-                                                    Dim oldValue As String = CStr(attr.DefaultValue)
+                                                    Dim oldValue As String = attr.DefaultValue
                                                     attr.DefaultValue = 0
                                                     blk2.Attributes(StringTable.GetString1071()) = attr
                                                     blk2.regen()
@@ -381,11 +381,11 @@ Partial Module GripMover
                                         ' direction depends on whether the partner's name passes
                                         ' the same test.
                                         If newStartBlock IsNot Nothing AndAlso newEndBlock IsNot Nothing AndAlso newStartBlock.Attributes.ContainsKey(StringTable.GetString1071()) Then
-                                            Dim value As String = CStr(newStartBlock.Attributes(StringTable.GetString1071()).DefaultValue)
+                                            Dim value As String = newStartBlock.Attributes(StringTable.GetString1071()).DefaultValue
                                             Dim linked As ObjLib.BlockInsert = FindBlockWithValue(value)
                                             If linked Is Nothing AndAlso newStartBlock.blok1.Name.Contains(StringTable.CachedString353()) Then
                                                 linked = newStartBlock
-                                                value = CStr(newStartBlock.Attributes(StringTable.GetString868()).DefaultValue)
+                                                value = newStartBlock.Attributes(StringTable.GetString868()).DefaultValue
                                             End If
                                             If linked IsNot Nothing Then
                                                 newEndBlock = linked

@@ -54,7 +54,7 @@ Partial Module GripMover
                         ' Blocks whose name contains GetString1179 are skipped here, although
                         ' FindBlockWithValue accepts them.
                         If Not objbt.blok1.Name.Contains(StringTable.GetString1179()) AndAlso objbt.Attributes.ContainsKey(StringTable.GetString1071()) Then
-                            Dim bt As String = CStr(objbt.Attributes(StringTable.GetString1071()).DefaultValue)
+                            Dim bt As String = objbt.Attributes(StringTable.GetString1071()).DefaultValue
                             If bt = StringTable.BJ() Then bt = CStr(0)
                             If ar = bt Then
                                 ' The entry is copied out, changed and stored back under the same

@@ -143,7 +143,7 @@ Partial Module GripMover
                                 ' Records which side of the chord the current midposition lies on:
                                 ' -1 when it is nearer the mirrored point. The endpoint grips
                                 ' reuse this, so the bulge keeps its side and radius.
-                                If (CType(((.endposition + .startposition) / 2) - (normalizeStartMid * .radius), Vector) - CType(.midposition, Vector)).norm2() < (firstPosition - CType(.midposition, Vector)).norm2() Then firstORlast = -1
+                                If (((.endposition + .startposition) / 2) - (normalizeStartMid * .radius) - CType(.midposition, Vector)).norm2() < (firstPosition - CType(.midposition, Vector)).norm2() Then firstORlast = -1
 
                                 Select Case gripno
                                     Case 1

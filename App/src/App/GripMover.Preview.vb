@@ -23,7 +23,7 @@ Partial Module GripMover
         For Each secdata As SecimInfo In SecilmisObjelerKullanilanlar
             Dim pointlerilekayit As Integer
             ' ObjeNo holds a GCHandle pointer; its Target is the entity object itself.
-            Dim AktifNesne As Object = CType(GCHandle.FromIntPtr(secdata.ObjeNo).Target, Object)
+            Dim AktifNesne As Object = GCHandle.FromIntPtr(secdata.ObjeNo).Target
             ' The offset is measured from the drag's base point, not from the last frame. The line
             ' and vertex cases below read the stored points unchanged and add this offset at draw
             ' time.
@@ -31,7 +31,7 @@ Partial Module GripMover
             Dim delY As Double = (RibbonSetup.MainForm.newMousePt.Y - GpBasePt.Y) ' ilk sürüklemeye göre farktalk.
             Dim delz As Double = (RibbonSetup.MainForm.newMousePt.Z - GpBasePt.Z) ' ilk sürüklemeye göre farktalk.
 
-            Select Case CType(AktifNesne, Object).Type
+            Select Case AktifNesne.Type
                 Case 1
                     Dim lineObj As ObjLib.Line = CType(AktifNesne, ObjLib.Line)
                     Dim linepstpt As Vector = lineObj.StartPt
@@ -209,13 +209,13 @@ Partial Module GripMover
         Next
         For Each secdata As SecimInfo In SecilmisObjelerKullanilanlar
             Dim pointlerilekayit As Integer
-            Dim AktifNesne As Object = CType(GCHandle.FromIntPtr(secdata.ObjeNo).Target, Object)
+            Dim AktifNesne As Object = GCHandle.FromIntPtr(secdata.ObjeNo).Target
 
             Dim deltax As Double = eSonrakinokta.X - ebasinokta.X ' ilk sürüklemeye göre farktalk.
             Dim deltaY As Double = eSonrakinokta.Y - ebasinokta.Y ' ilk sürüklemeye göre farktalk.
             Dim deltaz As Double = eSonrakinokta.Z - ebasinokta.Z ' ilk sürüklemeye göre farktalk.
 
-            Select Case CType(AktifNesne, Object).Type
+            Select Case AktifNesne.Type
                 Case 1
 
                     Dim lineObj As ObjLib.Line = CType(AktifNesne, ObjLib.Line)

@@ -935,19 +935,19 @@ Module RubberBandPreview
                                 ' and its evening flag from different members.
                                 Dim kind As Integer = 0
                                 If marker IsNot Nothing Then
-                                    Dim markerType As String = CStr(marker.Attributes(StringTable.CachedString575()).DefaultValue)
+                                    Dim markerType As String = marker.Attributes(StringTable.CachedString575()).DefaultValue
                                     kind = 1
                                     If markerType = StringTable.GetString967() Then
                                         kind = 2
                                     End If
                                     Dim squareMarks As Boolean = False
-                                    If CStr(marker.Attributes(StringTable.GetString968()).DefaultValue).Contains(StringTable.GetString969()) Then
+                                    If marker.Attributes(StringTable.GetString968()).DefaultValue.Contains(StringTable.GetString969()) Then
                                         squareMarks = True
                                     End If
                                     Dim hasMarks As Boolean = False
                                     If My.Forms.DocumentWindow.planlamaobj IsNot Nothing AndAlso CallByName(My.Forms.DocumentWindow.planlamaobj, StringTable.GetString970(), CallType.Get) IsNot Nothing Then
                                         For Each pl As ObjLib.PolyLineObj In CallByName(My.Forms.DocumentWindow.planlamaobj, StringTable.GetString970(), CallType.Get)
-                                            If CStr(pl.Attributes(StringTable.GetString971()).DefaultValue) = StringTable.GetString972() Then
+                                            If pl.Attributes(StringTable.GetString971()).DefaultValue = StringTable.GetString972() Then
                                                 hasMarks = True
                                                 Exit For
                                             End If
