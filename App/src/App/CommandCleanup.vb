@@ -535,7 +535,7 @@ Namespace App
                                                                                 Dim basliktextObj = CType(ent_, TextObj)
                                                                                 If basliktextObj.Uniqid = direkid Then
                                                                                     list.Add(insertPtr2)
-                                                                                    RibbonSetup.MainForm.UndoClass.Ekle(basliktextObj, Nothing, Nothing, CType(1, UndoRedoEvent), RibbonSetup.MainForm.UndoClass.SiraNo)
+                                                                                    RibbonSetup.MainForm.UndoClass.Ekle(basliktextObj, Nothing, Nothing, UndoRedoEvent.Deleted, RibbonSetup.MainForm.UndoClass.SiraNo)
                                                                                 End If
                                                                             End If
                                                                     End Select
@@ -642,7 +642,7 @@ Namespace App
                                                                             Dim txt = entY.textStr
                                                                             If entY.Uniqid = KatId Then
                                                                                 list.Add(insertPtr3)
-                                                                                RibbonSetup.MainForm.UndoClass.Ekle(entY, Nothing, Nothing, CType(1, UndoRedoEvent), RibbonSetup.MainForm.UndoClass.SiraNo)
+                                                                                RibbonSetup.MainForm.UndoClass.Ekle(entY, Nothing, Nothing, UndoRedoEvent.Deleted, RibbonSetup.MainForm.UndoClass.SiraNo)
                                                                             End If
                                                                         End If
                                                                     Case 9
@@ -650,7 +650,7 @@ Namespace App
                                                                             Dim entY = CType(ent3, BlockInsert)
                                                                             If entY.Attributes.ContainsKey(StringTable.GetString868()) AndAlso CInt(entY.Attributes(StringTable.GetString868()).DefaultValue) = KatId Then
                                                                                 list.Add(insertPtr3)
-                                                                                RibbonSetup.MainForm.UndoClass.Ekle(entY, Nothing, Nothing, CType(1, UndoRedoEvent), RibbonSetup.MainForm.UndoClass.SiraNo)
+                                                                                RibbonSetup.MainForm.UndoClass.Ekle(entY, Nothing, Nothing, UndoRedoEvent.Deleted, RibbonSetup.MainForm.UndoClass.SiraNo)
                                                                             End If
                                                                         End If
                                                                 End Select
@@ -734,7 +734,7 @@ Namespace App
                                             ' The undo entry is recorded before removal, for every
                                             ' selected entity queued, under the SiraNo shared by
                                             ' this deletion.
-                                            RibbonSetup.MainForm.UndoClass.Ekle(ent1, Nothing, Nothing, CType(1, UndoRedoEvent), RibbonSetup.MainForm.UndoClass.SiraNo)
+                                            RibbonSetup.MainForm.UndoClass.Ekle(ent1, Nothing, Nothing, UndoRedoEvent.Deleted, RibbonSetup.MainForm.UndoClass.SiraNo)
                                     End Select
                                 End If
                             Next

@@ -91,7 +91,7 @@ Module CopyCommands
                         newgeo.direk_ek_semboller_ekle(newgeo)
                     End If
                 End If
-                RibbonSetup.MainForm.UndoClass.Ekle(newline, newline, Nothing, CType(0, ObjLib.UndoRedoEvent), RibbonSetup.MainForm.UndoClass.SiraNo)
+                RibbonSetup.MainForm.UndoClass.Ekle(newline, newline, Nothing, ObjLib.UndoRedoEvent.Added, RibbonSetup.MainForm.UndoClass.SiraNo)
 
             End If
 

@@ -19,7 +19,7 @@ Partial Friend Module DrawingCommands
         Dim mLayer As Layers = Nothing
         Dim mColor As AciColor = New AciColor
         Dim mTip As CizgiTipi = Nothing
-        Dim mWeight As LineWeight = CType(-1, LineWeight)
+        Dim mWeight As LineWeight = ObjLib.LineWeight.ByLayer
         Call ReadActiveLayerStyle(mLayer, mColor, mTip, mWeight)
         ' Whatever layer the active style gives, poles always go on the drawing layer; color, line
         ' type and weight still come from the style.
@@ -141,7 +141,7 @@ bpOK2:
                         End If
 
                         Dim Direk1 As Object = AlnoRen.MainForm.ENHObj.Direk_Ekle(mHand, mLayer, mColor, mWeight)
-                        Dim mMainPLn As Object = AlnoRen.MainForm.ENHObj.PolylineElemanizi_Ekle(mHand, blPt, trPt, Direk1, mLayer, mColor, CType(-1, LineWeight), mTip)
+                        Dim mMainPLn As Object = AlnoRen.MainForm.ENHObj.PolylineElemanizi_Ekle(mHand, blPt, trPt, Direk1, mLayer, mColor, ObjLib.LineWeight.ByLayer, mTip)
 
                         '****** MODULE 48 *********PROFIL ÜZERINDE DIREKI IRTIFA TASIMA*************
                         Dim direkObj = CType(mMainPLn, Direk)
@@ -192,7 +192,7 @@ ende:
         Dim mLayer As Layers = Nothing
         Dim mColor As AciColor = New AciColor
         Dim mTip As CizgiTipi = Nothing
-        Dim mWeight As LineWeight = CType(-1, LineWeight)
+        Dim mWeight As LineWeight = ObjLib.LineWeight.ByLayer
         Call ReadActiveLayerStyle(mLayer, mColor, mTip, mWeight)
         Dim mHand As Integer = GeometryHelpers.GetGlID
         If RibbonSetup.MainForm.BlockEditBaslandi = True Then mHand = 0
@@ -214,7 +214,7 @@ ende:
         Dim mLayer As Layers = Nothing
         Dim mColor As AciColor = New AciColor
         Dim mTip As CizgiTipi = Nothing
-        Dim mWeight As LineWeight = CType(-1, LineWeight)
+        Dim mWeight As LineWeight = ObjLib.LineWeight.ByLayer
         Call ReadActiveLayerStyle(mLayer, mColor, mTip, mWeight)
         Dim mHand As Integer = GeometryHelpers.GetGlID
         If RibbonSetup.MainForm.BlockEditBaslandi = True Then mHand = 0
@@ -236,7 +236,7 @@ ende:
             Dim textLayer As Layers = Nothing
             Dim textColor As AciColor = New AciColor(256S)
             Dim Ctip As CizgiTipi = Nothing
-            Dim weight As LineWeight = CType(-1, LineWeight)
+            Dim weight As LineWeight = ObjLib.LineWeight.ByLayer
             Dim contents As String = RibbonSetup.MainForm.TaslakText.textStr
             Dim mTextStyle As TextStylesInfo = RibbonSetup.MainForm.TaslakText.TextStyle
             Dim mayla As Vector = RibbonSetup.MainForm.TaslakText.Angle
@@ -335,7 +335,7 @@ ende:
             Dim textLayer As Layers = Nothing
             Dim textColor As AciColor = New AciColor(256S)
             Dim Ctip As CizgiTipi = Nothing
-            Dim weight As LineWeight = CType(-1, LineWeight)
+            Dim weight As LineWeight = ObjLib.LineWeight.ByLayer
             Dim contents As String = RubberBandPreview.MtextPreview.textStr
             Dim mTextStyle As TextStylesInfo = RubberBandPreview.MtextPreview.TextStyle
             Dim mayla As Vector = RubberBandPreview.MtextPreview.Angle
@@ -383,7 +383,7 @@ ende:
         Dim layer As Layers = Nothing
         Dim Color As AciColor = New AciColor(256S)
         Dim Ctip As CizgiTipi = Nothing
-        Dim weight As LineWeight = CType(-1, LineWeight)
+        Dim weight As LineWeight = ObjLib.LineWeight.ByLayer
         Dim contents As String = ObjLib.AttributeForm.AttributeName
         ' A missing style falls back to the standard style and is written back to the form, so
         ' later attribute texts keep it.

@@ -40,9 +40,9 @@ Partial Module EntityCommands
                     ' The type is read late-bound, so every comparison with an EntityType below is
                     ' also late-bound. Codes 1, 42 and 41 share the two-point handling.
                     Dim inspectedobjtype As Object = CallByName(inspectedobj, StringTable.CachedString542(), CallType.Get)
-                    If inspectedobjtype = CType(1, EntityType) _
-                        OrElse inspectedobjtype = CType(42, EntityType) _
-                        OrElse inspectedobjtype = CType(41, EntityType) Then
+                    If inspectedobjtype = EntityType.Line _
+                        OrElse inspectedobjtype = EntityType.ConstLine _
+                        OrElse inspectedobjtype = EntityType.RayLine Then
                         Dim entobj = inspectedobj
                         If OSNAPMODES.Endpoint = True Then
                             MatrixHistory.Add({CallByName(CallByName(entobj, StringTable.CachedString656(), CallType.Get), StringTable.GetString847(), CallType.Get),
@@ -100,8 +100,8 @@ Partial Module EntityCommands
                                 If findede Then MatrixHistory.Add({Point.X, Point.Y, Point.Z, 7})
                             End If
                         End If
-                    ElseIf inspectedobjtype = CType(3, EntityType) OrElse inspectedobjtype = CType(14, EntityType) OrElse
-                           inspectedobjtype = CType(13, EntityType) OrElse inspectedobjtype = CType(501, EntityType) Then
+                    ElseIf inspectedobjtype = EntityType.PolyLine OrElse inspectedobjtype = EntityType.Spline OrElse
+                           inspectedobjtype = EntityType.MultiLine OrElse inspectedobjtype = EntityType.KabloPolyline Then
                         If OSNAPMODES.Endpoint Then 'Nesnenin tüm uç noktaları
                             ' The upper bound of a VB For loop is evaluated once, before the first
                             ' pass. With zero vertices the range is 0 To -1 and the body never
@@ -117,7 +117,7 @@ Partial Module EntityCommands
                         ' Segment midpoints are collected only for type 3. Types 14, 13 and 501
                         ' get vertices, nearest, perpendicular and intersection points, but no
                         ' midpoints.
-                        If CallByName(inspectedobj, StringTable.CachedString542(), CallType.Get) = CType(3, EntityType) AndAlso OSNAPMODES.Midpoint Then
+                        If CallByName(inspectedobj, StringTable.CachedString542(), CallType.Get) = EntityType.PolyLine AndAlso OSNAPMODES.Midpoint Then
                             For pointIndex As Object = 0 To CallByName(CallByName(inspectedobj, StringTable.GetString1138(), CallType.Get), StringTable.GetString983(), CallType.Get) - 1 Step 1
                                 Dim pointTMP As Vector = CType(CallByName(CallByName(inspectedobj, StringTable.GetString1138(), CallType.Get, pointIndex), StringTable.VertexPointName(), CallType.Get), Vector)
                                 Dim pointTMP1 As Vector
@@ -200,7 +200,7 @@ Partial Module EntityCommands
                                 Next
                             End If
                         End If
-                    ElseIf inspectedobjtype = CType(4, EntityType) Then
+                    ElseIf inspectedobjtype = EntityType.Circle Then
                         Dim circleobj As Circle = CType(inspectedobj, Circle)
                         If OSNAPMODES.Center Then
                             MatrixHistory.Add({circleobj.Center.X, circleobj.Center.Y, circleobj.Center.Z, 1})
@@ -239,14 +239,14 @@ Partial Module EntityCommands
                         ' (44) or a circle (4) and more than one handle is hit. "Or" evaluates
                         ' both type reads.
                         If OSNAPMODES.Intersection AndAlso HitHandles.Count > 1 AndAlso
-                           (CallByName(inspectedentobj, StringTable.CachedString542(), CallType.Get) = CType(44, EntityType) Or
-                            CallByName(inspectedentobj, StringTable.CachedString542(), CallType.Get) = CType(4, EntityType)) Then
+                           (CallByName(inspectedentobj, StringTable.CachedString542(), CallType.Get) = EntityType.Arc Or
+                            CallByName(inspectedentobj, StringTable.CachedString542(), CallType.Get) = EntityType.Circle) Then
                             Dim findede As Boolean = False
                             Dim Point As Vector
                             SnapEngine.SnapToEntityIntersections(pointarr, inspectedentobj, mousex, mousey, Point, findedobject, findede, findedtype, New RectangleF())
                             If findede Then MatrixHistory.Add({Point.X, Point.Y, Point.Z, 7})
                         End If
-                    ElseIf inspectedobjtype = CType(44, EntityType) Then
+                    ElseIf inspectedobjtype = EntityType.Arc Then
                         Dim arcobj As ArcEntity = CType(inspectedobj, ArcEntity)
                         If OSNAPMODES.Center Then
                             MatrixHistory.Add({arcobj.Center.X, arcobj.Center.Y, arcobj.Center.Z, 1})
@@ -270,21 +270,21 @@ Partial Module EntityCommands
                             If findede Then MatrixHistory.Add({nPoint.X, nPoint.Y, nPoint.Z, 4})
                         End If
                         If OSNAPMODES.Intersection AndAlso HitHandles.Count > 1 AndAlso
-                           (CallByName(inspectedentobj, StringTable.CachedString542(), CallType.Get) = CType(44, EntityType) Or
-                            CallByName(inspectedentobj, StringTable.CachedString542(), CallType.Get) = CType(4, EntityType)) Then
+                           (CallByName(inspectedentobj, StringTable.CachedString542(), CallType.Get) = EntityType.Arc Or
+                            CallByName(inspectedentobj, StringTable.CachedString542(), CallType.Get) = EntityType.Circle) Then
                             Dim findede As Boolean = False
                             Dim Point As Vector
                             SnapEngine.SnapToEntityIntersections(pointarr, inspectedentobj, mousex, mousey, Point, findedobject, findede, findedtype, New RectangleF())
                             If findede Then MatrixHistory.Add({Point.X, Point.Y, Point.Z, 7})
                         End If
-                    ElseIf inspectedobjtype = CType(10, EntityType) Then
+                    ElseIf inspectedobjtype = EntityType.Hatch Then
                         Dim hatchobj As Hatch = CType(inspectedobj, Hatch)
                         If OSNAPMODES.Insertion Then
                             ' The hatch origin is added with Z forced to 0 and coded 0, not as a
                             ' separate insertion kind.
                             MatrixHistory.Add({hatchobj.Origin.X, hatchobj.Origin.Y, 0, 0})
                         End If
-                    ElseIf inspectedobjtype = CType(9, EntityType) Then
+                    ElseIf inspectedobjtype = EntityType.Insert Then
                         Dim blockobj As BlockInsert = CType(inspectedobj, BlockInsert)
                         If OSNAPMODES.Insertion Then
                             ' The block origin is added with Z forced to 0 before any extra points
@@ -316,12 +316,12 @@ Partial Module EntityCommands
                                 Next
                             End If
                         End If
-                    ElseIf inspectedobjtype = CType(2, EntityType) Then
+                    ElseIf inspectedobjtype = EntityType.Point Then
                         Dim pointobj As PointEnt = CType(inspectedobj, PointEnt)
                         If OSNAPMODES.Endpoint Then
                             MatrixHistory.Add({pointobj._x, pointobj._y, 0, 0})
                         End If
-                    ElseIf inspectedobjtype = CType(40, EntityType) Then
+                    ElseIf inspectedobjtype = EntityType.Image Then
                         Dim imageobj As Images = CType(inspectedobj, Images)
                         If OSNAPMODES.Endpoint Then
                             For pointIndex As Integer = 0 To imageobj.Points.Count() - 1
@@ -330,12 +330,12 @@ Partial Module EntityCommands
                                 MatrixHistory.Add({imageobj.Points(pointIndex).X + imageobj._origin.X, imageobj.Points(pointIndex).Y + imageobj._origin.Y, 0, 0})
                             Next
                         End If
-                    ElseIf inspectedobjtype = CType(7, EntityType) Then
+                    ElseIf inspectedobjtype = EntityType.Text Then
                         Dim textobj As TextObj = CType(inspectedobj, TextObj)
                         If OSNAPMODES.Endpoint Then
                             MatrixHistory.Add({textobj.Origin.X, textobj.Origin.Y, 0, 0})
                         End If
-                    ElseIf inspectedobjtype = CType(19, EntityType) Then
+                    ElseIf inspectedobjtype = EntityType.DimentionLinear Then
                         Dim linearobj As DimentionLinear = CType(inspectedobj, DimentionLinear)
                         If OSNAPMODES.Endpoint Then
                             ' Both reference points of the dimension are added, with Z forced to
@@ -343,13 +343,13 @@ Partial Module EntityCommands
                             MatrixHistory.Add({linearobj.firstreferencepoint.X, linearobj.firstreferencepoint.Y, 0, 0})
                             MatrixHistory.Add({linearobj.secondreferencepoint.X, linearobj.secondreferencepoint.Y, 0, 0})
                         End If
-                    ElseIf inspectedobjtype = CType(190, EntityType) Then
+                    ElseIf inspectedobjtype = EntityType.DimentionAligned Then
                         Dim alignedobj As DimentionAligned = CType(inspectedobj, DimentionAligned)
                         If OSNAPMODES.Endpoint Then
                             MatrixHistory.Add({alignedobj.firstreferencepoint.X, alignedobj.firstreferencepoint.Y, 0, 0})
                             MatrixHistory.Add({alignedobj.secondreferencepoint.X, alignedobj.secondreferencepoint.Y, 0, 0})
                         End If
-                    ElseIf inspectedobjtype = CType(45, EntityType) Then
+                    ElseIf inspectedobjtype = EntityType.Ellipse Then
                         Dim ellipseobj As Ellipse = CType(inspectedobj, Ellipse)
                         ' The minor axis is the unit major axis crossed with +Z, so it lies in the
                         ' XY plane at right angles to the major axis. The ellipse's four axis ends

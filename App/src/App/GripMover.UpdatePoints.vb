@@ -40,13 +40,13 @@ Partial Module GripMover
                         uyg.Pt.Y = (varObje.GetFirstPoint.Y + varObje.GetLastPoint.Y) / 2
                         uyg.Pt.Z = (varObje.GetFirstPoint.Z + varObje.GetLastPoint.Z) / 2
                     End If
-                ElseIf t = CType(41, EntityType) OrElse t = CType(42, EntityType) Then
+                ElseIf t = EntityType.RayLine OrElse t = EntityType.ConstLine Then
                     If grip = 0 Then
                         uyg.Pt = varObje.GetFirstPoint()
                     ElseIf grip = 1 Then
                         uyg.Pt = varObje.GetLastPoint()
                     End If
-                ElseIf t = CType(3, EntityType) OrElse t = CType(47, EntityType) OrElse t = CType(760, EntityType) Then
+                ElseIf t = EntityType.PolyLine OrElse t = EntityType.EnhHat OrElse t = CType(760, EntityType) Then
                     Dim plyA As PolyLineObj = CType(varObje, ObjLib.PolyLineObj)
                     If uyg.Type = 0 Then
                         ' Vertex grips are 1-based, so GripNo 0 would index -1 and throw. Any
@@ -197,7 +197,7 @@ Partial Module GripMover
                 ElseIf t = 9 Then
                     ' Only grip 0 is updated for this type.
                     If uyg.GripNo = 0 Then uyg.Pt = varObje.GetFirstPoint()
-                ElseIf t = CType(19, EntityType) OrElse t = CType(190, EntityType) Then
+                ElseIf t = EntityType.DimentionLinear OrElse t = EntityType.DimentionAligned Then
                     Dim solidObje As Object = varObje
                     Select Case uyg.GripNo
                         ' Each property is read by name at run time, so the object must expose a
@@ -206,7 +206,7 @@ Partial Module GripMover
                         Case 2 : uyg.Pt = CallByName(solidObje, StringTable.GetString1212(), CallType.Get)
                         Case 3 : uyg.Pt = CallByName(solidObje, StringTable.GetString1213(), CallType.Get)
                     End Select
-                ElseIf t = CType(191, EntityType) OrElse t = CType(192, EntityType) OrElse t = CType(193, EntityType) Then
+                ElseIf t = EntityType.DimentionRadius OrElse t = EntityType.DimentionDiameter OrElse t = EntityType.DimentionAngular Then
                     Dim faceObje As Object = varObje
                     Select Case uyg.GripNo
                         ' Only grip 3 is updated for these face types.

@@ -595,9 +595,9 @@ Module SceneRenderer
                     ' Only the listed entity types draw their selected grip; grips on other types
                     ' are ignored.
                     Select Case CallByName(rhandle.Target, StringTable.CachedString542(), CallType.Get)
-                        Case CType(45, EntityType)
+                        Case EntityType.Ellipse
                             Selecteditem.gripDraw(Secim.GripNo)
-                        Case EntityType.Line, EntityType.PolyLine, CType(4, EntityType), CType(44, EntityType), CType(13, EntityType), CType(14, EntityType), EntityType.Insert
+                        Case EntityType.Line, EntityType.PolyLine, EntityType.Circle, EntityType.Arc, EntityType.MultiLine, EntityType.Spline, EntityType.Insert
                             Selecteditem.gripDraw(Secim.GripNo)
                     End Select
                     Selecteditem = Nothing
