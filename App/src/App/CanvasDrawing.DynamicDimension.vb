@@ -81,8 +81,7 @@ Partial Module CanvasDrawing
                 ' and skip every other dimension for these modes.
                 If RibbonSetup.MainForm.Flag_Polyline >= 90 And RibbonSetup.MainForm.Flag_Polyline <= 94 Then
                     inputDist = (cizpt - sonpt).Lenght
-                    Dim showvector As String = inputDist & StringTable.CachedString647()
-                    DrawPromptText(cizpt, showvector)
+                    DrawPromptText(cizpt, inputDist & StringTable.CachedString647())
                     Exit Sub
                 End If
                 If ptSayisi = 1 Then
@@ -168,8 +167,7 @@ Partial Module CanvasDrawing
                             If cizilcekKenarAci < 0 Then
                                 cizilcekKenarAci = cizilcekKenarAci + 360
                             End If
-                            Dim adim As String = cizilcekKenarAci & StringTable.CachedString1479()
-                            DrawPromptText(cizpt, adim)
+                            DrawPromptText(cizpt, cizilcekKenarAci & StringTable.CachedString1479())
                             DrawArc(RibbonSetup.MainForm.CadPolylinePoints(2).Location, (RibbonSetup.MainForm.newMousePt - RibbonSetup.MainForm.CadPolylinePoints(2).Location).Lenght, 0, cizilcekKenarAci)
                             Exit Sub
                         Else
@@ -252,8 +250,7 @@ Partial Module CanvasDrawing
                             Exit Sub
                         End If
                         Dim ilkcizgiAcisi As Double = GeometryHelpers.GetAngle(New Vector(1, 0, 0), (RibbonSetup.MainForm.newMousePt - RibbonSetup.MainForm.CadPolylinePoints(1).Location).norm)
-                        Dim cizilcekAci As String = Math.Round(ilkcizgiAcisi, 2) & StringTable.CachedString1479
-                        DrawPromptText(cizpt, cizilcekAci)
+                        DrawPromptText(cizpt, Math.Round(ilkcizgiAcisi, 2) & StringTable.CachedString1479)
                         DrawArc(RibbonSetup.MainForm.CadPolylinePoints(1).Location, (RibbonSetup.MainForm.newMousePt - RibbonSetup.MainForm.CadPolylinePoints(1).Location).Lenght, 0, ilkcizgiAcisi)
                     Case 10
                         If RibbonSetup.MainForm.CadPolylinePoints.Count() < 3 Then
@@ -261,8 +258,7 @@ Partial Module CanvasDrawing
                             Exit Sub
                         End If
                         Dim ikinciCizgiAcidaOlmayanKenar As Double = (RibbonSetup.MainForm.newMousePt - RibbonSetup.MainForm.CadPolylinePoints(2).Location).Lenght
-                        Dim cizilcekKenar As String = Math.Round(ikinciCizgiAcidaOlmayanKenar, 2) & StringTable.CachedString647
-                        DrawPromptText(cizpt, cizilcekKenar)
+                        DrawPromptText(cizpt, Math.Round(ikinciCizgiAcidaOlmayanKenar, 2) & StringTable.CachedString647)
 
                 End Select
 
@@ -278,8 +274,7 @@ Partial Module CanvasDrawing
                     Else
                         inputDist = (sonpt - cizpt).Lenght
                     End If
-                    Dim girdi As String = Math.Round(inputDist, 2) & StringTable.CachedString647()
-                    DrawPromptText(cizpt, girdi)
+                    DrawPromptText(cizpt, Math.Round(inputDist, 2) & StringTable.CachedString647())
                 End If
             Case DrawingMode.Kutu, DrawingMode.Ayna
                 'noktalar sonpt veya CadPolyLinePoints 4 nokta kutu icin
@@ -288,8 +283,7 @@ Partial Module CanvasDrawing
                 If (ptSayisi <> 1) Then
                     Dim cizgiAcisi As Double = GeometryHelpers.GetAngle(xekseni, (RibbonSetup.MainForm.newMousePt - RibbonSetup.MainForm.CadPolylinePoints(1).Location).norm)
                     ' The label shows whole degrees, but the arc uses the untruncated angle.
-                    Dim cizgiAcisi1 As String = Int(cizgiAcisi) & StringTable.CachedString1479()
-                    DrawPromptText(cizpt, cizgiAcisi1)
+                    DrawPromptText(cizpt, Int(cizgiAcisi) & StringTable.CachedString1479())
                     DrawArc(RibbonSetup.MainForm.CadPolylinePoints(1).Location, (RibbonSetup.MainForm.newMousePt - RibbonSetup.MainForm.CadPolylinePoints(1).Location).Lenght, 0, cizgiAcisi)
                     Exit Sub
                 End If
@@ -321,8 +315,7 @@ Partial Module CanvasDrawing
                         radius = (sonpt - cizpt).Lenght
 
                     End If
-                    Dim cevap As String = Math.Round(radius, 2) & StringTable.CachedString647()
-                    DrawPromptText(cizpt, cevap)
+                    DrawPromptText(cizpt, Math.Round(radius, 2) & StringTable.CachedString647())
                     Exit Sub
                 End If
 
@@ -341,8 +334,7 @@ Partial Module CanvasDrawing
                     mesafe = (sonpt - cizpt).Lenght
                 End If
 
-                Dim donustur As String = Math.Round(mesafe, 2) & StringTable.CachedString647()
-                DrawPromptText(cizpt, donustur)
+                DrawPromptText(cizpt, Math.Round(mesafe, 2) & StringTable.CachedString647())
 
 
         End Select

@@ -399,8 +399,7 @@ Partial Module CanvasDrawing
             Else
                 txt = CadCommandHelper.PrimaryInput.Text
             End If
-            Dim txtSize As Integer = System.Windows.Forms.TextRenderer.MeasureText(txt, RibbonSetup.MainForm.TextDegerGirisi.Font).Width
-            RibbonSetup.MainForm.TextDegerGirisi.Width = txtSize
+            RibbonSetup.MainForm.TextDegerGirisi.Width = System.Windows.Forms.TextRenderer.MeasureText(txt, RibbonSetup.MainForm.TextDegerGirisi.Font).Width
 
             RibbonSetup.MainForm.TextDegerGirisi.SelectionStart = 0
             RibbonSetup.MainForm.TextDegerGirisi.SelectionLength = Len(RibbonSetup.MainForm.TextDegerGirisi.Text)

@@ -303,8 +303,7 @@ Partial Module CanvasDrawing
             stk = RibbonSetup.MainForm.cameraPos + t1 * dir
         End If
 
-        Dim res5 As Vector = stk - ene
-        Return res5
+        Return stk - ene
     End Function
     ''' <summary>
     ''' Turns a pixel delta into a model offset along the fixed world X and Y axes, using

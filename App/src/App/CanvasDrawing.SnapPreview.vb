@@ -296,8 +296,7 @@ Namespace App
             ' gives ff=-2, so each wheel notch changes ScaleFactor.X by 2. Only ScaleFactor.X is
             ' changed.
             Dim ff As Double = -500.0 / (Math.Abs(MaxDeltaCoord.X - ktemp.X))
-            Dim msh1 As System.Windows.Forms.MouseEventArgs = e
-            If msh1.Delta > 0 Then
+            If e.Delta > 0 Then
                 ActiveDrawing.activePage.activeViewPort.ScaleFactor.X += ff
             Else
                 ActiveDrawing.activePage.activeViewPort.ScaleFactor.X -= ff

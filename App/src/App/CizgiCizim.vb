@@ -31,8 +31,7 @@ Module RotateTool
                     ' direction from point 2 to point 3 instead of the X axis.
                     If RibbonSetup.MainForm.CadPolylinePoints.Count = 4 Then
                         pt3 = (RibbonSetup.MainForm.CadPolylinePoints(3).Location - RibbonSetup.MainForm.CadPolylinePoints(2).Location).norm
-                        Dim tempact As Double = GeometryHelpers.GetAngle(p, pt3)
-                        Actover -= tempact
+                        Actover -= GeometryHelpers.GetAngle(p, pt3)
                     End If
                     ' Translating to the base point before rotating turns the display list around
                     ' that point. The matrix is popped again so the rubber-band line is drawn
