@@ -159,6 +159,15 @@ Public Class ToolTests
         Assert.False(Layer("B").IsLocked)
     End Sub
 
+    ''' <summary>Lock and Freeze with a selection are taken by the layer commands' handler (1), not left as unknown (0).</summary>
+    <Fact> Public Sub LayerLockAndFreeze_Selection_TakenByTheLayerHandler()
+        For Each w In {"LAYLCK", "LAYFRZ"}
+            A.SelectEnts(LineOn("B", 0, 0, 2, 0))
+            A.Run(Sub() Assert.Equal(1, CInt(AppFixture.CallApp("App.CadCommandHelper", "RunCommand", w))))
+        Next
+        Assert.True(Layer("B").IsLocked) : Assert.True(Layer("B").isFrozen)
+    End Sub
+
     ''' <summary>The Layers panel's Freeze, Thaw All and Delete buttons (Delete answered Yes): the selection's layer frozen,
     ''' thawed, then emptied (the line picked again, with its grips) and the view repainted.</summary>
     <Fact> Public Sub LayerFreeze_SelectionsLayer_ThawAll_Delete()

@@ -125,6 +125,7 @@ Partial Module CadCommandHelper
                     RibbonSetup.MainForm.CadPolylinePoints = New PolylineVertex(0) {}
                 End If
                 layerList = Nothing
+                result = 1
             Case StringTable.LayerUnlockCommand
                 RibbonSetup.MainForm.LastCommandEkle(command)
                 RibbonSetup.MainForm.secimiptal()
@@ -180,6 +181,7 @@ Partial Module CadCommandHelper
                     RibbonSetup.MainForm.CadPolylinePoints = New PolylineVertex(0) {}
                 End If
                 layerList = Nothing
+                result = 1
             Case StringTable.LayerUnisolateCommand
                 RibbonSetup.MainForm.LastCommandEkle(command)
                 For Each layer As Layers In RibbonSetup.MainForm.activePage.LayerCollection.Values
