@@ -81,6 +81,15 @@ Public Class DrawTests
         Assert.True(pl.vertexler.Length > 5) : Assert.Equal(0, pl.vertexler.Last().Location.norm2, 6)
     End Sub
 
+    ''' <summary>LINE's typed-value step given the close keyword after three points: the closing line is drawn and the
+    ''' command ends with the point list back to its one placeholder slot.</summary>
+    <Fact> Public Sub Line_CloseKeywordStep_EndsTheCommand()
+        A.Word("LINE") : A.Typed("0,0") : A.Typed("10,0") : A.Typed("10,10")
+        A.Run(Sub() AppFixture.CallApp("App.PolylineCommandModule", "RunEntityStep", EntityType.Polyline, "C"))
+        Assert.Equal(3, A.Ents().OfType(Of Line)().Count())
+        A.Run(Sub() Assert.Equal({0, 1}, {A.Doc.DrawingMode, A.Doc.CadPolylinePoints.Length}))
+    End Sub
+
     ''' <summary>PLINE's Width keyword with a start and an end width typed: the first segment takes both as given.</summary>
     <Fact> Public Sub Polyline_WidthKeyword_StartAndEndWidth()
         A.Word("PLINE")

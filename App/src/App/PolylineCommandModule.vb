@@ -234,6 +234,7 @@ Module PolylineCommandModule
                     RibbonSetup.MainForm.DrawingMode = 0
                     ReDim RibbonSetup.MainForm.CadPolylinePoints(0)
                     CadCommandHelper.SetCommandLineText(StringTable.CommandPrompt(), Keys.None, GeometryHelpers.GetStr(StringTable.CommandHint()) & StringTable.PromptSuffix())
+                    Exit Sub
                 End If
 
                 If dynamikdeger = StringTable.CachedString655() Or dynamikdeger = StringTable.CachedString654() Or dynamikdeger = StringTable.GetString752() Or dynamikdeger = StringTable.GetString753() Then
