@@ -90,6 +90,20 @@ Public Class DrawTests
         A.Run(Sub() Assert.Equal({0, 1}, {A.Doc.DrawingMode, A.Doc.CadPolylinePoints.Length}))
     End Sub
 
+    ''' <summary>Tangent snap on a circle with no point placed yet offers nothing (there is no point to draw the tangents from).</summary>
+    <Fact> Public Sub TangentSnap_CircleBeforeAnyPoint_NoSnap()
+        A.Run(Sub()
+                  Dim p = A.Doc.activePage
+                  Dim c As New Circle(1, Class1.GetGlID, New Vector(10, 0, 0), 5, p.LayerCollection(p.ActiveLayerIndex.Name), p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                  A.Doc.CizimNesnesiEkleGonder(c)
+                  A.Doc.OSNAP_GECICI = False : A.Doc.OSNAP_MODES = New ObjSnaps With {.Tangent = True}
+                  A.Doc.CadPolylinePoints = New PolylineVertex(0) {}
+                  Dim args As Object() = {c, 7.6, 4.2, New Vector() {}, 0, 0, False, New Vector(), 0}
+                  AppFixture.CallApp("App.SnapEngine", "CollectOsnapCandidates", args)
+                  Assert.False(CBool(args(6)))
+              End Sub)
+    End Sub
+
     ''' <summary>PLINE's Width keyword with a start and an end width typed: the first segment takes both as given.</summary>
     <Fact> Public Sub Polyline_WidthKeyword_StartAndEndWidth()
         A.Word("PLINE")

@@ -589,10 +589,11 @@ Namespace App
                             End If
                         End If
                     End If
-                    ' Tangent points come from the last placed point; with that point inside the
-                    ' circle, nothing changes. There is no aperture test here. The nearer tangent
-                    ' point competes only against BestDistance.
-                    If snapModes.Tangent Then
+                    ' Tangent points come from the last placed point, so they need points already
+                    ' placed; with that point inside the circle, nothing changes. There is no
+                    ' aperture test here. The nearer tangent point competes only against
+                    ' BestDistance.
+                    If snapModes.Tangent And RibbonSetup.MainForm.CadPolylinePoints.Count > 1 Then
                         Dim circleObj As ObjLib.Circle = CType(objnesne, ObjLib.Circle)
                         Dim tan1, tan2 As ObjLib.Vector
                         Dim lastPt As ObjLib.Vector = RibbonSetup.MainForm.CadPolylinePoints(RibbonSetup.MainForm.CadPolylinePoints.Count - 1).Location
@@ -709,7 +710,7 @@ Namespace App
                             osnapvar = True
                         End If
                     End If
-                    If snapModes.Tangent Then
+                    If snapModes.Tangent And RibbonSetup.MainForm.CadPolylinePoints.Count > 1 Then
                         Dim arcTan As ObjLib.Arc = CType(objnesne, ObjLib.Arc)
                         Dim tan1, tan2 As ObjLib.Vector
                         Dim lastPt As ObjLib.Vector = RibbonSetup.MainForm.CadPolylinePoints(RibbonSetup.MainForm.CadPolylinePoints.Count - 1).Location
