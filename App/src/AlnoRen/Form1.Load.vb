@@ -88,9 +88,9 @@ Partial Public Class Form1
 
             ' Example: an 800 by 600 control gives AspectRat 1.333 and a vertical range of ±0.75.
             AspectRat = RibbonSetup.MainForm.ActiveGlControl.Width / RibbonSetup.MainForm.ActiveGlControl.Height
-            Gl.glOrtho(-1, 1, -1 / AspectRat, 1 / AspectRat, -100000, 100000)
             Gl.glMatrixMode(Gl.GL_PROJECTION)
             Gl.glLoadIdentity()
+            Gl.glOrtho(-1, 1, -1 / AspectRat, 1 / AspectRat, -100000, 100000)
             Gl.glMatrixMode(Gl.GL_MODELVIEW)
 
             SceneRenderer.ApplyViewport(activePage.activeViewPort)
