@@ -104,6 +104,20 @@ Public Class ViewTests
         Assert.True(InView(8, 4)) : Assert.False(InView(20, 10))
     End Sub
 
+    ''' <summary>ZoomHelper.ZoomToLayer with a layer's name fits that layer's lines, not another layer's far line.</summary>
+    <Fact> Public Sub ZoomToLayer_Named_FitsThatLayerOnly()
+        A.Lines(0, 0, 10, 10)
+        A.Run(Sub()
+                  Dim p = A.Doc.activePage
+                  Dim k As New Layers("Far", New AciColor(7), False, False, True, p.ActiveLineType, LineWeight.Default, True)
+                  k.Handle = Runtime.InteropServices.GCHandle.ToIntPtr(Runtime.InteropServices.GCHandle.Alloc(k)) : k.Owner = p.id
+                  p.LayerCollection.Add(k.Name, k)
+                  A.Doc.CizimNesnesiEkleGonder(New Line(New Vector(5000, 5000, 0), New Vector(5010, 5000, 0), 1, Class1.GetGlID, k, p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight))
+                  AppFixture.CallApp("App.ZoomHelper", "ZoomToLayer", p.ActiveLayerIndex.Name)
+              End Sub)
+        Assert.True(InView(0, 0)) : Assert.True(InView(10, 10)) : Assert.False(InView(5000, 5000))
+    End Sub
+
     ''' <summary>A middle-button drag moves the view with the mouse; a click afterwards picks a line with no command,
     ''' and still gives a point to LINE.</summary>
     <Fact> Public Sub Pan_MiddleDrag_ThenClicksWork()

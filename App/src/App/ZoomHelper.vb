@@ -78,6 +78,7 @@ Module ZoomHelper
             Dim YMin As Double = 10 ^ 12
             Dim XMax As Double = -10 ^ 12
             Dim YMax As Double = -10 ^ 12
+            Dim allLayers As Boolean = L = Resources.StringTable.GetAllLayersKey()
             For Each layer1 As ObjLib.Layers In RibbonSetup.MainForm.activePage.LayerCollection.Values
                 ' The key is replaced by each layer's name, so the name test below matches every
                 ' layer.
@@ -164,9 +165,9 @@ Module ZoomHelper
                         End If
                     Next ehandle
                 End If
-                ' L is reset to the all-layers key here. From the second layer on, every unfrozen
-                ' layer therefore passes the name test.
-                L = Resources.StringTable.GetAllLayersKey()
+                ' With the all-layers key, L goes back to the key here so the next layer passes the
+                ' name test too; a named layer keeps its name.
+                If allLayers Then L = Resources.StringTable.GetAllLayersKey()
             Next layer1
 
             ' Nothing was measured, so the view is left as it is. The zoom state pushed above
