@@ -104,15 +104,25 @@ Public Class SelectTests
     End Sub
 
     ''' <summary>A window dragged left to right selects only what lies wholly inside; dragged right to left (crossing) it
-    ''' also selects what it touches.</summary>
+    ''' also selects what it touches. The GL attributes the pick render pushes are popped again.</summary>
     <Fact> Public Sub Window_Inside_Crossing_Touched()
         Dim a1 = NewLine(0, 0, 4, 0), b1 = NewLine(3, 1, 9, 1)
+        Dim depth = Function() As Integer
+                        Dim v(0) As Integer
+                        A.Run(Sub()
+                                  D.ActiveGlControl.MakeCurrent()
+                                  Tao.OpenGl.Gl.glGetIntegerv(&HBB0, v) ' GL_ATTRIB_STACK_DEPTH
+                              End Sub)
+                        Return v(0)
+                    End Function
+        Dim d0 As Integer = depth()
         A.Drag(-1, 2, 6, -2)
         Assert.Same(a1, Assert.Single(Selected()))
         A.Esc()
         Assert.Empty(Selected())
         A.Drag(6, -2, 3, 2)
         Assert.Equal({a1, b1}.ToList(), Selected().OrderBy(Function(e) If(e Is a1, 0, 1)).ToList())
+        Assert.Equal(d0, depth())
     End Sub
 
     ''' <summary>The selection's context menu: Select Similar adds the other lines of the layer, not the circle.</summary>

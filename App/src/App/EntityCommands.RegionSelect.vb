@@ -501,8 +501,8 @@ STARTSECIM:
             End If ' check if layer visible/frozen
         Next
 
-        If toplam_secilen_obj_adedi = 0 Then GoTo ENDSECIM
         Gl.glPopAttrib()
+        If toplam_secilen_obj_adedi = 0 Then GoTo ENDSECIM
 
         trials += 1
         If trials > 100 Then GoTo ENDSECIM
