@@ -110,7 +110,7 @@ Public Class SplashScreen1
 
         Else
             Try
-                Dim URLstr As String = "http://updates.example/"
+                Dim URLstr As String = "https://updates.example/"
 
                 Dim UpdateURL As String
 
