@@ -297,13 +297,9 @@ Public Class DimentionAngular
             TextObj.Origin = midTextPoint + YonVec1 * (MyDimStyle.TextOffset * MyDimStyle.DimScaleOverall) - YonVec1perp * DimTextsize.Width / 2
         ElseIf MyDimStyle.DIMTIH = 1 Then
             TextObj.Origin = midTextPoint - YonVec1perp * DimTextsize.Width / 2 - YonVec1 * TextObj.FontSize / 2
-            Dimp1_text = midTextPoint - DimVector * (DimTextsize.Width / 2 + MyDimStyle.TextOffset * MyDimStyle.DimScaleOverall)
-            Dimp2_text = midTextPoint + DimVector * (DimTextsize.Width / 2 + MyDimStyle.TextOffset * MyDimStyle.DimScaleOverall)
         Else
             YonVec1perp = New Vector(1, 0, 0)
             TextObj.Origin = midTextPoint - YonVec1perp * DimTextsize.Width / 2 - DimTextsize.Height / 2 * New Vector(0, 1, 0)
-            Dimp1_text = midTextPoint - DimVector * (DimTextsize.Width / 2 + MyDimStyle.TextOffset * MyDimStyle.DimScaleOverall)
-            Dimp2_text = midTextPoint + DimVector * (DimTextsize.Width / 2 + MyDimStyle.TextOffset * MyDimStyle.DimScaleOverall)
         End If
 
         AnglesArray = Nothing

@@ -225,6 +225,21 @@ Public Class EntityJobTests
         Assert.Equal("12", d.DimText) : Assert.Contains("12", d.TextObj.textStr)
     End Sub
 
+    ''' <summary>An angular dimension between the X and Y axes with horizontal text: each arrow turns with the arc at
+    ''' its end (0.05 radian past the tangent), whatever the text alignment.</summary>
+    <Fact> Public Sub DimAngular_HorizontalText_ArrowsAlongTheArc()
+        Add(Function(l, c, t, w) New DimentionAngular(New Vector(0, 0, 0), New Vector(10, 0, 0), 2, New Vector(5, 5, 0), 0, "Standard", Class1.GetGlID, l, c, t, w))
+        Dim d = Assert.IsType(Of DimentionAngular)(Assert.Single(A.Ents()))
+        A.Run(Sub()
+                  d.FirstLineEndPt = New Vector(10, 0, 0) : d.SecondLineEndPt = New Vector(0, 10, 0) : d.midTextPoint = New Vector(5, 5, 0)
+                  d.MyDimStyle.DIMTIH = 0 : d.DimDataUpdate()
+              End Sub)
+        Assert.Equal("90", d.DimText)
+        For Each p In {Tuple.Create(d.Dimp1_text.X, Math.PI / 2 + 0.05), Tuple.Create(d.Dimp2_text.X, -0.05)}
+            Assert.Equal(Math.Cos(p.Item2), Math.Cos(p.Item1 * Math.PI / 180), 6) : Assert.Equal(Math.Sin(p.Item2), Math.Sin(p.Item1 * Math.PI / 180), 6)
+        Next
+    End Sub
+
     <Fact> Public Sub AciColor_IndexAndRgb()
         Dim orange As New AciColor(30)
         Assert.Equal({255, 127, 0}, {CInt(orange.R), CInt(orange.G), CInt(orange.B)})
