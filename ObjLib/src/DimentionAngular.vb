@@ -643,9 +643,9 @@ Public Class DimentionAngular
         ang._StartAngle = Angular1 * Math.PI / 180
         ang._EndAngle = angular2 * Math.PI / 180
         ang._Radius = offset
+        If ang._StartAngle > ang._EndAngle Then ang._EndAngle += 2 * Math.PI
         delta = Math.Abs(ang._StartAngle - ang._EndAngle) / segmentsayisi
         If delta > 0.00001 Then
-            If ang._StartAngle > ang._EndAngle Then ang._EndAngle += 2 * Math.PI
             For i As Double = ang._StartAngle To ang._EndAngle - delta Step delta
                 '---------------------------------------------------------------
                 'Bu bolum boyutlandirma cizgisini parca parca cizmek icin.

@@ -240,6 +240,31 @@ Public Class EntityJobTests
         Next
     End Sub
 
+    ''' <summary>An angular dimension whose 10 degree arc wraps through 0 (355 to 5 degrees) printed: the arc is drawn in
+    ''' its own steps, and no line runs from its end to the drawing's origin.</summary>
+    <Fact> Public Sub DimAngular_WrappedArcPrinted_NoLineToTheOrigin()
+        Dim r As Double = 5 * Math.PI / 180
+        Add(Function(l, c, t, w) New DimentionAngular(New Vector(50, 50, 0), New Vector(80, 50, 0), 2, New Vector(70, 50, 0), 0, "Standard", Class1.GetGlID, l, c, t, w))
+        Dim d = Assert.IsType(Of DimentionAngular)(Assert.Single(A.Ents()))
+        Using bmp As New Drawing.Bitmap(200, 200)
+            A.Run(Sub()
+                      d.FirstLineStrtPt = d.firstreferencepoint : d.FirstLineEndPt = New Vector(50 + 30 * Math.Cos(r), 50 - 30 * Math.Sin(r), 0)
+                      d.SecondLineStrtPt = d.firstreferencepoint : d.SecondLineEndPt = New Vector(50 + 30 * Math.Cos(r), 50 + 30 * Math.Sin(r), 0)
+                      d.midTextPoint = New Vector(70, 50, 0)
+                      d.DimDataUpdate()
+                      Using g = Drawing.Graphics.FromImage(bmp), pen As New Drawing.Pen(Drawing.Color.Black, 1)
+                          g.Clear(Drawing.Color.White)
+                          ' (x, y) prints at (x + 10, 110 - y): the origin at (10, 110).
+                          d.Print(g, pen, New Vector(-10, 110, 0), New Vector(1, 1, 1))
+                      End Using
+                  End Sub)
+            Assert.Equal("10", d.DimText)
+            For x As Integer = 20 To 40 : For y As Integer = 85 To 105
+                    Assert.Equal(Drawing.Color.White.ToArgb(), bmp.GetPixel(x, y).ToArgb())
+                Next : Next
+        End Using
+    End Sub
+
     <Fact> Public Sub AciColor_IndexAndRgb()
         Dim orange As New AciColor(30)
         Assert.Equal({255, 127, 0}, {CInt(orange.R), CInt(orange.G), CInt(orange.B)})
