@@ -209,6 +209,9 @@ Public Class DimentionRadius
         BBoxMinPt.Y = -10 ^ 11
         BBoxMaxPt.X = 10 ^ 11
         BBoxMaxPt.Y = 10 ^ 11
+        ' Nothing else sets these four, so they take the centre rather than pull the box to the
+        ' drawing origin.
+        ptC2 = firstreferencepoint : ptD2 = firstreferencepoint : ptD = firstreferencepoint : ptE = firstreferencepoint
         'Find Min Point of BoundingBox
         If firstreferencepoint.X < BBoxMaxPt.X Then BBoxMaxPt.X = firstreferencepoint.X
         If firstreferencepoint.Y < BBoxMaxPt.Y Then BBoxMaxPt.Y = firstreferencepoint.Y
