@@ -452,25 +452,25 @@ Public Class DimentionRadius
         Me.definitionPoint = p1 + ((definitionPoint - p1).norm2 * New Vector(sect.X * sFactor.X, sect.Y * sFactor.Y, sect.Z * sFactor.Z))
 
         sect = (FirstLineStrtPt - p1).norm
-        Me.FirstLineStrtPt = p1 + ((FirstLineStrtPt - p1).norm2 * sFactor)
+        Me.FirstLineStrtPt = p1 + ((FirstLineStrtPt - p1).norm2 * New Vector(sect.X * sFactor.X, sect.Y * sFactor.Y, sect.Z * sFactor.Z))
 
         sect = (FirstLineEndPt - p1).norm
-        Me.FirstLineEndPt = p1 + ((FirstLineEndPt - p1).norm2 * sFactor)
+        Me.FirstLineEndPt = p1 + ((FirstLineEndPt - p1).norm2 * New Vector(sect.X * sFactor.X, sect.Y * sFactor.Y, sect.Z * sFactor.Z))
 
         sect = (SecondLineStrtPt - p1).norm
-        Me.SecondLineStrtPt = p1 + ((SecondLineStrtPt - p1).norm2 * sFactor)
+        Me.SecondLineStrtPt = p1 + ((SecondLineStrtPt - p1).norm2 * New Vector(sect.X * sFactor.X, sect.Y * sFactor.Y, sect.Z * sFactor.Z))
 
         sect = (SecondLineEndPt - p1).norm
-        Me.SecondLineEndPt = p1 + ((SecondLineEndPt - p1).norm2 * sFactor)
+        Me.SecondLineEndPt = p1 + ((SecondLineEndPt - p1).norm2 * New Vector(sect.X * sFactor.X, sect.Y * sFactor.Y, sect.Z * sFactor.Z))
 
         sect = (firstreferencepoint - p1).norm
-        Me.firstreferencepoint = p1 + ((firstreferencepoint - p1).norm2 * sFactor)
+        Me.firstreferencepoint = p1 + ((firstreferencepoint - p1).norm2 * New Vector(sect.X * sFactor.X, sect.Y * sFactor.Y, sect.Z * sFactor.Z))
 
         sect = (secondreferencepoint - p1).norm
-        Me.secondreferencepoint = p1 + ((secondreferencepoint - p1).norm2 * sFactor)
+        Me.secondreferencepoint = p1 + ((secondreferencepoint - p1).norm2 * New Vector(sect.X * sFactor.X, sect.Y * sFactor.Y, sect.Z * sFactor.Z))
 
         sect = (midTextPoint - p1).norm
-        Me.midTextPoint = p1 + ((midTextPoint - p1).norm2 * sFactor)
+        Me.midTextPoint = p1 + ((midTextPoint - p1).norm2 * New Vector(sect.X * sFactor.X, sect.Y * sFactor.Y, sect.Z * sFactor.Z))
 
         DimDataUpdate()
         regen()

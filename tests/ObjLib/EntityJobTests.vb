@@ -265,6 +265,17 @@ Public Class EntityJobTests
         End Using
     End Sub
 
+    ''' <summary>A radius dimension (centre (10,10), rim (15,10)) boxed around its points, then SCALE by 2 about the
+    ''' origin: centre, rim and text all move outward along their own directions.</summary>
+    <Fact> Public Sub DimRadius_BoxAroundItsPoints_ScaledAboutTheOrigin()
+        Add(Function(l, c, t, w) New DimentionRadius(New Vector(10, 10, 0), New Vector(15, 10, 0), 4, New Vector(13, 10, 0), 0, "Standard", Class1.GetGlID, l, c, t, CInt(w)))
+        Dim d = Assert.IsType(Of DimentionRadius)(Assert.Single(A.Ents()))
+        Assert.Equal(10, d.BOundingBox.X, 3) : Assert.Equal(10, d.BOundingBox.Y, 3)
+        A.SelectEnts(d)
+        A.Word("SCALE") : A.Click(0, 0) : A.Typed("2")
+        Near(d.firstreferencepoint, 20, 20) : Near(d.secondreferencepoint, 30, 20) : Near(d.midTextPoint, 26, 20)
+    End Sub
+
     <Fact> Public Sub AciColor_IndexAndRgb()
         Dim orange As New AciColor(30)
         Assert.Equal({255, 127, 0}, {CInt(orange.R), CInt(orange.G), CInt(orange.B)})
