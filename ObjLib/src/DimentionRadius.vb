@@ -723,6 +723,7 @@ Public Class DimentionRadius
         Set(ByVal value As String)
             Me.MyDimStyle = ActiveDoc1.DimStyles.Item(value)
             DimDataUpdate()
+            regen()
         End Set
     End Property
     <DisplayName("First reference X"), _
