@@ -36,9 +36,8 @@ Partial Public Class DimentionOption
             ComboDimensionStyleList.Items.Add(dis1.name)
         Next
 
-        ' Index 1 is the second entry, so at least two dimension styles must exist, or WinForms
-        ' throws ArgumentOutOfRangeException.
-        ComboDimensionStyleList.SelectedIndex = 1
+        ' Index 0 is the first entry, so the one style a drawing always has is enough.
+        ComboDimensionStyleList.SelectedIndex = 0
 
         Dim texts As TextStylesInfo
 
