@@ -3,11 +3,10 @@ Partial Public Class DimentionOption
 
     Dim isLoad As Boolean
     ''' <summary>
-    ''' Handles both Load and FormClosing, so every step below also runs when the form is closing.
     ''' isLoad is True only between the first and last lines of this handler, and an exception
     ''' part-way leaves it True.
     ''' </summary>
-    Private Sub DimentionOption_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load, Me.FormClosing
+    Private Sub DimentionOption_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         isLoad = True
         Dim k As Integer
 

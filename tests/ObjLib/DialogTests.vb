@@ -159,6 +159,26 @@ Public Class DialogTests
               End Sub)
     End Sub
 
+    ''' <summary>A drawing with a single dimension style: the dialog loads without an error; a close that is cancelled
+    ''' leaves its lists as they were.</summary>
+    <Fact> Public Sub DimStyle_OneStyle_Loads_CancelledCloseKeepsTheLists()
+        Dim errs As Integer = A.Errors.Count
+        A.Run(Sub()
+                  For Each k In D.DimentionStyles.Keys.ToList()
+                      If k <> D.CurrentDimStyle.name Then D.DimentionStyles.Remove(k)
+                  Next
+              End Sub)
+        Modal(Of DimentionOption)(Sub() CadStart("DIMSTYLE"), Sub(f)
+                                                                   Dim colors = C(Of ComboBox)(f, "ComboDimLineColor")
+                                                                   Assert.Equal(257, colors.Items.Count)
+                                                                   Dim keep As FormClosingEventHandler = Sub(s, e) e.Cancel = True
+                                                                   AddHandler f.FormClosing, keep : f.Close() : RemoveHandler f.FormClosing, keep
+                                                                   Assert.True(f.Visible) : Assert.Equal(257, colors.Items.Count)
+                                                                   C(Of Button)(f, "ButtonOK").PerformClick()
+                                                               End Sub)
+        Assert.Equal(errs, A.Errors.Count)
+    End Sub
+
     <Fact> Public Sub DraftSettings_SnapAndGridWrittenToTheDrawing()
         A.Word("DSETTINGS")
         A.Run(Sub()
