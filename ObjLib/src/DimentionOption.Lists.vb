@@ -149,19 +149,19 @@ Partial Public Class DimentionOption
             tempGCH = System.Runtime.InteropServices.GCHandle.FromIntPtr(tempPtr)
             Dim tEnt As Entity = tempGCH.Target
 
-            ' Only the listed types are processed; any other type is skipped. Move shifts the
-            ' entity by the negative block origin, so its coordinates become relative to that
-            ' origin.
+            ' Only the listed types are processed; any other type is skipped. Move with no offset
+            ' draws the entity where it is, since Block.AddEntity already made its coordinates
+            ' relative to the block origin.
             Select Case tEnt.Type
                 Case 1, 2, 4, 10, 11, 13, 14, 18, 19, 40
                     Gl.glPushMatrix()
-                    tEnt.Move(-Blok1.Origin.X, -Blok1.Origin.Y, -Blok1.Origin.Z)
+                    tEnt.Move(0, 0, 0)
                     Gl.glPopMatrix()
                 Case 3 'pline
                     Dim tEnt2 As PolyLineObj = tEnt
                     'kordinatık sisteminde blok arrow seçmişiz
                     Gl.glPushMatrix()
-                    tEnt.Move(-Blok1.Origin.X, -Blok1.Origin.Y, -Blok1.Origin.Z)
+                    tEnt.Move(0, 0, 0)
                     Gl.glPopMatrix()
                 Case 7 'attribute object
                     Dim tEnt2 As TextObj = tEnt
@@ -170,14 +170,14 @@ Partial Public Class DimentionOption
                     If tEnt2.AttributeName = LanguageStrings.DefaultString Then
                         'tag gözükecek
                         Gl.glPushMatrix()
-                        tEnt.Move(-Blok1.Origin.X, -Blok1.Origin.Y, -Blok1.Origin.Z)
+                        tEnt.Move(0, 0, 0)
                         Gl.glPopMatrix()
                     Else
                         If ActiveDoc1.Attributes.Contains(tEnt2.AttributeName) Then
                             'tag görünmez
                             If CType(ActiveDoc1.Attributes.Item(tEnt2.AttributeName), AttributeStructure).Invisible = False Then
                                 Gl.glPushMatrix()
-                                tEnt.Move(-Blok1.Origin.X, -Blok1.Origin.Y, -Blok1.Origin.Z)
+                                tEnt.Move(0, 0, 0)
                                 Gl.glPopMatrix()
                             End If
                         End If

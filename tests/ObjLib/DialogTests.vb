@@ -1,5 +1,6 @@
 Imports System.Reflection
 Imports ObjLib
+Imports Tao.OpenGl
 
 Namespace ObjLibTests
 ''' <summary>
@@ -177,6 +178,31 @@ Public Class DialogTests
                                                                    C(Of Button)(f, "ButtonOK").PerformClick()
                                                                End Sub)
         Assert.Equal(errs, A.Errors.Count)
+    End Sub
+
+    ''' <summary>The style preview draws an arrow block's entities where they are: Block.AddEntity has already made them
+    ''' relative to the block's origin.</summary>
+    <Fact> Public Sub DimStyle_PreviewArrowBlock_DrawnAtItsOrigin()
+        Dim blk As Block = Nothing
+        Dim ln = A.Lines(0.5, 0.1, 0.9, 0.1)
+        A.Run(Sub() blk = BlockDefinition.CreateBlock("ArrowAt", New Vector(0.5, 0, 0), New List(Of Entity)(ln)))
+        Modal(Of DimentionOption)(Sub() CadStart("DIMSTYLE"), Sub(f)
+                                                                   Dim g = C(Of OpenTK.GLControl)(f, "SimpleOpenGlControl1")
+                                                                   g.MakeCurrent()
+                                                                   Gl.glViewport(0, 0, g.Width, g.Height)
+                                                                   Gl.glMatrixMode(Gl.GL_PROJECTION) : Gl.glLoadIdentity()
+                                                                   Gl.glMatrixMode(Gl.GL_MODELVIEW) : Gl.glLoadIdentity()
+                                                                   Gl.glClearColor(0, 0, 0, 1) : Gl.glClear(Gl.GL_COLOR_BUFFER_BIT)
+                                                                   Gl.glColor3f(1, 1, 1)
+                                                                   f.DrawBlokk(blk)
+                                                                   ' The line runs from x 0 to 0.4 at y 0.1 of the view (-1 to 1).
+                                                                   Dim stride As Integer = ((g.Width * 3 + 3) \ 4) * 4, px(stride * 5 - 1) As Byte
+                                                                   Gl.glReadBuffer(Gl.GL_BACK)
+                                                                   Gl.glReadPixels(0, CInt(g.Height * 0.55) - 2, g.Width, 5, Gl.GL_RGB, Gl.GL_UNSIGNED_BYTE, px)
+                                                                   Dim lit = Function(x As Double) Enumerable.Range(0, 5).Any(Function(r) px(r * stride + CInt((x + 1) / 2 * g.Width) * 3) > 0)
+                                                                   Assert.True(lit(0.2)) : Assert.False(lit(-0.3))
+                                                                   C(Of Button)(f, "ButtonCancel").PerformClick()
+                                                               End Sub)
     End Sub
 
     <Fact> Public Sub DraftSettings_SnapAndGridWrittenToTheDrawing()
