@@ -205,6 +205,22 @@ Public Class DialogTests
                                                                End Sub)
     End Sub
 
+    ''' <summary>The coordinate drawing options form builds its controls once: shown, typed into, and a close that is
+    ''' cancelled, it keeps the same controls and the typed text.</summary>
+    <Fact> Public Sub CoordinateDrawingOption_CancelledClose_KeepsControlsAndInput()
+        A.Run(Sub()
+                  Using f As New CoordinateDrawingOption
+                      f.Show()
+                      Dim t = C(Of TextBox)(f, "TXTPoint"), n As Integer = f.Controls.Count
+                      t.Text = "1,2"
+                      Dim keep As FormClosingEventHandler = Sub(s, e) e.Cancel = True
+                      AddHandler f.FormClosing, keep : f.Close() : RemoveHandler f.FormClosing, keep
+                      Assert.Same(t, C(Of TextBox)(f, "TXTPoint")) : Assert.Equal("1,2", t.Text) : Assert.Equal(n, f.Controls.Count)
+                      f.Close()
+                  End Using
+              End Sub)
+    End Sub
+
     <Fact> Public Sub DraftSettings_SnapAndGridWrittenToTheDrawing()
         A.Word("DSETTINGS")
         A.Run(Sub()

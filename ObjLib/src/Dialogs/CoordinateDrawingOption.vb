@@ -1,10 +1,14 @@
 ''' <summary>
 ''' The form whose InitializeComponent sits in CoordinateDrawingOption.Designer.vb (coordinate and point drawing options: plane
-''' of the 2D drawing, coordinate list, layers and colours of marks, tags and tables). Nothing opens it; its designer
-''' runs InitializeComponent on Load. These are the controls that designer creates.
+''' of the 2D drawing, coordinate list, layers and colours of marks, tags and tables). Nothing opens it; its constructor
+''' runs InitializeComponent. These are the controls that designer creates.
 ''' </summary>
 Partial Public Class CoordinateDrawingOption
     Inherits System.Windows.Forms.Form
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
