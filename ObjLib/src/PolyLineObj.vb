@@ -1423,6 +1423,7 @@ Public Class PolyLineObj
         Next
 
 
+        regenVertex()
         BBoxupdate()
         regen()
     End Sub

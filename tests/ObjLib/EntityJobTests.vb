@@ -36,7 +36,8 @@ Public Class EntityJobTests
     End Sub
 
     ''' <summary>A polyline whose first segment is a half circle bulging below (bulge 1), mirrored by the command about
-    ''' the X axis: the image's bulge changes sign and its box lies below.</summary>
+    ''' the X axis: the image's bulge changes sign and its box lies below. MirrorEnd alone, with no regen after it, on the
+    ''' original, whose arc points are already built, gives the same box.</summary>
     <Fact> Public Sub Mirror_PolylineArcSegment_BulgeFlips()
         Add(Function(l, c, t, w)
                 Dim v(2) As PolylineVertex
@@ -49,6 +50,8 @@ Public Class EntityJobTests
         A.Word("MIRROR") : A.Click(-5, 0) : A.Click(5, 0)
         Dim m = Assert.Single(A.Ents().OfType(Of PolyLineObj)().Where(Function(p) p IsNot pl))
         Assert.Equal(-1, m.Points(0).Bulge, 6) : Box(m, 0, -3, 2, 4)
+        A.Run(Sub() pl.MirrorEnd(New Vector(-5, 0, 0), New Vector(5, 0, 0)))
+        Box(pl, 0, -3, 2, 4)
     End Sub
 
     ''' <summary>An image 4 by 2 with its origin at a corner, mirrored by the command about the X axis: the image's
