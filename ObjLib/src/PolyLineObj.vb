@@ -644,7 +644,11 @@ Public Class PolyLineObj
                         gl.glColor3f(Me._Color.gl_r, Me._Color.gl_g, Me._Color.gl_b)
                     End If
 
+                    ' With _Filled cleared drawalt draws only the outline, so the fill above
+                    ' keeps its own colour.
+                    _Filled = False
                     Me.drawalt()
+                    _Filled = True
                 End If
             End If
 

@@ -54,6 +54,31 @@ Public Class EntityJobTests
         Box(pl, 0, -3, 2, 4)
     End Sub
 
+    ''' <summary>A closed square with its border on, the polyline green and its fill red: its display list, replayed with
+    ''' no depth test to hide a second coplanar fill, shows the fill colour inside, not the border's.</summary>
+    <Fact> Public Sub Polyline_FilledWithBorder_InsideInFillColour()
+        Add(Function(l, c, t, w)
+                Dim v(3) As PolylineVertex
+                v(0).Location = New Vector(0, 0, 0) : v(1).Location = New Vector(10, 0, 0) : v(2).Location = New Vector(10, 10, 0) : v(3).Location = New Vector(0, 10, 0)
+                Dim p As New PolyLineObj(3, Class1.GetGlID, v, True, l, New AciColor(3), False, t, w)
+                p._Fillcolor = New AciColor(1) : p._Border = True : p._Filled = True
+                Return p
+            End Function)
+        Dim pl = A.Ents().OfType(Of PolyLineObj)().Single(), m = A.Pixel(5, 5), px(3) As Byte
+        A.Run(Sub()
+                  A.Doc.ActiveGlControl.MakeCurrent()
+                  AppFixture.CallApp("App.SceneRenderer", "ApplyViewport", A.Doc.activePage.activeViewPort)
+                  Tao.OpenGl.Gl.glClear(Tao.OpenGl.Gl.GL_COLOR_BUFFER_BIT Or Tao.OpenGl.Gl.GL_DEPTH_BUFFER_BIT)
+                  For Each s In {Tao.OpenGl.Gl.GL_DEPTH_TEST, Tao.OpenGl.Gl.GL_TEXTURE_2D, Tao.OpenGl.Gl.GL_BLEND, Tao.OpenGl.Gl.GL_LIGHTING}
+                      Tao.OpenGl.Gl.glDisable(s)
+                  Next
+                  Tao.OpenGl.Gl.glCallList(pl.ID)
+                  Tao.OpenGl.Gl.glReadBuffer(Tao.OpenGl.Gl.GL_BACK)
+                  Tao.OpenGl.Gl.glReadPixels(m.X, A.Doc.ActiveGlControl.Height - m.Y - 1, 1, 1, Tao.OpenGl.Gl.GL_RGB, Tao.OpenGl.Gl.GL_UNSIGNED_BYTE, px)
+              End Sub)
+        Assert.Equal({255, 0, 0}, px.Take(3).Select(Function(b) CInt(b)))
+    End Sub
+
     ''' <summary>An image 4 by 2 with its origin at a corner, mirrored by the command about the X axis: the image's
     ''' outline is the reflection, below the axis, not a copy turned about the origin.</summary>
     <Fact> Public Sub Mirror_Image_OutlineReflected()
