@@ -117,10 +117,10 @@ Public Class TesisatArmatur
         Dim pyeni As Vector
         width = bboxmax.X
         height = bboxmax.Y
-        pyeni = H.Rotate3Dpoint(New Vector(width, 0, 0), New Vector(0, 0, 1), Angl) + Origin
-        p3 = H.Rotate3Dpoint(New Vector(width, height, 0), New Vector(0, 0, 1), Angl) + Origin
+        pyeni = H.Rotate3Dpoint(New Vector(width, 0, 0), New Vector(0, 0, 1), Angl)
+        p3 = H.Rotate3Dpoint(New Vector(width, height, 0), New Vector(0, 0, 1), Angl)
         Dim p4 As Vector
-        p4 = H.Rotate3Dpoint(New Vector(0, height, 0), New Vector(0, 0, 1), Angl) + Origin
+        p4 = H.Rotate3Dpoint(New Vector(0, height, 0), New Vector(0, 0, 1), Angl)
         If bboxmin.X > pyeni.X Then
             bboxmin.X = pyeni.X
         End If
@@ -157,8 +157,8 @@ Public Class TesisatArmatur
         If bboxmax.Y < p4.Y Then
             bboxmax.Y = p4.Y
         End If
-        width = Math.Abs((bboxmin.X + Origin.X) - bboxmax.X)
-        height = Math.Abs((bboxmin.Y + Origin.Y) - bboxmax.Y)
+        width = Math.Abs(bboxmin.X - bboxmax.X)
+        height = Math.Abs(bboxmin.Y - bboxmax.Y)
         ' A degenerate symbol still gets a 0.01 box, so it keeps a non-zero area for picking
         ' and drawing.
         If width < 0.001 Then

@@ -245,6 +245,19 @@ Public Class EntityJobTests
         Box(ins, 105, 55, 20, 10)
     End Sub
 
+    ''' <summary>A fixture whose symbol block is a line from (0,0) to (2,1), inserted at (-100,-50): its box is the
+    ''' symbol's, at the insertion point.</summary>
+    <Fact> Public Sub Fixture_AtNegativePosition_BoxOnTheSymbol()
+        Dim f As TesisatArmatur = Nothing
+        A.Run(Sub()
+                  Dim p = A.Doc.activePage, l = p.LayerCollection(p.ActiveLayerIndex.Name)
+                  BlockDefinition.CreateBlock("F", New Vector(0, 0, 0), New List(Of Entity) From {New Line(New Vector(0, 0, 0), New Vector(2, 1, 0), 1, Class1.GetGlID, l, p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)})
+                  f = New TesisatArmatur(New Vector(-100, -50, 0), 0, "F", Class1.GetGlID, l, p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                  f.BBoxupdate()
+              End Sub)
+        Box(f, -100, -50, 2, 1)
+    End Sub
+
     ''' <summary>DIMLINEAR: two points, then the dimension line's place above them: it measures along X (12), not the
     ''' distance between the points.</summary>
     <Fact> Public Sub DimLinear_PlacedAbove_MeasuresAlongX()
