@@ -24,9 +24,9 @@ Partial Public Class SaveFileClass1
     ''' styles before attributes, because opening resolves those references by id.
     ''' </summary>
     Public Sub SaveFile(ByVal FileName As String, Doc1 As Object)
+        Dim FileNo As Integer = FreeFile()
         Try
             ActiveDoc = Doc1 : Materials1 = Doc1
-            Dim FileNo As Integer = FreeFile()
             FileOpen(FileNo, FileName, OpenMode.Binary)
             save_header(FileNo)
             save_Header2(FileNo)
@@ -41,9 +41,10 @@ Partial Public Class SaveFileClass1
             save_dimention_styles(FileNo)
             save_textures(FileNo)
             save_entities(FileNo)
-            FileClose(FileNo)
         Catch ex As Exception
             MsgBox(ex.Message)
+        Finally
+            FileClose(FileNo)
         End Try
     End Sub
     Public Sub OpenFile(ByVal FileName As String, Doc1 As Object, ByVal ProgresBar As ProgressBar)

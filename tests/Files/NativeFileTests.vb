@@ -62,6 +62,21 @@ Namespace Files
             IO.File.Open(path, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Dispose()
         End Sub
 
+        ''' <summary>A save that fails partway (a layer without a line type stops the layer section) shows its error and
+        ''' lets the file go.</summary>
+        <Fact> Public Sub Save_FailsPartway_FileLetGo()
+            Dim path As String = TempFile("failed.enh")
+            Dim shown As List(Of String) = Nothing
+            A.Run(Sub()
+                      Dim doc = Drawing(path)
+                      doc.activePage.LayerCollection.Add("Bad", New Layers("Bad", New AciColor(2), False, False, True, Nothing, LineWeight.Default, True))
+                      shown = Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss)
+                      doc.activePage.LayerCollection.Remove("Bad")
+                  End Sub)
+            Assert.Single(shown)
+            IO.File.Open(path, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Dispose()
+        End Sub
+
         ''' <summary>File > Save As with a .enh name, past the demo check (the flag the check reads is cleared for the step
         ''' only): the drawing is written under that name and the document takes it.</summary>
         <Fact> Public Sub SaveAs_EnhName_WritesTheDrawing()
