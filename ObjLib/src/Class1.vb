@@ -2464,9 +2464,10 @@ Public Class Class1
                             solidobj.f(i)(ı - 1)(0) = CInt(tempval) - NokBasHesaba 'vertex index
                         Else
                             ' Relative indices count back from ToplamNok, the number of v lines
-                            ' read so far in the whole file. With 120 read, -1 gives 120 and -3
-                            ' gives 118.
-                            solidobj.f(i)(ı - 1)(0) = CInt(ToplamNok + 1 + tempval)
+                            ' read so far in the whole file, and are then made local the same
+                            ' way. With 120 read and 100 used by earlier objects, -1 gives 20
+                            ' and -3 gives 18.
+                            solidobj.f(i)(ı - 1)(0) = CInt(ToplamNok + 1 + tempval) - NokBasHesaba
                         End If
 
 
@@ -2474,12 +2475,13 @@ Public Class Class1
                             If (Not vd(1) = My.Resources.Strings.EmptyString) Then
                                 ' CInt throws on text that is not a number, unlike the Val used
                                 ' for the vertex field. Texture and normal indices get the same
-                                ' base subtraction as vertices.
-                                solidobj.f(i)(ı - 1)(1) = CInt(vd(1)) - VTBasHesaba 'vertex texture
+                                ' handling as vertices: a relative one counts back from the total
+                                ' read so far, then the base is subtracted.
+                                solidobj.f(i)(ı - 1)(1) = CInt(vd(1)) + If(CInt(vd(1)) < 0, ToplamVT + 1, 0) - VTBasHesaba 'vertex texture
                             End If
                             If ((vd.Count > 2)) Then
                                 If (Not vd(2) = My.Resources.Strings.EmptyString) Then
-                                    solidobj.f(i)(ı - 1)(2) = CInt(vd(2)) - VNBasHesaba 'vertex normal
+                                    solidobj.f(i)(ı - 1)(2) = CInt(vd(2)) + If(CInt(vd(2)) < 0, ToplamVN + 1, 0) - VNBasHesaba 'vertex normal
                                 End If
                             End If
                         End If

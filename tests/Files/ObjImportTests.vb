@@ -51,6 +51,24 @@ Namespace Files
             Assert.Equal(n, A.Errors.Count)
         End Sub
 
+        ''' <summary>Faces given by negative (relative) indices, as many exporters write them: each of two objects, a
+        ''' triangle after its own three points and texture points, takes those points (the second object's, not past its own).</summary>
+        <Fact> Public Sub ObjFile_RelativeIndices_EachObjectTakesItsOwnPoints()
+            Dim path As String = TempFile("relative.obj")
+            Dim part = Function(z As Integer) $"v 0 0 {z}{vbLf}v 10 0 {z}{vbLf}v 0 10 {z}{vbLf}vt 0 0{vbLf}vt 1 0{vbLf}vt 0 1{vbLf}f -3/-3 -2/-2 -1/-1{vbLf}"
+            IO.File.WriteAllText(path, "o A" & vbLf & part(0) & "o B" & vbLf & part(5))
+            Dim doc As AlnoRen.Form1 = A.NewDrawing()
+            A.Run(Sub() Assert.Single(Answer(AddressOf MainItem("ObjFileFormatToolStripMenuItem").PerformClick, Choose(path))))
+            Dim solids As Solid3d() = Ents(doc).OfType(Of Solid3d)().OrderBy(Function(s) -s.Center.Y).ToArray()
+            Assert.Equal(2, solids.Length)
+            For Each s As Solid3d In solids
+                Assert.Equal({0, 1, 1, 2, 2, 3}, s.Faces.Single().Skip(9))
+            Next
+            ' The file's Y is up, the drawing's Z: the second triangle lies 5 behind the first.
+            Assert.Equal({0, 0, 0, 10, 0, 0, 0, 0, 10, 0, -5, 0, 10, -5, 0, 0, -5, 10},
+                         solids.SelectMany(Function(s) {0, 1, 2}.Select(AddressOf s.DunyaNoktasi)).SelectMany(Function(v) {v.X, v.Y, v.Z}).Select(Function(v) Math.Round(v, 3)))
+        End Sub
+
         ''' <summary>A new drawing with house.obj imported through the File menu's OBJ entry, the snaps off (the saved settings
         ''' may have them on: they would move the mouse's points to the grid or the solid's corners).</summary>
         Private Function ImportHouse() As AlnoRen.Form1
