@@ -36,37 +36,37 @@ Partial Public Class SaveFileClass1
         End Select
         Dim tmp1 As New Ver1Dimenion2
         Dim tmp2 As Integer = 0
-        tmp1.style = Kesitli.AAp.Nb
-        tmp1.Rotation = Kesitli.EU
+        tmp1.style = Kesitli.MyDimStyle.id
+        tmp1.Rotation = Kesitli.Rotation
         ' Each point is shifted by the document offset, unless the block flag is set, in which
         ' case the zero vector is added. The style, attachment point and the other scalar fields
         ' are copied unchanged.
-        tmp1.definitionPoint = CType(Kesitli.AAQ, Vector) + myDimemtionLinear
-        tmp1.FirstLineStrtPt = CType(Kesitli.AAq2, Vector) + myDimemtionLinear
-        tmp1.FirstLineEndPt = CType(Kesitli.AAR, Vector) + myDimemtionLinear
-        tmp1.SecondLineStrtPt = CType(Kesitli.AAr2, Vector) + myDimemtionLinear
-        tmp1.SecondLineEndPt = CType(Kesitli.AAS, Vector) + myDimemtionLinear
-        tmp1.firstreferencepoint = CType(Kesitli.AAs2, Vector) + myDimemtionLinear
-        tmp1.secondreferencepoint = CType(Kesitli.AAT, Vector) + myDimemtionLinear
-        tmp1.midTextPoint = CType(Kesitli.AAt2, Vector) + myDimemtionLinear
-        tmp1.attachmentPoint = Kesitli.AAU
-        tmp1.lineSpacingStyle = Kesitli.AAu2
-        tmp1.dimensionType = Kesitli.AAV
-        tmp1.Layer = Kesitli.NH.AAv
-        tmp1.LineType = Kesitli.AAW.Nb
+        tmp1.definitionPoint = CType(Kesitli.definitionPoint, Vector) + myDimemtionLinear
+        tmp1.FirstLineStrtPt = CType(Kesitli.FirstLineStrtPt, Vector) + myDimemtionLinear
+        tmp1.FirstLineEndPt = CType(Kesitli.FirstLineEndPt, Vector) + myDimemtionLinear
+        tmp1.SecondLineStrtPt = CType(Kesitli.SecondLineStrtPt, Vector) + myDimemtionLinear
+        tmp1.SecondLineEndPt = CType(Kesitli.SecondLineEndPt, Vector) + myDimemtionLinear
+        tmp1.firstreferencepoint = CType(Kesitli.firstreferencepoint, Vector) + myDimemtionLinear
+        tmp1.secondreferencepoint = CType(Kesitli.secondreferencepoint, Vector) + myDimemtionLinear
+        tmp1.midTextPoint = CType(Kesitli.midTextPoint, Vector) + myDimemtionLinear
+        tmp1.attachmentPoint = Kesitli.attachmentPoint
+        tmp1.lineSpacingStyle = Kesitli.lineSpacingStyle
+        tmp1.dimensionType = Kesitli.dimensionType
+        tmp1.Layer = Kesitli._Layer.GlID
+        tmp1.LineType = Kesitli.MyLineType.id
         With tmp1.Color
-            .R = Kesitli.NG.CO
-            .G = Kesitli.NG.Co2
-            .B = Kesitli.NG.CP
-            .i = Kesitli.NG.Ng
-            .T = Kesitli.NG.XW
+            .R = Kesitli._Color.R
+            .G = Kesitli._Color.G
+            .B = Kesitli._Color.B
+            .i = Kesitli._Color.Index
+            .T = Kesitli._Color.UseTrueColor
         End With
-        tmp1.LineWeight = Kesitli.AAc
+        tmp1.LineWeight = Kesitli._LineWeight
         tmp1.owner = ownerid
-        tmp1.LineTypeScale = Kesitli.AAw2
-        tmp1.kalinlik = Kesitli.AAX
+        tmp1.LineTypeScale = Kesitli._LineTypeScale
+        tmp1.kalinlik = Kesitli.kalinlik
         Dim btsc12 As Byte()
-        btsc12 = System.Text.Encoding.UTF8.GetBytes(Kesitli.AAY & ada.adp.wu())
+        btsc12 = System.Text.Encoding.UTF8.GetBytes(Kesitli.userText & ada.adp.wu())
         ' This is the upper bound, not the length. For example, 5 bytes are written as 4. It goes
         ' ahead of the record so the byte array's size is known before the record.
         tmp2 = btsc12.Count - 1
@@ -125,7 +125,7 @@ Partial Public Class SaveFileClass1
         Dim i As Integer
         Dim yazilanSayi As Integer = 0
         For i = 1 To Kesitli.Segments.Count
-            Dim lyn0 As Entity = Kesitli.Segments(i).AAy
+            Dim lyn0 As Entity = Kesitli.Segments(i).Obje
             Select Case lyn0.Type
                 Case EntityType.Line, EntityType.PolyLine_3dPolyline, EntityType.Arc, EntityType.Circle
                     yazilanSayi += 1
@@ -136,7 +136,7 @@ Partial Public Class SaveFileClass1
         For i = 1 To Kesitli.Segments.Count
             ' Only planes are explicitly skipped. Types not listed here, such as ellipses, write
             ' nothing at all.
-            Dim lyn1 As Entity = Kesitli.Segments(i).AAy
+            Dim lyn1 As Entity = Kesitli.Segments(i).Obje
             Select Case lyn1.Type
                 Case EntityType.Plane
                     'bunlar file kısmına kaydedilmeyecek

@@ -59,7 +59,7 @@ Partial Public Class SaveFileClass1
         tcCol = New Collection
         LineTypes = llCol : Ltypes = llCol : _LineTypes = llCol : lineTypeCollection = llCol : CizgiTipleri = llCol : SayfaCollection = D
         Layers = layercol : _Layers = layercol : layerCollection = layercol : blok = blCol : _Blocks = blCol : blockCollection = blCol : blocks = blCol
-        _TextStyles = tsCol : textStyleCollection = tsCol : _DimStyles = dimsCol
+        _TextStyles = tsCol : textStyleCollection = tsCol : _DimStyles = dimsCol : dimensionStyles = dimsCol
 
         Dim leng As Long
         leng = FileLen(FileName)

@@ -77,6 +77,25 @@ Namespace Files
             IO.File.Open(path, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Dispose()
         End Sub
 
+        ''' <summary>A drawing with a hatch (its boundary segments) and a linear dimension (its style and points) is
+        ''' saved without an error and opened back with both.</summary>
+        <Fact> Public Sub SavedThenOpened_HatchAndDimension()
+            Dim path As String = TempFile("hatch.enh")
+            Dim doc As AlnoRen.Form1 = Nothing, back As AlnoRen.Form1 = Nothing
+            A.Run(Sub()
+                      doc = Drawing(path)
+                      DrawSample(doc, True)
+                      Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
+                      Assert.Single(Answer(AddressOf MainItem("OpenToolStripMenuItem").PerformClick, Choose(path)))
+                      back = A.Doc
+                  End Sub)
+            Assert.Equal(Sigs(doc), Sigs(back))
+            Assert.Equal(4, Ents(back).OfType(Of Hatch)().Single().Segments.Count)
+            Dim d As DimentionLinear = Ents(back).OfType(Of DimentionLinear)().Single()
+            Assert.Equal({0, 0, 100, 0}, {d.firstreferencepoint.X, d.firstreferencepoint.Y, d.secondreferencepoint.X, d.secondreferencepoint.Y})
+            Assert.Equal(doc.CurrentDimStyle.name, d.MyDimStyle.name)
+        End Sub
+
         ''' <summary>File > Save As with a .enh name, past the demo check (the flag the check reads is cleared for the step
         ''' only): the drawing is written under that name and the document takes it.</summary>
         <Fact> Public Sub SaveAs_EnhName_WritesTheDrawing()
