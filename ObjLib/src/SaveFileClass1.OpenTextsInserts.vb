@@ -72,7 +72,7 @@ Partial Public Class SaveFileClass1
         End If
         multiline1.Closed = multi.Closed
         multiline1._Border = multi.Border
-        multiline1.mlStyle = multilineStyleCollection(multi.mlStyle.ToString)
+        multiline1.mlStyle = msCol(multi.mlStyle.ToString)
         multiline1.regen()
         multiline1.BBoxupdate()
 

@@ -259,10 +259,10 @@ Partial Public Class SaveFileClass1
             .T = obj._Fillcolor.UseTrueColor
         End With
 
-        ' The style is looked up by its Name in the mLineStyles Collection. That key must already
-        ' exist, because a missing key makes Collection throw. The file stores the style's Nb, not
-        ' its name.
-        yaz.mlStyle = mLineStyles(obj.mlStyle.Name).Nb
+        ' The style is looked up by its Name in the MultilineStyles Collection that
+        ' save_multilinestyles fills. That key must already exist, because a missing key makes
+        ' Collection throw. The file stores the style's id, not its name.
+        yaz.mlStyle = MultilineStyles(obj.mlStyle.Name).id
         FilePut(Fileno, 13, -1)
         FilePut(Fileno, yaz, -1)
         yaz = New Ver1Multiline

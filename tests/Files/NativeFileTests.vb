@@ -77,14 +77,17 @@ Namespace Files
             IO.File.Open(path, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Dispose()
         End Sub
 
-        ''' <summary>A drawing with a hatch (its boundary segments) and a linear dimension (its style and points) is
-        ''' saved without an error and opened back with both.</summary>
-        <Fact> Public Sub SavedThenOpened_HatchAndDimension()
+        ''' <summary>A drawing with a hatch (its boundary segments), a linear dimension (its style and points) and a
+        ''' multiline (its style and points) is saved without an error and opened back with all three.</summary>
+        <Fact> Public Sub SavedThenOpened_HatchDimensionAndMultiline()
             Dim path As String = TempFile("hatch.enh")
             Dim doc As AlnoRen.Form1 = Nothing, back As AlnoRen.Form1 = Nothing
             A.Run(Sub()
                       doc = Drawing(path)
                       DrawSample(doc, True)
+                      Dim v(2) As PolylineVertex
+                      For i As Integer = 0 To 2 : v(i).Location = New Vector(10 * i, 5 * (i Mod 2), 0) : Next
+                      AppFixture.CallApp("App.DrawingCommands", "AddEntity", New MultiLine(13, Class1.GetGlID, v, False, doc.activePage.ActiveLayerIndex, New AciColor(256), False, doc.activePage.ActiveLineType, LineWeight.ByLayer))
                       Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
                       Assert.Single(Answer(AddressOf MainItem("OpenToolStripMenuItem").PerformClick, Choose(path)))
                       back = A.Doc
@@ -94,6 +97,9 @@ Namespace Files
             Dim d As DimentionLinear = Ents(back).OfType(Of DimentionLinear)().Single()
             Assert.Equal({0, 0, 100, 0}, {d.firstreferencepoint.X, d.firstreferencepoint.Y, d.secondreferencepoint.X, d.secondreferencepoint.Y})
             Assert.Equal(doc.CurrentDimStyle.name, d.MyDimStyle.name)
+            Dim m As MultiLine = Ents(back).OfType(Of MultiLine)().Single()
+            Assert.Equal({0, 0, 10, 5, 20, 0}, m.Points.SelectMany(Function(p) {p.Location.X, p.Location.Y}))
+            Assert.Equal(Ents(doc).OfType(Of MultiLine)().Single().mlStyle.Name, m.mlStyle.Name)
         End Sub
 
         ''' <summary>File > Save As with a .enh name, past the demo check (the flag the check reads is cleared for the step
