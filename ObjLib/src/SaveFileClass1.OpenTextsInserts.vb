@@ -136,7 +136,7 @@ Partial Public Class SaveFileClass1
         text1.BBoxupdate()
         ' Any non-zero id counts as True; 0 means the text carries no attribute name.
         If textobject.AttributeNameID Then
-            text1.AttributeName = attributeCollection(textobject.AttributeNameID.ToString).DisplayName
+            text1.AttributeName = atCol(textobject.AttributeNameID.ToString).Name
         End If
         If BlockGLID = 0 Then
             CType(blockCollection((-textobject.owner).ToString), Block).Objects.Add(text1.Handle, text1.Handle.GetHashCode.ToString)
@@ -190,7 +190,7 @@ Partial Public Class SaveFileClass1
         text1.regen()
         text1.BBoxupdate()
         If textobject.AttributeNameID Then
-            text1.AttributeName = attributeCollection(textobject.AttributeNameID.ToString).DisplayName
+            text1.AttributeName = atCol(textobject.AttributeNameID.ToString).Name
         End If
         If BlockGLID = 0 Then
             CType(blockCollection((-textobject.owner).ToString), Block).Objects.Add(text1.Handle, text1.Handle.GetHashCode.ToString)

@@ -399,7 +399,9 @@ Partial Public Class SaveFileClass1
         Dim step11 As Integer = 15
         Dim bytes1 As Integer = 0
         FileGet(Fileno, bytes1)
-        Do Until step11 = 0
+        ' Only the zero length ends the loop. step11 also takes the bound of the version text,
+        ' which is 0 for a one-character version, so it cannot be the loop's test.
+        Do
             FileGet(Fileno, step11)
             If step11 = 0 Then FileGet(Fileno, bytes1) : Exit Do
             Dim b(CheckedLength(Fileno, step11)) As Byte

@@ -102,6 +102,23 @@ Namespace Files
             Assert.Equal(Ents(doc).OfType(Of MultiLine)().Single().mlStyle.Name, m.mlStyle.Name)
         End Sub
 
+        ''' <summary>A drawing with an attribute definition is opened back whole (the sections after the definitions too),
+        ''' and a text that carries the definition's name (a block attribute's tag) keeps it.</summary>
+        <Fact> Public Sub SavedThenOpened_AttributeTextKeepsItsName()
+            Dim path As String = TempFile("attribute.enh")
+            Dim doc As AlnoRen.Form1 = Nothing, back As AlnoRen.Form1 = Nothing
+            A.Run(Sub()
+                      doc = Drawing(path)
+                      doc.GetAttribute().Add(New AttributeStructure With {.Name = "TAG", .DefaultValue = "1", .Promt = "Number", .TextStyle = doc.TextStyles.Values.First()}, "TAG")
+                      Ents(doc).OfType(Of TextObj)().Single().AttributeName = "TAG"
+                      Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
+                      Assert.Single(Answer(AddressOf MainItem("OpenToolStripMenuItem").PerformClick, Choose(path)))
+                      back = A.Doc
+                  End Sub)
+            Assert.Equal(Sigs(doc), Sigs(back))
+            Assert.Equal("TAG", Ents(back).OfType(Of TextObj)().Single().AttributeName)
+        End Sub
+
         ''' <summary>File > Save As with a .enh name, past the demo check (the flag the check reads is cleared for the step
         ''' only): the drawing is written under that name and the document takes it.</summary>
         <Fact> Public Sub SaveAs_EnhName_WritesTheDrawing()
