@@ -13,7 +13,7 @@ Partial Public Class SaveFileClass1
         Dim MF As New Vector
         If bxj = False Then MF = Class1.ActiveDoc1.MyMatrix
         Dim yaz As New Ver1Insert
-        yaz.BlockName = System.Text.Encoding.UTF8.GetBytes(ins.BlockName & Chr(34) & "0")
+        yaz.BlockName = System.Text.Encoding.UTF8.GetBytes(ins.BlockName & ClassActiveDoc1.pp)
         yaz.Origin = ins.Origin + MF
         yaz.Scale = ins.Scale
         yaz.Angle = ins.Angle

@@ -119,6 +119,26 @@ Namespace Files
             Assert.Equal("TAG", Ents(back).OfType(Of TextObj)().Single().AttributeName)
         End Sub
 
+        ''' <summary>An insert of a block (a line) is opened back as an insert of that block.</summary>
+        <Fact> Public Sub SavedThenOpened_BlockInsert()
+            Dim path As String = TempFile("insert.enh")
+            Dim doc As AlnoRen.Form1 = Nothing, back As AlnoRen.Form1 = Nothing
+            A.Run(Sub()
+                      doc = Drawing(path)
+                      Dim p = doc.activePage
+                      Dim blk As New Block With {.Name = "B1", .ID = Class1.GetGlID, .Scale = New Vector(1, 1, 1)}
+                      blk.AddEntity(New Line(New Vector(0, 0, 0), New Vector(5, 0, 0), 1, 0, p.ActiveLayerIndex, p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight), blk.Origin)
+                      blk.Draw()
+                      doc.BlokCollection.Add(blk, blk.Name)
+                      AppFixture.CallApp("App.DrawingCommands", "AddEntity", New BlockInsert(New Vector(5, 5, 0), New Vector(1, 1, 1), New Vector(0, 0, 0), "B1", Class1.GetGlID, p.ActiveLayerIndex, New AciColor(256), p.ActiveLineType, LineWeight.ByLayer))
+                      Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
+                      Assert.Single(Answer(AddressOf MainItem("OpenToolStripMenuItem").PerformClick, Choose(path)))
+                      back = A.Doc
+                  End Sub)
+            Assert.Equal(Sigs(doc), Sigs(back))
+            Assert.Contains("Walls: INSERT B1 5,5", Sigs(back))
+        End Sub
+
         ''' <summary>File > Save As with a .enh name, past the demo check (the flag the check reads is cleared for the step
         ''' only): the drawing is written under that name and the document takes it.</summary>
         <Fact> Public Sub SaveAs_EnhName_WritesTheDrawing()
