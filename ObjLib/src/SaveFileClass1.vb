@@ -27,6 +27,9 @@ Partial Public Class SaveFileClass1
         Dim FileNo As Integer = FreeFile()
         Try
             ActiveDoc = Doc1 : Materials1 = Doc1
+            ' Binary mode writes over an existing file without shortening it, so a file saved
+            ' before with more in it would keep its old tail after the new end.
+            IO.File.Delete(FileName)
             FileOpen(FileNo, FileName, OpenMode.Binary)
             save_header(FileNo)
             save_Header2(FileNo)

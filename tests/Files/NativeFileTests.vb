@@ -139,6 +139,21 @@ Namespace Files
             Assert.Contains("Walls: INSERT B1 5,5", Sigs(back))
         End Sub
 
+        ''' <summary>Saving again after an entity is deleted leaves no part of the earlier, longer file behind.</summary>
+        <Fact> Public Sub SavedAgainSmaller_FileShrinks()
+            Dim path As String = TempFile("again.enh")
+            Dim first, second As Long
+            A.Run(Sub()
+                      Dim doc = Drawing(path)
+                      Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
+                      first = New IO.FileInfo(path).Length
+                      doc.activePage.LayerCollection("Walls").CollectionEntities.RemoveAt(0)
+                      Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
+                      second = New IO.FileInfo(path).Length
+                  End Sub)
+            Assert.InRange(second, 1, first - 1)
+        End Sub
+
         ''' <summary>File > Save As with a .enh name, past the demo check (the flag the check reads is cleared for the step
         ''' only): the drawing is written under that name and the document takes it.</summary>
         <Fact> Public Sub SaveAs_EnhName_WritesTheDrawing()
