@@ -503,10 +503,10 @@ Partial Public Class SaveFileClass1
         End While
 
 
-        ' Linking happens only after the whole section is read. Owner must refer to an entry in
-        ' SayfaCollection, or the lookup throws.
+        ' Linking happens only after the whole section is read. Owner is the page id, the key
+        ' open_pages files each page under in SayfaCollection; a missing key throws.
         For Each Layer As Layers In Layers
-            Dim MySayfa As SayfaStructure = SayfaCollection.Item(Layer.Owner)
+            Dim MySayfa As SayfaStructure = SayfaCollection.Item(CStr(Layer.Owner))
             ' Each layer gets the next value of the document-wide counter.
             ActiveDocument.GlIDCounter += 1
             Layer.GlID = ActiveDocument.GlIDCounter

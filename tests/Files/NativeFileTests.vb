@@ -154,6 +154,22 @@ Namespace Files
             Assert.InRange(second, 1, first - 1)
         End Sub
 
+        ''' <summary>A drawing with a second layout is opened back with both layouts, each with its own layers.</summary>
+        <Fact> Public Sub SavedThenOpened_TwoLayouts()
+            Dim path As String = TempFile("layouts.enh")
+            Dim back As AlnoRen.Form1 = Nothing
+            A.Run(Sub()
+                      Dim doc = Drawing(path)
+                      Dim first As String = doc.ActiveTab
+                      doc.TabEkleByName("Second")
+                      Assert.Empty(Answer(Sub() Call New SaveFileClass1().SaveFile(doc.FileName, doc, "", False), AddressOf Dismiss))
+                      Assert.Single(Answer(AddressOf MainItem("OpenToolStripMenuItem").PerformClick, Choose(path)))
+                      back = A.Doc
+                      Assert.Equal({"0", "Walls"}, back.ActivePages(first).LayerCollection.Keys.OrderBy(Function(k) k))
+                  End Sub)
+            Assert.Equal({"0"}, back.ActivePages("Second").LayerCollection.Keys)
+        End Sub
+
         ''' <summary>File > Save As with a .enh name, past the demo check (the flag the check reads is cleared for the step
         ''' only): the drawing is written under that name and the document takes it.</summary>
         <Fact> Public Sub SaveAs_EnhName_WritesTheDrawing()
