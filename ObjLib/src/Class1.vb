@@ -2495,7 +2495,7 @@ Public Class Class1
 
                         ' matsurfacesindex is the slot picked by the last material line. It
                         ' carries over into every following face until the next such line, and
-                        ' across a flush as well.
+                        ' across a flush as well, where the material moves with it to slot 1.
                         solidobj.f(i)(ı - 1)(5) = matsurfacesindex 'material surface index
                     Next
                     i += 1
@@ -2605,12 +2605,19 @@ Public Class Class1
                             FaceCount = 0
                             j = 0
                             ' The next object starts, as the first, with DefaultBlack in slot 0.
+                            ' The material picked last is still current for its faces, so it
+                            ' comes along into slot 1.
+                            Dim sonMalzeme As Surface = solidobj.Materials(matsurfacesindex)
                             solidobj = New ObjeYeni
                             solidobj.pt = New Double(0)() {}
                             solidobj.vt = New Double(0)() {}
                             solidobj.vn = New Double(0)() {}
                             solidobj.f = New Integer(1000000)()() {}
                             solidobj.Materials = New Surface() {DirectCast(Class1.SurfacesMats(My.Resources.Strings.DefaultBlack), Surface)}
+                            If matsurfacesindex > 0 Then
+                                solidobj.Materials = {solidobj.Materials(0), sonMalzeme}
+                                matsurfacesindex = 1
+                            End If
                             solidobj.Groups = New ObjGroupStr(0) {}
                             i = 0
                         End If

@@ -69,6 +69,16 @@ Namespace Files
                          solids.SelectMany(Function(s) {0, 1, 2}.Select(AddressOf s.DunyaNoktasi)).SelectMany(Function(v) {v.X, v.Y, v.Z}).Select(Function(v) Math.Round(v, 3)))
         End Sub
 
+        ''' <summary>A material line before two objects stays current for both (an OBJ file's state carries on): both are
+        ''' imported.</summary>
+        <Fact> Public Sub ObjFile_MaterialBeforeTwoObjects_BothImported()
+            Dim path As String = TempFile("material.obj")
+            IO.File.WriteAllText(path, String.Join(vbLf, "usemtl Red", "o A", "v 0 0 0", "v 10 0 0", "v 0 10 0", "f 1 2 3", "o B", "v 0 0 5", "v 10 0 5", "v 0 10 5", "f 4 5 6"))
+            Dim doc As AlnoRen.Form1 = A.NewDrawing()
+            A.Run(Sub() Assert.Single(Answer(AddressOf MainItem("ObjFileFormatToolStripMenuItem").PerformClick, Choose(path))))
+            Assert.Equal(2, Ents(doc).OfType(Of Solid3d)().Count())
+        End Sub
+
         ''' <summary>A new drawing with house.obj imported through the File menu's OBJ entry, the snaps off (the saved settings
         ''' may have them on: they would move the mouse's points to the grid or the solid's corners).</summary>
         Private Function ImportHouse() As AlnoRen.Form1
