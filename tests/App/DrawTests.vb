@@ -104,6 +104,23 @@ Public Class DrawTests
               End Sub)
     End Sub
 
+    ''' <summary>PLINE's dynamic input box: a length, Tab, an angle with the program's decimal comma, Enter: the next
+    ''' point lies at that angle, fraction included.</summary>
+    <Fact> Public Sub Polyline_DynamicInput_AngleWithDecimalComma()
+        A.Word("PLINE") : A.Typed("0,0")
+        A.Run(Sub()
+                  Dim tb As TextBox = A.Doc.TextDegerGirisi
+                  For Each t In {Tuple.Create("10", Keys.Tab), Tuple.Create("12,5", Keys.Enter)}
+                      tb.Text = t.Item1 : A.Doc.TextDegerGirisiIslemYapildi = True
+                      A.Doc.TextDegerGirisi_Keydown_preview(tb, New PreviewKeyDownEventArgs(t.Item2))
+                  Next
+              End Sub)
+        A.Enter()
+        Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
+        Assert.Equal(10 * Math.Cos(12.5 * Math.PI / 180), pl.Points(1).Location.X, 6)
+        Assert.Equal(10 * Math.Sin(12.5 * Math.PI / 180), pl.Points(1).Location.Y, 6)
+    End Sub
+
     ''' <summary>PLINE's Width keyword with a start and an end width typed: the first segment takes both as given.</summary>
     <Fact> Public Sub Polyline_WidthKeyword_StartAndEndWidth()
         A.Word("PLINE")

@@ -50,13 +50,10 @@ Partial Module CadCommandHelper
                             dist1 = (RibbonSetup.MainForm.CadPolylinePoints(w).Location - RibbonSetup.MainForm.newMousePt).norm2
                         End If
 
-                        ' If the angle text parses, the value kept is Val's reading of it, not
-                        ' TryParse's. Val always reads "." as the decimal point, whatever the
-                        ' current culture. If the text does not parse, the angle is the direction
-                        ' from the last point to the mouse. Angles are in degrees.
-                        If Double.TryParse(SecondaryInput.Text, ang1) Then
-                            ang1 = Val(SecondaryInput.Text)
-                        Else
+                        ' If the angle text parses in the current culture, that value is kept. If
+                        ' it does not, the angle is the direction from the last point to the
+                        ' mouse. Angles are in degrees.
+                        If Not Double.TryParse(SecondaryInput.Text, ang1) Then
                             ang1 = GeometryHelpers.GetAngle(New Vector(1, 0, 0), (RibbonSetup.MainForm.newMousePt - RibbonSetup.MainForm.CadPolylinePoints(w).Location).norm)
                         End If
                         Dim lastPt As Vector
@@ -255,9 +252,7 @@ Partial Module CadCommandHelper
                             dist = (RibbonSetup.MainForm.CadPolylinePoints(w).Location - RibbonSetup.MainForm.newMousePt).norm2
                         End If
 
-                        If Double.TryParse(SecondaryInput.Text, ang) Then
-                            ang = Val(SecondaryInput.Text)
-                        Else
+                        If Not Double.TryParse(SecondaryInput.Text, ang) Then
                             ang = GeometryHelpers.GetAngle(New Vector(1, 0, 0), (RibbonSetup.MainForm.newMousePt - RibbonSetup.MainForm.CadPolylinePoints(w).Location).norm)
                         End If
                         Dim spt As Vector
@@ -377,9 +372,7 @@ Partial Module CadCommandHelper
                             dist = (RibbonSetup.MainForm.CadPolylinePoints(w).Location - RibbonSetup.MainForm.newMousePt).norm2
                         End If
 
-                        If Double.TryParse(SecondaryInput.Text, ang) Then
-                            ang = Val(SecondaryInput.Text)
-                        Else
+                        If Not Double.TryParse(SecondaryInput.Text, ang) Then
                             ang = GeometryHelpers.GetAngle(New Vector(1, 0, 0), (RibbonSetup.MainForm.newMousePt - RibbonSetup.MainForm.CadPolylinePoints(w).Location).norm)
                         End If
                         Dim spt As Vector
