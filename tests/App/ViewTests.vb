@@ -252,6 +252,19 @@ Public Class ViewTests
         Assert.InRange((ln.StartPt - New Vector(7.5, Math.Sqrt(18.75), 0)).Lenght, 0.1, 1)
     End Sub
 
+    ''' <summary>Both object snaps off and no grip list (as closing a drawing leaves it): the mouse moves over the view
+    ''' without an error.</summary>
+    <Fact> Public Sub Osnap_BothOff_NoGripList_MouseMoves()
+        A.Run(Sub()
+                  A.Doc.OSNAP = False : A.Doc.OSNAP_GECICI = False : A.Doc.SecimGrips = Nothing
+              End Sub)
+        Try
+            Mouse("OnMouseMove", MouseButtons.None, A.Pixel(1, 1))
+        Finally
+            A.Run(Sub() A.Doc.SecimGrips = New ArrayList)
+        End Try
+    End Sub
+
     ''' <summary>A right click with no command offers to repeat the last one (LINE runs again); the history window
     ''' lists the command and opens on the screen, from Command line > Command History and from the "..." button at the
     ''' command line's left (the control on top under the button's middle gets the click).</summary>

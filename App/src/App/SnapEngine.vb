@@ -1179,7 +1179,7 @@ Namespace App
 
             ' With both osnap kinds off, grips still pull the cursor, but within CursorX rather
             ' than twice that.
-            If RibbonSetup.MainForm.OSNAP = False And RibbonSetup.MainForm.OSNAP_GECICI = False Then
+            If RibbonSetup.MainForm.OSNAP = False And RibbonSetup.MainForm.OSNAP_GECICI = False AndAlso RibbonSetup.MainForm.SecimGrips IsNot Nothing Then
                 For i As Integer = 0 To RibbonSetup.MainForm.SecimGrips.Count - 1
 
                     Dim lenn As ObjLib.Vector = RibbonSetup.MainForm.newMousePt - CType(RibbonSetup.MainForm.SecimGrips(i).GripPoint, ObjLib.Vector)
