@@ -148,7 +148,7 @@ Module RubberBandPreview
                         End If
 
                         If CadCommandHelper.SecondaryInput.Text <> StringTable.EmptyText() Then
-                            angle = Val(CadCommandHelper.SecondaryInput.Text)
+                            If Not Double.TryParse(CadCommandHelper.SecondaryInput.Text, angle) Then angle = Val(CadCommandHelper.SecondaryInput.Text)
                         Else
 
                             Dim zx As New Vector
