@@ -240,7 +240,7 @@ Public Class DimentionAngular
         ' userText equal to Tanimsiz means no override and shows the computed value with the style
         ' prefix and suffix. Any other value replaces the whole text.
         If userText = raltafen.Tanimsiz Then
-            TextObj.textStr = MyDimStyle.prefix & ChrW(&HB0) & DimText & ChrW(&HB0) & MyDimStyle.suffix
+            TextObj.textStr = MyDimStyle.prefix & DimText & ChrW(&HB0) & MyDimStyle.suffix
         Else
             TextObj.textStr = userText
         End If

@@ -30,7 +30,7 @@ Public Class PhysicsForm
             ' These values are passed by position to AddObjectPhysics, so their order must match
             ' its parameter list. Every object in one click gets the same values.
             Dim TFriction As Single = 0.4
-            Dim TRestitution As Single = 100
+            Dim TRestitution As Single = 0
             Dim TLinDamping As Single = 0.5
             Dim TAngDamping As Single = 0
             Dim TccdMotionThreshold As Integer = 4

@@ -156,7 +156,7 @@ Public Class PolyLineObj
 
             For i = 1 To vertexler.Count - 1
                 Dim idx2 As Object
-                If i < Points.Count - 1 Then
+                If i < vertexler.Count - 1 Then
                     idx2 = i + 1
                 Else
                     idx2 = 1
@@ -178,7 +178,12 @@ Public Class PolyLineObj
                 For j = Points.Count - 1 To 0 Step -1
                     Points_(jj) = New PolylineVertex
                     Points_(jj).Location = New Vector(Points(j).Location.X, Points(j).Location.Y, Points(j).Location.Z)
-                    Points_(jj).Bulge = Points(j).Bulge
+                    ' The segment now leaving Points(j) is the one that came into it, run backwards, so
+                    ' its bulge changes sign and its start and end widths swap.
+                    Dim k As Integer = (j + Points.Count - 1) Mod Points.Count
+                    Points_(jj).Bulge = -Points(k).Bulge
+                    Points_(jj).StartWidth = Points(k).EndWidth
+                    Points_(jj).EndWidth = Points(k).StartWidth
                     jj += 1
                 Next
                 Points = Points_
@@ -239,21 +244,21 @@ Public Class PolyLineObj
         For i = 0 To Triangles.Count - 1
             Dim contour_ As Integer = Triangles(i).P1_Obj - 1
             If contour_ = 0 Then
-                p1 = vertexler(Triangles(i).P1).Location
+                p1 = vertexler(Triangles(i).P1 + 1).Location
             Else
                 p1 = Contours(contour_).Points(Triangles(i).P1).Location
             End If
 
             contour_ = Triangles(i).P2_Obj - 1
             If contour_ = 0 Then
-                p2 = vertexler(Triangles(i).P2).Location
+                p2 = vertexler(Triangles(i).P2 + 1).Location
             Else
                 p2 = Contours(contour_).Points(Triangles(i).P2).Location
             End If
 
             contour_ = Triangles(i).P3_Obj - 1
             If contour_ = 0 Then
-                p3 = vertexler(Triangles(i).P3).Location
+                p3 = vertexler(Triangles(i).P3 + 1).Location
             Else
                 p3 = Contours(contour_).Points(Triangles(i).P3).Location
             End If

@@ -210,7 +210,7 @@ Public Class TesisatPriz
                                         Case 4 : vartext.Origin -= New Vector(0, vartext.BOundingBox.Height / 2 / Math.Abs(Scale.Y), 0)
                                         Case 5 : vartext.Origin -= New Vector(vartext.BOundingBox.Width / 2 / Math.Abs(Scale.X), vartext.BOundingBox.Height / 2 / Math.Abs(Scale.Y), 0)
                                         Case 6 : vartext.Origin -= New Vector(vartext.BOundingBox.Width / Math.Abs(Scale.X), vartext.BOundingBox.Height / 2 / Math.Abs(Scale.Y), 0)
-                                        Case 7 : vartext.Origin -= New Vector(0, vartext.BOundingBox.Height / 2 / Math.Abs(Scale.Y), 0)
+                                        Case 7 : vartext.Origin -= New Vector(0, vartext.BOundingBox.Height / Math.Abs(Scale.Y), 0)
                                         Case 8 : vartext.Origin -= New Vector(vartext.BOundingBox.Width / 2 / Math.Abs(Scale.X), vartext.BOundingBox.Height / Math.Abs(Scale.Y), 0)
                                         Case 9 : vartext.Origin -= New Vector(vartext.BOundingBox.Width / Math.Abs(Scale.X), vartext.BOundingBox.Height / Math.Abs(Scale.Y), 0)
                                     End Select

@@ -79,6 +79,38 @@ Public Class EntityJobTests
         Assert.Equal({255, 0, 0}, px.Take(3).Select(Function(b) CInt(b)))
     End Sub
 
+    ''' <summary>A filled closed quadrilateral running counter-clockwise, (0,0) (10,0) (10,10) (-20,10): it keeps its
+    ''' order, and its fill triangles add up to its area, 200.</summary>
+    <Fact> Public Sub Polyline_FilledCounterClockwise_KeptAndTrianglesGiveTheArea()
+        Add(Function(l, c, t, w)
+                Dim v(3) As PolylineVertex
+                v(0).Location = New Vector(0, 0, 0) : v(1).Location = New Vector(10, 0, 0) : v(2).Location = New Vector(10, 10, 0) : v(3).Location = New Vector(-20, 10, 0)
+                Dim p As New PolyLineObj(3, Class1.GetGlID, v, True, l, c, False, t, w)
+                p._Filled = True
+                Return p
+            End Function)
+        Dim pl = A.Ents().OfType(Of PolyLineObj)().Single()
+        Near(pl.Points(1).Location, 10, 0)
+        Assert.Equal(200, pl.CalcArea_trimethod(), 6)
+    End Sub
+
+    ''' <summary>A filled closed square running clockwise whose first side, (0,0) to (0,10), is a half circle bulging
+    ''' out to the left and widens from 1 to 2: turned counter-clockwise for the fill, the arc and the widths stay on
+    ''' that side.</summary>
+    <Fact> Public Sub Polyline_FilledClockwise_ArcAndWidthsStayOnTheirSide()
+        Add(Function(l, c, t, w)
+                Dim v(3) As PolylineVertex
+                v(0).Location = New Vector(0, 0, 0) : v(1).Location = New Vector(0, 10, 0) : v(2).Location = New Vector(10, 10, 0) : v(3).Location = New Vector(10, 0, 0)
+                v(0).Bulge = -1 : v(0).StartWidth = 1 : v(0).EndWidth = 2
+                Dim p As New PolyLineObj(3, Class1.GetGlID, v, True, l, c, False, t, w)
+                p._Filled = True
+                Return p
+            End Function)
+        Dim pl = A.Ents().OfType(Of PolyLineObj)().Single()
+        Box(pl, -5, 0, 15, 10)
+        Near(pl.Points(2).Location, 0, 10) : Assert.Equal({2.0, 1.0}, {pl.Points(2).StartWidth, pl.Points(2).EndWidth})
+    End Sub
+
     ''' <summary>An image 4 by 2 with its origin at a corner, mirrored by the command about the X axis: the image's
     ''' outline is the reflection, below the axis, not a copy turned about the origin.</summary>
     <Fact> Public Sub Mirror_Image_OutlineReflected()
@@ -258,6 +290,26 @@ Public Class EntityJobTests
         Box(f, -100, -50, 2, 1)
     End Sub
 
+    ''' <summary>A socket whose symbol holds an attribute placed top left (justification 7): drawn, the value hangs
+    ''' its full height below the attribute's point.</summary>
+    <Fact> Public Sub Socket_TopLeftAttribute_HangsBelowItsPoint()
+        Dim b As Block = Nothing
+        A.Run(Sub()
+                  Dim p = A.Doc.activePage, l = p.LayerCollection(p.ActiveLayerIndex.Name), st = A.Doc.TextStyles.Values.First()
+                  A.Doc.GetAttribute().Add(New AttributeStructure With {.Name = "TL", .DefaultValue = "AB", .TextStyle = st, .TextJustification = 7, .TextHeight = 2}, "TL")
+                  Dim t As New TextObj(New Vector(0, 0, 0), 0, Class1.GetGlID, l, p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight, st, 2, "TL", New Vector(0, 0, 0), False)
+                  t.AttributeName = "TL"
+                  b = BlockDefinition.CreateBlock("S", New Vector(0, 0, 0), New List(Of Entity) From {t})
+                  Dim s As New TesisatPriz(New Vector(0, 0, 0), 0, "S", Class1.GetGlID, l, p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                  s.AddAttribute(New AttributeStructureShort With {.Name = "TL", .DefaultValue = "AB", .InsertPt = New Vector(3, 4, 0)})
+                  A.Doc.ActiveGlControl.MakeCurrent()
+                  s.drawalt()
+              End Sub)
+        Dim v = CType(Runtime.InteropServices.GCHandle.FromIntPtr(CType(b.Objects(1), IntPtr)).Target, TextObj)
+        Assert.Equal("AB", v.textStr) : Assert.True(v.BOundingBox.Height > 0)
+        Near(v.Origin, 3, 4 - v.BOundingBox.Height)
+    End Sub
+
     ''' <summary>DIMLINEAR: two points, then the dimension line's place above them: it measures along X (12), not the
     ''' distance between the points.</summary>
     <Fact> Public Sub DimLinear_PlacedAbove_MeasuresAlongX()
@@ -275,7 +327,7 @@ Public Class EntityJobTests
                   d.FirstLineEndPt = New Vector(10, 0, 0) : d.SecondLineEndPt = New Vector(0, 10, 0) : d.midTextPoint = New Vector(5, 5, 0)
                   d.MyDimStyle.DIMTIH = 0 : d.DimDataUpdate()
               End Sub)
-        Assert.Equal("90", d.DimText)
+        Assert.Equal("90", d.DimText) : Assert.Equal("90" & ChrW(176), d.TextObj.textStr)
         For Each p In {Tuple.Create(d.Dimp1_text.X, Math.PI / 2 + 0.05), Tuple.Create(d.Dimp2_text.X, -0.05)}
             Assert.Equal(Math.Cos(p.Item2), Math.Cos(p.Item1 * Math.PI / 180), 6) : Assert.Equal(Math.Sin(p.Item2), Math.Sin(p.Item1 * Math.PI / 180), 6)
         Next
