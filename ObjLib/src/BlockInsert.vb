@@ -564,7 +564,7 @@ Public Class BlockInsert
                                         Case 6
                                             TxtObj.Origin -= New Vector(TxtObj.BOundingBox.Width / Math.Abs(Scale.X), TxtObj.BOundingBox.Height / 2 / Math.Abs(Scale.Y), 0)
                                         Case 7
-                                            TxtObj.Origin -= New Vector(0, TxtObj.BOundingBox.Height / 2 / Math.Abs(Scale.Y), 0)
+                                            TxtObj.Origin -= New Vector(0, TxtObj.BOundingBox.Height / Math.Abs(Scale.Y), 0)
                                         Case 8
                                             TxtObj.Origin -= New Vector(TxtObj.BOundingBox.Width / 2 / Math.Abs(Scale.X), TxtObj.BOundingBox.Height / Math.Abs(Scale.Y), 0)
                                         Case 9

@@ -290,24 +290,29 @@ Public Class EntityJobTests
         Box(f, -100, -50, 2, 1)
     End Sub
 
-    ''' <summary>A socket whose symbol holds an attribute placed top left (justification 7): drawn, the value hangs
-    ''' its full height below the attribute's point.</summary>
+    ''' <summary>A socket, and a block insert, whose symbol holds an attribute placed top left (justification 7):
+    ''' drawn, the value hangs its full height below the attribute's point.</summary>
     <Fact> Public Sub Socket_TopLeftAttribute_HangsBelowItsPoint()
-        Dim b As Block = Nothing
+        Dim b As Block = Nothing, s As TesisatPriz = Nothing, ins As BlockInsert = Nothing
         A.Run(Sub()
                   Dim p = A.Doc.activePage, l = p.LayerCollection(p.ActiveLayerIndex.Name), st = A.Doc.TextStyles.Values.First()
                   A.Doc.GetAttribute().Add(New AttributeStructure With {.Name = "TL", .DefaultValue = "AB", .TextStyle = st, .TextJustification = 7, .TextHeight = 2}, "TL")
                   Dim t As New TextObj(New Vector(0, 0, 0), 0, Class1.GetGlID, l, p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight, st, 2, "TL", New Vector(0, 0, 0), False)
                   t.AttributeName = "TL"
                   b = BlockDefinition.CreateBlock("S", New Vector(0, 0, 0), New List(Of Entity) From {t})
-                  Dim s As New TesisatPriz(New Vector(0, 0, 0), 0, "S", Class1.GetGlID, l, p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
-                  s.AddAttribute(New AttributeStructureShort With {.Name = "TL", .DefaultValue = "AB", .InsertPt = New Vector(3, 4, 0)})
-                  A.Doc.ActiveGlControl.MakeCurrent()
-                  s.drawalt()
+                  s = New TesisatPriz(New Vector(0, 0, 0), 0, "S", Class1.GetGlID, l, p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
+                  ins = New BlockInsert(New Vector(0, 0, 0), New Vector(1, 1, 1), New Vector(0, 0, 0), "S", Class1.GetGlID, l, p.ActiveColorIndex, p.ActiveLineType, p.ActiveLineWeight)
               End Sub)
         Dim v = CType(Runtime.InteropServices.GCHandle.FromIntPtr(CType(b.Objects(1), IntPtr)).Target, TextObj)
-        Assert.Equal("AB", v.textStr) : Assert.True(v.BOundingBox.Height > 0)
-        Near(v.Origin, 3, 4 - v.BOundingBox.Height)
+        For Each e As Entity In New Entity() {s, ins}
+            A.Run(Sub()
+                      CallByName(e, "AddAttribute", CallType.Method, New AttributeStructureShort With {.Name = "TL", .DefaultValue = "AB", .InsertPt = New Vector(3, 4, 0)})
+                      A.Doc.ActiveGlControl.MakeCurrent()
+                      e.drawalt()
+                  End Sub)
+            Assert.Equal("AB", v.textStr) : Assert.True(v.BOundingBox.Height > 0)
+            Near(v.Origin, 3, 4 - v.BOundingBox.Height)
+        Next
     End Sub
 
     ''' <summary>DIMLINEAR: two points, then the dimension line's place above them: it measures along X (12), not the
