@@ -308,6 +308,25 @@ Public Class FormTests
         Assert.False(palette.IntersectsWith(drawings), "the drawings " & drawings.ToString() & " cover the palette " & palette.ToString())
     End Sub
 
+    ''' <summary>File > Save (past the demo check, the flag cleared for the step only) on a drawing saved before, with the
+    ''' backup of an earlier save beside it: the older backup is numbered and the drawing written again.</summary>
+    <Fact> Public Sub Save_BackupBesideIt_OlderBackupNumberedAndDrawingWritten()
+        Dim path As String = Files.FileJobs.TempFile("twice.enh"), bak As String = IO.Path.ChangeExtension(path, ".bak")
+        IO.File.WriteAllText(path, "old") : IO.File.WriteAllText(bak, "older")
+        A.Run(Sub()
+                  D.FileName = path
+                  A.Main.demomode = False
+                  Try
+                      Assert.Empty(Files.FileJobs.Answer(Sub() A.Main.saveFile(D, False), AddressOf Files.FileJobs.Dismiss))
+                  Finally
+                      A.Main.demomode = True
+                  End Try
+              End Sub)
+        Assert.Equal("older", IO.File.ReadAllText(bak & "2"))
+        Assert.Equal("old", IO.File.ReadAllText(bak))
+        Assert.True(New IO.FileInfo(path).Length > 3)
+    End Sub
+
     ''' <summary>The Start tab of the drawing tabs shows the start page over the drawings' area; its Start Drawing button
     ''' opens a new drawing, which hides the page again.</summary>
     <Fact> Public Sub StartTab_ShowsTheStartPage_StartDrawingOpensADrawing()

@@ -280,9 +280,9 @@ Partial Public Class MainForm
                     Dim fixedname As String = Strings.Left(Document1.FileName, Document1.FileName.ToString.Length - 4)
                     If System.IO.File.Exists(fixedname & RibbonSetup.GlobalSettings.File_Safety_BackupExtention) = True Then
                         ' The number starts from the text after the first "$" in the backup path.
-                        ' Empty text counts as 1, so the first numbered copy tries 2. Text that is
-                        ' not a number goes through Val as 0 and becomes 1.
-                        Dim bakno As String = (fixedname & RibbonSetup.GlobalSettings.File_Safety_BackupExtention).Split("$")(1)
+                        ' Empty text, or a path with no "$", counts as 1, so the first numbered
+                        ' copy tries 2. Text that is not a number goes through Val as 0 and becomes 1.
+                        Dim bakno As String = (fixedname & RibbonSetup.GlobalSettings.File_Safety_BackupExtention).Split("$").ElementAtOrDefault(1)
                         If bakno = "" Then bakno = "1"
                         bakno = CStr(Val(bakno) + 1)
                         ' Counts upward until no file with that number exists. With backups 2 and
