@@ -327,6 +327,24 @@ Public Class FormTests
         Assert.True(New IO.FileInfo(path).Length > 3)
     End Sub
 
+    ''' <summary>File > Save on a drawing whose name is not a native one (.dxf): Save As asks for the name, and the drawing,
+    ''' not written when that is cancelled, stays changed.</summary>
+    <Fact> Public Sub Save_DxfName_AsksForTheName_CancelledStaysChanged()
+        Dim shown As List(Of String) = Nothing
+        A.Run(Sub()
+                  D.FileName = Files.FileJobs.TempFile("plan.dxf")
+                  D.Change = True
+                  A.Main.demomode = False
+                  Try
+                      shown = Files.FileJobs.Answer(Sub() A.Main.saveFile(D, False), AddressOf Files.FileJobs.Dismiss)
+                  Finally
+                      A.Main.demomode = True
+                  End Try
+                  Assert.True(D.Change)
+              End Sub)
+        Assert.Single(shown)
+    End Sub
+
     ''' <summary>The Start tab of the drawing tabs shows the start page over the drawings' area; its Start Drawing button
     ''' opens a new drawing, which hides the page again.</summary>
     <Fact> Public Sub StartTab_ShowsTheStartPage_StartDrawingOpensADrawing()

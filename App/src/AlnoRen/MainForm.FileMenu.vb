@@ -266,8 +266,8 @@ Partial Public Class MainForm
         If CallByName(Document1.ClosedWithoutAsking, StringTable.CachedString501(), CallType.Method, StringTable.GetString1361()) Then
             Document1.ClosedWithoutAsking = ""
         End If
-        ' A document that has no file name yet is sent to Save As instead.
-        If Document1.FileName <> "" Then
+        ' A document that has no .enh file name yet is sent to Save As instead.
+        If System.IO.Path.GetExtension(Document1.FileName) = ".enh" Then
             Dim fix As String = System.IO.Path.GetExtension(Document1.FileName)
             If System.IO.File.Exists(Document1.FileName) = True Then
                 ' A backup is kept only when the drawing already exists on disk and the backup
