@@ -345,6 +345,31 @@ Public Class FormTests
         Assert.Single(shown)
     End Sub
 
+    ''' <summary>A right click on the drawing tabs, the main window away from the screen's corner: the tabs' menu opens at
+    ''' the pointer.</summary>
+    <Fact> Public Sub DrawingTabs_RightClick_MenuAtThePointer()
+        Dim at, want As Point
+        A.Run(Sub()
+                  Dim was As Point = A.Main.Location, tabs As TabControl = A.Main.TabDrawingForms
+                  A.Main.Location = New Point(40, 30) : Application.DoEvents()
+                  want = tabs.PointToScreen(New Point(20, 5)) : Cursor.Position = want
+                  Dim menu As Object = A.Main.GetType().GetField("_contextMenu", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Main)
+                  Dim t As New Timer With {.Interval = 100}
+                  AddHandler t.Tick, Sub()
+                                         Dim w = CType(GetType(Menu).GetField("Wnd", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(menu), Control)
+                                         If w Is Nothing OrElse Not w.Visible Then Exit Sub
+                                         t.Stop() : at = w.Location : w.Hide()
+                                     End Sub
+                  t.Start()
+                  Try
+                      GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tabs, {New MouseEventArgs(MouseButtons.Right, 1, 20, 5, 0)})
+                  Finally
+                      t.Dispose() : A.Main.Location = was
+                  End Try
+              End Sub)
+        Assert.Equal(want, at)
+    End Sub
+
     ''' <summary>The Start tab of the drawing tabs shows the start page over the drawings' area; its Start Drawing button
     ''' opens a new drawing, which hides the page again.</summary>
     <Fact> Public Sub StartTab_ShowsTheStartPage_StartDrawingOpensADrawing()

@@ -607,7 +607,7 @@ Partial Public Class MainForm
                     End Sub
             End If
 
-            _contextMenu.Show(Me, Cursor.Position)
+            _contextMenu.Show(Me, PointToClient(Cursor.Position))
         End If
     End Sub
 
