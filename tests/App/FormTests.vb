@@ -370,6 +370,19 @@ Public Class FormTests
         Assert.Equal(want, at)
     End Sub
 
+    ''' <summary>A native drawing opened for the planning (MainForm.YeniFilePlanlamaOpen): it opens in a window of its own
+    ''' under its file name.</summary>
+    <Fact> Public Sub PlanningOpen_NativeDrawing_OpensUnderItsName()
+        Dim path As String = Files.FileJobs.TempFile("plan.enh")
+        A.Run(Sub()
+                  D.FileName = path
+                  Call New SaveFileClass1().SaveFile(path, D, "", False)
+                  A.Main.YeniFilePlanlamaOpen(path)
+                  Assert.NotSame(D, A.Doc)
+                  Assert.Equal(path, A.Doc.ProjeAdi)
+              End Sub)
+    End Sub
+
     ''' <summary>The Start tab of the drawing tabs shows the start page over the drawings' area; its Start Drawing button
     ''' opens a new drawing, which hides the page again.</summary>
     <Fact> Public Sub StartTab_ShowsTheStartPage_StartDrawingOpensADrawing()

@@ -661,7 +661,7 @@ Partial Public Class MainForm
             If (Val(My.Application.Info.Version.Major.ToString()) < Val(header(0))) Then
                 MsgBox(ObjLib.GeometryHelpers.GetStr(StringTable.GetString1360()))
             Else
-                YeniFilePlanlamaOpen(FileName)
+                DrawingCommands2.ReadProjectDrawing(FileName)
             End If
         Catch ex As Exception
             MsgBox(ex.Message)
