@@ -267,7 +267,7 @@ Partial Public Class MainForm
             Document1.ClosedWithoutAsking = ""
         End If
         ' A document that has no .enh file name yet is sent to Save As instead.
-        If System.IO.Path.GetExtension(Document1.FileName) = ".enh" Then
+        If System.IO.Path.GetExtension(Document1.FileName).ToLower = ".enh" Then
             Dim fix As String = System.IO.Path.GetExtension(Document1.FileName)
             If System.IO.File.Exists(Document1.FileName) = True Then
                 ' A backup is kept only when the drawing already exists on disk and the backup
