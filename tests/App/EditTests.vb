@@ -186,6 +186,16 @@ Public Class EditTests
         Assert.InRange(el.m_endAngle, 3 * Math.PI - t - 0.01, 3 * Math.PI - t + 0.01)
     End Sub
 
+    ''' <summary>A circle crossed by a line, its upper half picked, then undo: the circle is back and the arc gone.</summary>
+    <Fact> Public Sub Trim_CircleAtALine_UndoPutsItBack()
+        A.Word("CIRCLE") : A.Typed("0,0") : A.Typed("5")
+        A.SelectEnts(A.Lines(-10, 0, 10, 0))
+        A.Word("TRIM") : A.Click(0, 5)
+        Assert.Equal({"Arc", "Line"}, A.Ents().Select(Function(e) e.GetType().Name).OrderBy(Function(n) n))
+        A.Esc() : Undo()
+        Assert.Equal({"Circle", "Line"}, A.Ents().Select(Function(e) e.GetType().Name).OrderBy(Function(n) n))
+    End Sub
+
     <Fact> Public Sub Extend_SelectedBoundary_PickedLineReachesIt()
         Dim ln = A.Lines(0, 0, 2, 0, 3, -1, 3, 1)
         A.SelectEnts(ln(1))

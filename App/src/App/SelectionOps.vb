@@ -88,7 +88,7 @@ Namespace App
                                 RibbonSetup.MainForm.UndoClass.Ekle(newarc, newarc, Nothing, UndoRedoEvent.Added, RibbonSetup.MainForm.UndoClass.SiraNo)
                                 RibbonSetup.MainForm.activePage.SecilenCizgiler.Add(newarc.Handle)
                                 alayer.CollectionEntities.Remove(t.Handle)
-                                RibbonSetup.MainForm.activePage.SecilenCizgiler.Remove(arc.Obje.hu)
+                                RibbonSetup.MainForm.activePage.SecilenCizgiler.Remove(t.Handle)
                                 RibbonSetup.MainForm.UndoClass.Ekle(t, Nothing, Nothing, UndoRedoEvent.Deleted, RibbonSetup.MainForm.UndoClass.SiraNo)
 
                             ' The picked piece's two ends are turned into parameter angles, and a
@@ -235,7 +235,7 @@ Namespace App
                                         ' recorded as Deleted instead of ArcChanged.
                                         If Math.Abs(t._StartAngle - t._EndAngle) < 0.1 Then
                                             alayer.CollectionEntities.Remove(t.Handle)
-                                            RibbonSetup.MainForm.activePage.SecilenCizgiler.Remove(arc.Obje.hu)
+                                            RibbonSetup.MainForm.activePage.SecilenCizgiler.Remove(t.Handle)
                                             RibbonSetup.MainForm.UndoClass.Ekle(t, Nothing, Nothing, UndoRedoEvent.Deleted, RibbonSetup.MainForm.UndoClass.SiraNo)
                                         Else
                                             t.regen()
@@ -265,7 +265,7 @@ Namespace App
                                         t.regen()
                                         If Math.Abs(t._StartAngle - t._EndAngle) < 0.1 Then
                                             alayer.CollectionEntities.Remove(t.Handle)
-                                            RibbonSetup.MainForm.activePage.SecilenCizgiler.Remove(arc.Obje.hu)
+                                            RibbonSetup.MainForm.activePage.SecilenCizgiler.Remove(t.Handle)
                                             RibbonSetup.MainForm.UndoClass.Ekle(t, Nothing, Nothing, UndoRedoEvent.Deleted, RibbonSetup.MainForm.UndoClass.SiraNo)
                                         Else
 
@@ -786,7 +786,7 @@ Namespace App
                             Else
 
                                 Dim delta_angle As Double
-                                Dim nena = CType(kk.Obje, ArcEntity)
+                                Dim nena = TryCast(kk.Obje, ArcEntity)
                                 Dim segs As Integer = GeometryHelpers.segmentsayisi
                                 Dim cx_f = kk.Obje.Center
                                 Dim radx_f = kk.Obje.Radius
@@ -1015,7 +1015,7 @@ Namespace App
                     Else
 
                         Dim delta_angle As Double
-                        Dim arcObj = CType(cizgi.Obje, ArcEntity)
+                        Dim arcObj = TryCast(cizgi.Obje, ArcEntity)
                         Dim segs As Integer = GeometryHelpers.segmentsayisi
                         Dim cx_f = cizgi.Obje.Center
                         Dim radx_f = cizgi.Obje.Radius
