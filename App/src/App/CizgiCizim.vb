@@ -117,9 +117,9 @@ Module RotateTool
                     Dim matrixX As New Vector(solid.matrix(0), solid.matrix(1), solid.matrix(2))
                     Dim matrixY As New Vector(solid.matrix(4), solid.matrix(5), solid.matrix(6))
                     Dim matrixZ As New Vector(solid.matrix(8), solid.matrix(9), solid.matrix(10))
-                    Dim ucsX As Vector
-                    Dim ucsY As Vector
-                    Dim ucsZ As Vector
+                    Dim ucsX As New Vector(1, 0, 0)
+                    Dim ucsY As New Vector(0, 1, 0)
+                    Dim ucsZ As New Vector(0, 0, 1)
                     ' Cases 1, 2, 3 and 7 pass this value to RotateVectorAroundAxis without
                     ' conversion, so it is used as radians there. Case 0 replaces it with a mouse
                     ' angle in degrees and converts it.
