@@ -303,6 +303,18 @@ Public Class ToolTests
         Assert.Same(D.activePage.ActiveLineType, l.MyLineType)
     End Sub
 
+    ''' <summary>The colour dialog (LayerDrawing.ShowColorDialog) answered with ByLayer and OK: the current colour stays
+    ''' by-layer, index 256 and not a true colour.</summary>
+    <Fact> Public Sub ColourDialog_ByLayer_CurrentColourStaysByLayer()
+        D.activePage.ActiveColorIndex = New AciColor(1)
+        A.Run(Sub() Files.Answer(Sub() AppFixture.CallApp("App.LayerDrawing", "ShowColorDialog", New Point(0, 0)),
+                                 Sub(f)
+                                     CType(f.Controls("ButtonByLayer"), Button).PerformClick()
+                                     CType(f.Controls("ButtonOK"), Button).PerformClick()
+                                 End Sub))
+        Assert.Equal(256, D.activePage.ActiveColorIndex.Index) : Assert.False(D.activePage.ActiveColorIndex.UseTrueColor)
+    End Sub
+
     ''' <summary>The status bar's Draw Order: Send under Objects puts the selected line before the other in its layer's
     ''' list (drawn under it), Bring above Objects after it.</summary>
     <Fact> Public Sub DrawOrder_UnderAndAboveObjects_ReorderTheLayer()

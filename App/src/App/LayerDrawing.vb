@@ -567,10 +567,10 @@ Module LayerDrawing
                 End If
             End If
             ColorChangeActive = False
-            ' The active color becomes the dialog's own outColor object, not a copy, and is then
-            ' marked as a true color.
+            ' The active color becomes the dialog's own outColor object, not a copy. Any color
+            ' but by-layer (256) and by-block (0) is then marked as a true color.
             RibbonSetup.MainForm.activePage.ActiveColorIndex = ccFORM.outColor
-            RibbonSetup.MainForm.activePage.ActiveColorIndex.UseTrueColor = True
+            If ccFORM.outColor.Index <> 256 And ccFORM.outColor.Index <> 0 Then RibbonSetup.MainForm.activePage.ActiveColorIndex.UseTrueColor = True
             Dim ccx As Integer = 0
             For Each ColorIndex As AciColor In RibbonSetup.MainForm.ColorCollection
                 ccx += 1
