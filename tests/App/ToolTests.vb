@@ -315,6 +315,22 @@ Public Class ToolTests
         Assert.Equal(256, D.activePage.ActiveColorIndex.Index) : Assert.False(D.activePage.ActiveColorIndex.UseTrueColor)
     End Sub
 
+    ''' <summary>The row the owner-drawn layer list (LayerDrawing.DrawLayerItem) draws for the red layer Walls shows its
+    ''' red swatch.</summary>
+    <Fact> Public Sub LayerListRow_Walls_ShowsItsRedSwatch()
+        LineOn("Walls", 0, 0, 2, 0)
+        Layer("Walls").color = New AciColor(1)
+        Dim px As Color
+        A.Run(Sub()
+                  Using bmp As New Bitmap(200, 36), g As Graphics = Graphics.FromImage(bmp)
+                      Dim row As Integer = D.activePage.LayerCollection.Keys.ToList().IndexOf("Walls")
+                      AppFixture.CallApp("App.LayerDrawing", "DrawLayerItem", Nothing, New DrawItemEventArgs(g, SystemFonts.DefaultFont, New Rectangle(0, 18, 200, 18), row, DrawItemState.None))
+                      px = bmp.GetPixel(72, 26)
+                  End Using
+              End Sub)
+        Assert.Equal(Color.Red.ToArgb(), px.ToArgb())
+    End Sub
+
     ''' <summary>The status bar's Draw Order: Send under Objects puts the selected line before the other in its layer's
     ''' list (drawn under it), Bring above Objects after it.</summary>
     <Fact> Public Sub DrawOrder_UnderAndAboveObjects_ReorderTheLayer()

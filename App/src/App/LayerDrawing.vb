@@ -217,13 +217,13 @@ Module LayerDrawing
             Dim fontstr As String = StringTable.DefaultText()
             Dim myfont As Drawing.Font
             If e.Index < 0 Then Exit Sub
-            Dim varColor As AciColor = New AciColor
+            Dim varColor As AciColor = RibbonSetup.MainForm.activePage.LayerCollection.Values.ElementAt(e.Index).color
             Dim colorbyte As Drawing.Color = Drawing.Color.FromArgb(varColor.R, varColor.G, varColor.B)
             fontsize = 8
             fontFam = Drawing.FontFamily.GenericSansSerif
-            fontstr = StringTable.DefaultText()
-            ' The layer drawn is the one keyed by fontstr, which holds DefaultText. A missing key
-            ' throws before DrawBackground, and the catch leaves the row unpainted.
+            fontstr = RibbonSetup.MainForm.activePage.LayerCollection.Keys.ElementAt(e.Index)
+            ' Row n draws the page's n-th layer, keyed by its name in fontstr. An index past the
+            ' last layer throws before DrawBackground, and the catch leaves the row unpainted.
             Dim curlayer As Layers = RibbonSetup.MainForm.activePage.LayerCollection.Item(fontstr)
             e.DrawBackground()
             ' Row layout: visibility icon at x 6, frozen icon at 26, locked icon at 46, a 12 by 12
