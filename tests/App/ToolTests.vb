@@ -331,6 +331,27 @@ Public Class ToolTests
         Assert.Equal(Color.Red.ToArgb(), px.ToArgb())
     End Sub
 
+    ''' <summary>The owner-drawn line type list (LayerDrawing.DrawLineTypeItem): the last row shows the last line type, so
+    ''' renaming that type changes the row.</summary>
+    <Fact> Public Sub LineTypeListLastRow_ShowsTheLastType()
+        Dim t As New CizgiTipi With {.name = "Rail", .segments = New Collection}
+        Dim lastRow = Function() As Byte()
+                          Using bmp As New Bitmap(200, 18), g As Graphics = Graphics.FromImage(bmp), ms As New IO.MemoryStream
+                              AppFixture.CallApp("App.LayerDrawing", "DrawLineTypeItem", Nothing, New DrawItemEventArgs(g, SystemFonts.DefaultFont, New Rectangle(0, 0, 200, 18), D.LineTypesCollection.Count - 1, DrawItemState.None))
+                              bmp.Save(ms, Imaging.ImageFormat.Bmp)
+                              Return ms.ToArray()
+                          End Using
+                      End Function
+        Dim before As Byte() = Nothing, after As Byte() = Nothing
+        A.Run(Sub()
+                  D.LineTypesCollection.Add(t, t.name)
+                  before = lastRow()
+                  t.name = "Track"
+                  after = lastRow()
+              End Sub)
+        Assert.NotEqual(before, after)
+    End Sub
+
     ''' <summary>The status bar's Draw Order: Send under Objects puts the selected line before the other in its layer's
     ''' list (drawn under it), Bring above Objects after it.</summary>
     <Fact> Public Sub DrawOrder_UnderAndAboveObjects_ReorderTheLayer()

@@ -108,9 +108,9 @@ Module LayerDrawing
                     myfont = New Drawing.Font(fontFam, fontsize, Drawing.FontStyle.Regular)
                     fontstr = StringTable.CachedString1480()
                 Case Else
-                    ' LineTypesCollection is 1-based, so list index n shows collection item n - 1.
+                    ' LineTypesCollection is 1-based, so list index n shows collection item n + 1.
                     ' Indexes 0 to 2 show the three fixed labels instead.
-                    Dim ltypee As CizgiTipi = CType(RibbonSetup.MainForm.LineTypesCollection(e.Index - 1), CizgiTipi)
+                    Dim ltypee As CizgiTipi = CType(RibbonSetup.MainForm.LineTypesCollection(e.Index + 1), CizgiTipi)
                     myfont = New Drawing.Font(fontFam, fontsize, Drawing.FontStyle.Regular)
                     fontstr = ltypee.name
             End Select
