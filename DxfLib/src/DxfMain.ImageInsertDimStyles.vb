@@ -213,13 +213,14 @@ Partial Public Class DxfMain
             If CallByName(CallByName(Database, StringTable.BK(), CallType.Get), StringTable.aS(), CallType.Get, blocknametmp) = False Or Left(blocknametmp, 1) = StringTable.Bt_3() Then
             End If
             ' Only a non-default extrusion moves the base point through the normal matrix. In that
-            ' case the X and Z scale signs are also flipped.
+            ' case the X and Z scale signs and the rotation's sign are also flipped.
             If extrusion1.X <> 0 Or extrusion1.Y <> 0 Or extrusion1.Z <> 1 Then
 
                 Dim basept As Vector
                 basept = Transform(p1, extrusion1)
                 scale1.Z = scale1.Z * (-1)
                 scale1.X = scale1.X * (-1)
+                Rotate1 = Rotate1 * (-1)
                 p1 = basept
 
             End If

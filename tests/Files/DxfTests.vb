@@ -124,5 +124,15 @@ Namespace Files
             Assert.Equal({0.5, 0.5, 0.5}, pl.Points.Select(Function(v) v.StartWidth))
             Assert.Equal({0.0, 0.0, 0.0}, pl.Points.Select(Function(v) v.EndWidth))
         End Sub
+
+        ''' <summary>An INSERT of Box (a 10 by 10 square) at (-30,5) and 90 degrees in the coordinate system of the extrusion
+        ''' (0,0,-1), whose X axis is the world's -X: the square lies at x 30 to 40, y 5 to 15.</summary>
+        <Fact> Public Sub InsertExtrudedDownAndTurned_LiesWhereItsOcsPutsIt()
+            Dim doc As AlnoRen.Form1 = Nothing
+            A.Run(Sub() doc = Import(SampleWith("  0", "INSERT", "  5", "60", "330", "1F", "100", "AcDbEntity", "  8", "0", "100", "AcDbBlockReference",
+                                                "  2", "Box", " 10", "-30.0", " 20", "5.0", " 30", "0.0", " 50", "90.0", "210", "0.0", "220", "0.0", "230", "-1.0")))
+            Dim box As RectangleF = Ents(doc).OfType(Of BlockInsert)().Single(Function(b) b._Layer.Name = "0").BOundingBox
+            Assert.Equal({30.0, 5.0, 40.0, 15.0}, {box.Left, box.Top, box.Right, box.Bottom}.Select(Function(v) Math.Round(v, 1)))
+        End Sub
     End Class
 End Namespace
