@@ -242,7 +242,7 @@ Partial Public Class DxfMain
             bl12 = Nothing
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub

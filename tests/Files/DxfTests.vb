@@ -134,5 +134,14 @@ Namespace Files
             Dim box As RectangleF = Ents(doc).OfType(Of BlockInsert)().Single(Function(b) b._Layer.Name = "0").BOundingBox
             Assert.Equal({30.0, 5.0, 40.0, 15.0}, {box.Left, box.Top, box.Right, box.Bottom}.Select(Function(v) Math.Round(v, 1)))
         End Sub
+
+        ''' <summary>An INSERT of a block the file does not define cannot be built: the import says so, as the other
+        ''' entities' readers do, instead of dropping it silently.</summary>
+        <Fact> Public Sub InsertOfUndefinedBlock_Reported()
+            Dim shown As New List(Of String)
+            A.Run(Sub() Import(SampleWith("  0", "INSERT", "  5", "60", "330", "1F", "100", "AcDbEntity", "  8", "0", "100", "AcDbBlockReference",
+                                          "  2", "Nowhere", " 10", "0.0", " 20", "0.0", " 30", "0.0"), shown))
+            Assert.Single(shown)
+        End Sub
     End Class
 End Namespace
