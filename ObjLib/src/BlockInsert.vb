@@ -806,9 +806,20 @@ Public Class BlockInsert
                         pen3.Dispose()
                         C1 = Nothing
                     Else
+                        ' An insert a level deeper is cloned and carried through insertobject1's
+                        ' transform, then this insert's, as drawalt composes them on screen; the
+                        ' clone then prints its own block from that composed place.
+                        Dim C2 As Entity = Nothing
+                        Obj9.Clone(C2)
+                        C2.RotateEnd(New Vector(0, 0, 0), New Vector(0, 0, 1), insertobject1.Angle.Z * Math.PI / 180)
+                        C2.ScaleEnd(New Vector(0, 0, 0), insertobject1.Scale)
+                        C2.MoveEnd(insertobject1.Origin.X, insertobject1.Origin.Y, insertobject1.Origin.Z)
+                        C2.RotateEnd(New Vector(0, 0, 0), New Vector(0, 0, 1), Angle.Z * Math.PI / 180)
+                        C2.ScaleEnd(New Vector(0, 0, 0), scale2)
+                        C2.MoveEnd(Origin.X, Origin.Y, Origin.Z)
                         Dim insertobject2 As BlockInsert
-                        insertobject2 = Obj9
-                        printinsertalt(Gr, pen1, Panpt, scale1, insertobject2)
+                        insertobject2 = C2
+                        insertobject2.printinsertalt(Gr, pen1, Panpt, scale1, insertobject2)
                     End If
                 Next
             End If

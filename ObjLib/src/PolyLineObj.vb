@@ -932,12 +932,21 @@ Public Class PolyLineObj
 
             vert(2) = FirstmidpointV0
             vert(3) = FirstmidpointV1
-            gl.glBegin(gl.GL_POLYGON)
-            gl.glVertex2f(vert(0).X, vert(0).Y)
-            gl.glVertex2f(vert(1).X, vert(1).Y)
-            gl.glVertex2f(vert(2).X, vert(2).Y)
-            gl.glVertex2f(vert(3).X, vert(3).Y)
-            gl.glEnd()
+            If mode1 = EF() Then
+                gl.glBegin(gl.GL_POLYGON)
+                gl.glVertex2f(vert(0).X, vert(0).Y)
+                gl.glVertex2f(vert(1).X, vert(1).Y)
+                gl.glVertex2f(vert(2).X, vert(2).Y)
+                gl.glVertex2f(vert(3).X, vert(3).Y)
+                gl.glEnd()
+            Else
+                Dim curvePoints2(3) As PointF
+                curvePoints2(0) = New PointF(vert(0).X * scale1.X - panpt.X, (vert(0).Y * scale1.Y - panpt.Y) * -1)
+                curvePoints2(1) = New PointF(vert(1).X * scale1.X - panpt.X, (vert(1).Y * scale1.Y - panpt.Y) * -1)
+                curvePoints2(2) = New PointF(vert(2).X * scale1.X - panpt.X, (vert(2).Y * scale1.Y - panpt.Y) * -1)
+                curvePoints2(3) = New PointF(vert(3).X * scale1.X - panpt.X, (vert(3).Y * scale1.Y - panpt.Y) * -1)
+                gr.FillPolygon(New SolidBrush(pen1.Color), curvePoints2)
+            End If
 
         End If
     End Sub
@@ -1596,13 +1605,14 @@ Public Class PolyLineObj
     End Function
 
     ''' <summary>
-    ''' Arc of the bulged segment from Points(i) to Points(i + 1), so i must be below Points.Count -
-    ''' 1. Its midpoint is found as in regenVertex. The end points are passed in the arc's
-    ''' counterclockwise order: start to end for a positive bulge, reversed for a negative one.
+    ''' Arc of the bulged segment from Points(i) to the next point, which for the last index of a
+    ''' closed polyline is Points(0). Its midpoint is found as in regenVertex. The end points are
+    ''' passed in the arc's counterclockwise order: start to end for a positive bulge, reversed for
+    ''' a negative one.
     ''' </summary>
     Public Function GetArcFromIndex(ByVal i As Integer) As Arc
         Dim p1 As Vector = Points(i).Location
-        Dim p2 As Vector = Points(i + 1).Location
+        Dim p2 As Vector = Points((i + 1) Mod Points.Count).Location
         Dim arccenter As New Vector
         arccenter.X = (p1.X + p2.X) / 2
         arccenter.Y = (p1.Y + p2.Y) / 2

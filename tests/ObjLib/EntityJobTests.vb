@@ -363,6 +363,70 @@ Public Class EntityJobTests
         End Using
     End Sub
 
+    ''' <summary>Prints e onto a white 200 by 200 bitmap, with (x, y) at (x + 10, 110 - y), and returns the bitmap.</summary>
+    Private Function Printed(ByVal e As Entity) As Drawing.Bitmap
+        Dim bmp As New Drawing.Bitmap(200, 200)
+        A.Run(Sub()
+                  Using g = Drawing.Graphics.FromImage(bmp), pen As New Drawing.Pen(Drawing.Color.Black, 1)
+                      g.Clear(Drawing.Color.White)
+                      e.Print(g, pen, New Vector(-10, 110, 0), New Vector(1, 1, 1))
+                  End Using
+              End Sub)
+        Return bmp
+    End Function
+    ''' <summary>Whether a pixel within one of (x, y) is not white.</summary>
+    Private Shared Function Inked(ByVal bmp As Drawing.Bitmap, ByVal x As Integer, ByVal y As Integer) As Boolean
+        Return Enumerable.Range(-1, 3).Any(Function(dx) Enumerable.Range(-1, 3).Any(Function(dy) bmp.GetPixel(x + dx, y + dy).ToArgb() <> Drawing.Color.White.ToArgb()))
+    End Function
+
+    ''' <summary>An insert at (50,10) of a block holding an insert, at (20,0) turned 90 degrees, of a block holding an
+    ''' insert at (0,30) of a block of one line (0,0)-(10,0): printed, the line lies where the three places compose,
+    ''' (40,10) to (40,20), not at the outer insert's place.</summary>
+    <Fact> Public Sub BlockInsert_NestedTwoDeepPrinted_PlacesCompose()
+        Dim ins As BlockInsert = Nothing
+        A.Run(Sub()
+                  Dim p = A.Doc.activePage, l = p.LayerCollection(p.ActiveLayerIndex.Name), c = p.ActiveColorIndex, t = p.ActiveLineType, w = p.ActiveLineWeight
+                  BlockDefinition.CreateBlock("N1", New Vector(0, 0, 0), New List(Of Entity) From {New Line(New Vector(0, 0, 0), New Vector(10, 0, 0), 1, 0, l, c, t, w)})
+                  BlockDefinition.CreateBlock("N2", New Vector(0, 0, 0), New List(Of Entity) From {New BlockInsert(New Vector(0, 30, 0), New Vector(1, 1, 1), New Vector(0, 0, 0), "N1", 0, l, c, t, w)})
+                  BlockDefinition.CreateBlock("N3", New Vector(0, 0, 0), New List(Of Entity) From {New BlockInsert(New Vector(20, 0, 0), New Vector(1, 1, 1), New Vector(0, 0, 90), "N2", 0, l, c, t, w)})
+                  ins = New BlockInsert(New Vector(50, 10, 0), New Vector(1, 1, 1), New Vector(0, 0, 0), "N3", 0, l, c, t, w)
+              End Sub)
+        Using bmp = Printed(ins)
+            Assert.True(Inked(bmp, 50, 95)) : Assert.False(Inked(bmp, 65, 100))
+        End Using
+    End Sub
+
+    ''' <summary>A closed square 10 wide, width 2, printed: its closing side, (0,10) to (0,0), is inked too.</summary>
+    <Fact> Public Sub Polyline_ClosedWithWidthPrinted_ClosingSideInked()
+        Add(Function(l, c, t, w)
+                Dim v(3) As PolylineVertex
+                v(0).Location = New Vector(0, 0, 0) : v(1).Location = New Vector(10, 0, 0) : v(2).Location = New Vector(10, 10, 0) : v(3).Location = New Vector(0, 10, 0)
+                For i As Integer = 0 To 3 : v(i).StartWidth = 2 : v(i).EndWidth = 2 : Next
+                Return New PolyLineObj(3, Class1.GetGlID, v, True, l, c, False, t, w)
+            End Function)
+        Using bmp = Printed(Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents())))
+            Assert.True(Inked(bmp, 10, 105))
+        End Using
+    End Sub
+
+    ''' <summary>A closed square whose last side, (0,10) to (0,0), is a half circle bulging left, picked at (-5,5) as
+    ''' the tangent and fillet edge picks do (GetClosestIndex, then GetArcFromIndex): the closing side, index 3, is
+    ''' found and its arc is centred on (0,5), radius 5.</summary>
+    <Fact> Public Sub Polyline_ClosingArcPicked_ArcOfTheClosingSide()
+        Add(Function(l, c, t, w)
+                Dim v(3) As PolylineVertex
+                v(0).Location = New Vector(0, 0, 0) : v(1).Location = New Vector(10, 0, 0) : v(2).Location = New Vector(10, 10, 0) : v(3).Location = New Vector(0, 10, 0)
+                v(3).Bulge = 1
+                Return New PolyLineObj(3, Class1.GetGlID, v, True, l, c, False, t, w)
+            End Function)
+        Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents())), i As Integer, k As Arc = Nothing
+        A.Run(Sub()
+                  i = pl.GetClosestIndex(New Vector(-5, 5, 0))
+                  k = pl.GetArcFromIndex(3)
+              End Sub)
+        Assert.Equal(3, i) : Near(k.Center, 0, 5) : Assert.Equal(5, k._Radius, 6)
+    End Sub
+
     ''' <summary>A radius dimension (centre (10,10), rim (15,10)) boxed around its points, then SCALE by 2 about the
     ''' origin: centre, rim and text all move outward along their own directions.</summary>
     <Fact> Public Sub DimRadius_BoxAroundItsPoints_ScaledAboutTheOrigin()
