@@ -121,6 +121,57 @@ Public Class DrawTests
         Assert.Equal(10 * Math.Sin(12.5 * Math.PI / 180), pl.Points(1).Location.Y, 6)
     End Sub
 
+    ''' <summary>POINT's dynamic input box: an X, Tab, then text that is no number, Enter: the point takes the typed X
+    ''' and, as for an empty box, the cursor's Y.</summary>
+    <Fact> Public Sub Point_DynamicInput_NonNumericY_TakesCursorY()
+        A.Word("POINT")
+        A.Run(Sub()
+                  A.Doc.newMousePt = New Vector(7, 8, 0)
+                  Dim tb As TextBox = A.Doc.TextDegerGirisi
+                  For Each t In {Tuple.Create("5", Keys.Tab), Tuple.Create("y", Keys.Enter)}
+                      tb.Text = t.Item1 : A.Doc.TextDegerGirisiIslemYapildi = True
+                      A.Doc.TextDegerGirisi_Keydown_preview(tb, New PreviewKeyDownEventArgs(t.Item2))
+                  Next
+              End Sub)
+        Dim p = Assert.IsType(Of PointEnt)(Assert.Single(A.Ents()))
+        Assert.Equal(5, p._x, 6) : Assert.Equal(8, p._y, 6)
+    End Sub
+
+    ''' <summary>POLYGON's dynamic input box: the centre given as an X and text that is no number (the cursor's Y is
+    ''' taken), then the corner as X and Y offsets, the Y with the program's decimal comma.</summary>
+    <Fact> Public Sub Polygon_DynamicInput_NonNumericCentreY_CornerWithDecimalComma()
+        A.Word("POLYGON")
+        A.Run(Sub()
+                  A.Doc.newMousePt = New Vector(7, 8, 0)
+                  Dim tb As TextBox = A.Doc.TextDegerGirisi
+                  For Each t In {Tuple.Create("2", Keys.Tab), Tuple.Create("y", Keys.Enter), Tuple.Create("3", Keys.Tab), Tuple.Create("2,5", Keys.Enter)}
+                      tb.Text = t.Item1 : A.Doc.TextDegerGirisiIslemYapildi = True
+                      A.Doc.TextDegerGirisi_Keydown_preview(tb, New PreviewKeyDownEventArgs(t.Item2))
+                  Next
+              End Sub)
+        Dim pl = Assert.IsType(Of PolyLineObj)(Assert.Single(A.Ents()))
+        Assert.Equal(5, pl.Points(0).Location.X, 6) : Assert.Equal(10.5, pl.Points(0).Location.Y, 6)
+        Assert.True(pl.Points.All(Function(v) Math.Abs((v.Location - New Vector(2, 8, 0)).norm2 - Math.Sqrt(15.25)) < 0.000001))
+    End Sub
+
+    ''' <summary>ARC with the Centre keyword, the centre clicked, then in the dynamic input box the angle (with the
+    ''' program's decimal comma) typed first, Tab, the length, Enter: the arc starts that length from the centre at
+    ''' that angle, fraction included; the end is clicked.</summary>
+    <Fact> Public Sub Arc_CentreThenDynamicInput_AngleWithDecimalCommaFirst()
+        A.Word("ARC") : A.Typed("C") : A.Click(0, 0)
+        A.Run(Sub()
+                  Dim tb As TextBox = A.Doc.TextDegerGirisi
+                  For Each t In {Tuple.Create("", Keys.Tab), Tuple.Create("12,5", Keys.Tab), Tuple.Create("10", Keys.Enter)}
+                      tb.Text = t.Item1 : A.Doc.TextDegerGirisiIslemYapildi = t.Item1 <> ""
+                      A.Doc.TextDegerGirisi_Keydown_preview(tb, New PreviewKeyDownEventArgs(t.Item2))
+                  Next
+              End Sub)
+        A.Click(0, 10)
+        Dim a1 = Assert.IsType(Of Arc)(Assert.Single(A.Ents()))
+        Assert.Equal(10, a1._Radius, 6)
+        Assert.Equal(12.5 * Math.PI / 180, a1._StartAngle, 6) : Assert.Equal(Math.PI / 2, a1._EndAngle, 6)
+    End Sub
+
     ''' <summary>PLINE's Width keyword with a start and an end width typed: the first segment takes both as given.</summary>
     <Fact> Public Sub Polyline_WidthKeyword_StartAndEndWidth()
         A.Word("PLINE")

@@ -317,11 +317,9 @@ Module PolylineCommandModule
                     distance = RibbonSetup.MainForm.newMousePt.X - RibbonSetup.MainForm.CadPolylinePoints(1).Location.X
                 End If
 
-                ' TryParse only decides whether the box holds a number. The value itself is read
-                ' with Val, which always expects a period as the decimal separator.
-                If Double.TryParse(CadCommandHelper.SecondaryInput.Text, trueAngle) Then
-                    trueAngle = Val(CadCommandHelper.SecondaryInput.Text)
-                Else
+                ' The value TryParse reads in the current culture is kept. Text that is not a
+                ' number falls back to the cursor, as empty text does.
+                If Not Double.TryParse(CadCommandHelper.SecondaryInput.Text, trueAngle) Then
                     trueAngle = RibbonSetup.MainForm.newMousePt.Y - RibbonSetup.MainForm.CadPolylinePoints(1).Location.Y
                 End If
 
@@ -345,17 +343,12 @@ Module PolylineCommandModule
                 Dim distance As Double = 0.0
                 Dim trueAngle As Double = 0.0
 
-                If CadCommandHelper.PrimaryInput.Text <> StringTable.Blank() Then
-                    ' Double.Parse throws on text that is not a number, unlike the Val reads in
-                    ' the branch above.
-                    distance = Double.Parse(CadCommandHelper.PrimaryInput.Text)
-                Else
+                ' Text that is not a number falls back to the cursor, as empty text does.
+                If Not Double.TryParse(CadCommandHelper.PrimaryInput.Text, distance) Then
                     distance = RibbonSetup.MainForm.newMousePt.X
                 End If
 
-                If CadCommandHelper.SecondaryInput.Text <> StringTable.Blank() Then
-                    trueAngle = Double.Parse(CadCommandHelper.SecondaryInput.Text)
-                Else
+                If Not Double.TryParse(CadCommandHelper.SecondaryInput.Text, trueAngle) Then
                     trueAngle = RibbonSetup.MainForm.newMousePt.Y
                 End If
 
@@ -537,9 +530,7 @@ Module PolylineCommandModule
                     distance = (RibbonSetup.MainForm.CadPolylinePoints(points).Location - RibbonSetup.MainForm.newMousePt).norm2
                 End If
 
-                If Double.TryParse(CadCommandHelper.SecondaryInput.Text, trueAngle) Then
-                    trueAngle = Val(CadCommandHelper.SecondaryInput.Text)
-                Else
+                If Not Double.TryParse(CadCommandHelper.SecondaryInput.Text, trueAngle) Then
                     trueAngle = GeometryHelpers.GetAngle(New Vector(1, 0, 0), (RibbonSetup.MainForm.newMousePt - RibbonSetup.MainForm.CadPolylinePoints(points).Location).norm)
                 End If
 
@@ -557,14 +548,15 @@ Module PolylineCommandModule
                 Dim dx As Double = 0.0
                 Dim dy As Double = 0.0
 
-                If CadCommandHelper.PrimaryInput.Text <> StringTable.Blank() Then
-                    dx = Double.Parse(CadCommandHelper.PrimaryInput.Text) - RibbonSetup.MainForm.activePage.activeViewPort.VirtualPan.X
+                ' Text that is not a number falls back to the cursor, as empty text does.
+                If Double.TryParse(CadCommandHelper.PrimaryInput.Text, dx) Then
+                    dx = dx - RibbonSetup.MainForm.activePage.activeViewPort.VirtualPan.X
                 Else
                     dx = RibbonSetup.MainForm.newMousePt.X
                 End If
 
-                If CadCommandHelper.SecondaryInput.Text <> StringTable.Blank() Then
-                    dy = Double.Parse(CadCommandHelper.SecondaryInput.Text) - RibbonSetup.MainForm.activePage.activeViewPort.VirtualPan.Y
+                If Double.TryParse(CadCommandHelper.SecondaryInput.Text, dy) Then
+                    dy = dy - RibbonSetup.MainForm.activePage.activeViewPort.VirtualPan.Y
                 Else
                     dy = RibbonSetup.MainForm.newMousePt.Y
                 End If

@@ -50,9 +50,9 @@ Module UcsGizmoRenderer
             Gl.glPopMatrix()
             Dim sVector, eVector As ObjLib.Vector
 
-            ' The X handle is left out in the OTHER_3D and OTHER_POINT_OF_VIEW views. Below, Y is
+            ' The X handle is left out in the left and right views. Below, Y is
             ' left out in front and back views and Z in top and bottom views.
-            If (Not viewPort.View = ObjLib.ViewPortName.OTHER_3D) And (Not viewPort.View = ObjLib.ViewPortName.OTHER_POINT_OF_VIEW) Then
+            If (Not viewPort.View = ObjLib.ViewPortName.Left) And (Not viewPort.View = ObjLib.ViewPortName.Right) Then
                 Gl.glLoadName(-89673220)
                 Gl.glColor3f(1.0F, 0.0F, 0.0F)
                 ' The shaft starts at a quarter of the length, leaving a gap around the centre
@@ -212,7 +212,7 @@ Module UcsGizmoRenderer
             Gl.glPopMatrix()
             Dim sVector, eVector As ObjLib.Vector
 
-            If (Not viewPort.View = ObjLib.ViewPortName.OTHER_3D) And (Not viewPort.View = ObjLib.ViewPortName.OTHER_POINT_OF_VIEW) Then
+            If (Not viewPort.View = ObjLib.ViewPortName.Left) And (Not viewPort.View = ObjLib.ViewPortName.Right) Then
                 Gl.glLoadName(-89673216)
                 Gl.glColor3f(1.0F, 0.0F, 0.0F)
                 sVector = Pt3 + RibbonSetup.MainForm.X_UCS * axisLength / 4
@@ -307,7 +307,7 @@ Module UcsGizmoRenderer
             Gl.glPopMatrix()
             Dim sVector, eVector As ObjLib.Vector
 
-            If (Not viewPort.View = ObjLib.ViewPortName.OTHER_3D) And (Not viewPort.View = ObjLib.ViewPortName.OTHER_POINT_OF_VIEW) Then
+            If (Not viewPort.View = ObjLib.ViewPortName.Left) And (Not viewPort.View = ObjLib.ViewPortName.Right) Then
                 Gl.glLoadName(-89673212)
                 Gl.glColor3f(1.0F, 0.0F, 0.0F)
                 sVector = Pt3 + RibbonSetup.MainForm.X_UCS * axisLength / 4
