@@ -84,9 +84,10 @@ Partial Public Class Class1
     Public Const kVsonek As String = " kV ", kVsonek2 As String = " kV", kVAsonek As String = " kVA", ayrac As String = "/"
 
     ' Words of the OBJ/MTL reader and material names, private to Class1.
-    Private Const newmtl As String = "newmtl", Ka As String = "Ka", Kd As String = "Kd", Ks As String = "Ks", d As String = "d"
-    Private Const Tr As String = "Tr", Ns As String = "Ns", Illum As String = "illum", map_kd As String = "map_Kd"
-    Private Const map_Bump As String = "map_Bump", bump As String = "bump", V As String = "v", vt As String = "vt", vn As String = "vn"
+    ' The MTL words are lower case: ReadObjFile matches them against the line's first word put in lower case.
+    Private Const newmtl As String = "newmtl", Ka As String = "ka", Kd As String = "kd", Ks As String = "ks", d As String = "d"
+    Private Const Tr As String = "tr", Ns As String = "ns", Illum As String = "illum", map_kd As String = "map_kd"
+    Private Const map_Bump As String = "map_bump", bump As String = "bump", V As String = "v", vt As String = "vt", vn As String = "vn"
     Private Const f As String = "f", s As String = "s", off As String = "off", Group As String = "g", useingmtl As String = "o"
     Private Const useingmat As String = "usemtl", ch1 As String = vbCr
     Private Const DefaultBlack As String = "DefaultBlack", Emr As String = "Emerald", Vase As String = "Vase", Wall As String = "Wall"

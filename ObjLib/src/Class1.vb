@@ -2279,6 +2279,7 @@ Public Class Class1
                                             SMaterialCollections.Add(mirror1, specturedFile)
                                         Case 4 'glass
                                             Dim Glass1 As New GlassShader(SurfaceType.Glass, specturedFile, spec_col, Amb_col, sharpness1, 0, shininess1, ntrans, Nothing)
+                                            SMaterialCollections.Add(Glass1, specturedFile)
                                         Case 5 'diffuse
                                             Dim diffuse1 As New DiffuseShader(SurfaceType.Shinydiffusemat, specturedFile, Diff_Col, spec_col, Amb_col, sharpness1, 0, shininess1, ntrans, tex1, bump1)
                                             SMaterialCollections.Add(diffuse1, specturedFile)
@@ -2290,6 +2291,7 @@ Public Class Class1
 
                                         Case 9
                                             Dim Glosy As New GlassShader(SurfaceType.Glass, specturedFile, spec_col, Amb_col, sharpness1, 0, shininess1, ntrans, Nothing)
+                                            SMaterialCollections.Add(Glosy, specturedFile)
 
 
                                     End Select
@@ -2312,6 +2314,8 @@ Public Class Class1
                             bump1 = Nothing
                         End If
                     Case Ka
+                        ' Diff_Col, spec_col and Amb_col are what the shaders above take as ambient,
+                        ' diffuse and specular colour, so Ka, Kd and Ks fill them in that order.
                         smat(1) = Replace(smat(1), description1, description2)
                         Dim ı As Integer
                         For ı = 1 To smat.Count - 1
@@ -2320,27 +2324,27 @@ Public Class Class1
                         ' Double.Parse throws FormatException on a malformed number. Nothing in
                         ' this function catches it, so the whole import stops there.
                         Dim Mat_Col1 As Double = Double.Parse(smat(1))
-                        Dim Mat_Col2 As Double = Double.Parse(smat(3))
-                        Dim Mat_Col3 As Double = Double.Parse(smat(2))
-                        Diff_Col = New Color3d(1, 1, 1)
+                        Dim Mat_Col2 As Double = Double.Parse(smat(2))
+                        Dim Mat_Col3 As Double = Double.Parse(smat(3))
+                        Diff_Col = New Color3d(Mat_Col1, Mat_Col2, Mat_Col3)
                     Case Kd
                         Dim ı As Integer
                         For ı = 1 To smat.Count - 1
                             smat(ı) = Replace(smat(ı), description1, description2)
                         Next
                         Dim Mat_Col1 As Double = Double.Parse(smat(1))
-                        Dim Mat_Col2 As Double = Double.Parse(smat(3))
-                        Dim Mat_Col3 As Double = Double.Parse(smat(2))
-                        spec_col = New Color3d(1, 1, 1)
+                        Dim Mat_Col2 As Double = Double.Parse(smat(2))
+                        Dim Mat_Col3 As Double = Double.Parse(smat(3))
+                        spec_col = New Color3d(Mat_Col1, Mat_Col2, Mat_Col3)
                     Case Ks
                         Dim ı As Integer
                         For ı = 1 To smat.Count - 1
                             smat(ı) = Replace(smat(ı), description1, description2)
                         Next
-                        Dim Mat_Col1 As Integer = Double.Parse(smat(1))
-                        Dim Mat_Col2 As Integer = Double.Parse(smat(3))
-                        Dim Mat_Col3 As Integer = Double.Parse(smat(2))
-                        Amb_col = New Color3d(1, 1, 1)
+                        Dim Mat_Col1 As Double = Double.Parse(smat(1))
+                        Dim Mat_Col2 As Double = Double.Parse(smat(2))
+                        Dim Mat_Col3 As Double = Double.Parse(smat(3))
+                        Amb_col = New Color3d(Mat_Col1, Mat_Col2, Mat_Col3)
                     Case d
                         smat(1) = Replace(smat(1), description1, description2)
                         ntrans = Double.Parse(smat(1))
@@ -2354,21 +2358,22 @@ Public Class Class1
                         Texturetype = CInt(smat(1))
                     Case map_kd
                         smat(1) = Trim(smat(1))
-                        ' tex1 is set only when this file is new to STextureCollections. A texture
-                        ' already loaded, for example by an earlier material, leaves tex1 as it
-                        ' was; bump1 below follows the same rule.
+                        ' A file new to STextureCollections is loaded and added; a texture already
+                        ' loaded, for example by an earlier material, is shared.
                         If Not STextureCollections.Contains(smat(1)) Then
                             ' Texture paths are taken relative to the OBJ file's folder.
                             Dim tex11 = New Texture(dir + My.Resources.Strings.Backslash + smat(1), smat(1), False, 1, True)
                             STextureCollections.Add(tex11, smat(1))
-                            tex1 = STextureCollections.Item(smat(1))
                         End If
+                        tex1 = STextureCollections.Item(smat(1))
                     Case map_Bump, bump
                         smat(1) = Trim(smat(1))
+                        ' The list keeps a Texture of the file, and bump1 a BumpMap read from the same
+                        ' file; both are made only when the file is new to the list.
                         If Not STextureCollections.Contains(smat(1)) Then
                             Dim tex11 = New Texture(dir + My.Resources.Strings.Backslash + smat(1), smat(1), True, 1, True)
                             STextureCollections.Add(tex11, smat(1))
-                            bump1 = STextureCollections.Item(smat(1))
+                            bump1 = New BumpMap(dir + My.Resources.Strings.Backslash + smat(1), smat(1), 1)
                         End If
                     Case Else
                 End Select

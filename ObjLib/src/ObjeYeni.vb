@@ -260,7 +260,9 @@ Public Class ObjeYeni
                                                         New Vector(p3(0), p3(1), p3(2)))
                             End If
                             Dim Alpha As Double = surf.GetAlpha
-                            If Not surf.GetMyTexture Is Nothing Then
+                            ' A face without texture coordinates (t1 is the empty vt(0)) is drawn
+                            ' in the material's colours below.
+                            If Not surf.GetMyTexture Is Nothing AndAlso t1 IsNot Nothing Then
                                 ' Fragments with alpha of 0.1 or less are discarded.
                                 Gl.glAlphaFunc(Gl.GL_GREATER, 0.1)
                                 Gl.glEnable(Gl.GL_ALPHA_TEST)

@@ -79,6 +79,31 @@ Namespace Files
             Assert.Equal(2, Ents(doc).OfType(Of Solid3d)().Count())
         End Sub
 
+        ''' <summary>The MTL file beside an OBJ file gives its materials what its lines say: a material's Ka, Kd and Ks
+        ''' colours (not white), an illum 4 material followed by another its glass shader, two materials naming one map_Kd
+        ''' file both that texture (also on a face without texture points), and a map_Bump line a bump map (in the App's
+        ''' shared list of materials).</summary>
+        <Fact> Public Sub ObjFile_MtlMaterials_KeepColoursGlassAndSharedTexture()
+            Dim path As String = TempFile("mtl.obj"), id As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+            Dim red As String = "r" & id, glass As String = "g" & id, other As String = "o" & id, tex As String = "t" & id & ".png"
+            IO.File.WriteAllText(IO.Path.ChangeExtension(path, "mtl"), String.Join(vbLf, "newmtl " & red, "Ka 0.1 0.2 0.3", "Kd 1 0 0", "Ks 0.5 0.5 0.5", "map_Kd " & tex, "map_Bump n" & tex,
+                                                                               "illum 2", "newmtl " & glass, "Kd 0.2 0.4 0.6", "illum 4", "newmtl " & other, "map_Kd " & tex, "illum 2"))
+            IO.File.WriteAllText(path, String.Join(vbLf, "v 0 0 0", "v 10 0 0", "v 0 10 0", "vt 0 0", "vt 1 0", "vt 0 1", "usemtl " & red, "f 1/1 2/2 3/3",
+                                                   "usemtl " & glass, "f 1/1 2/2 3/3", "usemtl " & other, "f 1 2 3"))
+            A.NewDrawing()
+            Dim n As Integer = A.Errors.Count
+            A.Run(Sub() Assert.Single(Answer(AddressOf MainItem("ObjFileFormatToolStripMenuItem").PerformClick, Choose(path))))
+            Dim mat = Function(name As String) CType(Class1.SurfacesMats(name), Surface)
+            Dim rgb = Function(c As Color3d) {c.R, c.G, c.B}
+            Assert.Equal({0.1, 0.2, 0.3, 1, 0, 0, 0.5, 0.5, 0.5}, {mat(red).GetAmbientColor, mat(red).GetDiffuse, mat(red).GetSpecularColor}.SelectMany(rgb))
+            Assert.IsType(Of GlassShader)(mat(glass))
+            Assert.Equal({0.2, 0.4, 0.6}, rgb(mat(glass).GetDiffuse))
+            Assert.Equal(tex, mat(red).GetMyTexture.Name)
+            Assert.Same(mat(red).GetMyTexture, mat(other).GetMyTexture)
+            Assert.Equal("n" & tex, mat(red).GetMyBumpMap.Name)
+            Assert.Equal(n, A.Errors.Count)
+        End Sub
+
         ''' <summary>A new drawing with house.obj imported through the File menu's OBJ entry, the snaps off (the saved settings
         ''' may have them on: they would move the mouse's points to the grid or the solid's corners).</summary>
         Private Function ImportHouse() As AlnoRen.Form1
