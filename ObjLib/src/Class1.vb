@@ -2324,27 +2324,27 @@ Public Class Class1
                         ' Double.Parse throws FormatException on a malformed number. Nothing in
                         ' this function catches it, so the whole import stops there.
                         Dim Mat_Col1 As Double = Double.Parse(smat(1))
-                        Dim Mat_Col2 As Double = Double.Parse(smat(2))
-                        Dim Mat_Col3 As Double = Double.Parse(smat(3))
-                        Diff_Col = New Color3d(Mat_Col1, Mat_Col2, Mat_Col3)
+                        Dim Mat_Col2 As Double = Double.Parse(smat(3))
+                        Dim Mat_Col3 As Double = Double.Parse(smat(2))
+                        Diff_Col = New Color3d(Mat_Col1, Mat_Col3, Mat_Col2)
                     Case Kd
                         Dim ı As Integer
                         For ı = 1 To smat.Count - 1
                             smat(ı) = Replace(smat(ı), description1, description2)
                         Next
                         Dim Mat_Col1 As Double = Double.Parse(smat(1))
-                        Dim Mat_Col2 As Double = Double.Parse(smat(2))
-                        Dim Mat_Col3 As Double = Double.Parse(smat(3))
-                        spec_col = New Color3d(Mat_Col1, Mat_Col2, Mat_Col3)
+                        Dim Mat_Col2 As Double = Double.Parse(smat(3))
+                        Dim Mat_Col3 As Double = Double.Parse(smat(2))
+                        spec_col = New Color3d(Mat_Col1, Mat_Col3, Mat_Col2)
                     Case Ks
                         Dim ı As Integer
                         For ı = 1 To smat.Count - 1
                             smat(ı) = Replace(smat(ı), description1, description2)
                         Next
                         Dim Mat_Col1 As Double = Double.Parse(smat(1))
-                        Dim Mat_Col2 As Double = Double.Parse(smat(2))
-                        Dim Mat_Col3 As Double = Double.Parse(smat(3))
-                        Amb_col = New Color3d(Mat_Col1, Mat_Col2, Mat_Col3)
+                        Dim Mat_Col2 As Double = Double.Parse(smat(3))
+                        Dim Mat_Col3 As Double = Double.Parse(smat(2))
+                        Amb_col = New Color3d(Mat_Col1, Mat_Col3, Mat_Col2)
                     Case d
                         smat(1) = Replace(smat(1), description1, description2)
                         ntrans = Double.Parse(smat(1))
